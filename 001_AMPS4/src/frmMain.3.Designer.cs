@@ -1,0 +1,941 @@
+using AMPS4;
+using AMPS4.Controls;
+using Infragistics.Win;
+using Infragistics.Win.Misc;
+using Infragistics.Win.UltraWinTabControl;
+using Microsoft.VisualBasic;
+using Microsoft.VisualBasic.CompilerServices;
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Diagnostics;
+using System.Drawing;
+using System.IO;
+using System.Runtime.CompilerServices;
+using System.Windows.Forms;
+using TenTec.Windows.iGridLib;
+
+namespace AMPS4;
+
+public partial class frmMain : Form
+{
+	private void PublishBtmTabs(bool bDisplay)
+	{
+		if (!bDisplay)
+		{
+			uTabsBtm.SelectedTab = uTabsBtm.Tabs[0];
+			panelLowerTabs.Visible = false;
+			return;
+		}
+		if (iTabLevel > 0)
+		{
+			sTypeKey = RuntimeHelpers.GetObjectValue(uTabsTop.Tabs[iTabLevel].Tag).ToString();
+		}
+		else
+		{
+			sTypeKey = "";
+		}
+		uTabsBtm.SuspendLayout();
+		int num = 0;
+		if (uTabsBtm.Tabs.Count > num)
+		{
+			if (Operators.CompareString(AppState.sDisplayLanguage, "HEB", TextCompare: false) == 0)
+			{
+				uTabsBtm.Tabs[num].Text = modCommon.fTranslate.lblHakol.Text;
+			}
+			else
+			{
+				uTabsBtm.Tabs[num].Text = "All";
+			}
+		}
+		else if (Operators.CompareString(AppState.sDisplayLanguage, "HEB", TextCompare: false) == 0)
+		{
+			uTabsBtm.Tabs.Add().Text = modCommon.fTranslate.lblHakol.Text;
+		}
+		else
+		{
+			uTabsBtm.Tabs.Add().Text = "All";
+		}
+
+		num++;
+		DebugLog debugLog = new DebugLog();
+		SortedList<string, int> sortedList = library.ForEachSongList(btmTabValue);
+		debugLog.Tick(sortedList.Count.ToString() + " Bottom tabs list built, Stopwatch = ");
+		string text = "";
+		foreach (string key in sortedList.Keys)
+		{
+			if (Operators.CompareString(key.ToLower(), text, TextCompare: false) != 0)
+			{
+				if (uTabsBtm.Tabs.Count > num)
+				{
+					uTabsBtm.Tabs[num].Text = key;
+					uTabsBtm.Tabs[num].Visible = true;
+				}
+				else
+				{
+					uTabsBtm.Tabs.Add().Text = key;
+				}
+
+				num++;
+				text = key.ToLower();
+			}
+		}
+		debugLog.Tick(num.ToString() + " Bottom tabs valued, Stopwatch = ");
+		while (num < uTabsBtm.Tabs.Count)
+		{
+			uTabsBtm.Tabs[num].Visible = false;
+
+			num++;
+		}
+		uTabsBtm.ResumeLayout();
+		UpdateTabWidths(uTabsBtm);
+		uTabsBtm.Height = checked(uTabsTop.Height - uTabsTop.TabPageSize.Height);
+		panelLowerTabs.Height = checked(uTabsBtm.Height + 4);
+		panelLowerTabs.Visible = true;
+		debugLog.Tick("Bottom tabs, Stopwatch = ");
+	}
+
+	private void ResizeLibrary()
+	{
+		_ = bShowSubTabs;
+		try
+		{
+			int num = checked(pnlLibraryData.Height - panelLibraryGrid.Top);
+			if (panelLibraryGrid.Height != num)
+			{
+				panelLibraryGrid.Height = num;
+			}
+		}
+		catch (Exception ex)
+		{
+			ProjectData.SetProjectError(ex);
+			Exception ex2 = ex;
+			AppState.Log(ex2, AppState.LogLevels.Normal);
+			ProjectData.ClearProjectError();
+		}
+	}
+
+	private void panelLibraryGrid_Layout(object sender, LayoutEventArgs e)
+	{
+		if (panelLibraryGrid.Size == _lastSize_panelLibraryGrid)
+		{
+			return;
+		}
+
+		_lastSize_panelLibraryGrid = panelLibraryGrid.Size;
+		if (_bInLayoutGuard)
+		{
+			return;
+		}
+
+		_bInLayoutGuard = true;
+		try
+		{
+			ResizeLibrary();
+		}
+		finally
+		{
+			_bInLayoutGuard = false;
+		}
+	}
+
+	/// <summary>
+	/// Remove any playlist or request-list rows that reference a song being
+	/// removed, so nothing keeps pointing at a stale file. Call before any delete.
+	/// </summary>
+	private void RemoveSongFromPlayList(Song s)
+	{
+		if (s == null)
+		{
+			return;
+		}
+
+		iGrid[] array = new iGrid[3]
+		{
+			iGridPlayList1,
+			iGridPlayList2,
+			iGridRequestList1
+		};
+		foreach (iGrid grid in array)
+		{
+			try
+			{
+				RemoveSongFromGrid(grid, s.ID);
+			}
+			catch (Exception ex)
+			{
+				ProjectData.SetProjectError(ex);
+				Exception ex2 = ex;
+				AppState.Log(ex2, AppState.LogLevels.Normal);
+				ProjectData.ClearProjectError();
+			}
+		}
+	}
+
+	/// <summary>
+	/// Re-point list/deck rows that reference <paramref name="from"/> to the renamed song
+	/// <paramref name="to"/>, matching by existing song ID (PlayListSong.SongObj holds the
+	/// stale pre-rename instance, and iGridViews are denormalized copies, so both the row
+	/// identity and its cached song fields must be updated).
+	/// </summary>
+	internal void RepointListEntries(Song from, Song to)
+	{
+		if (from == null || to == null || from.ID == to.ID)
+		{
+			return;
+		}
+
+		iGrid[] array = new iGrid[3]
+		{
+			iGridPlayList1,
+			iGridPlayList2,
+			iGridRequestList1
+		};
+		foreach (iGrid iGridToUse in array)
+		{
+			try
+			{
+				if (iGridToUse == null || iGridToUse.Rows.Count == 0 || !iGridToUse.Cols.KeyExists("SongObj"))
+				{
+					continue;
+				}
+
+				foreach (iGRow row in iGridToUse.Rows)
+				{
+					if (row.Cells["SongObj"].Value is PlayListSong playListSong && playListSong.SongObj != null && playListSong.SongObj.ID == from.ID)
+					{
+						playListSong.SongObj = to;
+						playListSong.CacheColumn("SongID", to.ID);
+						from.Onlist = checked(from.Onlist - 1);
+						to.Onlist = checked(to.Onlist + 1);
+						if (iGridToUse.Cols.KeyExists("Name"))
+						{
+							row.Cells["Name"].Value = RuntimeHelpers.GetObjectValue(to.GetField(FieldKeyValue.Title));
+						}
+
+						if (iGridToUse.Cols.KeyExists("Name2"))
+						{
+							object field = to.GetField(FieldKeyValue.Artist);
+							row.Cells["Name2"].Value = ((field == null || field is DBNull) ? "" : field.ToString().TrimEnd());
+						}
+
+						if (iGridToUse.Cols.KeyExists("Length"))
+						{
+							row.Cells["Length"].Value = RuntimeHelpers.GetObjectValue(to.GetField(FieldKeyValue.Duration));
+						}
+					}
+				}
+			}
+			catch (Exception ex)
+			{
+				ProjectData.SetProjectError(ex);
+				Exception ex2 = ex;
+				AppState.Log(ex2, AppState.LogLevels.Normal);
+				ProjectData.ClearProjectError();
+			}
+		}
+		ColorizeRow(to);
+	}
+
+	private void RemoveSongFromGrid(iGrid grid, int songId)
+	{
+		if (grid == null || grid.Rows.Count == 0 || !grid.Cols.KeyExists("SongObj"))
+		{
+			return;
+		}
+		bool flag = false;
+		grid.PerformAction(iGActions.DeselectAllRows);
+		foreach (iGRow row in grid.Rows)
+		{
+			if (row.Cells["SongObj"].Value is PlayListSong playListSong && playListSong.SongObj != null && playListSong.SongObj.ID == songId)
+			{
+				row.Selected = true;
+				flag = true;
+			}
+		}
+		if (flag)
+		{
+			IK_GridManagersHelper.DelSelItems(grid);
+			int countOut = 0;
+			IK_GridManagersHelper.ProcessStops(grid, ref countOut);
+			IK_GridManagersHelper.RecalcStartTime(grid);
+		}
+	}
+
+	private int CountVisibleSelectedRows(iGrid mygrid)
+	{
+		int num = 0;
+		foreach (iGRow selectedRow in mygrid.SelectedRows)
+		{
+			if (selectedRow.Visible)
+			{
+				num = checked(num + 1);
+			}
+		}
+
+		return num;
+	}
+
+	private bool ConfirmDeleteRows(int count, string firstTitle, bool PurgeFile, IWin32Window owner)
+	{
+		bool result = true;
+		bool flag = PurgeFile;
+		if (flag)
+		{
+			result = Conversions.ToBoolean(modReg.ReadSetting("Options", "DeletePrompt", "1"));
+		}
+		else if (!flag)
+		{
+			result = Conversions.ToBoolean(modReg.ReadSetting("Options", "RemovePrompt", "1"));
+		}
+
+		if (result)
+		{
+			frmConfirm1 frmConfirm = new frmConfirm1();
+			string text = firstTitle;
+			Func<string, string, string> func = (string key, string sEnglish) => modTranslation.GetText("frmMain", key) ?? sEnglish;
+			if (Operators.CompareString(AppState.sDisplayLanguage, "HEB", TextCompare: false) == 0)
+			{
+				frmConfirm.RightToLeft = RightToLeft.Yes;
+			}
+			flag = PurgeFile;
+			if (flag)
+			{
+				if (count > 1)
+				{
+					frmConfirm.Text = func("msgDeleteTracksTitle", "Remove and Delete Tracks");
+					frmConfirm.lblInfo.Text = string.Format(func("msgDeleteTracks", "Delete {0} tracks from the hard drive?"), count);
+				}
+				else
+				{
+					frmConfirm.Text = func("msgDeleteTrackTitle", "Remove and Delete Track");
+					frmConfirm.lblInfo.Text = func("msgDeleteTrack", "Delete track from the hard drive?") + "\r\n" + text;
+				}
+			}
+			else if (!flag)
+			{
+				if (count > 1)
+				{
+					frmConfirm.Text = func("msgRemoveTracksTitle", "Remove Tracks");
+					frmConfirm.lblInfo.Text = string.Format(func("msgRemoveTracks", "Remove {0} tracks from the library?"), count);
+				}
+				else
+				{
+					frmConfirm.Text = func("msgRemoveTrackTitle", "Remove Track");
+					frmConfirm.lblInfo.Text = func("msgRemoveTrack", "Remove track from the media library?") + "\r\n" + text;
+				}
+			}
+
+			frmConfirm.ShowDialog(owner);
+			if (frmConfirm.DialogResult != DialogResult.OK)
+			{
+				frmConfirm.Dispose();
+				return false;
+			}
+
+			if (frmConfirm.chkHideDialog.Checked)
+			{
+				flag = PurgeFile;
+				if (flag)
+				{
+					modReg.WriteSetting("Options", "DeletePrompt", "0");
+				}
+				else if (!flag)
+				{
+					modReg.WriteSetting("Options", "RemovePrompt", "0");
+				}
+			}
+			frmConfirm.Dispose();
+		}
+		return true;
+	}
+
+	private void DoDeleteRows(bool PurgeFile)
+	{
+		int num = CountVisibleSelectedRows(iGridLibrary);
+		if (num > 0)
+		{
+			int num2 = iGridLibrary.SelectedRows[0].Index;
+			foreach (iGRow selectedRow in iGridLibrary.SelectedRows)
+			{
+				if (selectedRow.Visible)
+				{
+					num2 = selectedRow.Index;
+					break;
+				}
+			}
+
+			if (!ConfirmDeleteRows(num, iGridLibrary.Cells[num2, "#" + 1.ToString()].Text, PurgeFile, this))
+			{
+				return;
+			}
+
+			List<string> list = new List<string>();
+			for (int num3 = checked(iGridLibrary.SelectedRows.Count - 1); num3 >= 0; num3 = checked(num3 - 1))
+			{
+				iGRow iGRow = iGridLibrary.SelectedRows[num3];
+				if (iGRow.Visible)
+				{
+					Song song = (Song)iGRow.Cells["SongObj"].Value;
+					string text = Conversions.ToString(song.GetField("#" + 5.ToString()));
+					if (LibraryHooks.IsFileLoadedInPlayer != null && LibraryHooks.IsFileLoadedInPlayer(text))
+					{
+						list.Add(Path.GetFileName(text));
+						continue;
+					}
+					RemoveSongFromPlayList(song);
+					song.Delete();
+					iGridLibrary.Rows.RemoveAt(iGRow.Index);
+					iVisibleRows = checked(iVisibleRows - 1);
+					if (PurgeFile)
+					{
+						if (library.FindSongByKeyCaseIgnore("#" + 5.ToString(), text) == null)
+						{
+							if (File.Exists(text))
+							{
+								try
+								{
+									Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(text, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin);
+								}
+								catch (Exception ex)
+								{
+									ProjectData.SetProjectError(ex);
+									Exception ex2 = ex;
+									AppState.Log(ex2, AppState.LogLevels.Normal);
+									frmFancyMsgBox.ShowMsg(ex2.Message, MsgBoxStyle.OkOnly, "File Error");
+									ProjectData.ClearProjectError();
+								}
+							}
+							else
+							{
+								frmFancyMsgBox.ShowMsg(text + "\r\nFile not found", MsgBoxStyle.OkOnly, "Could not delete file");
+							}
+						}
+						else
+						{
+							frmFancyMsgBox.ShowMsg(text + "\r\nFile used by another track", MsgBoxStyle.OkOnly, "Could not delete file");
+						}
+					}
+				}
+			}
+			FocusOnNearestRow(num2);
+			if (iGridLibrary.CurRow != null)
+			{
+				iGridLibrary.CurRow.Selected = true;
+				iGridLibrary.CurRow.EnsureVisible();
+			}
+			if (list.Count > 0)
+			{
+				frmFancyMsgBox.ShowMsg("Not removed while loaded on a deck:\r\n" + string.Join("\r\n", list), MsgBoxStyle.Exclamation, "AMPS");
+			}
+		}
+		RefreshStatus();
+		PrepareSearchCollection();
+		sQueryLast = "***";
+		DoFilterRequest(bForceRefresh: false);
+	}
+
+	/// <summary>
+	/// Why a song may not be removed/deleted: a bulk task is running, or its file
+	/// is loaded on a player deck.
+	/// Returns "" when the song is eligible.
+	/// </summary>
+	internal string RemoveRefusal(Song s)
+	{
+		if (modTasks.BulkTaskBusy)
+		{
+			return "Not removed: a bulk task is running.";
+		}
+		string text = s.GetField("#" + 5.ToString())?.ToString() ?? "";
+		if (text != "" && LibraryHooks.IsFileLoadedInPlayer != null && LibraryHooks.IsFileLoadedInPlayer(text))
+		{
+			return "Not removed while loaded on a deck: " + Path.GetFileName(text);
+		}
+		return "";
+	}
+
+	/// <summary>
+	/// Remove one track from the library (no file delete): confirm, guard,
+	/// drop it from playlists, remove its grid row and refresh the UI.
+	/// </summary>
+	internal bool RemoveTrackFromLibrary(Song s, IWin32Window owner)
+	{
+		if (s == null || library.Loading)
+		{
+			return false;
+		}
+		iGRow iGRow = library.FindGridRowByID(s.ID);
+		if (iGRow == null)
+		{
+			return false;
+		}
+		string text = RemoveRefusal(s);
+		if (text != "")
+		{
+			frmFancyMsgBox.ShowMsg(text, MsgBoxStyle.Exclamation, "AMPS");
+			return false;
+		}
+		if (!ConfirmDeleteRows(1, iGRow.Cells["#" + 1.ToString()].Text, false, owner))
+		{
+			return false;
+		}
+		text = RemoveRefusal(s);
+		if (text != "")
+		{
+			frmFancyMsgBox.ShowMsg(text, MsgBoxStyle.Exclamation, "AMPS");
+			return false;
+		}
+		iGRow = library.FindGridRowByID(s.ID);
+		if (iGRow == null)
+		{
+			return false;
+		}
+		RemoveSongFromPlayList(s);
+		s.Delete();
+		if (iGRow.Visible)
+		{
+			iVisibleRows = checked(iVisibleRows - 1);
+		}
+		iGridLibrary.Rows.RemoveAt(iGRow.Index);
+		RefreshStatus();
+		PrepareSearchCollection();
+		sQueryLast = "***";
+		DoFilterRequest(bForceRefresh: false);
+		return true;
+	}
+
+	/// <summary>
+	/// One removal for Remove/PurgeFile tasks (bulk or single): delete the
+	/// song from the library, drop it from playlists and grid, optionally
+	/// delete its file. No confirmation or per-track UI refresh — the caller
+	/// confirms per batch and refreshes once at the end. Returns an error
+	/// message, or "" on success.
+	/// </summary>
+	internal string RemoveTrackEntry(Song s, bool deleteFile)
+	{
+		if (s == null || library.Loading)
+		{
+			return "";
+		}
+		string text = RemoveRefusal(s);
+		if (text != "")
+		{
+			return text;
+		}
+		string text2 = s.GetField("#" + 5.ToString())?.ToString() ?? "";
+		iGRow iGRow = library.FindGridRowByID(s.ID);
+		RemoveSongFromPlayList(s);
+		s.Delete();
+		if (iGRow != null)
+		{
+			if (iGRow.Visible)
+			{
+				iVisibleRows = checked(iVisibleRows - 1);
+			}
+			iGridLibrary.Rows.RemoveAt(iGRow.Index);
+		}
+		if (!deleteFile || string.IsNullOrEmpty(text2))
+		{
+			return "";
+		}
+		if (library.FindSongByKeyCaseIgnore("#" + 5.ToString(), text2) != null)
+		{
+			return text2 + ": used by another track, not deleted";
+		}
+		if (!File.Exists(text2))
+		{
+			return text2 + ": file not found";
+		}
+		try
+		{
+			Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(text2, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin);
+		}
+		catch (Exception ex)
+		{
+			ProjectData.SetProjectError(ex);
+			Exception ex2 = ex;
+			AppState.Log(ex2, AppState.LogLevels.Normal);
+			string result = text2 + ": " + ex2.Message;
+			ProjectData.ClearProjectError();
+			return result;
+		}
+		return "";
+	}
+
+	/// <summary>
+	/// Refresh the status bar and search collection after a batch of
+	/// removals (RemoveTrackEntry calls don't refresh per track).
+	/// </summary>
+	internal void AfterTracksRemoved()
+	{
+		RefreshStatus();
+		PrepareSearchCollection();
+		sQueryLast = "***";
+		DoFilterRequest(bForceRefresh: false);
+	}
+
+	private void FocusOnNearestRow(int row)
+	{
+		int num = row;
+		while (num < iGridLibrary.Rows.Count)
+		{
+			if (iGridLibrary.Rows[num].Visible)
+			{
+				iGridLibrary.CurRow = iGridLibrary.Rows[num];
+				return;
+			}
+
+			num = checked(num + 1);
+		}
+		num = Math.Min(row, checked(iGridLibrary.Rows.Count - 1));
+		while (num >= 0)
+		{
+			if (iGridLibrary.Rows[num].Visible)
+			{
+				iGridLibrary.CurRow = iGridLibrary.Rows[num];
+				return;
+			}
+
+			num = checked(num - 1);
+		}
+		iGridLibrary.CurRow = null;
+	}
+
+	private void mnuEditDelete_Click(object sender, EventArgs e)
+	{
+		if (library.Loading || modTasks.BulkTaskBusy)
+		{
+			return;
+		}
+		if (!modCommon.bUtilityMode)
+		{
+			return;
+		}
+
+		DoDeleteRows(PurgeFile: false);
+	}
+
+	/// <summary>
+	/// Switches the app into Player mode.
+	/// </summary>
+	private void DoSetModePlayer()
+	{
+		Stopwatch stopwatch = Stopwatch.StartNew();
+		long num = 0L;
+		Application.UseWaitCursor = true;
+		Cursor.Current = Cursors.WaitCursor;
+		Update();
+		myDisplayMode = 1;
+		PanelsLoad();
+		AppState.Log("TRANSITION TM->Player PanelsLoad=" + checked(stopwatch.ElapsedMilliseconds - num).ToString() + "ms", AppState.LogLevels.Timing);
+		num = stopwatch.ElapsedMilliseconds;
+		DoSetDisplayMode(myDisplayMode);
+		AppState.Log("TRANSITION TM->Player DoSetDisplayMode=" + checked(stopwatch.ElapsedMilliseconds - num).ToString() + "ms", AppState.LogLevels.Timing);
+		Application.UseWaitCursor = false;
+		Cursor.Current = Cursors.Default;
+		stopwatch.Stop();
+		AppState.Log("TRANSITION TrackManager->Player duration=" + stopwatch.ElapsedMilliseconds.ToString() + "ms", AppState.LogLevels.Timing);
+	}
+
+	private void DoSetModeUtility()
+	{
+		Stopwatch stopwatch = Stopwatch.StartNew();
+		Application.UseWaitCursor = true;
+		Cursor.Current = Cursors.WaitCursor;
+		Update();
+		memoryStreamPro = new MemoryStream();
+		DockManager.SaveAsBinary(memoryStreamPro);
+		myDisplayMode = 0;
+		DoSetDisplayMode(myDisplayMode);
+		BeginInvoke((System.Action)delegate
+		{
+			DoRowDisplay();
+		});
+		Application.UseWaitCursor = false;
+		Cursor.Current = Cursors.Default;
+		stopwatch.Stop();
+		AppState.Log("TRANSITION Player->TrackManager duration=" + stopwatch.ElapsedMilliseconds.ToString() + "ms", AppState.LogLevels.Timing);
+	}
+
+	private void mnuPlayer_Click(object sender, EventArgs e)
+	{
+		DoSetModePlayer();
+	}
+
+	private void mnuUtility_Click(object sender, EventArgs e)
+	{
+		DoSetModeUtility();
+	}
+
+	private void DoPrepareFonts()
+	{
+		ProcessFont1();
+		ProcessFont2();
+		ProcessFont3();
+		ProcessFont4();
+		ProcessFont5();
+		ProcessFont6();
+		ApplyFxFonst();
+		if (AMPS4.Properties.Settings.Default.bCustomRowColor)
+		{
+			b2ColorRows = true;
+			TenTec.Windows.iGridLib.iGrid obj = iGridLibrary;
+			obj.BackColorOddRows = AMPS4.Properties.Settings.Default.RowColor1;
+			obj.BackColorEvenRows = AMPS4.Properties.Settings.Default.RowColor2;
+			return;
+		}
+
+		string text = @"C:\AMPS\custom\4800\skins\";
+		string text2 = modReg.ReadSetting("Options", "Skin", "");
+		if (text2.Length > 0)
+		{
+			text = @"C:\AMPS\custom\4800\skins\" + text2;
+		}
+		Color colorFromFile = modTasks.DoGetColorFromFile(text + "\\libraryeven_back.png");
+		Color colorFromFile2 = modTasks.DoGetColorFromFile(text + "\\libraryodd_back.png");
+		b2ColorRows = true;
+		TenTec.Windows.iGridLib.iGrid obj2 = iGridLibrary;
+		obj2.BackColorOddRows = colorFromFile2;
+		obj2.BackColorEvenRows = colorFromFile;
+	}
+
+	private void ProcessFont1()
+	{
+		string setting = modReg.ReadSetting("Fonts", "Font1Name", modTasks.GetDefaultConfigFont());
+		int fromStringDefault = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font1Size", "9"));
+		bool boolean2 = Conversions.ToBoolean(modReg.ReadSetting("Fonts", "Font1Bold", "False"));
+		FontStyle style = FontStyle.Regular;
+		if (boolean2)
+		{
+			style = FontStyle.Bold;
+		}
+		Font fonte;
+		try
+		{
+			fonte = new Font(setting, (float)fromStringDefault, style);
+		}
+		catch (Exception ex)
+		{
+			ProjectData.SetProjectError(ex);
+			ProjectData.ClearProjectError();
+			fonte = new Font(modTasks.GetDefaultConfigFont(), 9f, FontStyle.Regular);
+		}
+		iGridLibrary.Font = fonte;
+		modTasks.FixGridFont(iGridLibrary);
+		iGridPlayList1.Font = fonte;
+		modTasks.FixGridFont(iGridPlayList1);
+		iGridHistoryList1.Font = fonte;
+		modTasks.FixGridFont(iGridHistoryList1);
+		iGridPlayList2.Font = fonte;
+		modTasks.FixGridFont(iGridPlayList2);
+		iGridHistoryList2.Font = fonte;
+		modTasks.FixGridFont(iGridHistoryList2);
+		iGridHistoryAll.Font = fonte;
+		modTasks.FixGridFont(iGridHistoryAll);
+	}
+
+	private void ProcessFont2()
+	{
+		string setting = modReg.ReadSetting("Fonts", "Font2Name", modTasks.GetDefaultConfigFont());
+		int fromStringDefault = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font2Size", "9"));
+		FontStyle style = FontStyle.Regular;
+		Font fonte;
+		try
+		{
+			fonte = new Font(setting, (float)fromStringDefault, style);
+		}
+		catch (Exception ex)
+		{
+			ProjectData.SetProjectError(ex);
+			ProjectData.ClearProjectError();
+			fonte = new Font(modTasks.GetDefaultConfigFont(), 9f, FontStyle.Regular);
+		}
+		uTabsTop.Font = fonte;
+		uTabsBtm.Font = fonte;
+		UpdateTabWidths(uTabsTop);
+		UpdateTabWidths(uTabsBtm);
+		panelTabsTop.Height = checked(uTabsTop.Height - uTabsTop.TabPageSize.Height - 3);
+		uTabsBtm.Height = checked(uTabsTop.Height - uTabsTop.TabPageSize.Height);
+	}
+
+	private void ProcessFont3()
+	{
+		string setting = modReg.ReadSetting("Fonts", "Font3Name", modTasks.GetDefaultConfigFont());
+		int fromStringDefault = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font3Size", "8"));
+		bool boolean2 = Conversions.ToBoolean(modReg.ReadSetting("Fonts", "Font3Bold", "False"));
+		FontStyle style = FontStyle.Regular;
+		if (boolean2)
+		{
+			style = FontStyle.Bold;
+		}
+		Font fonte;
+		try
+		{
+			fonte = new Font(setting, (float)fromStringDefault, style);
+		}
+		catch (Exception ex)
+		{
+			ProjectData.SetProjectError(ex);
+			ProjectData.ClearProjectError();
+			fonte = new Font(modTasks.GetDefaultConfigFont(), 8f, FontStyle.Regular);
+		}
+		SetCategoryFonts(fonte);
+		SetCategoryStyles(modSkins.StyleButtons(checked((int)Math.Round(Conversion.Val(modReg.ReadSetting("Display", "CatStyle", "1"))))));
+		if (iGridLibrary != null && iGridLibrary.Width >= 20)
+		{
+			MatrixResize();
+		}
+	}
+
+	private void ProcessFont4()
+	{
+		string setting = modReg.ReadSetting("Fonts", "Font4Name", modTasks.GetDefaultConfigFont());
+		int fromStringDefault = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font4Size", "9"));
+		bool boolean2 = Conversions.ToBoolean(modReg.ReadSetting("Fonts", "Font4Bold", "False"));
+		FontStyle style = FontStyle.Regular;
+		if (boolean2)
+		{
+			style = FontStyle.Bold;
+		}
+		Font fonte;
+		try
+		{
+			fonte = new Font(setting, (float)fromStringDefault, style);
+		}
+		catch (Exception ex)
+		{
+			ProjectData.SetProjectError(ex);
+			ProjectData.ClearProjectError();
+			fonte = new Font(modTasks.GetDefaultConfigFont(), 9f, FontStyle.Regular);
+		}
+		IGridFields.Font = fonte;
+		iGridRequestList1.Font = fonte;
+		modTasks.FixGridFont(iGridRequestList1);
+	}
+
+	private void ProcessFont5()
+	{
+		string setting = modReg.ReadSetting("Fonts", "Font5Name", modTasks.GetDefaultConfigFont());
+		int fromStringDefault = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font5Size", "9"));
+		FontStyle style = FontStyle.Regular;
+		Font fonte;
+		try
+		{
+			fonte = new Font(setting, (float)fromStringDefault, style);
+		}
+		catch (Exception ex)
+		{
+			ProjectData.SetProjectError(ex);
+			ProjectData.ClearProjectError();
+			fonte = new Font(modTasks.GetDefaultConfigFont(), 9f, FontStyle.Regular);
+		}
+		ugBox1.Font = fonte;
+		ugBox2.Font = fonte;
+		ugBox3.Font = fonte;
+	}
+
+	private void ProcessFont6()
+	{
+		string setting = modReg.ReadSetting("Fonts", "Font6Name", modTasks.GetDefaultConfigFont());
+		int fromStringDefault = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font6Size", "18"));
+		bool boolean2 = Conversions.ToBoolean(modReg.ReadSetting("Fonts", "Font6Bold", "True"));
+		FontStyle style = FontStyle.Regular;
+		if (boolean2)
+		{
+			style = FontStyle.Bold;
+		}
+		Font fonte;
+		try
+		{
+			fonte = new Font(setting, (float)fromStringDefault, style);
+		}
+		catch (Exception ex)
+		{
+			ProjectData.SetProjectError(ex);
+			ProjectData.ClearProjectError();
+			fonte = new Font(modTasks.GetDefaultConfigFont(), 18f, FontStyle.Bold);
+		}
+		lblTime.Font = fonte;
+	}
+
+	private void iGridLive_RequestEdit(object sender, iGRequestEditEventArgs e)
+	{
+		e.DoDefault = false;
+	}
+
+	private void iGridLibrary_RequestEdit(object sender, iGRequestEditEventArgs e)
+	{
+		if (!modCommon.bUtilityMode)
+		{
+			if (e.ColIndex == iGridLibrary.Cols["#9"].Index)
+			{
+				if (modCommon.bShowLock)
+				{
+					e.DoDefault = false;
+					return;
+				}
+
+				e.DoDefault = true;
+			}
+			else
+			{
+				e.DoDefault = false;
+			}
+			return;
+		}
+		if (e.KeyChar == 0)
+		{
+			e.DoDefault = true;
+		}
+		else
+		{
+			e.DoDefault = false;
+			return;
+		}
+		Field byKeyValue = Field.GetByKeyValue(iGridLibrary.Cols[e.ColIndex].Key);
+		if (byKeyValue != null && Conversions.ToBoolean(byKeyValue.GetColumn("AutoComplete")) & (byKeyValue.Key != FieldKeyValue.IsAmpsUrl))
+		{
+			iGridLibrary.BeginUpdate();
+			iGridLibrary.SuspendLayout();
+			iGridLibrary.Cols[e.ColIndex].CellStyle.DropDownControl = byKeyValue.AutoCompleteList;
+			iGridLibrary.Cols[e.ColIndex].CellStyle.TypeFlags = iGCellTypeFlags.SimpleDropDown;
+			iGridLibrary.ResumeLayout();
+			iGridLibrary.EndUpdate();
+		}
+	}
+
+	private void btnBack_Click(object sender, EventArgs e)
+	{
+		DoBackBtn(1);
+	}
+
+	private void btnBack2_Click(object sender, EventArgs e)
+	{
+		DoBackBtn(2);
+	}
+
+	public void DoBackBtn(int index)
+	{
+		FocusGrid();
+		if (Publics.SongPlaying[index].State == SongPlayState.Playing || Publics.SongPlaying[index].State == SongPlayState.Paused)
+		{
+			DoRePlay(index);
+		}
+		else
+		{
+			DoNext(index, Publics.SongPlaying[index].State == SongPlayState.Playing, AdvanceEnum.Back, bSkipCountdownTimer: true);
+		}
+	}
+
+	private void btnPlay_Click(object sender, EventArgs e)
+	{
+		FocusGrid();
+		DoPlaySong(1);
+	}
+
+	private void btnPlay2_Click(object sender, EventArgs e)
+	{
+		FocusGrid();
+		DoPlaySong(2);
+	}
+}

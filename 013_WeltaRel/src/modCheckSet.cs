@@ -1,0 +1,110 @@
+using System;
+using System.IO;
+using System.Windows.Forms;
+using Microsoft.VisualBasic;
+
+namespace WeltaRel;
+
+internal static class modCheckSet
+{
+    /// <summary>
+    /// Creates the root folder and each MediaManager subfolder in turn; the root must exist first
+    /// because MkDir does not create parents.
+    /// </summary>
+    public static void DoCheckSetPaths()
+    {
+        string text = "";
+        // The registry root path is expected to end with a backslash, since the subfolders are
+        // appended directly.
+        string root = modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\AMPS4\\General", "RootPath", "C:\\AMPS\\");
+        text = root;
+        if (!Directory.Exists(text))
+        {
+            FileSystem.MkDir(text);
+        }
+
+        text = root + "MediaManager\\";
+        if (!Directory.Exists(text))
+        {
+            FileSystem.MkDir(text);
+        }
+
+        text = root + "MediaManager\\data2010\\";
+        if (!Directory.Exists(text))
+        {
+            FileSystem.MkDir(text);
+        }
+
+        text = root + "MediaManager\\filters\\";
+        if (!Directory.Exists(text))
+        {
+            FileSystem.MkDir(text);
+        }
+
+        text = root + "MediaManager\\xml\\";
+        if (!Directory.Exists(text))
+        {
+            FileSystem.MkDir(text);
+        }
+    }
+
+    /// <summary>
+    /// Opens the Access database or creates a blank one with tables, then records Access as the
+    /// data engine in the registry.
+    /// </summary>
+    public static void DoCreateAccess()
+    {
+        string text = "";
+        bool flag = false;
+        bool flag2 = false;
+        text = modCommon.LibraryDataFolder() + "\\" + modCommon.sMyDatabase + ".mdb";
+        if (File.Exists(text))
+        {
+            flag = true;
+        }
+        else
+        {
+            // ADOX creates only an empty file, so tables are made right after, and only for a new
+            // file.
+            dynamic obj = Interaction.CreateObject("ADOX.Catalog");
+            obj.Create("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + text);
+            obj = null;
+            flag = false;
+        }
+
+        if (!flag)
+        {
+            modDataAccess.DoMakeAccessTables(text);
+        }
+
+        // Checks again after creation; if the file is still absent the program exits.
+        if (File.Exists(text))
+        {
+            flag2 = true;
+        }
+        else
+        {
+            flag2 = false;
+        }
+
+        if (!flag2)
+        {
+            Interaction.MsgBox("Error opening database.", MsgBoxStyle.OkOnly, "Data Error");
+            Environment.Exit(0);
+        }
+
+        if (flag)
+        {
+            Interaction.MsgBox("Connected to existing database.", MsgBoxStyle.OkOnly, "Access Database");
+        }
+        else
+        {
+            Interaction.MsgBox(text + "\r\n\r\nBlank database prepared.", MsgBoxStyle.OkOnly, "New Media Database");
+        }
+
+        // Registry values are written only after the file is confirmed to exist.
+        modCommon.sDataEngine = "MSACCESS";
+        modReg.fnSaveRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\WeltaRel\\General", "DataEngine", "MSACCESS");
+        modReg.fnSaveRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\WeltaRel\\General", "AccessPath", text);
+    }
+}

@@ -1,0 +1,895 @@
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Drawing.Drawing2D;
+using System.IO;
+using System.Text;
+using System.Windows.Forms;
+using System.Xml;
+using Infragistics.Win;
+using Infragistics.Win.Misc;
+using Microsoft.VisualBasic;
+using Microsoft.VisualBasic.CompilerServices;
+using TenTec.Windows.iGridLib;
+
+namespace BELVEDOR
+{
+	public partial class frmMain : Form
+	{
+		private bool DoSaveFile(string filename, bool bRecoveryCopy = false)
+		{
+			Cursor = Cursors.WaitCursor;
+			// Writes go to "<filename>.tmp" and only then replace the target through
+			// CommitTempFile, so a failed save leaves the existing library file untouched.
+			string path = filename + ".tmp";
+			// Set once the temp file is fully written; after that point the temp file is not
+			// deleted on failure, because it may be the only complete copy.
+			bool flag = false;
+			try
+			{
+				XmlDocument xmlDocument = new XmlDocument();
+				XmlElement xmlElement = xmlDocument.CreateElement("AMPS_FX_Library");
+				xmlDocument.AppendChild(xmlElement);
+				// Grid rows are addressed as bank*100 + section*10 + track, so bank 3, section 4,
+				// track 7 is row 347; the three loops below depend on this layout of 1000 rows.
+				for (int i = 0; i <= 9; i++)
+				{
+					XmlElement xmlElement2 = xmlDocument.CreateElement("Bank");
+					bool flag2 = false;
+					xmlElement2.SetAttribute("Index", i.ToString());
+					// Bank names are stored only on the first row of each bank, row i*100.
+					xmlElement2.SetAttribute("Name", XmlSafe(iGridFX.Cells[checked(i * 100), "Bank"].Value));
+					// A bank whose name differs from its default index text is written even if it
+					// holds no tracks, so a renamed empty bank survives a save and load.
+					if (Conversions.ToBoolean(Operators.ConditionalCompareObjectNotEqual(iGridFX.Cells[checked(i * 100), "Bank"].Value, i.ToString(), false)))
+					{
+						flag2 = true;
+					}
+					for (int j = 0; j <= 9; j++)
+					{
+						XmlElement xmlElement3 = xmlDocument.CreateElement("Section");
+						bool flag3 = false;
+						xmlElement3.SetAttribute("Index", j.ToString());
+						// Section names sit on the first row of each section, row i*100 + j*10,
+						// for example 350 for bank 3, section 5.
+						xmlElement3.SetAttribute("Name", XmlSafe(iGridFX.Cells[checked(i * 100 + j * 10), "Section"].Value));
+						if (Conversions.ToBoolean(Operators.ConditionalCompareObjectNotEqual(iGridFX.Cells[checked(i * 100 + j * 10), "Section"].Value, j.ToString(), false)))
+						{
+							flag3 = true;
+						}
+						for (int k = 0; k <= 9; k++)
+						{
+							iGRow iGRow = iGridFX.Rows[checked(i * 100 + j * 10 + k)];
+							// Only rows whose Ready cell equals 1 are saved; empty slots produce
+							// no Track element.
+							if (!Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(iGRow.Cells["Ready"].Value, 1, false)))
+							{
+								continue;
+							}
+							XmlElement xmlElement4 = xmlDocument.CreateElement("Track");
+							xmlElement4.SetAttribute("Number", k.ToString());
+							xmlElement4.SetAttribute("Name", XmlSafe(iGRow.Cells["Name"].Value));
+							xmlElement4.SetAttribute("Graphic", XmlSafe(iGRow.Cells["Graphic"].Value));
+							xmlElement4.SetAttribute("Fullpath", XmlSafe(iGRow.Cells["Fullpath"].Value));
+							xmlElement4.SetAttribute("Loop", XmlSafe(iGRow.Cells["Loop"].Value));
+							xmlElement4.SetAttribute("Length", XmlSafe(iGRow.Cells["Length"].Value));
+							xmlElement4.SetAttribute("Volume", XmlSafe(iGRow.Cells["Volume"].Value));
+							xmlElement4.SetAttribute("Speed", XmlSafe(iGRow.Cells["Speed"].Value));
+							xmlElement4.SetAttribute("Pitch", XmlSafe(iGRow.Cells["Pitch"].Value));
+							// The comment is stored as element text rather than as an attribute,
+							// and DoLoadLibrary reads it back from InnerText.
+							XmlNode newChild = xmlDocument.CreateTextNode(XmlSafe(iGRow.Cells["Comment"].Value));
+							xmlElement4.AppendChild(newChild);
+							flag3 = true;
+							xmlElement3.AppendChild(xmlElement4);
+						}
+						// A section is written only if it has a track or a custom name, and it
+						// also forces its bank to be written; empty default banks and sections are
+						// left out of the file.
+						if (flag3)
+						{
+							flag2 = true;
+							xmlElement2.AppendChild(xmlElement3);
+						}
+					}
+					if (flag2)
+					{
+						xmlElement.AppendChild(xmlElement2);
+					}
+				}
+				xmlDocument.Save(path);
+				flag = true;
+				modCommon.CommitTempFile(path, filename);
+				// A recovery copy must not change the current file name or clear the dirty flag,
+				// or the real library would look saved when it is not.
+				if (!bRecoveryCopy)
+				{
+					bDirtyLibrary = false;
+					sMyFileName = filename;
+					sMyShortName = modCommon.ParseName(sMyFileName);
+					DoRefreshCaption();
+				}
+				return true;
+			}
+			catch (Exception value)
+			{
+				// A temp file from a failed or partial XmlDocument.Save is removed here; errors
+				// from the delete are ignored so the original exception is the one that gets
+				// logged.
+				if (!flag)
+				{
+					try
+					{
+						File.Delete(path);
+					}
+					catch
+					{
+					}
+				}
+				Logger.Log("Library save failed: " + filename + ": " + value.ToString(), Logger.LogLevels.Severe);
+				// No message box during a recovery save, because that runs while the form is
+				// closing for shutdown.
+				if (!bRecoveryCopy)
+				{
+					Interaction.MsgBox("The library could not be saved.\r\n" + value.Message, MsgBoxStyle.OkOnly, "Error");
+				}
+				return false;
+			}
+			finally
+			{
+				Cursor = Cursors.Default;
+			}
+		}
+
+		/// <summary>
+		/// Converts any cell value to text, with null becoming "", and drops characters that XML
+		/// cannot hold so that XmlDocument.Save does not throw on them. Valid surrogate pairs are
+		/// kept together.
+		/// </summary>
+		private string XmlSafe(object value)
+		{
+			string text = Conversions.ToString(Operators.ConcatenateObject(value, ""));
+			StringBuilder stringBuilder = new StringBuilder(text.Length);
+			int num = 0;
+			while (num < text.Length)
+			{
+				// IsXmlSurrogatePair takes the low surrogate first, which is why the arguments are
+				// in the order num + 1, then num.
+				if (num + 1 < text.Length && XmlConvert.IsXmlSurrogatePair(text[num + 1], text[num]))
+				{
+					stringBuilder.Append(text[num]).Append(text[checked(num + 1)]);
+					num = checked(num + 2);
+					continue;
+				}
+				// Lone surrogates and control characters that XML does not allow are dropped
+				// without any replacement.
+				if (XmlConvert.IsXmlChar(text[num]))
+				{
+					stringBuilder.Append(text[num]);
+				}
+				num = checked(num + 1);
+			}
+			return stringBuilder.ToString();
+		}
+
+		private void frmMain_FormClosing(object sender, FormClosingEventArgs e)
+		{
+			// When closing is not started by the user, no prompt can be shown, so unsaved changes
+			// are written to a recovery copy before shutting down.
+			if (e.CloseReason == CloseReason.WindowsShutDown || e.CloseReason == CloseReason.TaskManagerClosing || e.CloseReason == CloseReason.ApplicationExitCall)
+			{
+				SaveRecoveryCopy();
+			}
+			if (e.CloseReason == CloseReason.WindowsShutDown)
+			{
+				DoShutDown();
+			}
+			if (e.CloseReason == CloseReason.ApplicationExitCall)
+			{
+				DoShutDown();
+			}
+			if (e.CloseReason == CloseReason.TaskManagerClosing)
+			{
+				DoShutDown();
+			}
+			if (e.CloseReason == CloseReason.UserClosing)
+			{
+				DoShutDownRequest();
+			}
+			// The close is always cancelled here; DoShutDown and DoShutDownRequest decide whether
+			// and how the program actually exits. A close reason that none of the branches above
+			// handle is just ignored.
+			e.Cancel = true;
+		}
+
+		private void SaveRecoveryCopy()
+		{
+			// Nothing to recover when the library has no unsaved changes.
+			if (!bDirtyLibrary)
+			{
+				return;
+			}
+			string path;
+			if (!string.IsNullOrEmpty(sMyFileName))
+			{
+				// The recovery file sits next to the library, so "sfx.xml" gets
+				// "sfx.recovered.xml" and the library itself is not overwritten.
+				path = Path.Combine(Path.GetDirectoryName(sMyFileName), Path.GetFileNameWithoutExtension(sMyFileName) + ".recovered.xml");
+			}
+			else
+			{
+				path = modCommon.sBasePath + "xml\\untitled.recovered.xml";
+			}
+			if (DoSaveFile(path, true))
+			{
+				Logger.Log("Unsaved library changes kept in " + path, Logger.LogLevels.Severe);
+			}
+		}
+
+		private void DoShutDownRequest()
+		{
+			// Cancelling the save prompt aborts the exit.
+			if (!ConfirmDiscard())
+			{
+				FocusGrid();
+				return;
+			}
+			if (modCommon.iniAmpsFx.GetBoolean("Options/ExitPrompt", true))
+			{
+				MsgBoxResult msgBoxResult = Interaction.MsgBox("Quit program?", MsgBoxStyle.YesNo | MsgBoxStyle.DefaultButton2, "Exit AMPSfx");
+				// The prompt is YesNo with No as the default button; Cancel is checked as well in
+				// case the dialog is dismissed that way.
+				if (msgBoxResult == MsgBoxResult.Cancel | msgBoxResult == MsgBoxResult.No)
+				{
+					FocusGrid();
+					return;
+				}
+			}
+			DoShutDown();
+		}
+
+		/// <summary>
+		/// Returns true when it is fine to drop the current library: either it has no changes, the
+		/// user said No, or the user chose to save and the save succeeded.
+		/// </summary>
+		private bool ConfirmDiscard()
+		{
+			if (!bDirtyLibrary)
+			{
+				return true;
+			}
+			MsgBoxResult msgBoxResult;
+			if (string.IsNullOrEmpty(sMyShortName))
+			{
+				msgBoxResult = Interaction.MsgBox("Save this sound library?", MsgBoxStyle.YesNoCancel, "New library");
+			}
+			else
+			{
+				msgBoxResult = Interaction.MsgBox("Save changes to " + sMyShortName, MsgBoxStyle.YesNoCancel, "Save " + sMyShortName);
+			}
+			switch (msgBoxResult)
+			{
+			case MsgBoxResult.Yes:
+				// If the save fails or the save dialog is cancelled, this returns false, so the
+				// caller keeps the library.
+				return PromptSaveFile();
+			case MsgBoxResult.No:
+				return true;
+			default:
+				return false;
+			}
+		}
+
+		private void mnuFileLoadLibrary_Click(object sender, EventArgs e)
+		{
+			if (!ConfirmDiscard())
+			{
+				return;
+			}
+			OpenFileDialog openFileDialog = new OpenFileDialog();
+			openFileDialog.InitialDirectory = modCommon.sBasePath + "xml\\";
+			openFileDialog.Filter = "XML files (*.xml)|*.xml";
+			if (openFileDialog.ShowDialog() == DialogResult.OK)
+			{
+				DoLoadLibrary(openFileDialog.FileName);
+			}
+		}
+
+		private void DoLoadLibrary(string SourceFile)
+		{
+			// Bank names, section names and tracks are first collected into these holders, and the
+			// grid is cleared only once the whole file has parsed. That way a bad file leaves the
+			// current library intact.
+			string[] array = new string[10];
+			string[] array2 = new string[100];
+			List<LibraryTrack> list = new List<LibraryTrack>();
+			// Counts entries skipped because of a bad index or track number; the count is reported
+			// after loading.
+			int num = 0;
+			try
+			{
+				XmlDocument xmlDocument = new XmlDocument();
+				xmlDocument.Load(SourceFile);
+				int num2 = 0;
+				foreach (XmlElement item in xmlDocument.DocumentElement.SelectNodes("/*/Bank"))
+				{
+					// The Index attribute wins when present; without it, the position in the
+					// document is used, so files that lack Index still load in order.
+					int num3 = ReadLibraryIndex(item, num2);
+					num2 = checked(num2 + 1);
+					if (num3 < 0)
+					{
+						num = checked(num + 1);
+						continue;
+					}
+					array[num3] = item.GetAttribute("Name");
+					int num4 = 0;
+					foreach (XmlElement item2 in item.SelectNodes("Section"))
+					{
+						int num5 = ReadLibraryIndex(item2, num4);
+						num4 = checked(num4 + 1);
+						if (num5 < 0)
+						{
+							num = checked(num + 1);
+							continue;
+						}
+						// Section names are kept by bank*10 + section, giving 0 to 99.
+						array2[checked(num3 * 10 + num5)] = item2.GetAttribute("Name");
+						foreach (XmlElement item3 in item2.SelectNodes("Track"))
+						{
+							// Track numbers outside 0 to 9 are skipped rather than being allowed
+							// to spill into another section's rows.
+							if (!int.TryParse(item3.GetAttribute("Number"), out var result) || result < 0 || result > 9)
+							{
+								num = checked(num + 1);
+								continue;
+							}
+							LibraryTrack libraryTrack = new LibraryTrack();
+							libraryTrack.Row = checked(num3 * 100 + num5 * 10 + result);
+							libraryTrack.Name = item3.GetAttribute("Name");
+							libraryTrack.Graphic = item3.GetAttribute("Graphic");
+							libraryTrack.FullPath = item3.GetAttribute("Fullpath");
+							string attribute = item3.GetAttribute("Loop");
+							// Loop accepts either "1" or "True", ignoring case.
+							libraryTrack.LoopTrack = attribute == "1" || string.Equals(attribute, "True", StringComparison.OrdinalIgnoreCase);
+							// Out-of-range numbers are clamped to the range and unreadable ones
+							// get the default. For example, Volume 250 becomes 200, and a missing
+							// Pitch becomes 1000.
+							libraryTrack.Length = ReadLibraryNumber(item3, "Length", 0, 0, int.MaxValue);
+							libraryTrack.Volume = ReadLibraryNumber(item3, "Volume", 100, 0, 200);
+							libraryTrack.Speed = ReadLibraryNumber(item3, "Speed", 100, 90, 110);
+							libraryTrack.Pitch = ReadLibraryNumber(item3, "Pitch", 1000, 500, 1500);
+							libraryTrack.Comment = item3.InnerText;
+							list.Add(libraryTrack);
+						}
+					}
+				}
+			}
+			catch (Exception value)
+			{
+				Logger.Log("Library load failed: " + SourceFile + ": " + value.ToString(), Logger.LogLevels.Severe);
+				Interaction.MsgBox("The library could not be loaded.\r\n" + value.Message, MsgBoxStyle.SystemModal, "Error");
+				return;
+			}
+			try
+			{
+				// From this point the old library is gone; if anything below fails, the file name
+				// is cleared so the half-loaded grid is not saved over the source file.
+				ClearAllSounds();
+				ResetGrid();
+				PictureCache.ClearPictureMemory();
+				for (int i = 0; i <= 9; i++)
+				{
+					if (array[i] != null)
+					{
+						iGridFX.Cells[checked(i * 100), "Bank"].Value = array[i];
+					}
+				}
+				for (int j = 0; j <= 99; j++)
+				{
+					if (array2[j] != null)
+					{
+						// Maps the index back to a row: entry 35 becomes bank 3, section 5, row
+						// 350.
+						iGridFX.Cells[checked(j / 10 * 100 + j % 10 * 10), "Section"].Value = array2[j];
+					}
+				}
+				int num6 = 0;
+				foreach (LibraryTrack item4 in list)
+				{
+					iGRow iGRow = iGridFX.Rows[item4.Row];
+					// Each track row copies its bank and section names from the first row of its
+					// bank (row/100*100) and the first row of its section (row/10*10).
+					iGRow.Cells["Bank"].Value = iGridFX.Cells[checked(item4.Row / 100 * 100), "Bank"].Value;
+					iGRow.Cells["Section"].Value = iGridFX.Cells[checked(item4.Row / 10 * 10), "Section"].Value;
+					iGRow.Cells["Name"].Value = item4.Name;
+					iGRow.Cells["Graphic"].Value = item4.Graphic;
+					iGRow.Cells["Fullpath"].Value = item4.FullPath;
+					if (item4.LoopTrack)
+					{
+						iGRow.Cells["Loop"].Value = "1";
+						iGRow.Cells["VisualLength"].Value = "LOOP";
+					}
+					else
+					{
+						iGRow.Cells["Loop"].Value = "0";
+						iGRow.Cells["VisualLength"].Value = modCommon.PlayTimeFormat(item4.Length);
+					}
+					iGRow.Cells["Length"].Value = item4.Length;
+					iGRow.Cells["Volume"].Value = item4.Volume;
+					iGRow.Cells["Speed"].Value = item4.Speed;
+					iGRow.Cells["Pitch"].Value = item4.Pitch;
+					iGRow.Cells["Comment"].Value = item4.Comment;
+					iGRow.Cells["Ready"].Value = 1;
+					// A track whose audio file is missing is still loaded; it is only counted for
+					// the report.
+					if (string.IsNullOrEmpty(item4.FullPath) || !File.Exists(item4.FullPath))
+					{
+						num6 = checked(num6 + 1);
+					}
+				}
+				SetBank();
+				SetSection();
+				LoadTracks(iCurrentBank, iCurrentSection);
+				sMyFileName = SourceFile;
+				sMyShortName = modCommon.ParseName(sMyFileName);
+				bDirtyLibrary = false;
+				HistoryEvent("Load " + sMyShortName);
+				if (num > 0)
+				{
+					HistoryEvent(Conversions.ToString(num) + " library entries skipped");
+				}
+				if (num6 > 0)
+				{
+					HistoryEvent(Conversions.ToString(num6) + " track files not found");
+				}
+				DoRefreshCaption();
+			}
+			catch (Exception value2)
+			{
+				sMyFileName = "";
+				sMyShortName = "";
+				DoRefreshCaption();
+				Logger.Log("Library load failed: " + SourceFile + ": " + value2.ToString(), Logger.LogLevels.Severe);
+				Interaction.MsgBox("The library could not be loaded.\r\n" + value2.Message, MsgBoxStyle.SystemModal, "Error");
+			}
+		}
+
+		private int ReadLibraryIndex(XmlElement element, int order)
+		{
+			int result = order;
+			// Returns -1 for an Index that is present but unreadable, or a value outside 0 to 9,
+			// which makes the caller skip that element.
+			if (element.HasAttribute("Index") && !int.TryParse(element.GetAttribute("Index"), out result))
+			{
+				return -1;
+			}
+			if (result < 0 || result > 9)
+			{
+				return -1;
+			}
+			return result;
+		}
+
+		private int ReadLibraryNumber(XmlElement element, string name, int defaultValue, int minValue, int maxValue)
+		{
+			if (!int.TryParse(element.GetAttribute(name), out var result))
+			{
+				return defaultValue;
+			}
+			return Math.Max(minValue, Math.Min(maxValue, result));
+		}
+
+		private void lblTrack_DoubleClick(object sender, EventArgs e)
+		{
+			Label label = (Label)sender;
+			DoStartEdit(Conversions.ToInteger(label.Tag));
+		}
+
+		private void DoStartEdit(int index)
+		{
+			if (!bAllowTrackEdit)
+			{
+				HistoryEvent("Editing is locked");
+				return;
+			}
+			// The row is built by joining the digits, so bank 2, section 0, track 5 gives "205",
+			// that is row 205. This works only because each of the three parts is a single digit.
+			int num = checked((int)Math.Round(Conversion.Val(iCurrentBank.ToString() + iCurrentSection.ToString() + index.ToString())));
+			frmEditTrack frmEditTrack = new frmEditTrack();
+			frmEditTrack.TopMost = true;
+			frmEditTrack.ThisTrack.iBank = iCurrentBank;
+			frmEditTrack.ThisTrack.iSection = iCurrentSection;
+			frmEditTrack.ThisTrack.iTrack = index;
+			frmEditTrack.ThisTrack.Path = iGridFX.Cells[num, "FullPath"].Text ?? "";
+			frmEditTrack.ThisTrack.Name = iGridFX.Cells[num, "Name"].Text ?? "";
+			frmEditTrack.ThisTrack.Comment = iGridFX.Cells[num, "Comment"].Text ?? "";
+			frmEditTrack.ThisTrack.GraphicPath = iGridFX.Cells[num, "Graphic"].Text ?? "";
+			if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(iGridFX.Cells[num, "Loop"].Value, 1, false)))
+			{
+				frmEditTrack.ThisTrack.LoopPlay = true;
+			}
+			else
+			{
+				frmEditTrack.ThisTrack.LoopPlay = false;
+			}
+			frmEditTrack.ThisTrack.Length = Conversions.ToInteger(iGridFX.Cells[num, "Length"].Value);
+			// editPreview points to the dialog only while it is open; the finally block clears it
+			// even if ShowDialog throws.
+			editPreview = frmEditTrack;
+			try
+			{
+				frmEditTrack.ShowDialog();
+			}
+			finally
+			{
+				editPreview = null;
+			}
+			// The library is marked dirty only when the edit dialog reports that it wrote a
+			// change.
+			if (frmEditTrack.bWritten)
+			{
+				bDirtyLibrary = true;
+			}
+			frmEditTrack.Dispose();
+			LoadTracks(iCurrentBank, iCurrentSection);
+			DoRefreshCaption();
+		}
+
+		private void RefreshTrackButtons()
+		{
+			for (int i = 0; i <= 9; i++)
+			{
+				int num = Conversions.ToInteger(iCurrentBank.ToString() + iCurrentSection.ToString() + i.ToString());
+				if (Conversions.ToBoolean(Operators.ConditionalCompareObjectGreater(iGridFX.Cells[num, "SoundNumb"].Value, 0, false)))
+				{
+					CheckSetButton(i, "warm");
+				}
+				else
+				{
+					CheckSetButton(i, "cold");
+				}
+			}
+		}
+
+		private void CheckSetButton(int index, string warmth)
+		{
+			bTrackWarm[index] = warmth == "warm";
+			SetTrackFace(TrackButtons()[index]);
+		}
+
+		private void SetTrackFace(UltraButton button)
+		{
+			// The appearances are built by StyleTrackButtons; before that runs, buttons keep
+			// whatever look they already have.
+			if ((object)appTrackCold == null)
+			{
+				return;
+			}
+			int index = int.Parse(Conversions.ToString(button.Tag));
+			bool flag = bTrackHover[index];
+			Infragistics.Win.Appearance appearance = appTrackCold;
+			string text = Conversions.ToString(button.Tag);
+			// Warm, which means a sound is loaded, takes priority over hover. Both warm and hover
+			// hide the number text so the play graphic shows instead.
+			if (bTrackWarm[index])
+			{
+				appearance = appTrackWarm;
+				text = "";
+			}
+			else if (flag)
+			{
+				appearance = appTrackHover;
+				text = "";
+			}
+			// The appearance and text are assigned only when they change, so mouse enter and leave
+			// events do not cause needless repaints.
+			if ((object)button.Appearance != appearance)
+			{
+				button.Appearance = appearance;
+			}
+			if ((Conversions.ToString(button.Text) ?? "") != (text ?? ""))
+			{
+				button.Text = text;
+			}
+		}
+
+		private void TrackButton_MouseEnter(object sender, EventArgs e)
+		{
+			UltraButton ultraButton = (UltraButton)sender;
+			bTrackHover[int.Parse(Conversions.ToString(ultraButton.Tag))] = true;
+			SetTrackFace(ultraButton);
+		}
+
+		private void TrackButton_MouseLeave(object sender, EventArgs e)
+		{
+			UltraButton ultraButton = (UltraButton)sender;
+			bTrackHover[int.Parse(Conversions.ToString(ultraButton.Tag))] = false;
+			SetTrackFace(ultraButton);
+		}
+
+		private UltraButton[] TrackButtons()
+		{
+			return new UltraButton[10] { Button0, Button1, Button2, Button3, Button4, Button5, Button6, Button7, Button8, Button9 };
+		}
+
+		private UltraButton[] StopButtons()
+		{
+			return new UltraButton[10] { Stop0, Stop1, Stop2, Stop3, Stop4, Stop5, Stop6, Stop7, Stop8, Stop9 };
+		}
+
+		private void StyleTrackButtons(Font fnt)
+		{
+			// The previous bitmaps are kept aside and disposed only after every button has been
+			// switched over to the new ones.
+			Bitmap[] array = new Bitmap[4] { imgPlay, imgPlayHot, imgStop, imgStopHot };
+			// The icon is 80% of the font height but never smaller than 10 pixels; a font 20
+			// pixels high gives 16.
+			int num = Math.Max(10, checked((int)Math.Round((double)fnt.Height * 0.8)));
+			imgPlay = DrawPlayGraphic(num, Color.FromArgb(64, 64, 64));
+			imgPlayHot = DrawPlayGraphic(num, Color.FromArgb(0, 160, 0));
+			imgStop = DrawStopGraphic(num, Color.FromArgb(64, 64, 64));
+			imgStopHot = DrawStopGraphic(num, Color.FromArgb(220, 30, 30));
+			Infragistics.Win.Appearance normalLook = (Infragistics.Win.Appearance)Bank0.Appearance;
+			Infragistics.Win.Appearance checkedAppearance = (Infragistics.Win.Appearance)Bank0.CheckedAppearance;
+			appTrackCold = BankStyledAppearance(normalLook, null);
+			appTrackHover = BankStyledAppearance(normalLook, imgPlay);
+			appTrackWarm = BankStyledAppearance(normalLook, imgPlayHot);
+			// The warm look borrows only those checked-bank colours that are actually set, and
+			// otherwise keeps the normal bank colours.
+			Color backColor = checkedAppearance.BackColor;
+			if (!backColor.IsEmpty)
+			{
+				appTrackWarm.BackColor = checkedAppearance.BackColor;
+			}
+			backColor = checkedAppearance.BackColor2;
+			if (!backColor.IsEmpty)
+			{
+				appTrackWarm.BackColor2 = checkedAppearance.BackColor2;
+			}
+			backColor = checkedAppearance.BorderColor;
+			if (!backColor.IsEmpty)
+			{
+				appTrackWarm.BorderColor = checkedAppearance.BorderColor;
+			}
+			backColor = checkedAppearance.ForeColor;
+			if (!backColor.IsEmpty)
+			{
+				appTrackWarm.ForeColor = checkedAppearance.ForeColor;
+			}
+			Infragistics.Win.Appearance normalLook2 = BankStyledAppearance(normalLook, imgStop);
+			UltraButton[] array2 = TrackButtons();
+			foreach (UltraButton ultraButton in array2)
+			{
+				ultraButton.UseAppStyling = false;
+				ultraButton.UseHotTracking = DefaultableBoolean.True;
+				ultraButton.ImageList = null;
+				ultraButton.ImageSize = imgPlay.Size;
+				ultraButton.Font = fnt;
+				ultraButton.HotTrackAppearance.Image = null;
+				ultraButton.PressedAppearance.Image = imgPlayHot;
+				SetTrackFace(ultraButton);
+			}
+			UltraButton[] array3 = StopButtons();
+			foreach (UltraButton ultraButton2 in array3)
+			{
+				ultraButton2.UseAppStyling = false;
+				ultraButton2.UseHotTracking = DefaultableBoolean.True;
+				ultraButton2.ImageList = null;
+				ultraButton2.ImageSize = imgStop.Size;
+				ultraButton2.Appearance = normalLook2;
+				ultraButton2.HotTrackAppearance.Image = imgStopHot;
+				ultraButton2.PressedAppearance.Image = imgStopHot;
+			}
+			Bitmap[] array4 = array;
+			foreach (Bitmap image in array4)
+			{
+				if (image != null)
+				{
+					image.Dispose();
+				}
+			}
+		}
+
+		private Infragistics.Win.Appearance BankStyledAppearance(Infragistics.Win.Appearance bankLook, Image img)
+		{
+			Infragistics.Win.Appearance appearance = (Infragistics.Win.Appearance)bankLook.Clone();
+			appearance.Image = img;
+			appearance.ImageHAlign = HAlign.Center;
+			appearance.ImageVAlign = VAlign.Middle;
+			return appearance;
+		}
+
+		private Bitmap DrawPlayGraphic(int size, Color fill)
+		{
+			Bitmap bitmap = new Bitmap(size, size);
+			using (Graphics graphics = Graphics.FromImage(bitmap))
+			{
+				using (SolidBrush solidBrush = new SolidBrush(fill))
+				{
+					graphics.SmoothingMode = SmoothingMode.AntiAlias;
+					graphics.FillPolygon(solidBrush, new PointF[3]
+					{
+						new PointF((float)size * 0.2f, (float)size * 0.1f),
+						new PointF((float)size * 0.92f, (float)size * 0.5f),
+						new PointF((float)size * 0.2f, (float)size * 0.9f)
+					});
+				}
+			}
+			return bitmap;
+		}
+
+		private Bitmap DrawStopGraphic(int size, Color fill)
+		{
+			Bitmap bitmap = new Bitmap(size, size);
+			// The inset is 12% of the size and the corner arcs are 30% of it; with size 20 that
+			// gives an inset of 2.4, a square side of 15.2 and an arc box of 6.
+			float num = (float)size * 0.12f;
+			float num2 = (float)size - num * 2f;
+			float num3 = (float)size * 0.3f;
+			using (Graphics graphics = Graphics.FromImage(bitmap))
+			{
+				using (SolidBrush solidBrush = new SolidBrush(fill))
+				{
+					using (GraphicsPath graphicsPath = new GraphicsPath())
+					{
+						graphics.SmoothingMode = SmoothingMode.AntiAlias;
+						graphicsPath.AddArc(num, num, num3, num3, 180f, 90f);
+						graphicsPath.AddArc(num + num2 - num3, num, num3, num3, 270f, 90f);
+						graphicsPath.AddArc(num + num2 - num3, num + num2 - num3, num3, num3, 0f, 90f);
+						graphicsPath.AddArc(num, num + num2 - num3, num3, num3, 90f, 90f);
+						graphicsPath.CloseFigure();
+						graphics.FillPath(solidBrush, graphicsPath);
+					}
+				}
+			}
+			return bitmap;
+		}
+
+		private void RefreshTrackTimers()
+		{
+			for (int i = 0; i <= 9; i++)
+			{
+				int num = Conversions.ToInteger(iCurrentBank.ToString() + iCurrentSection.ToString() + i.ToString());
+				DoDrawTime(i, iGridFX.Cells[num, "Status"].Text ?? "");
+			}
+		}
+
+		private void DoDrawTime(int index, string value)
+		{
+			switch (index)
+			{
+			case 0:
+				lblTime0.Text = value;
+				break;
+			case 1:
+				lblTime1.Text = value;
+				break;
+			case 2:
+				lblTime2.Text = value;
+				break;
+			case 3:
+				lblTime3.Text = value;
+				break;
+			case 4:
+				lblTime4.Text = value;
+				break;
+			case 5:
+				lblTime5.Text = value;
+				break;
+			case 6:
+				lblTime6.Text = value;
+				break;
+			case 7:
+				lblTime7.Text = value;
+				break;
+			case 8:
+				lblTime8.Text = value;
+				break;
+			case 9:
+				lblTime9.Text = value;
+				break;
+			}
+		}
+
+		private void SplitContainer1_SplitterMoved(object sender, SplitterEventArgs e)
+		{
+			FocusGrid();
+		}
+
+		private void DoProcessDrop(int index, string[] theFiles)
+		{
+			if (!bAllowTrackDrag)
+			{
+				HistoryEvent("File drag locked");
+				return;
+			}
+			// The last row of the target section; for index 347 that is 349. Drops never spill
+			// into the next section.
+			int num = checked(index / 10 * 10 + 9);
+			int num2 = 0;
+			foreach (string text in theFiles)
+			{
+				if (index > num)
+				{
+					HistoryEvent(checked(theFiles.Length - num2).ToString() + " files not added: end of section");
+					break;
+				}
+				num2 = checked(num2 + 1);
+				HistoryEvent(text);
+				try
+				{
+					if (ProcessFileAdd(index, text))
+					{
+						// A file that is rejected does not use up a slot, so the next file tries
+						// the same track.
+						index = checked(index + 1);
+					}
+				}
+				catch (Exception value)
+				{
+					HistoryEvent("Can't add " + modCommon.ParseName(text));
+					Logger.Log("File drop failed: " + text + ": " + value.ToString(), Logger.LogLevels.Severe);
+				}
+			}
+			DoRefreshCaption();
+		}
+
+		private void Panel_DragDrop(object sender, DragEventArgs e)
+		{
+			Panel panel = (Panel)sender;
+			// The target row joins bank, section and the panel Tag digit together, in the same way
+			// DoStartEdit builds its row.
+			int index = checked((int)Math.Round(Conversion.Val(Operators.ConcatenateObject(iCurrentBank.ToString() + iCurrentSection.ToString(), panel.Tag))));
+			if (e.Data.GetDataPresent("FileDrop"))
+			{
+				string[] theFiles = (string[])e.Data.GetData("FileDrop", autoConvert: true);
+				DoProcessDrop(index, theFiles);
+			}
+			LoadTracks(iCurrentBank, iCurrentSection);
+			FocusGrid();
+		}
+
+		private void Panel_DragOver(object sender, DragEventArgs e)
+		{
+			if (bAllowTrackDrag && e.Data.GetDataPresent("FileDrop"))
+			{
+				e.Effect = DragDropEffects.Copy;
+			}
+			else
+			{
+				e.Effect = DragDropEffects.None;
+			}
+		}
+
+		private void mnuCustDisplay_Click(object sender, EventArgs e)
+		{
+			frmCustDisplay frmCustDisplay = new frmCustDisplay();
+			frmCustDisplay.TopMost = true;
+			if (frmCustDisplay.ShowDialog() == DialogResult.OK)
+			{
+				CommitSettings();
+			}
+			frmCustDisplay.Dispose();
+			// Fonts are reapplied even when the dialog is cancelled.
+			DoPrepareFonts();
+		}
+
+		private void CommitSettings()
+		{
+			if (!modCommon.iniAmpsFx.Commit())
+			{
+				Interaction.MsgBox("Your settings could not be saved.\r\nSee C:\\AMPS\\LOG for details.", MsgBoxStyle.Exclamation, "Settings");
+			}
+		}
+
+		private void DoPrepareFonts()
+		{
+			LoadDJLogo();
+			ProcessButtonFont();
+			ProcessTitleFont();
+			ProcessCommentFont();
+			SetButtonStyles(modCommon.StyleButtons(checked((int)Math.Round(Conversion.Val(modCommon.iniAmpsFx.GetSetting("Display/CatStyle", "4"))))));
+		}
+	}
+}
