@@ -521,9 +521,9 @@ namespace WeltaRel
 
             try
             {
-                // Creates the COM engine by its class id. On any failure ABX is null and
+                // Creates the engine by its ProgId. On any failure ABX is null and
                 // bEngineReady is not set.
-                ABX = (TalsaLio.AbxAudio)Activator.CreateInstance(Type.GetTypeFromCLSID(new Guid("AB5DC274-FB6E-4A89-D4BA-6CBE9F257A38")));
+                ABX = (TalsaLio.AbxAudio)Interaction.CreateObject("TalsaLio.AbxAudio");
                 _abxEventProvider = new TalsaLio._IAbxAudioEvents_EventProvider(ABX);
                 _abxEventProvider.PlayDone += ABX_PlayDone;
                 _abxEventProvider.PlayTimeRemaining += ABX_PlayTimeRemaining;

@@ -27,11 +27,6 @@ namespace AxABAXLib {
         private AxABAXEventMulticaster eventMulticaster = null;
     
         /// <summary>
-        /// Set only by CreateSink and needed by DetachSink to unadvise the event sink.
-        /// </summary>
-        private ConnectionPointCookie cookie;
-    
-        /// <summary>
         /// Backing list for PlayDone. It is null while no handler is subscribed.
         /// </summary>
         private _DABAXEvents_PlayDoneEventHandler _DABAXEvents_PlayDoneEvent = null;
@@ -49,6 +44,10 @@ namespace AxABAXLib {
             // Lets the designer's About entry call through to the control. The call throws if the
             // control is not yet attached.
             SetAboutBoxDelegate(new AboutBoxDelegate(AboutBox));
+            // Without COM (Mono) AxHost never creates the control, so the wrapper attaches it and
+            // its events here; with COM, AxHost attaches them again once the control exists.
+            AttachInterfaces();
+            CreateSink();
         }
     
         public event _DABAXEvents_PlayDoneEventHandler PlayDone {
@@ -401,11 +400,15 @@ namespace AxABAXLib {
             // Create the Event Binder for this control class
             try {
                 eventMulticaster = new AxABAXEventMulticaster(this);
-                // The cookie advises the control's _DABAXEvents connection point with the
-                // multicaster as sink. From then on the control calls PlayDone, PlayFadeCompleted
-                // and PlayTimeRemaining on the multicaster. This needs ocx to be set already, so
+                // The multicaster is hooked to the control's events: for a COM control the
+                // runtime advises its _DABAXEvents connection point, a managed one raises them
+                // itself. From then on the control calls PlayDone, PlayFadeCompleted and
+                // PlayTimeRemaining on the multicaster. This needs ocx to be set already, so
                 // AttachInterfaces must have run before this point.
-                cookie = new ConnectionPointCookie(ocx, eventMulticaster, typeof(ABAXLib._DABAXEvents));
+                ABAXLib._DABAXEvents_Event events = (ABAXLib._DABAXEvents_Event)ocx;
+                events.PlayDone += eventMulticaster.PlayDone;
+                events.PlayFadeCompleted += eventMulticaster.PlayFadeCompleted;
+                events.PlayTimeRemaining += eventMulticaster.PlayTimeRemaining;
             }
             catch (Exception) {
             }
@@ -416,10 +419,12 @@ namespace AxABAXLib {
         /// </summary>
         protected override void DetachSink() {
             try {
-                // Unadvises the sink, so the control stops calling back into a wrapper that is
-                // going away. If CreateSink failed and cookie was never set, the call throws, and
-                // the catch swallows it.
-                cookie.Disconnect();
+                // Unhooks the sink, so the control stops calling back into a wrapper that is
+                // going away. If CreateSink failed, the call throws, and the catch swallows it.
+                ABAXLib._DABAXEvents_Event events = (ABAXLib._DABAXEvents_Event)ocx;
+                events.PlayDone -= eventMulticaster.PlayDone;
+                events.PlayFadeCompleted -= eventMulticaster.PlayFadeCompleted;
+                events.PlayTimeRemaining -= eventMulticaster.PlayTimeRemaining;
             }
             catch (Exception) {
             }
@@ -431,11 +436,12 @@ namespace AxABAXLib {
         /// </summary>
         protected override void AttachInterfaces() {
             try {
-                // GetOcx hands back the control's COM object, and this cast to the dispatch
+                // GetOcx hands back the control's COM object; without COM activation the control
+                // is reached by its ProgId, as CreateObject does. This cast to the dispatch
                 // interface is the only place ocx is assigned. If the cast throws, the exception
                 // is swallowed and ocx stays null, so every wrapper method below then throws
                 // InvalidActiveXStateException instead of calling into the control.
-                ocx = (ABAXLib._DABAX)GetOcx();
+                ocx = (ABAXLib._DABAX)(GetOcx() ?? Microsoft.VisualBasic.Interaction.CreateObject("ABAXLib.ABAX"));
             }
             catch (Exception) {
             }

@@ -145,4 +145,25 @@ namespace TalsaLio
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(3)]
         void PlayTimeRemaining([In] int message, [In] short wParam, [In] int lParam);
     }
+
+    /// <summary>
+    /// The coclass interface the callers declare and cast to: the default interface and the
+    /// events. CoClass names the class that new would activate.
+    /// </summary>
+    [ComImport, Guid("8F3BA052-D94C-4E67-B2F8-4A9C7D035E16"), CoClass(typeof(AbxAudioClass))]
+    public interface AbxAudio : IAbxAudio, _IAbxAudioEvents_Event
+    {
+    }
+
+    /// <summary>
+    /// The events as .NET events. On a COM object the runtime routes them through the event
+    /// provider to the component's connection point.
+    /// </summary>
+    [ComEventInterface(typeof(_IAbxAudioEvents), typeof(_IAbxAudioEvents_EventProvider)), ComVisible(false), TypeLibType(TypeLibTypeFlags.FHidden)]
+    public interface _IAbxAudioEvents_Event
+    {
+        event _IAbxAudioEvents_PlayDoneEventHandler PlayDone;
+        event _IAbxAudioEvents_PlayFadeCompletedEventHandler PlayFadeCompleted;
+        event _IAbxAudioEvents_PlayTimeRemainingEventHandler PlayTimeRemaining;
+    }
 }

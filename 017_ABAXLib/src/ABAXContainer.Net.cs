@@ -273,7 +273,6 @@ namespace ABAXLib
 
         public void Dispose()
         {
-            this.Finalize();
             GC.SuppressFinalize(this);
         }
     }

@@ -200,4 +200,29 @@ namespace ABAXLib
   ///</summary>
   [ComVisible(false)]
   public delegate void _DABAXEvents_PlayTimeRemainingEventHandler(int message, short wParam, int lParam);
+
+  /// <summary>
+  /// The coclass interface of the control: the dispatch interface and the events. CoClass names
+  /// the class that new would activate.
+  /// </summary>
+  [ComImport()]
+  [Guid("206F40E4-48DD-11D2-8318-0060972020DB")]
+  [CoClass(typeof(ABAXClass))]
+  public interface ABAX : _DABAX, _DABAXEvents_Event
+  {
+  }
+
+  /// <summary>
+  /// The control's events as .NET events. On a COM object the runtime routes them through the
+  /// event provider to the control's connection point.
+  /// </summary>
+  [ComEventInterface(typeof(_DABAXEvents), typeof(_DABAXEvents_EventProvider))]
+  [ComVisible(false)]
+  [TypeLibType(TypeLibTypeFlags.FHidden)]
+  public interface _DABAXEvents_Event
+  {
+    event _DABAXEvents_PlayDoneEventHandler PlayDone;
+    event _DABAXEvents_PlayFadeCompletedEventHandler PlayFadeCompleted;
+    event _DABAXEvents_PlayTimeRemainingEventHandler PlayTimeRemaining;
+  }
 }

@@ -441,7 +441,7 @@ namespace BELVEDOR
 		{
 			try
 			{
-				this.ABX = (TalsaLio.AbxAudio)Activator.CreateInstance(Type.GetTypeFromCLSID(new Guid("AB5DC274-FB6E-4A89-D4BA-6CBE9F257A38")));
+				this.ABX = (TalsaLio.AbxAudio)Interaction.CreateObject("TalsaLio.AbxAudio");
 			}
 			catch (Exception)
 			{

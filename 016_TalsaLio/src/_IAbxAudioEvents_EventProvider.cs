@@ -9,7 +9,7 @@ namespace TalsaLio
     /// Bridges .NET event subscriptions to the COM connection point of the component. It keeps one
     /// advised sink per added handler, and all three events share a single list.
     /// </summary>
-    internal sealed class _IObbetixAudioEvents_EventProvider : _IObbetixAudioEvents_Event, IDisposable
+    public sealed class _IAbxAudioEvents_EventProvider : _IAbxAudioEvents_Event, IDisposable
     {
         /// <summary>
         /// The reference is weak, so the provider does not keep the COM object alive. If the object
@@ -34,7 +34,7 @@ namespace TalsaLio
             this.m_aEventSinkHelpers = new ArrayList();
         }
 
-        public event _IObbetixAudioEvents_PlayDoneEventHandler PlayDone
+        public event _IAbxAudioEvents_PlayDoneEventHandler PlayDone
         {
             add
             {
@@ -46,7 +46,7 @@ namespace TalsaLio
                     {
                         this.Init();
                     }
-                    _IObbetixAudioEvents_SinkHelper helper = new _IObbetixAudioEvents_SinkHelper();
+                    _IAbxAudioEvents_SinkHelper helper = new _IAbxAudioEvents_SinkHelper();
                     int dwCookie = 0;
                     // Advise is called before the helper is added to the list. If Advise throws,
                     // nothing is recorded. Adding the same delegate twice creates two separate
@@ -71,7 +71,7 @@ namespace TalsaLio
                         {
                             while (true)
                             {
-                                _IObbetixAudioEvents_SinkHelper helper = (_IObbetixAudioEvents_SinkHelper) this.m_aEventSinkHelpers[index];
+                                _IAbxAudioEvents_SinkHelper helper = (_IAbxAudioEvents_SinkHelper) this.m_aEventSinkHelpers[index];
                                 // Handlers are matched with Equals, and only the first match is
                                 // removed. A handler added twice needs two removes. A handler that
                                 // was never added leaves everything unchanged.
@@ -107,7 +107,7 @@ namespace TalsaLio
             }
         }
 
-        public event _IObbetixAudioEvents_PlayFadeCompletedEventHandler PlayFadeCompleted
+        public event _IAbxAudioEvents_PlayFadeCompletedEventHandler PlayFadeCompleted
         {
             add
             {
@@ -117,7 +117,7 @@ namespace TalsaLio
                     {
                         this.Init();
                     }
-                    _IObbetixAudioEvents_SinkHelper helper = new _IObbetixAudioEvents_SinkHelper();
+                    _IAbxAudioEvents_SinkHelper helper = new _IAbxAudioEvents_SinkHelper();
                     int dwCookie = 0;
                     this.m_ConnectionPoint.Advise(helper, out dwCookie);
                     helper.m_dwCookie = dwCookie;
@@ -137,7 +137,7 @@ namespace TalsaLio
                         {
                             while (true)
                             {
-                                _IObbetixAudioEvents_SinkHelper helper = (_IObbetixAudioEvents_SinkHelper) this.m_aEventSinkHelpers[index];
+                                _IAbxAudioEvents_SinkHelper helper = (_IAbxAudioEvents_SinkHelper) this.m_aEventSinkHelpers[index];
                                 // Same matching rule as PlayDone: the first sink whose
                                 // fade-completed delegate equals value is unadvised.
                                 if ((helper.m_PlayFadeCompletedDelegate == null) || !helper.m_PlayFadeCompletedDelegate.Equals(value))
@@ -168,7 +168,7 @@ namespace TalsaLio
             }
         }
 
-        public event _IObbetixAudioEvents_PlayTimeRemainingEventHandler PlayTimeRemaining
+        public event _IAbxAudioEvents_PlayTimeRemainingEventHandler PlayTimeRemaining
         {
             add
             {
@@ -178,7 +178,7 @@ namespace TalsaLio
                     {
                         this.Init();
                     }
-                    _IObbetixAudioEvents_SinkHelper helper = new _IObbetixAudioEvents_SinkHelper();
+                    _IAbxAudioEvents_SinkHelper helper = new _IAbxAudioEvents_SinkHelper();
                     int dwCookie = 0;
                     this.m_ConnectionPoint.Advise(helper, out dwCookie);
                     helper.m_dwCookie = dwCookie;
@@ -198,7 +198,7 @@ namespace TalsaLio
                         {
                             while (true)
                             {
-                                _IObbetixAudioEvents_SinkHelper helper = (_IObbetixAudioEvents_SinkHelper) this.m_aEventSinkHelpers[index];
+                                _IAbxAudioEvents_SinkHelper helper = (_IAbxAudioEvents_SinkHelper) this.m_aEventSinkHelpers[index];
                                 // Same matching rule as PlayDone: the first sink whose
                                 // time-remaining delegate equals value is unadvised.
                                 if ((helper.m_PlayTimeRemainingDelegate == null) || !helper.m_PlayTimeRemainingDelegate.Equals(value))
@@ -233,7 +233,7 @@ namespace TalsaLio
         /// A_0 must implement IConnectionPointContainer, or the cast throws here rather than on
         /// first subscription.
         /// </summary>
-        public _IObbetixAudioEvents_EventProvider(object A_0)
+        public _IAbxAudioEvents_EventProvider(object A_0)
         {
             this.m_wkConnectionPointContainer = new WeakReference((IConnectionPointContainer)A_0, false);
         }

@@ -9,8 +9,8 @@ namespace TalsaLio
     /// this CLSID. ComSourceInterfaces takes a null-separated list, so the trailing nulls end it
     /// after the single event interface.
     /// </summary>
-    [ComImport, ComSourceInterfaces("TalsaLio._IObbetixAudioEvents\0\0"), Guid("AB5DC274-FB6E-4A89-D4BA-6CBE9F257A38"), ClassInterface(ClassInterfaceType.None), TypeLibType(TypeLibTypeFlags.FCanCreate)]
-    public class ObbetixAudioClass : IObbetixAudio, ObbetixAudio, _IObbetixAudioEvents_Event
+    [ComImport, ComSourceInterfaces("TalsaLio._IAbxAudioEvents\0\0"), Guid("AB5DC274-FB6E-4A89-D4BA-6CBE9F257A38"), ClassInterface(ClassInterfaceType.None), TypeLibType(TypeLibTypeFlags.FCanCreate)]
+    public class AbxAudioClass : IAbxAudio, AbxAudio, _IAbxAudioEvents_Event
     {
         /// <summary>
         /// The extern members have no .NET body. Each call is dispatched to the COM object, and the
@@ -157,10 +157,10 @@ namespace TalsaLio
         /// Adding a handler to these events connects a sink to the component's source interface.
         /// Removing it disconnects that sink.
         /// </summary>
-        public virtual extern event _IObbetixAudioEvents_PlayDoneEventHandler PlayDone;
+        public virtual extern event _IAbxAudioEvents_PlayDoneEventHandler PlayDone;
 
-        public virtual extern event _IObbetixAudioEvents_PlayFadeCompletedEventHandler PlayFadeCompleted;
+        public virtual extern event _IAbxAudioEvents_PlayFadeCompletedEventHandler PlayFadeCompleted;
 
-        public virtual extern event _IObbetixAudioEvents_PlayTimeRemainingEventHandler PlayTimeRemaining;
+        public virtual extern event _IAbxAudioEvents_PlayTimeRemainingEventHandler PlayTimeRemaining;
     }
 }

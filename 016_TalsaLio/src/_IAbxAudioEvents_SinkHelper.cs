@@ -7,11 +7,11 @@ namespace TalsaLio
     /// set on a given sink, so the other two callbacks do nothing.
     /// </summary>
     [ClassInterface(ClassInterfaceType.None), TypeLibType(TypeLibTypeFlags.FHidden)]
-    public sealed class _IObbetixAudioEvents_SinkHelper : _IObbetixAudioEvents
+    public sealed class _IAbxAudioEvents_SinkHelper : _IAbxAudioEvents
     {
-        public _IObbetixAudioEvents_PlayDoneEventHandler m_PlayDoneDelegate;
-        public _IObbetixAudioEvents_PlayFadeCompletedEventHandler m_PlayFadeCompletedDelegate;
-        public _IObbetixAudioEvents_PlayTimeRemainingEventHandler m_PlayTimeRemainingDelegate;
+        public _IAbxAudioEvents_PlayDoneEventHandler m_PlayDoneDelegate;
+        public _IAbxAudioEvents_PlayFadeCompletedEventHandler m_PlayFadeCompletedDelegate;
+        public _IAbxAudioEvents_PlayTimeRemainingEventHandler m_PlayTimeRemainingDelegate;
         /// <summary>
         /// This is the cookie returned by Advise. Without it, this sink cannot be unadvised when
         /// its handler is removed.
@@ -22,7 +22,7 @@ namespace TalsaLio
         {
             // The field is read once into a local, so the null check and the call always see the
             // same delegate.
-            _IObbetixAudioEvents_PlayDoneEventHandler playDoneDelegate = this.m_PlayDoneDelegate;
+            _IAbxAudioEvents_PlayDoneEventHandler playDoneDelegate = this.m_PlayDoneDelegate;
             if (playDoneDelegate != null)
             {
                 playDoneDelegate(a, b, c);
@@ -31,7 +31,7 @@ namespace TalsaLio
 
         public void PlayFadeCompleted(int a, short b, int c)
         {
-            _IObbetixAudioEvents_PlayFadeCompletedEventHandler playFadeCompletedDelegate = this.m_PlayFadeCompletedDelegate;
+            _IAbxAudioEvents_PlayFadeCompletedEventHandler playFadeCompletedDelegate = this.m_PlayFadeCompletedDelegate;
             if (playFadeCompletedDelegate != null)
             {
                 playFadeCompletedDelegate(a, b, c);
@@ -40,14 +40,14 @@ namespace TalsaLio
 
         public void PlayTimeRemaining(int a, short b, int c)
         {
-            _IObbetixAudioEvents_PlayTimeRemainingEventHandler playTimeRemainingDelegate = this.m_PlayTimeRemainingDelegate;
+            _IAbxAudioEvents_PlayTimeRemainingEventHandler playTimeRemainingDelegate = this.m_PlayTimeRemainingDelegate;
             if (playTimeRemainingDelegate != null)
             {
                 playTimeRemainingDelegate(a, b, c);
             }
         }
 
-        internal _IObbetixAudioEvents_SinkHelper()
+        internal _IAbxAudioEvents_SinkHelper()
         {
             this.m_dwCookie = 0;
             this.m_PlayDoneDelegate = null;
