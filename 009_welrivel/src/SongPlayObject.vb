@@ -64,6 +64,9 @@ Public Class SongPlayObject
         init() 'Initializes pass level variables
 
         Call CreateABAX()
+        AddHandler ABAX2.PlayDone, AddressOf ABAX2_PlayDone
+        AddHandler ABAX2.PlayFadeCompleted, AddressOf ABAX2_PlayFadeCompleted
+        AddHandler ABAX2.PlayTimeRemaining, AddressOf ABAX2_PlayTimeRemaining
 
         Objects.Add(Me)
         ' ID is the collection count after adding, so the first player gets 1 and the third gets

@@ -165,6 +165,26 @@ Module modCommon
     Public sRegTxtPath As String = ""
     Public sRegTmpPath As String = ""
 
+    ''' <summary>
+    ''' Writes a file through a temporary one beside it (MyWebClient's downloads), so a write that
+    ''' fails leaves the old file whole.
+    ''' </summary>
+    Public Sub SafeWriteFile(ByVal target As String, ByVal write As Action(Of IO.Stream), ByVal keepBackup As Boolean)
+        Dim tempPath As String = target & ".tmp"
+        Try
+            Using fs As New IO.FileStream(tempPath, IO.FileMode.Create, IO.FileAccess.Write)
+                write(fs)
+            End Using
+            If IO.File.Exists(target) Then
+                IO.File.Replace(tempPath, target, If(keepBackup, target & ".bak", Nothing))
+            Else
+                IO.File.Move(tempPath, target)
+            End If
+        Finally
+            If IO.File.Exists(tempPath) Then IO.File.Delete(tempPath)
+        End Try
+    End Sub
+
 End Module
 
 
