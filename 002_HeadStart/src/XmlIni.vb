@@ -71,7 +71,7 @@ Public Class XMLINI
                 Return DefaultValue
             End If
 
-            Return nodeSetting.Attributes.Item("value").Value
+            Return nodeSetting.Attributes("value").Value
 
         Catch ex As Exception
 
@@ -104,7 +104,7 @@ Public Class XMLINI
                 Return DefaultValue
             End If
 
-            Return nodeSetting.Attributes.Item("value").Value
+            Return nodeSetting.Attributes("value").Value
 
         Catch ex As Exception
 
@@ -159,7 +159,7 @@ Public Class XMLINI
 
             Else
 
-                nodeSetting.Attributes.Item("value").Value = NewValue
+                nodeSetting.Attributes("value").Value = NewValue
 
             End If
 
