@@ -50,4 +50,9 @@ class Handler(BaseHTTPRequestHandler):
         self.reply(200, text)
 
 
-ThreadingHTTPServer(("127.0.0.1", int(sys.argv[1])), Handler).serve_forever()
+class Server(ThreadingHTTPServer):
+    def handle_error(self, request, client_address):
+        pass  # a client that drops its kept-alive connection
+
+
+Server(("127.0.0.1", int(sys.argv[1])), Handler).serve_forever()
