@@ -89,6 +89,23 @@ namespace WeltaRel
 
     }  // end class FilterList
 
+    /// <summary>
+    /// The kinds of rule; filter files store the names, the rule editor passes the numbers.
+    /// </summary>
+    public enum FilterRuleType
+    {
+        RegEx,
+        Blank,
+        NotBlank,
+        Contains,
+        Equals,
+        CompareEqual,
+        CompareNotEqual,
+        CompareLessThan,
+        CompareGreaterThan,
+        RegExError
+    }
+
     public class FilterRule
     {
         public FilterRule()

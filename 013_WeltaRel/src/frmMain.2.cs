@@ -1,5 +1,3 @@
-using AMPSDataLib;
-using AMPSDataLib.Utility;
 using Infragistics.Win.UltraWinEditors;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;

@@ -8,7 +8,6 @@ using System.Drawing.Drawing2D;
 using System.IO;
 using System.Web;
 using System.Windows.Forms;
-using WeltaRel.My;
 using Infragistics.Win;
 using Infragistics.Win.Misc;
 using Microsoft.VisualBasic;
@@ -447,7 +446,7 @@ namespace WeltaRel
 
 		private void DoPickDatabase()
 		{
-			frmDBSelect frmDBSelect = new frmDBSelect();
+			frmPickDatabase frmDBSelect = new frmPickDatabase();
 			frmDBSelect.ShowDialog();
 			bool flag = frmDBSelect.DialogResult != DialogResult.OK;
 			if (flag)
@@ -455,6 +454,8 @@ namespace WeltaRel
 				frmDBSelect.Dispose();
 				return;
 			}
+			// The chosen library is the one DoCheckSetData opens at the next start; DoShutDown commits it.
+			modReg.fnSaveRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\WeltaRel\\General", "Database", frmDBSelect._DataPath);
 			frmDBSelect.Dispose();
 			// Pooled connections are released before shutdown, and bDoReload is set so the app can
 			// reopen on the chosen database; the process then exits at once.

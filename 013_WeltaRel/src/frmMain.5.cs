@@ -1,5 +1,4 @@
 using WeltaRel;
-using FolderGenie;
 using Infragistics.Win;
 using Infragistics.Win.Misc;
 using Microsoft.VisualBasic;

@@ -1,4 +1,3 @@
-using ABCL;
 using WeltaRel.Properties;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;

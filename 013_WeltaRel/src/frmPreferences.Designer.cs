@@ -5,7 +5,6 @@ using Microsoft.VisualBasic.CompilerServices;
 using Microsoft.VisualBasic;
 using System.Windows.Forms;
 using System.Drawing;
-using Infragistics.Shared;
 using Infragistics.Win;
 using System.Diagnostics.Eventing;
 

@@ -162,13 +162,13 @@ namespace WeltaRel
 
                     switch (iStatus)
                     {
-                        case (int)modDatabase.modMedia.eStatus.eMetaError:
+                        case (int)modTasks.ScanResult.Skipped:
                             {
                                 iSkipCount = (int)(iSkipCount + 1L);
                                 break;
                             }
 
-                        case (int)modDatabase.modMedia.eStatus.eMetaBroken:
+                        case (int)modTasks.ScanResult.Broken:
                             {
                                 iBrokeCount = (int)(iBrokeCount + 1L);
                                 break;

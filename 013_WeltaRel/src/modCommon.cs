@@ -17,7 +17,9 @@ internal static class modCommon
         Mono,
         Stereo,
         MonoSplitLeft,
-        MonoSplitRight
+        MonoSplitRight,
+        // Both channels carry the merged signal: the Mono mode under the name frmAudio plays it by.
+        MonoRecombined = Mono
     }
 
     public struct MediaFileObject
@@ -190,7 +192,9 @@ internal static class modCommon
     public static string GetSafePath(string sourcePath)
     {
         StringBuilder stringBuilder = new StringBuilder(MAX_PATH);
-        int num = GetShortPathName(sourcePath, stringBuilder, MAX_PATH);
+        int num;
+        // kernel32 is not there on Mono: the path then stays as it is.
+        try { num = GetShortPathName(sourcePath, stringBuilder, MAX_PATH); } catch (DllNotFoundException) { num = 0; }
         string text;
         if (num > 0 && num <= MAX_PATH)
             text = stringBuilder.ToString(0, num);
