@@ -26,7 +26,8 @@ namespace TenTec.Windows.iGridLib
         iGRow cur, anchor;
         iGCol curCol;
         TextBox editor;
-        ToolStripDropDown popup;
+        Control dropDown;
+        IiGDropDownControl dropDownList;
         iGCell editCell;
         iGCell hot;
         iGCol hotHdr, sizing, pressHdr;
@@ -281,6 +282,7 @@ namespace TenTec.Windows.iGridLib
             if (row == null) return null;
             if (p.Y - row.Y >= NormalHeight(row)) return RowTextCol.Visible ? row.RowTextCell : null;
             col = ColAtX(p.X);
+            if (col == null) row = null;
             return col == null ? null : row.Cell(col);
         }
 
@@ -406,7 +408,8 @@ namespace TenTec.Windows.iGridLib
             if (nh < r.Height && RowTextCol.Visible) PaintCell(g, r, null, r.rowText, CellRect(r, null), back);
             if (FocusRect && Focused && r == cur)
             {
-                var fr = RowMode || curCol == null || !curCol.Visible ? new Rectangle(area.Left, r.Y, Math.Min(area.Width, vcols.Sum(c => c.w)), r.Height) : CellRect(r, curCol);
+                int w = Math.Min(area.Width, vcols.Sum(c => c.w));
+                var fr = RowMode || curCol == null || !curCol.Visible ? new Rectangle(Rtl ? area.Right - w : area.Left, r.Y, w, r.Height) : CellRect(r, curCol);
                 ControlPaint.DrawFocusRectangle(g, fr);
             }
         }
@@ -481,7 +484,8 @@ namespace TenTec.Windows.iGridLib
                 var rc = HeaderRect(c);
                 var st = c.ColHdrStyle;
                 if (c == hotHdr && (st.Flags & iGColHdrFlags.Hot) != 0) g.FillRectangle(SystemBrushes.ControlLight, rc);
-                using (var pen = new Pen(Header.VGridLinesStyle.Color)) g.DrawLine(pen, rc.Right - 1, rc.Top + 2, rc.Right - 1, rc.Bottom - 3);
+                int edge = Rtl ? rc.Left : rc.Right - 1;
+                using (var pen = new Pen(Header.VGridLinesStyle.Color)) g.DrawLine(pen, edge, rc.Top + 2, edge, rc.Bottom - 3);
                 if ((st.Flags & iGColHdrFlags.DrawNothing) != 0) continue;
                 var text = Rectangle.Inflate(rc, -3, 0);
                 var list = st.ImageList ?? ImageList;
@@ -492,10 +496,10 @@ namespace TenTec.Windows.iGridLib
                     g.DrawImage(img, ir);
                     text = Rectangle.FromLTRB(ir.Right + 2, rc.Top, rc.Right - 3, rc.Bottom);
                 }
-                int si = c.SortIndex;
+                int si = c.SortIndex, right = rc.Right - (filter != null ? 15 : 0);
                 if (si >= 0 && st.SortInfoVisible != iGBool.False)
                 {
-                    int x = rc.Right - 12, y = rc.Top + rc.Height / 2;
+                    int x = right - 12, y = rc.Top + rc.Height / 2;
                     var pts = SortObject[si].SortOrder == iGSortOrder.Ascending
                         ? new[] { new Point(x, y + 2), new Point(x + 8, y + 2), new Point(x + 4, y - 3) }
                         : new[] { new Point(x, y - 2), new Point(x + 8, y - 2), new Point(x + 4, y + 3) };
@@ -792,44 +796,51 @@ namespace TenTec.Windows.iGridLib
             if (key >= ' ') editor.SelectionStart = editor.Text.Length; else editor.SelectAll();
         }
 
+        /// <summary>Shows the cell's drop-down control under the cell (above it when there is no room below).</summary>
         void ShowDropDown(iGCell cell, IiGDropDownControl dd, Rectangle rc)
         {
             dd.SelectedItem = dd.GetItemByValue(cell.value, true);
             dd.OnShowing();
             var ctl = dd.GetDropDownControl(this, Font, typeof(IiGDropDownControl));
-            var host = new ToolStripControlHost(ctl) { AutoSize = false, Margin = Padding.Empty, Padding = Padding.Empty };
-            host.Size = new Size(Math.Max(rc.Width, dd.Width), Math.Max(dd.Height, Font.Height + 4));
-            popup = new ToolStripDropDown { Padding = Padding.Empty };
-            popup.Items.Add(host);
-            popup.Closed += (s, e) =>
-            {
-                dd.OnHide();
-                if (popup != s) return;
-                popup = null;
-                editCell = null;
-                if (e.CloseReason == ToolStripDropDownCloseReason.ItemClicked || dd.CommitOnHide)
-                {
-                    var item = dd.SelectedItem;
-                    Commit(cell, (item as iGDropDownListItem)?.Text ?? dd.Text, item == null ? null : dd.GetItemValue(item), true);
-                }
-                else CancelEdit?.Invoke(this, new iGCancelEditEventArgs(cell.RowIndex, cell.ColIndex));
-                Focus();
-            };
-            popup.Show(this, new Point(rc.Left, rc.Bottom));
+            int w = Math.Max(rc.Width, dd.Width), h = Math.Max(dd.Height, Font.Height + 4);
+            ctl.Bounds = new Rectangle(Math.Max(0, Math.Min(rc.X, ClientSize.Width - w)), rc.Bottom + h <= ClientSize.Height ? rc.Bottom : Math.Max(0, rc.Top - h), w, h);
+            ctl.KeyDown += (s, e) => { if (e.KeyCode == Keys.Escape) CloseDropDown(false); };
+            ctl.LostFocus += (s, e) => { if (s == dropDown) CloseDropDown(dd.CommitOnHide); };
+            dropDown = ctl;
+            dropDownList = dd;
+            Controls.Add(ctl);
+            ctl.BringToFront();
             ctl.Focus();
             dd.OnShow();
         }
 
         /// <summary>Closes the drop-down list as chosen (called by iGDropDownList when an item is picked).</summary>
-        internal void DropDownPicked() => popup?.Close(ToolStripDropDownCloseReason.ItemClicked);
+        internal void DropDownPicked() => CloseDropDown(true);
+
+        void CloseDropDown(bool commit)
+        {
+            var ctl = dropDown;
+            var dd = dropDownList;
+            var cell = editCell;
+            if (ctl == null) return;
+            dropDown = null;
+            editCell = null;
+            Controls.Remove(ctl);
+            dd.OnHide();
+            Focus();
+            if (cell == null || cell.row.grid != this) return;
+            var item = dd.SelectedItem;
+            if (commit) Commit(cell, (item as iGDropDownListItem)?.Text ?? dd.Text, item == null ? null : dd.GetItemValue(item), true);
+            else CancelEdit?.Invoke(this, new iGCancelEditEventArgs(cell.RowIndex, cell.ColIndex));
+        }
 
         /// <summary>Ends an open edit, keeping the typed text (commit) or dropping it.</summary>
         internal void EndEditing(bool commit)
         {
+            if (dropDown != null) { CloseDropDown(false); return; }
             if (editCell == null) return;
             var cell = editCell;
             editCell = null;
-            if (popup != null) { var p = popup; popup = null; p.Close(); CancelEdit?.Invoke(this, new iGCancelEditEventArgs(cell.RowIndex, cell.ColIndex)); return; }
             var ed = editor;
             editor = null;
             if (ed == null) return;
@@ -1126,7 +1137,7 @@ namespace TenTec.Windows.iGridLib
 
         protected override void Dispose(bool disposing)
         {
-            if (disposing) { tip.Dispose(); popup?.Dispose(); }
+            if (disposing) tip.Dispose();
             base.Dispose(disposing);
         }
         #endregion

@@ -45,11 +45,16 @@ namespace TenTec.Windows.iGridLib
         Control IiGDropDownControl.GetDropDownControl(iGrid grid, Font font, Type interfaceType)
         {
             this.grid = grid;
-            box = new ListBox { Font = font, IntegralHeight = false, BorderStyle = BorderStyle.FixedSingle };
+            if (box == null)
+            {
+                box = new ListBox { IntegralHeight = false, BorderStyle = BorderStyle.FixedSingle };
+                box.MouseClick += (s, e) => Pick();
+                box.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) Pick(); };
+            }
+            box.Font = font;
+            box.Items.Clear();
             box.Items.AddRange(Items.list.Select(i => (object)i.Text).ToArray());
             box.SelectedIndex = Items.list.IndexOf(SelectedItem as iGDropDownListItem);
-            box.MouseClick += (s, e) => Pick();
-            box.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) Pick(); };
             return box;
         }
 

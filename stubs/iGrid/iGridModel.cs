@@ -135,7 +135,8 @@ namespace TenTec.Windows.iGridLib
         int width = 100;
         internal int x, w;   // position and drawn width, set by the grid's layout
         internal iGCol(iGrid g) { grid = g; }
-        public string Key { get; set; }
+        string key;
+        public string Key { get => key; set { key = value; grid.Cols.keys = null; } }
         public string Text { get => text; set { text = value; grid.Changed(false); } }
         public bool Visible { get => visible; set { visible = value; grid.Changed(true); } }
         public int Width
@@ -267,8 +268,16 @@ namespace TenTec.Windows.iGridLib
         public int Count => list.Count;
         public iGCol this[int index] => list[index];
         public iGCol this[string key] => Find(key) ?? throw new ArgumentException("No column has the key " + key);
-        internal iGCol Find(string key) =>
-            list.Find(c => c.Key == key) ?? list.Find(c => string.Equals(c.Key, key, StringComparison.OrdinalIgnoreCase));
+        internal Dictionary<string, iGCol> keys;   // first column of each key, rebuilt after a change
+        internal iGCol Find(string key)
+        {
+            if (keys == null)
+            {
+                keys = new Dictionary<string, iGCol>();
+                foreach (var c in list) if (c.Key != null && !keys.ContainsKey(c.Key)) keys[c.Key] = c;
+            }
+            return key != null && keys.TryGetValue(key, out var col) ? col : list.Find(c => string.Equals(c.Key, key, StringComparison.OrdinalIgnoreCase));
+        }
         public bool KeyExists(string key) => Find(key) != null;
         public iGCol Add() => Add(null, null);
         public iGCol Add(string key) => Add(key, key);
@@ -282,6 +291,7 @@ namespace TenTec.Windows.iGridLib
             };
             c.Text = text;
             list.Add(c); order.Add(c);
+            keys = null;
             grid.Changed(true);
             return c;
         }
@@ -289,7 +299,7 @@ namespace TenTec.Windows.iGridLib
         public void Clear()
         {
             grid.EndEditing(false);
-            list.Clear(); order.Clear();
+            list.Clear(); order.Clear(); keys = null;
             grid.SortObject.items.Clear(); grid.GroupObject.items.Clear();
             foreach (var r in grid.Rows.list) r.cells.Clear();
             grid.Changed(true);
