@@ -32,9 +32,9 @@ Public Class frmNew
             MsgBox("A file name is required", , "File Name error")
             Exit Sub
         End If
-        ' The name is typed without an extension, so ".xml" is added for this check, in the same
-        ' fixed folder.
-        If System.IO.File.Exists("C:\AMPS\xml\" & sFile & ".xml") Then
+        ' The name is typed without an extension, so ".xml" is added for this check, in the local
+        ' folder that the new dictionary is saved to.
+        If System.IO.File.Exists("C:\AMPS\xml\local\" & sFile & ".xml") Then
             MsgBox("That file name already exists", , "File Name error")
             txtFileName.SelectAll()
             txtFileName.Focus()

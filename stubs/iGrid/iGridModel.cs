@@ -97,7 +97,7 @@ namespace TenTec.Windows.iGridLib
         internal iGGridLines() { }
         public iGGridLinesMode Mode { get; set; } = iGGridLinesMode.Grid;
         public iGPenStyle Horizontal { get; set; } = new iGPenStyle();
-        public iGPenStyle Vertical { get; set; } = new iGPenStyle();
+        internal readonly iGPenStyle Vertical = new iGPenStyle();
     }
 
     public class iGFrozenArea { internal iGFrozenArea() { } public int ColCount { get; set; } }
@@ -238,7 +238,7 @@ namespace TenTec.Windows.iGridLib
         public Type ValueType { get; set; }
         public int ImageIndex { get; set; } = -1;
         public int RowIndex => row.Index;
-        public int ColIndex => col?.index ?? -1;
+        internal int ColIndex => col?.index ?? -1;
         public string ColKey => col?.Key;
         /// <summary>The cell's own style; its settings win over the row's and the column's.</summary>
         public iGCellStyle Style => style ?? (style = new iGCellStyle());

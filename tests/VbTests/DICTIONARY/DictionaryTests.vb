@@ -18,11 +18,11 @@ Public Class DictionaryTests
         timers.ForEach(Sub(t) t.Dispose())
     End Sub
 
-    ''' <summary>Runs answer on the next dialog of type T once it shows.</summary>
-    Private Sub WhenShown(Of T As Form)(answer As Action(Of T))
+    ''' <summary>Runs answer on the next dialog of type T (and title, if given) once it shows.</summary>
+    Private Sub WhenShown(Of T As Form)(answer As Action(Of T), Optional title As String = Nothing)
         Dim tmr As New Timer With {.Interval = 20}
         AddHandler tmr.Tick, Sub()
-                                 Dim d = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                                 Dim d = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso (title Is Nothing OrElse f.Text = title))
                                  If d Is Nothing Then Return
                                  tmr.Stop()
                                  answer(d)
@@ -113,6 +113,28 @@ Public Class DictionaryTests
             Assert.Equal("Colors", f.txtDictionary.Text)
             Assert.Equal("3 dictionary entries, 3 shown", f.lblStatusText.Text)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub NewDictionaryUnderTheNameOfALocalOneIsRefused()
+        WriteDictionary("local", "colors.xml", "red", "adom")
+        Dim refused As Boolean
+        Using f = Start(Nothing)
+            WhenShown(Of Form)(Sub(m)
+                                   refused = True
+                                   m.Close()
+                               End Sub, "File Name error")
+            WhenShown(Of frmNew)(Sub(n)
+                                     n.txtDictionary.Text = "Other"
+                                     n.txtUsage.Text = "Other words"
+                                     n.txtFileName.Text = "colors"
+                                     n.cmdOK.PerformClick()
+                                     n.cmdCancel.PerformClick()
+                                 End Sub)
+            f.mnuFileNew.PerformClick()
+        End Using
+        Assert.True(refused)
+        Assert.Contains("V1=""red""", File.ReadAllText(Path.Combine(amps, "xml", "local", "colors.xml")))
     End Sub
 
     <Fact>
