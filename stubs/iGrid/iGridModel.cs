@@ -88,8 +88,8 @@ namespace TenTec.Windows.iGridLib
     public class iGRowHeader
     {
         internal iGRowHeader() { }
-        public bool Visible { get; set; }
-        public int Width { get; set; } = 16;
+        public bool Visible { get; set; } = true;
+        public int Width { get; set; } = 12;
     }
 
     public class iGGridLines
