@@ -396,11 +396,17 @@ namespace TenTec.Windows.iGridLib
             base.OnPaint(e);
         }
 
+        /// <summary>The visible columns, the frozen ones last so that scrolled columns pass under them.</summary>
+        IEnumerable<iGCol> PaintOrder
+        {
+            get { int f = Math.Min(FrozenArea.ColCount, vcols.Count); return vcols.Skip(f).Concat(vcols.Take(f)); }
+        }
+
         void PaintRow(Graphics g, iGRow r, Color back)
         {
             int nh = NormalHeight(r);
             if (nh > 0)
-                foreach (var c in vcols)
+                foreach (var c in PaintOrder)
                 {
                     var cell = c.index < r.cells.Count ? r.cells[c.index] : null;
                     PaintCell(g, r, c, cell, CellRect(r, c), back);
@@ -479,7 +485,7 @@ namespace TenTec.Windows.iGridLib
             var back = Header.BackColor.IsEmpty ? SystemColors.Control : Header.BackColor;
             using (var br = new SolidBrush(back)) g.FillRectangle(br, BorderSize, strip.Top, ClientSize.Width - 2 * BorderSize, strip.Height);
             g.SetClip(strip);
-            foreach (var c in vcols)
+            foreach (var c in PaintOrder)
             {
                 var rc = HeaderRect(c);
                 var st = c.ColHdrStyle;
