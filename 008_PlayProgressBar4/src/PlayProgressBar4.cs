@@ -27,6 +27,7 @@ namespace PlayProgressBar4 {
 
         private string myText1 = "0:00";
         private string myText2 = "0:00";
+        private string myText3 = "";
 
         private System.IO.FileInfo LogFile = null;
         private System.IO.FileStream LogWriter = null;
@@ -96,6 +97,9 @@ namespace PlayProgressBar4 {
                 // The right text ends 5 pixels from the right edge, matching the 5-pixel left
                 // margin.
                 gfx.DrawString(myText2, fntFont, brushes2, Width - 5 - intTextWidth, intTextHeight);
+                // The centre caption (e.g. "Saving 40%") is drawn in the left text colour.
+                int intText3Width = (int)Math.Round(gfx.MeasureString(myText3, fntFont).Width);
+                gfx.DrawString(myText3, fntFont, brushes1, (Width - intText3Width) / 2, intTextHeight);
 
                 //Freeing Resources
                 brushes1.Dispose();
@@ -264,6 +268,28 @@ namespace PlayProgressBar4 {
                 vTime2 = value;
                 myText2 = PlayTimeFormat(Val2);
             }
+        }
+
+        /// <summary>
+        /// The left and right captions. Val1 and Val2 set them to a play time; these set any text
+        /// (Nothing shows as empty).
+        /// </summary>
+        public string Text1 {
+            get { return myText1; }
+            set { myText1 = value ?? ""; Invalidate(); }
+        }
+
+        public string Text2 {
+            get { return myText2; }
+            set { myText2 = value ?? ""; Invalidate(); }
+        }
+
+        /// <summary>
+        /// A caption in the middle of the bar, empty by default.
+        /// </summary>
+        public string Text3 {
+            get { return myText3; }
+            set { myText3 = value ?? ""; Invalidate(); }
         }
 
         /// <summary>

@@ -156,6 +156,8 @@ Public Class WaveformGenerator
 
     ' Get the 8.3 short path so ffmpeg never sees Unicode characters in the filename
     Private Function GetSafePath(path As String) As String
+        ' Linux has no kernel32 and no 8.3 names; ffmpeg there takes the name as UTF-8.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then Return path
         Dim sb As New StringBuilder(1024)
         Dim result As Integer = GetShortPathName(path, sb, sb.Capacity)
         ' GetShortPathName returns 0 on failure and the required buffer size when the buffer is
