@@ -60,7 +60,7 @@ Public Class AapTests
     End Sub
 
     <Fact>
-    Public Sub OpenShowsFormatTagsAndLengthThenPlaysAndSeeks()
+    Public Sub OpenShowsFormatLengthAndTagsThenPlaysAndSeeks()
         Dim wav = MakeFile("song.wav", 6)
         Using f As New AAP.frmMain()
             f.Show()
@@ -79,6 +79,13 @@ Public Class AapTests
             Pump(2200)
             Assert.Equal(0, bar.Value)
             Assert.Equal("▶ Play", Find(f, "btnPlay").Text)
+
+            ' A tagged MP3: its tag kinds and fields are shown.
+            CallPrivate(f, "LoadSourceFile", MakeFile("tagged.mp3", 1, "-c:a libmp3lame -metadata title=Song -metadata artist=Band"))
+            Dim tags = Find(f, "lblSourceTagValue")
+            Assert.Equal("ID3v2", tags.Text)
+            Dim tip = DirectCast(f.GetType().GetProperty("toolTipTag", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), ToolTip)
+            Assert.StartsWith("Title: Song" & vbCrLf & "Artist: Band", tip.GetToolTip(tags))
         End Using
     End Sub
 
