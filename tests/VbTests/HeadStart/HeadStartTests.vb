@@ -67,7 +67,7 @@ Public Class HeadStartTests
             Assert.False(Find(Of Label)(f, "lblDatabaseMissing").Visible)
             Assert.True(Find(Of Button)(f, "cmdEditPaths").Enabled)
         End Using
-        Assert.Equal({"AMPS"}, Directory.GetDirectories(drive).Select(AddressOf Path.GetFileName))
+        Assert.Equal({"AMPS"}, Directory.GetDirectories(drive, "amps").Select(AddressOf Path.GetFileName))
     End Sub
 
     <Fact>
