@@ -628,7 +628,8 @@ namespace WeltaRel
                                 var fSource = new System.IO.FileInfo(sSource);
                                 // Creates the whole target folder chain, so tag-based folders such
                                 // as artist or album need not exist beforehand.
-                                fTarget.Directory.Create();
+                                // The path is split at each "\", also where the platform's separator is another one.
+                                System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(sTarget.Replace('\\', System.IO.Path.DirectorySeparatorChar)));
                                 if (bMove)
                                 {
                                     fSource.MoveTo(sTarget);

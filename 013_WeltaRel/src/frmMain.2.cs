@@ -48,7 +48,7 @@ public partial class frmMain : Form
 		string text = "";
 		// The registration tool is expected in the application directory. If the file is absent,
 		// the user is told to reinstall.
-		text = AppInfo.DirectoryPath + "\\welrivel.exe";
+		text = Path.Combine(AppInfo.DirectoryPath, "welrivel.exe");
 		if (File.Exists(text))
 		{
 			try

@@ -517,7 +517,11 @@ public partial class frmMain : Form
 			}
 			finally
 			{
-				Marshal.ReleaseComObject(comObject);
+				// The engine can be a managed class (the Jet stand-in), which has no COM reference to release.
+				if (Marshal.IsComObject(comObject))
+				{
+					Marshal.ReleaseComObject(comObject);
+				}
 			}
 			// File.Replace is the last step, so the original .mdb is untouched until the compacted
 			// copy exists. It swaps the compacted file in and keeps the previous file as the .bak

@@ -21,6 +21,16 @@ namespace WeltaRel
         /// <summary>The output mode chosen in Configure Audio, as StartOCX reads it (Mono, Stereo, MonoL, MonoR).</summary>
         private string sAudioMode;
 
+        /// <summary>The screen's dots per inch, which the layout scales by (Mono's WinForms has no Control.DeviceDpi).</summary>
+        private new int DeviceDpi
+        {
+            get
+            {
+                using (Graphics g = CreateGraphics())
+                    return (int)Math.Round(g.DpiX);
+            }
+        }
+
         private static string Read(string key, string item, string def)
         {
             return modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, key, item, def);

@@ -34,8 +34,9 @@ namespace ABX.VideoPlayer
         public void Play(string fileName)
         {
             Stop();
+            double seconds = 0;
             LastError = !Probe("-v error -show_entries format=duration -of default=nw=1:nk=1 \"" + fileName + "\"", out string output)
-                || !double.TryParse(output.Trim(), NumberStyles.Float, CultureInfo.InvariantCulture, out double seconds);
+                || !double.TryParse(output.Trim(), NumberStyles.Float, CultureInfo.InvariantCulture, out seconds);
             if (LastError)
                 return;
             Media.Duration = TimeSpan.FromSeconds(seconds);
