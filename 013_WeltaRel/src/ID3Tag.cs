@@ -40,7 +40,8 @@ namespace WeltaRel
                         int channels = file.Properties.AudioChannels;
                         Items["id3v2Channels"] = channels == 1 ? "Mono" : channels == 2 ? "Stereo" : channels > 2 ? channels + " channels" : "";
                     }
-                    if (file.GetTag(TagLib.TagTypes.Id3v2, false) is TagLib.Id3v2.Tag v2)
+                    // TagLib keeps both ID3 tags of an MP3 at hand; only those on disk count.
+                    if ((file.TagTypesOnDisk & TagLib.TagTypes.Id3v2) != 0 && file.GetTag(TagLib.TagTypes.Id3v2, false) is TagLib.Id3v2.Tag v2)
                     {
                         m_id3v2 = true;
                         m_id3v2ver = "2." + v2.Version;
@@ -48,7 +49,7 @@ namespace WeltaRel
                         Items["id3v2Tempo"] = v2.BeatsPerMinute > 0 ? v2.BeatsPerMinute.ToString() : "";
                         Items["id3v2TSSE"] = v2.GetTextAsString("TSSE") ?? "";
                     }
-                    if (file.GetTag(TagLib.TagTypes.Id3v1, false) is TagLib.Id3v1.Tag v1)
+                    if ((file.TagTypesOnDisk & TagLib.TagTypes.Id3v1) != 0 && file.GetTag(TagLib.TagTypes.Id3v1, false) is TagLib.Id3v1.Tag v1)
                     {
                         m_id3v1 = true;
                         m_id3v1ver = v1.Track > 0 ? "1.1" : "1.0";
@@ -117,6 +118,9 @@ namespace WeltaRel
             using (TagLib.File file = TagLib.File.Create(myPath))
             {
                 TagLib.Tag tag = file.GetTag(TagLib.TagTypes.Id3v2, true);
+                // Only the ID3v2 tag is written: an ID3v1 tag that the file does not have is not made.
+                if ((file.TagTypesOnDisk & TagLib.TagTypes.Id3v1) == 0)
+                    file.RemoveTags(TagLib.TagTypes.Id3v1);
                 foreach (string key in changed)
                 {
                     if (key.StartsWith("id3v2", StringComparison.OrdinalIgnoreCase))

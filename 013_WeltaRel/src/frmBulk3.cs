@@ -26,7 +26,7 @@ namespace WeltaRel
             iGridTracks = new iGrid { Dock = DockStyle.Fill, ReadOnly = true, RowMode = true };
             foreach (string key in new[] { "Title", "Source", "Target", "Status" })
                 iGridTracks.Cols.Add(key, key);
-            Panel pnlBottom = new Panel { Dock = DockStyle.Bottom, Height = 44 };
+            Panel pnlBottom = new Panel { Dock = DockStyle.Bottom, Height = 44, Width = ClientSize.Width };
             pbProgress = new ProgressBar { Bounds = new Rectangle(8, 12, 580, 20), Anchor = AnchorStyles.Left | AnchorStyles.Right | AnchorStyles.Top };
             cmdClose = new Button { Text = "Close", Enabled = false, Bounds = new Rectangle(603, 7, 85, 30), Anchor = AnchorStyles.Right | AnchorStyles.Top };
             cmdClose.Click += (s, e) => Close();

@@ -18,6 +18,7 @@ namespace WeltaRel
             {
                 Multiline = true,
                 ReadOnly = true,
+                TabStop = false,
                 Dock = DockStyle.Fill,
                 Text = "Bulk File Operations copy or move the visible tracks of the library to new names made from their tags.\r\n\r\n"
                     + "1. Choose a base path: the folder the tracks go into.\r\n"
@@ -28,7 +29,7 @@ namespace WeltaRel
                     + "to the Recycle Bin. A target that exists already gets \" - Copy\" in its name.\r\n\r\n"
                     + "Tracks whose tags were never read are left out: run Analyze Tracks first."
             };
-            Panel pnlBottom = new Panel { Dock = DockStyle.Bottom, Height = 44 };
+            Panel pnlBottom = new Panel { Dock = DockStyle.Bottom, Height = 44, Width = ClientSize.Width };
             chkHide = new CheckBox { Text = "Don't show this again", Bounds = new Rectangle(12, 12, 250, 24), Checked = Properties.Settings.Default.bHideBulkHelp };
             Button cmdClose = new Button { Text = "Close", DialogResult = DialogResult.OK, Bounds = new Rectangle(363, 7, 85, 30) };
             pnlBottom.Controls.AddRange(new Control[] { chkHide, cmdClose });

@@ -24,7 +24,7 @@ namespace WeltaRel
             lvDetails = new ListView { Dock = DockStyle.Fill, View = View.Details, FullRowSelect = true, HeaderStyle = ColumnHeaderStyle.Nonclickable };
             lvDetails.Columns.Add("Property", 120);
             lvDetails.Columns.Add("Value", 330);
-            pnlBottom = new Panel { Dock = DockStyle.Bottom, Height = 48 };
+            pnlBottom = new Panel { Dock = DockStyle.Bottom, Height = 48, Width = ClientSize.Width };
             Button cmdClose = new Button { Text = "Close", Bounds = new Rectangle(380, 9, 85, 30), Anchor = AnchorStyles.Top | AnchorStyles.Right };
             cmdClose.Click += (s, e) => Close();
             pnlBottom.Controls.Add(cmdClose);

@@ -28,16 +28,16 @@ namespace WeltaRel
             Controls.Add(grpTag);
             grpTag.BringToFront();
             lvDetails.BringToFront();
-            Button cmdSave = new Button { Text = "Save Tag", Bounds = new Rectangle(284, 9, 85, 30), Anchor = AnchorStyles.Top | AnchorStyles.Right };
+            Button cmdSave = new Button { Text = "Save Tag", Bounds = new Rectangle(290, 9, 85, 30), Anchor = AnchorStyles.Top | AnchorStyles.Right };
             cmdSave.Click += (s, e) => DoSaveTag();
             pnlBottom.Controls.Add(cmdSave);
-            int x = 12;
+            int x = 8;
             foreach (string kind in new[] { "id3v1", "id3v2", "APE" })
             {
-                Button cmdRemove = new Button { Text = "Remove " + kind, Bounds = new Rectangle(x, 9, 85, 30) };
+                Button cmdRemove = new Button { Text = "Remove " + kind, Bounds = new Rectangle(x, 9, 92, 30) };
                 cmdRemove.Click += (s, e) => DoRemoveTag(kind);
                 pnlBottom.Controls.Add(cmdRemove);
-                x += 90;
+                x += 94;
             }
         }
 

@@ -79,10 +79,11 @@ namespace WeltaRel
             {
                 return;
             }
-            foreach (string _FILE in Microsoft.VisualBasic.FileIO.FileSystem.GetFiles(_LOCAL_FOLDER, Microsoft.VisualBasic.FileIO.SearchOption.SearchTopLevelOnly, new[] { "*.mdb" }))
+            // System.IO lists a drive path on Mono too (its VB FileSystem does not), joining the names with "/".
+            foreach (string _FILE in System.IO.Directory.GetFiles(_LOCAL_FOLDER, "*.mdb"))
             {
                 _myTree_Row = iGrid.Rows.Add();
-                _myTree_Row.Cells["Name"].Value = modTasks.TrimFSOName(_FILE);
+                _myTree_Row.Cells["Name"].Value = modTasks.TrimFSOName(_FILE.Replace('/', '\\'));
                 _myTree_Row.Cells["Database"].Value = _FILE;
                 iCountLibraries += 1;
             }
