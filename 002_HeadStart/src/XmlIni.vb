@@ -114,6 +114,27 @@ Public Class XMLINI
     End Function
 
     ''' <summary>
+    ''' The setting at Index ("Section/Key") as a whole number; a missing or unreadable value gives
+    ''' DefaultValue.
+    ''' </summary>
+    Public Function GetInteger(ByVal Index As String, ByVal DefaultValue As Integer) As Integer
+        Dim result As Integer
+        If Integer.TryParse(GetSetting(Index, ""), result) Then Return result
+        Return DefaultValue
+    End Function
+
+    ''' <summary>
+    ''' The setting at Index ("Section/Key") saved as "1"/"0" or "True"/"False"; any other value
+    ''' gives DefaultValue.
+    ''' </summary>
+    Public Function GetBoolean(ByVal Index As String, ByVal DefaultValue As Boolean) As Boolean
+        Dim value As String = GetSetting(Index, "")
+        If value = "1" OrElse String.Equals(value, "True", StringComparison.OrdinalIgnoreCase) Then Return True
+        If value = "0" OrElse String.Equals(value, "False", StringComparison.OrdinalIgnoreCase) Then Return False
+        Return DefaultValue
+    End Function
+
+    ''' <summary>
     ''' Adds the section and item when they are absent; otherwise only the value attribute is
     ''' overwritten.
     ''' </summary>

@@ -19,13 +19,13 @@ Public Class frmAudioDevice
 
         cmbAudioDevice.Items.Clear()
         myCount = 0
-        myDesc = frmMain.AxABAX1.GetDeviceDescription(CShort(myCount))
+        myDesc = AppForms.frmMain.ABX.GetDeviceDescription(CShort(myCount))
         ' Devices are numbered from 0 and the list ends at the first empty description, so each
         ' item's index equals its device number.
         Do While myDesc <> ""
             Me.cmbAudioDevice.Items.Add(myCount & " - " & myDesc)
             myCount += 1
-            myDesc = frmMain.AxABAX1.GetDeviceDescription(CShort(myCount))
+            myDesc = AppForms.frmMain.ABX.GetDeviceDescription(CShort(myCount))
         Loop
         If cmbAudioDevice.Items.Count < 1 Then
             MsgBox("Error getting audio device list", MsgBoxStyle.OkOnly, "Error")

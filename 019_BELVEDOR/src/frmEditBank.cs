@@ -1,8 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
-using BaseCode;
-using AppForms;
 using System.Drawing;
 using System.Diagnostics;
 using System.Windows.Forms;
@@ -412,7 +410,7 @@ namespace BELVEDOR
 			{
 				// Each bank owns a block of 100 grid rows and its name sits in the block's first
 				// row, so bank 3's name is read from row 300.
-				sBank.Add(Microsoft.VisualBasic.CompilerServices.Conversions.ToString(frmMain.iGridFX.Cells[i * 100, "Bank"].Value));
+				sBank.Add(Microsoft.VisualBasic.CompilerServices.Conversions.ToString(AppForms.frmMain.iGridFX.Cells[i * 100, "Bank"].Value));
 			}
 			// get blank sections in place
 			for (i = 0; i <= 99; i++)
@@ -427,7 +425,7 @@ namespace BELVEDOR
 				{
 					// Section ii of bank i is read from grid row i*100 + ii*10 and stored at list
 					// index i*10 + ii; bank 2, section 5 is row 250 and index 25.
-					sSection[i * 10 + ii] = Microsoft.VisualBasic.CompilerServices.Conversions.ToString(frmMain.iGridFX.Cells[i * 100 + ii * 10, "Section"].Value);
+					sSection[i * 10 + ii] = Microsoft.VisualBasic.CompilerServices.Conversions.ToString(AppForms.frmMain.iGridFX.Cells[i * 100 + ii * 10, "Section"].Value);
 				}
 			}
 			
@@ -439,14 +437,14 @@ namespace BELVEDOR
 			// save banks
 			for (i = 0; i <= 9; i++)
 			{
-				frmMain.iGridFX.Cells[i * 100, "Bank"].Value = sBank[i];
+				AppForms.frmMain.iGridFX.Cells[i * 100, "Bank"].Value = sBank[i];
 			}
 			// save sections
 			for (i = 0; i <= 9; i++)
 			{
 				for (int ii = 0; ii <= 9; ii++)
 				{
-					frmMain.iGridFX.Cells[i * 100 + ii * 10, "Section"].Value = sSection[i * 10 + ii];
+					AppForms.frmMain.iGridFX.Cells[i * 100 + ii * 10, "Section"].Value = sSection[i * 10 + ii];
 				}
 			}
 			

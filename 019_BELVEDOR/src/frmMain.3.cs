@@ -7,7 +7,7 @@ using System.Windows.Forms;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using System.IO;
-using AMPS_ALL;
+using WeltaRel;
 using TalsaLio;
 
 namespace BELVEDOR
@@ -388,7 +388,7 @@ namespace BELVEDOR
         {
             var f = new frmCustAudio();
             int dev = 0;
-            if (!int.TryParse(AMPS_ALL.modCommon.iniAmpsFx.GetSetting("Options/AudioDevice", "0"), out dev))
+            if (!int.TryParse(modCommon.iniAmpsFx.GetSetting("Options/AudioDevice", "0"), out dev))
             {
                 dev = 0;
             }
@@ -402,7 +402,7 @@ namespace BELVEDOR
                 dev = f.cmbAudioDevice.SelectedIndex;
                 if (dev >= 0)
                 {
-                    AMPS_ALL.modCommon.iniAmpsFx.SaveSetting("Options", "AudioDevice", dev.ToString());
+                    modCommon.iniAmpsFx.SaveSetting("Options", "AudioDevice", dev.ToString());
                 }
                 // Determine what the mode is from the rb's ...
                 string mode = "";
@@ -410,7 +410,7 @@ namespace BELVEDOR
                 if (f.rbStereo.Checked) mode = "Stereo";
                 if (f.rbMonoL.Checked) mode = "MonoL";
                 if (f.rbMonoR.Checked) mode = "MonoR";
-                AMPS_ALL.modCommon.iniAmpsFx.SaveSetting("Options", "AudioMode", mode);
+                modCommon.iniAmpsFx.SaveSetting("Options", "AudioMode", mode);
                 // ok, now that we've change mode/device, close/reopen connection
                 this.CommitSettings();
                 this.ClearAllSounds();

@@ -305,6 +305,15 @@ namespace BELVEDOR
             Interaction.MsgBox("Audio engine could not start.", Microsoft.VisualBasic.MsgBoxStyle.Critical | Microsoft.VisualBasic.MsgBoxStyle.SystemModal, "Init Audio Failed");
         }
 
+        /// <summary>
+        /// The engine reports the end of a sound and its time left through these events.
+        /// </summary>
+        private void HookEngineEvents()
+        {
+            ABX.PlayDone += ABX_PlayDone;
+            ABX.PlayTimeRemaining += ABX_PlayTimeRemaining;
+        }
+
         private void tmrClock_Tick(object sender, EventArgs e)
         {
             // A tick that is already queued can still run after the timer is disabled during

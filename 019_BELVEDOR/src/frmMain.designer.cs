@@ -31,11 +31,11 @@ namespace BELVEDOR
 
 		private Bitmap imgStopHot;
 
-		private Appearance appTrackCold;
+		private Infragistics.Win.Appearance appTrackCold;
 
-		private Appearance appTrackHover;
+		private Infragistics.Win.Appearance appTrackHover;
 
-		private Appearance appTrackWarm;
+		private Infragistics.Win.Appearance appTrackWarm;
 
 		private frmEditTrack editPreview;
 

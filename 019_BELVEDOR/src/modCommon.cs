@@ -31,6 +31,14 @@ namespace BELVEDOR
 		public static bool bEngineReady = true;
 
 		/// <summary>
+		/// The form that holds the audio engine (ABX), under the name frmCustAudio reaches it by.
+		/// </summary>
+		public static frmMain fAudio
+		{
+			get { return AppForms.frmMain; }
+		}
+
+		/// <summary>
 		/// Given a (possibly unicode) path returns its 8.3 short form, or the
 		/// path itself when no short form is available.
 		/// </summary>
