@@ -443,7 +443,8 @@ namespace BELVEDOR
         private void CatchKey(ref System.Windows.Forms.KeyEventArgs e)
         {
             int sPos = -1;
-            switch (e.KeyValue)
+            // KeyCode, which is KeyValue without the modifier bits that Mono leaves in KeyValue.
+            switch ((int)e.KeyCode)
             {
                 case 48:
                     sPos = 0;

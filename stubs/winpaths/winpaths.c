@@ -183,3 +183,16 @@ int mkstemps(char *tmpl, int suffix)
     if (r >= 0 && lt >= (size_t)suffix + 6) memcpy(tmpl + lt - suffix - 6, b + lb - suffix - 6, 6);
     return r;
 }
+
+/* kernel32's GetShortPathName (019 hands every sound path through it), found here because Mono
+ * looks up kernel32 entries it does not map in the process, where this library is preloaded.
+ * Linux keeps no 8.3 names, so an existing path's short form is the path itself; as on Windows, a
+ * missing path gives 0 and a buffer too small gives the size needed, the terminating null counted. */
+unsigned int GetShortPathName(const char *path, char *out, unsigned int n)
+{
+    if (!path || access(path, F_OK)) return 0;
+    size_t k = strlen(path);
+    if (!out || n <= k) return k + 1;
+    memcpy(out, path, k + 1);
+    return k;
+}
