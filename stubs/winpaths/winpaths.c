@@ -146,10 +146,28 @@ int statvfs(const char *path, struct statvfs *st)
 { REAL(int, statvfs, const char *, struct statvfs *); MAPPED(path); return real_statvfs(path, st); }
 int inotify_add_watch(int fd, const char *path, uint32_t mask)
 { REAL(int, inotify_add_watch, int, const char *, uint32_t); MAPPED(path); return real_inotify_add_watch(fd, path, mask); }
+
+/* An argument with "\" that names a file once mapped is mapped too: Mono starts a .exe as "mono <path>",
+ * and the started runtime takes the program's folder from that path by itself. */
+#define ARGS 16
+#define MAPPED_ARGS(argv) char *a_[ARGS], b_[ARGS][PATH_MAX]; argv = map_args(argv, a_, b_)
+static char *const *map_args(char *const argv[], char **out, char (*b)[PATH_MAX])
+{
+    int i;
+    for (i = 0; argv && argv[i]; i++) {
+        if (i == ARGS - 1) return argv;
+        const char *m = strchr(argv[i], '\\') ? map(argv[i], b[i]) : argv[i];
+        out[i] = (char *)(m != argv[i] && exists(m) ? m : argv[i]);
+    }
+    if (!argv) return argv;
+    out[i] = NULL;
+    return out;
+}
+
 int execve(const char *path, char *const argv[], char *const envp[])
-{ REAL(int, execve, const char *, char *const *, char *const *); MAPPED(path); return real_execve(path, argv, envp); }
+{ REAL(int, execve, const char *, char *const *, char *const *); MAPPED(path); MAPPED_ARGS(argv); return real_execve(path, argv, envp); }
 int execv(const char *path, char *const argv[])
-{ REAL(int, execv, const char *, char *const *); MAPPED(path); return real_execv(path, argv); }
+{ REAL(int, execv, const char *, char *const *); MAPPED(path); MAPPED_ARGS(argv); return real_execv(path, argv); }
 
 /* Windows' CreateDirectory of a path whose folders Mono did not see (they were joined with "\")
  * gets them made here. */
