@@ -36,10 +36,24 @@ Public Enum CellColor As Integer
     Red = 2
     Invalid = 3
     Purple = 4
+    ' Other names the code gives these colours.
+    FavoritesList = Red
+    CurrentSet = Blue
+    ToDoList = Purple
+    InDecay = Invalid
+    Line = Invalid
+    NonCommercialOK = Normal
+    Black = Normal
+    White = Normal
+    Clear = Normal
 End Enum
 Public Enum FXPlayState
     Stopped = 0
     Playing = 1
+    isStopped = Stopped
+    isPlaying = Playing
+    FXclear = Stopped
+    FXPlaying = Playing
 End Enum
 ''' <summary>
 ''' Each value is the scale in percent: Zoom125 means a factor of 125 / 100 = 1.25, and None is 100,
@@ -54,10 +68,14 @@ Public Enum AmpsZoom As Integer
     Zoom200 = 200
     Zoom225 = 225
     Zoom250 = 250
+    Zoom100 = None
+    ' Fit keeps the size the host gives the panel.
+    Fit = None
 End Enum
 ''' <summary>
-''' Values are explicit and run without gaps from 0 to 43, so members can be reordered without
-''' changing any number. A new key should take 44 so that no existing value moves.
+''' Values are explicit and run without gaps from 0 to 95, so members can be reordered without
+''' changing any number. A new key should take 96 so that no existing value moves. After the keys
+''' stand the other names the code gives the same fields, each equal to its key.
 ''' </summary>
 Public Enum FieldKeyValue
     UserField = 0
@@ -104,16 +122,141 @@ Public Enum FieldKeyValue
     ID3BPM = 41
     BPM = 42
     TypeHebrew = 43
+    Bitrate = 44
+    Language = 45
+    Key = 46
+    Hidden = 47
+    Keywords = 48
+    Subfolder = 49
+    Group = 50
+    BookMarker = 51
+    PlayButton = 52
+    IsAmpsUrl = 53
+    Items = 54
+    DateStarted = 55
+    TimeToPlay = 56
+    Description = 57
+    LyricsHebFile = 58
+    EventDate = 59
+    ImsRefreshDate = 60
+    DanceDance = 61
+    DanceDanceheb = 62
+    DanceDate = 63
+    DanceYear = 64
+    DanceArtist = 65
+    DanceArtistheb = 66
+    DanceChoreo = 67
+    DanceChoreoheb = 68
+    DanceLable = 69
+    DanceDescriptionheb = 70
+    Setup = 71
+    SetupHebrew = 72
+    Count = 73
+    CountHebrew = 74
+    Tags = 75
+    TagsHebrew = 76
+    FileNameHeb = 77
+    ParentFileName = 78
+    FolderName = 79
+    FolderNameHeb = 80
+    SongLengthExtra = 81
+    MixLevel = 82
+    ID_DK = 83
+    ID_VK = 84
+    ID_Custom = 85
+    DancebookSongID = 86
+    RecordingID = 87
+    InfoID = 88
+    NoPerform = 89
+    Publisher5 = 90
+    StartPosition = 91
+    EndPosition = 92
+    PlayWith = 93
+    keyCatalogEAlternativeTitle = 94
+    keyCatalogHAlternativeTitle = 95
+    Name = Title
+    Performer = Title
+    ENGLISH_TITLE = Title
+    Last_Name = Title
+    tagEnglishSongTitleValue = Title
+    Artist = FileName
+    Path = FilePath
+    FileType = FileExtension
+    SourceFile = FullPath
+    File = FullPath
+    FileLength = Length
+    SongLength = Length
+    Duration = Length
+    PlayTime = Length
+    DateLastPlayed = LastPlayed
+    SongType = Type
+    Song_Type = Type
+    TypeName = Type
+    SongTypeID = Type
+    MediumKind = Type
+    Show = ShowForGroup
+    SongShow = ShowForGroup
+    FlagColor = FlagMark
+    Color = FlagMark
+    AdptSpeed = SpeedAdjustment
+    Speed = SpeedAdjustment
+    PitchAdjust = PitchAdjustment
+    Pitch = PitchAdjustment
+    Volume = VolumeAdjustment
+    TrackVolume = VolumeAdjustment
+    SongThru = VolumeAdjustment
+    MissingFile = Valid
+    Note = Notes
+    SongCode = ID
+    SourceFileModifiedDate = FileModified
+    ModifiedOn = FileModified
+    TitleHebrew = TitleHEB
+    Hebrew_Data = TitleHEB
+    NameHeb = TitleHEB
+    NameHebrew = TitleHEB
+    TransliteratedTitle = TitleHEB
+    HebrewName = TitleHEB
+    ParsedHeb = TitleHEB
+    Title2 = TitleHEB
+    AltLangName = TitleHEB
+    tagHebrewSongTitleValue = TitleHEB
+    SongDateLastPlayed = SongLastPlayed
+    NoteHebrew = NotesHEB
+    AddedOn = SongAdded
+    DateAdded = SongAdded
+    DateTimeRecord = SongAdded
+    ShowDate = LastMarked
+    PlayCount = TotalPlays
+    PlayHistory = TotalPlays
+    tagEnglishArtistValue = ID3Title
+    tagHebrewArtistValue = ID3Artist
+    tagSongYearValue = ID3Year
+    PerformanceTime = Categories
+    SongTypeHebrew = TypeHebrew
+    Song_Type_Hebrew = TypeHebrew
+    TypeName_HEB = TypeHebrew
+    HEBREW_TYPE = TypeHebrew
+    MediumType = TypeHebrew
 End Enum
 ''' <summary>
-''' Values are implicit, 0 to 3 in declaration order. Inserting a member anywhere but the end
-''' renumbers every member after it.
+''' Values are explicit, 0 to 3. The other names the code gives the same sources stand beside
+''' them, in an order that keeps ToString (a binary search over the values in declaration order)
+''' on LocalPlay, SentUnconfirmed, SentConfirmed and Received, the names the live history file keeps.
 ''' </summary>
 Public Enum LiveSongSource
-    LocalPlay
-    SentUnconfirmed
-    SentConfirmed
-    Received
+    Local = 0
+    play = 0
+    LocalPlay = 0
+    Pending = 1
+    SentUnconfirmed = 1
+    IptCandidate = 1
+    SentConfirmed = 2
+    Confirmed = 2
+    IptConfirmed = 2
+    Received = 3
+    IptReceived = 3
+    Remote = 3
+    Machine = 3
 End Enum
 
 ''' <summary>
@@ -398,6 +541,11 @@ Public Enum DataSource
     StringData
     MemoData
     FileData
+    RichText = MemoData
+    File = FileData
+    ' Values the program derives (from play lists or other fields) rather than stores.
+    Computed = 3
+    PlayList = 4
 End Enum
 ''' <summary>
 ''' Several members are above Integer.MaxValue (2841734242 is larger than 2147483647), so the base

@@ -324,15 +324,6 @@ Namespace AMPS4
         End Function
     End Class
 
-    Public Class DebugLog
-        Sub New()
-
-        End Sub
-        Public Sub Tick(ByVal message As String)
-        End Sub
-        Public Shared Sub Print(ByVal message As String)
-        End Sub
-    End Class
 #End Region
 
 End Namespace

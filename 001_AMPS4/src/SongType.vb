@@ -11,7 +11,7 @@ Public Class SongType
 
     Public ReadOnly Property Name() As String
         Get
-            If (modCommon.sDisplayLanguage.Equals("HEB")) Then
+            If (AppState.sDisplayLanguage.Equals("HEB")) Then
                 'Hebrew
                 Dim ret = GetColumn("AltLangName")
                 ' GetColumn already turns DBNull into "", so an empty Hebrew name falls back to

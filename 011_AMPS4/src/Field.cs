@@ -1,4 +1,3 @@
-using AMPS4.My.Resources;
 using Microsoft.VisualBasic;
 using System.Collections.Generic;
 using System.Data.OleDb;
