@@ -75,6 +75,8 @@ Public Module AppState
     Private LogLevel As LogLevels = LogLevels.Severe
     Private bLogLevelRead As Boolean = False
     Private ReadOnly LogLock As New Object
+    ' The level's own name (ToString may give one of its other spellings).
+    Private ReadOnly LevelNames() As String = {"None", "Severe", "Warning", "Information", "Debug"}
 
     ''' <summary>
     ''' A message is written to C:\AMPS\LOG\Player-yyyyMMdd.log when its level is at or below the
@@ -86,7 +88,7 @@ Public Module AppState
             Try
                 Directory.CreateDirectory("C:\AMPS\LOG")
                 File.AppendAllText("C:\AMPS\LOG\Player-" & Date.Now.ToString("yyyyMMdd") & ".log",
-                                   Date.Now.ToString("yyyy-MM-dd HH:mm:ss.fff") & " " & _LogLevel.ToString() & " " & message & vbCrLf)
+                                   Date.Now.ToString("yyyy-MM-dd HH:mm:ss.fff") & " " & LevelNames(_LogLevel) & " " & message & vbCrLf)
             Catch
             End Try
         End SyncLock
