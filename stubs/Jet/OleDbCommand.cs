@@ -50,7 +50,7 @@ namespace System.Data.OleDb
         public new OleDbDataReader ExecuteReader(CommandBehavior behavior)
         {
             SqliteCommand c = Build();
-            try { return new OleDbDataReader(JetSql.Run(() => c.ExecuteReader(behavior)), c); }
+            try { return new OleDbDataReader(JetSql.Run(() => c.ExecuteReader(behavior)), c, Connection); }
             catch { c.Dispose(); throw; }
         }
 

@@ -1,6 +1,7 @@
 // Stand-in for System.Data.OleDb with the Jet 4.0 provider (Access .mdb files), which Mono does not
 // implement: the .mdb named by "Data Source=" is a SQLite file, opened through Mono.Data.Sqlite.
 // Only the members the suite calls are here (see the README at the root).
+using System.Collections.Generic;
 using System.Data.Common;
 using Mono.Data.Sqlite;
 
@@ -10,6 +11,8 @@ namespace System.Data.OleDb
     {
         private string connectionString = "";
         internal SqliteConnection Inner;
+        /// <summary>Closing the connection closes its readers, as Jet's does.</summary>
+        internal readonly List<OleDbDataReader> OpenReaders = new List<OleDbDataReader>();
 
         public OleDbConnection() { }
         public OleDbConnection(string connectionString) { ConnectionString = connectionString; }
@@ -42,8 +45,17 @@ namespace System.Data.OleDb
 
         public override void Close()
         {
+            OleDbDataReader[] readers;
+            lock (OpenReaders) readers = OpenReaders.ToArray();
+            foreach (OleDbDataReader r in readers) r.Close();
             if (Inner != null) Inner.Dispose();
             Inner = null;
+        }
+
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing) Close();
+            base.Dispose(disposing);
         }
 
         public override void ChangeDatabase(string value) { throw new NotSupportedException(); }
@@ -99,6 +111,13 @@ namespace System.Data.OleDb
         public override IsolationLevel IsolationLevel { get { return IsolationLevel.ReadCommitted; } }
         public override void Commit() { JetSql.Run(() => { inner.Commit(); return 0; }); }
         public override void Rollback() { JetSql.Run(() => { inner.Rollback(); return 0; }); }
+
+        /// <summary>A transaction left open is rolled back.</summary>
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing) inner.Dispose();
+            base.Dispose(disposing);
+        }
     }
 
     public sealed class OleDbConnectionStringBuilder : DbConnectionStringBuilder

@@ -10,8 +10,15 @@ namespace System.Data.OleDb
     {
         private readonly SqliteDataReader r;
         private readonly SqliteCommand command;
+        private readonly OleDbConnection connection;
 
-        internal OleDbDataReader(SqliteDataReader reader, SqliteCommand command) { r = reader; this.command = command; }
+        internal OleDbDataReader(SqliteDataReader reader, SqliteCommand command, OleDbConnection connection)
+        {
+            r = reader;
+            this.command = command;
+            this.connection = connection;
+            lock (connection.OpenReaders) connection.OpenReaders.Add(this);
+        }
 
         public override object this[int ordinal] { get { return GetValue(ordinal); } }
         public override object this[string name] { get { return GetValue(GetOrdinal(name)); } }
@@ -28,6 +35,7 @@ namespace System.Data.OleDb
         {
             if (!r.IsClosed) r.Close();
             command.Dispose();
+            lock (connection.OpenReaders) connection.OpenReaders.Remove(this);
         }
 
         public override object GetValue(int ordinal) { return JetSql.FromSqlite(r.GetValue(ordinal), r.GetDataTypeName(ordinal)); }
