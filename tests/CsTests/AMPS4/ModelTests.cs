@@ -126,5 +126,24 @@ namespace CsTests.AMPS4Tests
             s.Delete();
             Assert.False(s.ExistsInDatabase());
         }
+
+        // The live window adds plays under the names it uses (Local, Pending, Confirmed, Remote); the history
+        // file keeps each by the enum's name and reads back the same source.
+        [Fact]
+        public void LiveHistoryKeepsTheSourceOfEachEvent()
+        {
+            var store = new LiveHistoryStore();
+            store.EnsureBasePath();
+            store.SetSession(4711);
+            LiveSongSource[] sources = { LiveSongSource.play, LiveSongSource.Pending, LiveSongSource.Confirmed, LiveSongSource.Remote };
+            DateTime t = DateTime.Now;
+            for (int i = 0; i < sources.Length; i++)
+                store.AppendEvent(new LiveSongItem { Source = sources[i], TimeAdded = t.AddSeconds(-i), TrackingId = "T" + i });
+
+            var loaded = store.LoadHistory();
+            Assert.Equal(new[] { "T0", "T1", "T2", "T3" }, loaded.Select(li => li.TrackingId).ToArray());
+            Assert.Equal(sources, loaded.Select(li => li.Source).ToArray());
+            Assert.Equal(LiveSongSource.Local, loaded[0].Source);
+        }
     }
 }
