@@ -133,7 +133,7 @@ namespace Infragistics.Win.UltraWinDock
 
         public override Size Size
         {
-            get => Host != null && Host.Visible ? Host.Size : base.Size;
+            get => Host != null ? Host.Size : base.Size;
             set
             {
                 StoreSize(value);
@@ -547,8 +547,9 @@ namespace Infragistics.Win.UltraWinDock
         void Stack()
         {
             stacked = new List<DockableWindow>();
+            // The panes' state decides, not Visible, which is false while the form is not shown yet.
             foreach (Control c in Controls)
-                if (c is DockableWindow w && w.Visible) stacked.Add(w);
+                if (c is DockableWindow w && (w.Pane == null || !w.Pane.Closed)) stacked.Add(w);
             Visible = stacked.Count > 0;
             if (stacked.Count == 0) return;
             stacked.Sort((a, b) => Across ? a.Left.CompareTo(b.Left) : a.Top.CompareTo(b.Top));
