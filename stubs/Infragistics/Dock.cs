@@ -302,24 +302,25 @@ namespace Infragistics.Win.UltraWinDock
         }
 
         /// <summary>
-        /// Joins each pane to the window its control was put in by the designer code: a window off the screen
-        /// (left beyond -10000) holds a closed pane, one in the flyout an unpinned pane.
+        /// Joins each pane to the window its control was put in by the designer code (one in the flyout holds an
+        /// unpinned pane); the areas then place every window, also those the designer code left off the screen.
         /// </summary>
         void Attach()
         {
+            // Hiding a window lays its area out: none until every pane is joined.
+            BeginUpdate();
             foreach (var pane in ControlPanes)
             {
                 if (pane.Window != null || !(pane.Control?.Parent is DockableWindow w)) continue;
                 pane.Window = w;
                 w.Pane = pane;
                 if (w.Parent is WindowDockingArea area && pane.DockAreaPane != null) pane.DockAreaPane.Host = area;
-                if (w.Left <= -10000) { pane.SetClosed(true); w.Visible = false; }
                 pane.SetPinned(!(w.Parent is AutoHideControl));
                 if (pane.Size.IsEmpty) pane.StoreSize(w.Size);
                 w.UpdateCaption();
             }
             if (AutoHide != null) AutoHide.Visible = false;
-            LayoutAll();
+            EndUpdate();
         }
 
         public void BeginUpdate() => updating++;
@@ -330,7 +331,8 @@ namespace Infragistics.Win.UltraWinDock
             LayoutAll();
         }
 
-        internal bool Updating => updating > 0;
+        /// <summary>No layout until EndInit has joined the panes to their windows.</summary>
+        internal bool Updating => updating > 0 || !initialized;
 
         internal void LayoutAll()
         {
@@ -552,7 +554,15 @@ namespace Infragistics.Win.UltraWinDock
                 if (c is DockableWindow w && (w.Pane == null || !w.Pane.Closed)) stacked.Add(w);
             Visible = stacked.Count > 0;
             if (stacked.Count == 0) return;
-            stacked.Sort((a, b) => Across ? a.Left.CompareTo(b.Left) : a.Top.CompareTo(b.Top));
+            // In the order of the panes in their dock area (the designer code's), else by position.
+            Func<DockableWindow, int> order = w =>
+            {
+                int i = -1, n = 0;
+                if (w.Pane?.DockAreaPane != null)
+                    foreach (var p in w.Pane.DockAreaPane.Panes) { if (p == w.Pane) i = n; n++; }
+                return i >= 0 ? i : Across ? w.Left : w.Top;
+            };
+            stacked.Sort((a, b) => order(a).CompareTo(order(b)));
 
             int bar = Bar;
             // The bar at the inner edge faces the middle of the form.
@@ -570,18 +580,23 @@ namespace Infragistics.Win.UltraWinDock
                 total += sizes[i];
                 if (p != null) crossMin = Math.Max(crossMin, Across ? p.MinimumSize.Height : p.MinimumSize.Width);
             }
-            // Too little room takes from the panes above their minimum; too much goes to those below their maximum.
-            for (int pass = 0; pass < 4 && total != room; pass++)
+            if (total > room) Shrink(sizes, room);
+            // Room left over goes to the panes below their maximum, in proportion to their sizes.
+            total = 0;
+            foreach (int v in sizes) total += v;
+            for (int pass = 0; pass < 4 && total < room; pass++)
             {
-                var movable = new List<int>();
+                long sum = 0;
+                int last = -1;
                 for (int i = 0; i < stacked.Count; i++)
-                    if (total > room ? sizes[i] > Clamp(i, 0) : sizes[i] < Clamp(i, int.MaxValue)) movable.Add(i);
-                if (movable.Count == 0) break;
-                int share = (room - total) / movable.Count, rest = (room - total) % movable.Count;
-                foreach (int i in movable)
+                    if (sizes[i] < Clamp(i, int.MaxValue)) { sum += sizes[i] + 1; last = i; }
+                if (last < 0) break;
+                long extra = room - total;
+                for (int i = 0; i <= last; i++)
                 {
+                    if (sizes[i] >= Clamp(i, int.MaxValue)) continue;
                     int before = sizes[i];
-                    sizes[i] = Clamp(i, sizes[i] + share + (i == movable[movable.Count - 1] ? rest : 0));
+                    sizes[i] = Clamp(i, sizes[i] + (int)(i == last ? room - total : extra * (sizes[i] + 1) / sum));
                     total += sizes[i] - before;
                 }
             }
@@ -597,6 +612,35 @@ namespace Infragistics.Win.UltraWinDock
             Size min = stacked[0].Pane?.DockAreaPane?.MinimumSize ?? Size.Empty;
             if (crossMin > 0) min = Across ? new Size(min.Width, Math.Max(min.Height, crossMin + bar)) : new Size(Math.Max(min.Width, crossMin + bar), min.Height);
             MinimumSize = min;
+        }
+
+        /// <summary>
+        /// Too little room is taken from the longest windows first: all longer than some length are cut to it
+        /// (none below its minimum), so a pane asking for far more than there is gives up the most.
+        /// </summary>
+        void Shrink(int[] sizes, int room)
+        {
+            Func<int, int> fit = level =>
+            {
+                int sum = 0;
+                for (int i = 0; i < sizes.Length; i++) sum += Math.Max(Clamp(i, 0), Math.Min(sizes[i], level));
+                return sum;
+            };
+            int lo = 0, hi = 0;
+            foreach (int v in sizes) hi = Math.Max(hi, v);
+            while (lo < hi)
+            {
+                int mid = (lo + hi + 1) / 2;
+                if (fit(mid) <= room) lo = mid; else hi = mid - 1;
+            }
+            int left = room - fit(lo);
+            for (int i = 0; i < sizes.Length; i++)
+            {
+                int cut = Math.Max(Clamp(i, 0), Math.Min(sizes[i], lo));
+                // What the cut leaves over goes, a pixel each, to the windows cut to the level.
+                if (left > 0 && cut == lo && sizes[i] > lo) { cut++; left--; }
+                sizes[i] = cut;
+            }
         }
 
         /// <summary>A window's length along the stack within its pane's minimum and maximum (zero: free).</summary>
@@ -787,14 +831,21 @@ namespace Infragistics.Win.UltraWinDock
         protected override void OnPaint(PaintEventArgs e)
         {
             base.OnPaint(e);
-            using (var vertical = new StringFormat(StringFormatFlags.DirectionVertical) { Alignment = StringAlignment.Center, LineAlignment = StringAlignment.Center })
+            var g = e.Graphics;
+            using (var centred = new StringFormat { Alignment = StringAlignment.Center, LineAlignment = StringAlignment.Center })
             using (var brush = new SolidBrush(ForeColor))
                 foreach (var t in tabs)
                 {
-                    e.Graphics.FillRectangle(SystemBrushes.Control, t.Value);
-                    e.Graphics.DrawRectangle(SystemPens.ControlDark, t.Value.X, t.Value.Y, t.Value.Width - 1, t.Value.Height - 1);
-                    if (Vertical) e.Graphics.DrawString(t.Key.Text, Font, brush, t.Value, vertical);
-                    else TextRenderer.DrawText(e.Graphics, t.Key.Text, Font, t.Value, ForeColor);
+                    var r = t.Value;
+                    g.FillRectangle(SystemBrushes.Control, r);
+                    g.DrawRectangle(SystemPens.ControlDark, r.X, r.Y, r.Width - 1, r.Height - 1);
+                    if (!Vertical) { g.DrawString(t.Key.Text, Font, brush, r, centred); continue; }
+                    // Down the side: the text is drawn turned a quarter round about the tab's centre.
+                    var state = g.Save();
+                    g.TranslateTransform(r.X + r.Width / 2f, r.Y + r.Height / 2f);
+                    g.RotateTransform(90);
+                    g.DrawString(t.Key.Text, Font, brush, new RectangleF(-r.Height / 2f, -r.Width / 2f, r.Height, r.Width), centred);
+                    g.Restore(state);
                 }
         }
 
