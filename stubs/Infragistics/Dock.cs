@@ -95,9 +95,6 @@ namespace Infragistics.Win.UltraWinDock
         readonly List<DockablePaneBase> panes = new List<DockablePaneBase>();
         internal DockablePanesCollection(DockAreaPane owner) { this.owner = owner; }
 
-        public int Count => panes.Count;
-        public DockablePaneBase this[int index] => panes[index];
-
         public void AddRange(DockablePaneBase[] range)
         {
             foreach (var p in range)
@@ -211,9 +208,6 @@ namespace Infragistics.Win.UltraWinDock
         readonly UltraDockManager owner;
         readonly List<DockAreaPane> areas = new List<DockAreaPane>();
         internal DockAreasCollection(UltraDockManager owner) { this.owner = owner; }
-
-        public int Count => areas.Count;
-        public DockAreaPane this[int index] => areas[index];
 
         public void AddRange(DockAreaPane[] range)
         {

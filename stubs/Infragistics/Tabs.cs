@@ -93,7 +93,6 @@ namespace Infragistics.Win.UltraWinTabControl
         public int IndexOf(UltraTab tab) => tabs.IndexOf(tab);
 
         public UltraTab Add() => Insert(tabs.Count, null, "");
-        public UltraTab Add(string key) => Insert(tabs.Count, key, key);
         public UltraTab Add(string key, string text) => Insert(tabs.Count, key, text);
         public UltraTab Insert(int index, string key) => Insert(index, key, key);
 
