@@ -95,7 +95,9 @@ Public Class frmRemoveDB
         End If
 
         ' The path is rebuilt from the listed name, matching the file found by PopulateDatabases.
-        Dim sPath = sRootPath & "database\4\" & sSelectedName & ".mdb"
+        ' Path.Combine joins with the system's separator, which FileIO.DeleteFile needs to find the
+        ' file's folder (Mono reads "\" as a letter of the name).
+        Dim sPath = Path.Combine(sRootPath, "database", "4", sSelectedName & ".mdb")
 
         Try
             ' A file that is already gone is skipped and the list is simply refreshed.

@@ -1,0 +1,15 @@
+Namespace My
+
+    ''' <summary>
+    ''' My.Settings: the shared MySettings instance that AutoSaveSettings saves on shutdown.
+    ''' </summary>
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
+    Friend Module MySettingsProperty
+
+        Friend ReadOnly Property Settings() As Global.dbmngr.My.MySettings
+            Get
+                Return Global.dbmngr.My.MySettings.Default
+            End Get
+        End Property
+    End Module
+End Namespace
