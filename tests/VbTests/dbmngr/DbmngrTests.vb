@@ -5,6 +5,7 @@ Imports System.Data.OleDb
 ' C:\AMPS\ is $WINDRIVES/c/AMPS/. Libraries are copied from the template that the build makes from the
 ' shipped schema; "Launch AMPS" and "Close" end the program, so they are tried on a started dbmngr.exe.
 Public Class DbmngrTests
+    Implements IDisposable
     Private ReadOnly drive As String = Path.Combine(Environment.GetEnvironmentVariable("WINDRIVES"), "c")
     Private ReadOnly libraries As String = Path.Combine(drive, "AMPS", "database", "4")
     Private Shared ReadOnly appDir As String = Path.GetDirectoryName(GetType(dbmngr.frmMain).Assembly.Location)
@@ -19,6 +20,13 @@ Public Class DbmngrTests
         Next
         If Directory.Exists(Path.Combine(drive, "AMPS")) Then Directory.Delete(Path.Combine(drive, "AMPS"), True)
         Directory.CreateDirectory(libraries)
+    End Sub
+
+    ' The template folder is shared with HeadStart's tests, which list it whole.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each name As String In {"Standard.mdb", "Standard.rtf"}
+            File.Delete(Path.Combine(appDir, "Templates", name))
+        Next
     End Sub
 
     ''' <summary>A library copied from the template, holding the given number of songs.</summary>
