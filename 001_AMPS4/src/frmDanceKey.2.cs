@@ -5,7 +5,6 @@ using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.Linq;
 using System.Windows.Forms;
-using AMPS4.Audio;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using TenTec.Windows.iGridLib;

@@ -1,6 +1,3 @@
-using AMPS4.Audio;
-using AMPS4.Controls;
-using AMPS4.IGridEditing;
 using Infragistics.Win.UltraWinEditors;
 using Infragistics.Win.UltraWinTabControl;
 using Microsoft.Web.WebView2.Core;

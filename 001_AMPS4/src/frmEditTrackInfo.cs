@@ -1,4 +1,3 @@
-using AMPS4.Audio;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using System;

@@ -2,19 +2,15 @@ using System.Diagnostics;
 using System.Drawing;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
-using AMPS4.My;
-using FolderGenie;
 using Infragistics.Win;
 using Infragistics.Win.Misc;
 using Infragistics.Win.UltraWinDock;
 using Infragistics.Win.UltraWinEditors;
 using Infragistics.Win.UltraWinTabControl;
-using Interop.ABXLib;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using Microsoft.VisualBasic.FileIO;
 using PlayProgressBar4;
-using SharpLibrary.Forms;
 using TenTec.Windows.iGridLib;
 using TenTec.Windows.iGridLib.Filtering;
 using TenTec.Windows.iGridLib.Printing;
@@ -22,7 +18,6 @@ using Appearance = Infragistics.Win.Appearance;
 
 namespace AMPS4
 {
-	[global::Microsoft.VisualBasic.CompilerServices.DesignerGenerated()]
 	public partial class frmMain : System.Windows.Forms.Form
 	{
 		[DebuggerStepThrough]

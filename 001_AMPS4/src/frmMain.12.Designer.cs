@@ -1,7 +1,6 @@
 #pragma warning disable format
 namespace AMPS4;
 
-[Microsoft.VisualBasic.CompilerServices.DesignerGenerated()]
 public partial class frmMain : System.Windows.Forms.Form
 {
         [System.Diagnostics.DebuggerStepThrough()]

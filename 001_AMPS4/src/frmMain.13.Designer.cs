@@ -2,7 +2,6 @@ using System.Drawing;
 using System.Windows.Forms;
 namespace AMPS4
 {
-   [global::Microsoft.VisualBasic.CompilerServices.DesignerGenerated()]
    public partial class frmMain : System.Windows.Forms.Form
    {
       [System.Diagnostics.DebuggerStepThrough()]

@@ -1,5 +1,4 @@
 namespace AMPS4{
-    [global::Microsoft.VisualBasic.CompilerServices.DesignerGenerated()]
     public partial class frmMain : System.Windows.Forms.Form
     {
         [System.Diagnostics.DebuggerStepThrough()]

@@ -18,9 +18,6 @@ using Microsoft.Win32;
 using Microsoft.Web.WebView2.WinForms;
 using Switch;
 using TenTec.Windows.iGridLib;
-using AMPS4.Controls;
-using AMPS4.Audio;
-using AMPS4.Core;
 
 namespace AMPS4;
 

@@ -6,7 +6,6 @@ using SharpLibrary;
 using SharpLibrary.WinControls;
 namespace AMPS4
 {
-	[global::Microsoft.VisualBasic.CompilerServices.DesignerGenerated()]
 	public partial class frmMain : Form
 	{
 		internal virtual Label lblSpeedMinus

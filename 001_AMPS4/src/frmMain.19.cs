@@ -8,7 +8,6 @@ using System.Media;
 using Microsoft.VisualBasic.CompilerServices;
 using Infragistics.Win.UltraWinTabControl;
 using Microsoft.VisualBasic;
-using Infragistics.Shared;
 using Infragistics.Win;
 using System.Drawing.Imaging;
 using System.Text.RegularExpressions;

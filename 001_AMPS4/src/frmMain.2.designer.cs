@@ -10,7 +10,6 @@ using Infragistics.Win.UltraWinTabControl;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using MiniFxMediaObject;
-using PlayProgressBar;
 using TenTec.Windows.iGridLib;
 using static AMPS4.modCommon;
 

@@ -1,5 +1,4 @@
 using AMPS4;
-using AMPS4.Controls;
 using Infragistics.Win;
 using Infragistics.Win.Misc;
 using Infragistics.Win.UltraWinTabControl;

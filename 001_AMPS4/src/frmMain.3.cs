@@ -1,4 +1,3 @@
-using AMPS4.Controls;
 using AMPS4.Properties;
 using Infragistics.Win;
 using Infragistics.Win.UltraWinDock;

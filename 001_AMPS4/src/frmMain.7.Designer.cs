@@ -1,9 +1,7 @@
-using AMPS4.My;
 using Microsoft.VisualBasic.CompilerServices;
 
 namespace AMPS4;
 
-[global::Microsoft.VisualBasic.CompilerServices.DesignerGenerated()]
 public partial class frmMain
 {
 

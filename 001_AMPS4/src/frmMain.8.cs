@@ -9,7 +9,6 @@ namespace AMPS4;
 
 public partial class frmMain : Form
 {
-	private iGrid iGridLive;
 
 	public void PreparePlayList(iGrid grid)
 	{

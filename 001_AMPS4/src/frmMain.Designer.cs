@@ -1,7 +1,6 @@
 using System;
 using System.Drawing;
 using System.Windows.Forms;
-using AMPS4.My;
 using Infragistics.Win;
 using Infragistics.Win.UltraWinDock;
 using Microsoft.VisualBasic.CompilerServices;

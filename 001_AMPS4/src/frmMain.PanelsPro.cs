@@ -11,7 +11,6 @@ using Font = System.Drawing.Font;
 
 namespace AMPS4;
 
-[global::Microsoft.VisualBasic.CompilerServices.DesignerGenerated()]
 public partial class frmMain
 {
     /// <summary>

@@ -1,4 +1,3 @@
-using FolderGenie;
 using PlayProgressBar4;
 using System;
 using System.Drawing;

@@ -7,7 +7,6 @@ using System.ComponentModel;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using TenTec.Windows.iGridLib;
-using AMPS4.Core;
 
 namespace AMPS4
 {
@@ -206,10 +205,10 @@ namespace AMPS4
                 try
                 {
                     // Check track volume (stored in field 13, 0 = no adjustment)
-                    var song = dr.Cells["SongObj"].Value as AMPS4.Core.Song;
+                    var song = dr.Cells["SongObj"].Value as Song;
                     if (song != null)
                     {
-                        int trackVol = Conversions.ToInteger(song.GetField(AMPS4.Core.FieldKeyValue.TrackVolume));
+                        int trackVol = Conversions.ToInteger(song.GetField(FieldKeyValue.TrackVolume));
                         if (trackVol != 0)
                         {
                             string perfName = "";

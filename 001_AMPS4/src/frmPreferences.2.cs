@@ -7,7 +7,6 @@ using System.Linq;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using Infragistics.Win;
-using Infragistics.Win.UltraWinColorPicker;
 using Infragistics.Win.UltraWinEditors;
 using Infragistics.Win.UltraWinTabs;
 using TenTec.Windows.iGridLib;
@@ -21,10 +20,6 @@ namespace AMPS4
         // --------------- Audio Engine choice ---------------
         // Added at runtime in the Audio output tab. A change takes effect at the next AMPS restart;
         // each engine keeps its own output device.
-        private ComboBox cmbAudioEngine;
-        private ComboBox cmbOutputMode;
-        private string engineBefore;
-        private bool exclusiveBefore;
 
         private void AddEngineChoice()
         {

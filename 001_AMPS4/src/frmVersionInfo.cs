@@ -142,13 +142,13 @@ namespace AMPS4
 
             // Fields are looked up by "#" followed by the numeric FieldKeyValue. When no field is
             // found, the English default above stays.
-            Forms.Fields.Field fieldTitle = Forms.Fields.Field.GetByKeyValue("#" + ((int)Forms.Fields.FieldKeyValue.Title).ToString());
+            Field fieldTitle = Field.GetByKeyValue("#" + ((int)FieldKeyValue.Title).ToString());
             if (fieldTitle is object)
                 colTitle = fieldTitle.Name;
 
             // The Hebrew header name is trimmed of trailing spaces.
             colHebTitle = "שם הריקוד";
-            Forms.Fields.Field fieldsHebrew = Forms.Fields.Field.GetByKeyValue("#" + ((int)Forms.Fields.FieldKeyValue.Hebrew_Data).ToString());
+            Field fieldsHebrew = Field.GetByKeyValue("#" + ((int)FieldKeyValue.Hebrew_Data).ToString());
             if (fieldsHebrew is object)
             {
                 // The Hebrew header is read from the raw "Name" column. A null, DBNull or empty
@@ -161,21 +161,21 @@ namespace AMPS4
                 }
             }
 
-            Forms.Fields.Field fieldLastPlayed = Forms.Fields.Field.GetByKeyValue("#" + ((int)Forms.Fields.FieldKeyValue.DateLastPlayed).ToString());
+            Field fieldLastPlayed = Field.GetByKeyValue("#" + ((int)FieldKeyValue.DateLastPlayed).ToString());
             if (fieldLastPlayed is object)
                 colLastPlayed = fieldLastPlayed.Name;
 
-            Forms.Fields.Field fieldSongLastPlayed = Forms.Fields.Field.GetByKeyValue("#" + ((int)Forms.Fields.FieldKeyValue.SongDateLastPlayed).ToString());
+            Field fieldSongLastPlayed = Field.GetByKeyValue("#" + ((int)FieldKeyValue.SongDateLastPlayed).ToString());
             if (fieldSongLastPlayed is object)
                 colSongLastPlayed = fieldSongLastPlayed.Name;
 
             string colSongType = "Type";
-            Forms.Fields.Field fieldSongType = Forms.Fields.Field.GetByKeyValue("#" + ((int)Forms.Fields.FieldKeyValue.Song_Type).ToString());
+            Field fieldSongType = Field.GetByKeyValue("#" + ((int)FieldKeyValue.Song_Type).ToString());
             if (fieldSongType is object)
                 colSongType = fieldSongType.Name;
 
             string colTypeHEB = "סוג";
-            Forms.Fields.Field fieldsTypeHEB = Forms.Fields.Field.GetByKeyValue("#" + ((int)Forms.Fields.FieldKeyValue.Song_Type_Hebrew).ToString());
+            Field fieldsTypeHEB = Field.GetByKeyValue("#" + ((int)FieldKeyValue.Song_Type_Hebrew).ToString());
             if (fieldsTypeHEB is object)
             {
                 object typeHebName = fieldsTypeHEB.GetColumn("Name");
@@ -189,7 +189,7 @@ namespace AMPS4
             }
 
             string colPlayLength = "PlayLength";
-            Forms.Fields.Field fieldPlayLength = Forms.Fields.Field.GetByKeyValue("#" + ((int)Forms.Fields.FieldKeyValue.SongLength).ToString());
+            Field fieldPlayLength = Field.GetByKeyValue("#" + ((int)FieldKeyValue.SongLength).ToString());
             if (fieldPlayLength is object)
                 colPlayLength = fieldPlayLength.Name;
 
@@ -342,13 +342,13 @@ namespace AMPS4
                 var row = iGridVersions.Rows.Add();
                 row.Cells["IdDk"].Value = targetSong.ID_DK.ToString();
                 row.Cells["IdVk"].Value = targetSong.ID_VK.ToString();
-                row.Cells["Title"].Value = Convert.ToString(targetSong.GetField(Forms.Fields.FieldKeyValue.Title));
-                row.Cells["TitleHEB"].Value = Convert.ToString(targetSong.GetField(Forms.Fields.FieldKeyValue.Hebrew_Data)).TrimEnd();
-                row.Cells["SongType"].Value = Convert.ToString(targetSong.GetField(Forms.Fields.FieldKeyValue.Song_Type));
-                row.Cells["TypeHEB"].Value = Convert.ToString(targetSong.GetField(Forms.Fields.FieldKeyValue.Song_Type_Hebrew));
-                row.Cells["PlayLength"].Value = DisplayFormat.PlayTimeFormat(Conversions.ToLong(targetSong.GetField(Forms.Fields.FieldKeyValue.SongLength)));
-                row.Cells["LastPlayed"].Value = FormatDate(targetSong.GetField(Forms.Fields.FieldKeyValue.DateLastPlayed));
-                row.Cells["SongLastPlayed"].Value = FormatDate(targetSong.GetField(Forms.Fields.FieldKeyValue.SongDateLastPlayed));
+                row.Cells["Title"].Value = Convert.ToString(targetSong.GetField(FieldKeyValue.Title));
+                row.Cells["TitleHEB"].Value = Convert.ToString(targetSong.GetField(FieldKeyValue.Hebrew_Data)).TrimEnd();
+                row.Cells["SongType"].Value = Convert.ToString(targetSong.GetField(FieldKeyValue.Song_Type));
+                row.Cells["TypeHEB"].Value = Convert.ToString(targetSong.GetField(FieldKeyValue.Song_Type_Hebrew));
+                row.Cells["PlayLength"].Value = DisplayFormat.PlayTimeFormat(Conversions.ToLong(targetSong.GetField(FieldKeyValue.SongLength)));
+                row.Cells["LastPlayed"].Value = FormatDate(targetSong.GetField(FieldKeyValue.DateLastPlayed));
+                row.Cells["SongLastPlayed"].Value = FormatDate(targetSong.GetField(FieldKeyValue.SongDateLastPlayed));
                 row.Cells["SongObj"].Value = targetSong;
                 ColorizeVersionRow(row, targetSong);
                 count = 1;
@@ -376,13 +376,13 @@ namespace AMPS4
                             var newRow = iGridVersions.Rows.Add();
                             newRow.Cells["IdDk"].Value = song.ID_DK.ToString();
                             newRow.Cells["IdVk"].Value = song.ID_VK.ToString();
-                            newRow.Cells["Title"].Value = Convert.ToString(song.GetField(Forms.Fields.FieldKeyValue.Title));
-                            newRow.Cells["TitleHEB"].Value = Convert.ToString(song.GetField(Forms.Fields.FieldKeyValue.Hebrew_Data)).TrimEnd();
-                            newRow.Cells["SongType"].Value = Convert.ToString(song.GetField(Forms.Fields.FieldKeyValue.Song_Type));
-                            newRow.Cells["TypeHEB"].Value = Convert.ToString(song.GetField(Forms.Fields.FieldKeyValue.Song_Type_Hebrew));
-                            newRow.Cells["PlayLength"].Value = DisplayFormat.PlayTimeFormat(Conversions.ToLong(song.GetField(Forms.Fields.FieldKeyValue.SongLength)));
-                            newRow.Cells["LastPlayed"].Value = FormatDate(song.GetField(Forms.Fields.FieldKeyValue.DateLastPlayed));
-                            newRow.Cells["SongLastPlayed"].Value = FormatDate(song.GetField(Forms.Fields.FieldKeyValue.SongDateLastPlayed));
+                            newRow.Cells["Title"].Value = Convert.ToString(song.GetField(FieldKeyValue.Title));
+                            newRow.Cells["TitleHEB"].Value = Convert.ToString(song.GetField(FieldKeyValue.Hebrew_Data)).TrimEnd();
+                            newRow.Cells["SongType"].Value = Convert.ToString(song.GetField(FieldKeyValue.Song_Type));
+                            newRow.Cells["TypeHEB"].Value = Convert.ToString(song.GetField(FieldKeyValue.Song_Type_Hebrew));
+                            newRow.Cells["PlayLength"].Value = DisplayFormat.PlayTimeFormat(Conversions.ToLong(song.GetField(FieldKeyValue.SongLength)));
+                            newRow.Cells["LastPlayed"].Value = FormatDate(song.GetField(FieldKeyValue.DateLastPlayed));
+                            newRow.Cells["SongLastPlayed"].Value = FormatDate(song.GetField(FieldKeyValue.SongDateLastPlayed));
                             newRow.Cells["SongObj"].Value = song;
                             ColorizeVersionRow(newRow, song);
                             count++;
@@ -455,13 +455,13 @@ namespace AMPS4
             sbVK.Text = string.Format("Version Key: {0} ({1} versions found)", targetSong.ID_VK, count);
 
             string headerSuffix = "Versions for ";
-            string songTitleText = Convert.ToString(targetSong.GetField(Forms.Fields.FieldKeyValue.Title));
+            string songTitleText = Convert.ToString(targetSong.GetField(FieldKeyValue.Title));
             // In Hebrew display use the Hebrew title when there is one; otherwise keep the Title
             if (AppState.sDisplayLanguage == "HEB")
             {
                 headerSuffix = "גרסאות עבור ";
                 // A Hebrew title that is only spaces trims to empty, so the English title is kept.
-                string titleHeb = Convert.ToString(targetSong.GetField(Forms.Fields.FieldKeyValue.Hebrew_Data)).TrimEnd();
+                string titleHeb = Convert.ToString(targetSong.GetField(FieldKeyValue.Hebrew_Data)).TrimEnd();
                 if (titleHeb.Length > 0) songTitleText = titleHeb;
             }
             Text = headerSuffix + songTitleText;
@@ -528,14 +528,14 @@ namespace AMPS4
             }
 
             // Color column strip — look up the song type's linked color name and fill the strip
-            object typeVal = s.GetField(Forms.Fields.FieldKeyValue.Song_Type);
+            object typeVal = s.GetField(FieldKeyValue.Song_Type);
             if (typeVal is object)
             {
                 string typeName = typeVal.ToString();
                 // The stored type is tried first as a name, then as a numeric type id.
-                Forms.Fields.SongType sType = Forms.Fields.SongType.GetSongTypeByName(typeName);
+                SongType sType = SongType.GetSongTypeByName(typeName);
                 if (sType is null && int.TryParse(typeName, out int typeId))
-                    sType = Forms.Fields.SongType.GetSongTypeByID(typeId);
+                    sType = SongType.GetSongTypeByID(typeId);
                 if (sType is object && sType.GetColumn("Color") is object && ((object)sType.GetColumn("Color")).ToString().Length > 0)
                     r.Cells["Color"].BackColor = System.Drawing.Color.FromName(((object)sType.GetColumn("Color")).ToString());
                 else

@@ -7,8 +7,6 @@ using System.Windows.Forms;
 using Infragistics.Win;
 using Infragistics.Win.Misc;
 using SharpLibrary.WinControls;
-using AMPS4.Core;
-using AMPS4.Audio;
 
 namespace AMPS4
 {

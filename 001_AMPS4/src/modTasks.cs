@@ -8,7 +8,6 @@ using System.Drawing;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using TenTec.Windows.iGridLib;
-using AMPS.Files;
 using System.Drawing.Text;
 
 namespace AMPS4
