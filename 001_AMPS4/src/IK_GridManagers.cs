@@ -292,7 +292,7 @@ namespace AMPS4
 
         private void EventSub_CellMouseDown(object sender, iGCellMouseDownEventArgs e)
         {
-            if (((sender as iGrid).Tag as IK_GridInfo).DragMode == AMPS_DragMode.Off)
+            if (((sender as iGrid).Tag as IK_GridInfo).DragMode == IK_GridInfo.DragModes.Simple)
             {
                 m_grid.PressedMouseMoveMode = iGPressedMouseMoveMode.None;
             }
@@ -497,7 +497,7 @@ namespace AMPS4
         {
             // With drag mode on, pressing an unselected row starts a row move; a press on a
             // selected row keeps the selection instead.
-            if (((sender as iGrid).Tag as IK_GridInfo).DragMode == AMPS_DragMode.Off)
+            if (((sender as iGrid).Tag as IK_GridInfo).DragMode == IK_GridInfo.DragModes.Simple)
             {
                 m_grid.PressedMouseMoveMode = iGPressedMouseMoveMode.None;
             }

@@ -199,7 +199,7 @@ namespace AMPS4
                 {
                     try
                     {
-                        svc.Load(forceReload: true, progress: (msg) =>
+                        svc.Load(forceIncrementalSync: true, onProgress: (msg) =>
                         {
                             SafeInvoke(() =>
                             {

@@ -887,7 +887,7 @@ namespace AMPS4
         private string LoadCatalogJsonl(string lang)
         {
             var svc = new JsonlCatalogService(lang);
-            var result = svc.Load(refresh: false, progress: msg =>
+            var result = svc.Load(forceIncrementalSync: false, onProgress: msg =>
             {
                 sbText.Text = msg;
                 Application.DoEvents();
@@ -912,7 +912,7 @@ namespace AMPS4
         private void LoadArtistsJsonl(string lang)
         {
             var svc = new JsonlArtistService(lang);
-            var result = svc.Load(progress: msg =>
+            var result = svc.Load(onProgress: msg =>
             {
                 sbText.Text = msg;
                 Application.DoEvents();
@@ -983,7 +983,7 @@ namespace AMPS4
                 using (var dlg = new frmDictionaryReview(
                     _isEn2HeLoaded ? "Israelidance.com - English to Hebrew Tracks" : "Israelidance.com - Hebrew to English Tracks",
                     _catalogRecords,
-                    hebToEn: !_isEn2HeLoaded))
+                    isRightToLeft: !_isEn2HeLoaded))
                 {
                     // The wait cursor is reset before ShowDialog, since the dialog blocks until it
                     // closes.
@@ -1001,7 +1001,7 @@ namespace AMPS4
                 using (var dlg = new frmDictionaryReview(
                     _isEn2HeLoaded ? "Israelidance.com - English to Hebrew Artists" : "Israelidance.com - Hebrew to English Artists",
                     _artistRecords,
-                    hebToEn: !_isEn2HeLoaded))
+                    isRightToLeft: !_isEn2HeLoaded))
                 {
                     Cursor = Cursors.Default;
                     dlg.ShowDialog(this);

@@ -187,7 +187,7 @@ namespace AMPS4
 			string heTitleName = GetFieldNameById(40, "Title (Hebrew)");
 			string enChorName = GetChoreographerName(false);
 			string heChorName = GetChoreographerName(true);
-			string enTypeName = GetFieldNameByKey(FieldKeyValue.TYPE, "Type");
+			string enTypeName = GetFieldNameByKey(FieldKeyValue.Type, "Type");
 			string heTypeName = GetFieldNameByKey(FieldKeyValue.HEBREW_TYPE, "סוג");
 
 			string combinedKeys = string.Format("{0} / {1}", cat.DbKey, cat.VersionKey);

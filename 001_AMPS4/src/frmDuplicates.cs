@@ -811,7 +811,7 @@ namespace AMPS4
                         e.TitleForms.Add(key);
                     }
                 }
-                e.FileKey = DuplicateFinder.FileKeyOf(TextOf(s.GetField(FieldKeyValue.Filename)));
+                e.FileKey = DuplicateFinder.FileKeyOf(TextOf(s.GetField(FieldKeyValue.FileName)));
                 e.PathKey = TextOf(s.GetField("#5")).ToLowerInvariant();
                 int.TryParse(TextOf(s.GetField(FieldKeyValue.Length)), out e.Length);
                 e.DK = s.ID_DK;
@@ -1004,7 +1004,7 @@ namespace AMPS4
                     r.Cells["Title"].Value = DisplayTitle(e);
                     r.Cells["Length"].Value = (e.Length > 0) ? DisplayFormat.PlayTimeFormat((long)e.Length) : "";
                     r.Cells["Flag"].ImageIndex = Publics.fMain.FlagImageIndexFor(e.Song.GetField(FieldKeyValue.Language));
-                    r.Cells["File"].Value = TextOf(e.Song.GetField(FieldKeyValue.Filename));
+                    r.Cells["File"].Value = TextOf(e.Song.GetField(FieldKeyValue.FileName));
                 }
             }
             finally
@@ -1412,7 +1412,7 @@ namespace AMPS4
 
         private static readonly HashSet<FieldKeyValue> FileKeys = new HashSet<FieldKeyValue>
         {
-            FieldKeyValue.Filename, FieldKeyValue.Subfolder, FieldKeyValue.Path, FieldKeyValue.FullPath
+            FieldKeyValue.FileName, FieldKeyValue.Subfolder, FieldKeyValue.Path, FieldKeyValue.FullPath
         };
 
         private class FieldsContent
@@ -1844,7 +1844,7 @@ namespace AMPS4
 
             Func<DupEntry, string> desc = x =>
             {
-                string f = TextOf(x.Song.GetField(FieldKeyValue.Filename));
+                string f = TextOf(x.Song.GetField(FieldKeyValue.FileName));
                 return "\"" + DisplayTitle(x) + "\"" + (string.IsNullOrEmpty(f) ? "" : " (" + f + ")");
             };
             string result = "";

@@ -1195,7 +1195,7 @@ namespace AMPS4
             {
                 // Version-scoped field names (English left, Hebrew right) so each name reads at
                 // the correct edge in a hybrid library.
-                foreach (FieldKeyValue k in new[] { FieldKeyValue.Id3Title, FieldKeyValue.Id3Artist, FieldKeyValue.Id3Year })
+                foreach (FieldKeyValue k in new[] { FieldKeyValue.ID3Title, FieldKeyValue.ID3Artist, FieldKeyValue.ID3Year })
                 {
                     Field f = Field.GetByKeyValue("#" + ((int)k).ToString());
                     if (f != null)
@@ -1208,9 +1208,9 @@ namespace AMPS4
             }
             else
             {
-                AddGridRowByKey(FieldKeyValue.Id3Title);
-                AddGridRowByKey(FieldKeyValue.Id3Artist);
-                AddGridRowByKey(FieldKeyValue.Id3Year);
+                AddGridRowByKey(FieldKeyValue.ID3Title);
+                AddGridRowByKey(FieldKeyValue.ID3Artist);
+                AddGridRowByKey(FieldKeyValue.ID3Year);
             }
             FinishCard(_currentCard);
 
@@ -1870,9 +1870,9 @@ namespace AMPS4
                 Title = _song.GetField(FieldKeyValue.Title)?.ToString(),
                 TitleHe = _song.GetField(FieldKeyValue.TransliteratedTitle)?.ToString(),
                 Year = _song.GetField("@Year")?.ToString(),
-                Id3Title = _song.GetField(FieldKeyValue.Id3Title)?.ToString(),
-                Id3Artist = _song.GetField(FieldKeyValue.Id3Artist)?.ToString(),
-                Id3Year = _song.GetField(FieldKeyValue.Id3Year)?.ToString()
+                Id3Title = _song.GetField(FieldKeyValue.ID3Title)?.ToString(),
+                Id3Artist = _song.GetField(FieldKeyValue.ID3Artist)?.ToString(),
+                Id3Year = _song.GetField(FieldKeyValue.ID3Year)?.ToString()
             };
 
             using (var dlg = new frmDancebookFieldSelect(selected, before))
@@ -1889,11 +1889,11 @@ namespace AMPS4
                     if (dlg.ApplyYear)
                         _song.SetField("Year", selected.year, "ENG");
                     if (dlg.ApplyId3Title)
-                        _song.SetField(FieldKeyValue.Id3Title, selected.id3_title);
+                        _song.SetField(FieldKeyValue.ID3Title, selected.id3_title);
                     if (dlg.ApplyId3Artist)
-                        _song.SetField(FieldKeyValue.Id3Artist, selected.id3_artist);
+                        _song.SetField(FieldKeyValue.ID3Artist, selected.id3_artist);
                     if (dlg.ApplyId3Year)
-                        _song.SetField(FieldKeyValue.Id3Year, selected.id3_year);
+                        _song.SetField(FieldKeyValue.ID3Year, selected.id3_year);
 
                     _hasChanges = true;
 

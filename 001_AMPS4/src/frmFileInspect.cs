@@ -376,7 +376,7 @@ public partial class frmFileInspect : Form
 					{
 						lock (EngineLock)
 						{
-							return Engine().AnalyzeFile(_fullPath, computeTrackGain: true, computeAlbumGain: true);
+							return Engine().AnalyzeFile(_fullPath);
 						}
 					});
 					// mp3gain reports the no-clip headroom in gain steps; times 1.505 dB per step
@@ -642,7 +642,7 @@ public partial class frmFileInspect : Form
 				{
 					// The mp3 path isn't given the token, so Cancel during this call doesn't stop
 					// it; the close waits in FormClosing until it returns.
-					return Engine().ApplyTrackGain(_fullPath, TargetDb, computeTrackGain: true, computeAlbumGain: true);
+					return Engine().ApplyTrackGain(_fullPath, TargetDb);
 				}
 			}) : await Task.Run(() => FxTools.ApplyGain(_fullPath, TargetDb, token));
 		}

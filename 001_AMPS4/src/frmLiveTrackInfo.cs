@@ -160,7 +160,7 @@ namespace AMPS4
         /// Minimal scan that returns the value after the first "key" match, or empty on no match or
         /// any exception.
         /// </summary>
-        private string ExtractJsonString(string payload, string key)
+        internal static string ExtractJsonString(string payload, string key)
         {
             try
             {

@@ -560,7 +560,7 @@ public partial class frmMain : Form
 					{
 						// When the field settings change, each field's library column order is
 						// reset from its property order.
-						item.SetColumn("LibraryZOrder", RuntimeHelpers.GetObjectValue(Conversions.ToInteger(item.GetColumn("PropertyzOrder"))));
+						item.SetColumn("LibraryZOrder", Conversions.ToString(Conversions.ToInteger(item.GetColumn("PropertyzOrder"))));
 					}
 				}
 				flag = true;
@@ -790,8 +790,8 @@ public partial class frmMain : Form
 		Publics.SongPlaying[0].StopPlay();
 		Publics.SongPlaying[1].StopPlay();
 		Publics.SongPlaying[2].StopPlay();
-		SignalVMMPosition(1, blankIt: true);
-		SignalVMMPosition(2, blankIt: true);
+		SignalVMMPosition(1, bStopped: true);
+		SignalVMMPosition(2, bStopped: true);
 	}
 
 	private void mnuToolsPlayHistory_Click(object sender, EventArgs e)

@@ -243,7 +243,7 @@ public partial class frmMain : Form
 	private void InitColumnSearch()
 	{
 		this.cmbSearch.Items.Clear();
-		if (Operators.CompareString(this.AppState.sDisplayLanguage, "HEB", false) == 0)
+		if (Operators.CompareString(AppState.sDisplayLanguage, "HEB", false) == 0)
 		{
 			this.cmbSearch.Text = "Title";
 			this.cmbFind.Items[0] = fTranslate.lblFindHeb.Text;
@@ -263,7 +263,7 @@ public partial class frmMain : Form
 
 	private void InitializeTypes()
     {
-        this._songTypeCache.Clear();
+        _songTypeCache.Clear();
         this.TypeDrop = new iGDropDownList();
 
 		TypeDrop.MaxVisibleRowCount = LiveEventsPerTick;
@@ -291,7 +291,7 @@ public partial class frmMain : Form
 			img.Dispose();
 		}
 
-		if (Operators.CompareString(this.AppState.sDisplayLanguage, "HEB", false) == 0)
+		if (Operators.CompareString(AppState.sDisplayLanguage, "HEB", false) == 0)
 		{
 			this.uTabsTop.Tabs.Add("All", fTranslate.lblHakol.Text);
 		}
@@ -339,7 +339,7 @@ public partial class frmMain : Form
 
 		if (this.uTabsLive.Tabs.Exists("UltraTabLiveAll"))
 		{
-			if (this.AppState.sDisplayLanguage == "HEB")
+			if (AppState.sDisplayLanguage == "HEB")
 			{
 				((UltraTabControlBase)this.uTabsLive).Tabs["UltraTabLiveAll"].Text = fTranslate.lblHakol.Text;
 			}

@@ -431,7 +431,7 @@ public partial class frmMain : Form
 		RefreshStatus();
 		PrepareSearchCollection();
 		sQueryLast = "***";
-		DoFilterRequest(bForceRefresh: false);
+		DoFilterRequest(force: false);
 	}
 
 	/// <summary>
@@ -499,7 +499,7 @@ public partial class frmMain : Form
 		RefreshStatus();
 		PrepareSearchCollection();
 		sQueryLast = "***";
-		DoFilterRequest(bForceRefresh: false);
+		DoFilterRequest(force: false);
 		return true;
 	}
 
@@ -570,7 +570,7 @@ public partial class frmMain : Form
 		RefreshStatus();
 		PrepareSearchCollection();
 		sQueryLast = "***";
-		DoFilterRequest(bForceRefresh: false);
+		DoFilterRequest(force: false);
 	}
 
 	private void FocusOnNearestRow(int row)
@@ -628,7 +628,7 @@ public partial class frmMain : Form
 		PanelsLoad();
 		AppState.Log("TRANSITION TM->Player PanelsLoad=" + checked(stopwatch.ElapsedMilliseconds - num).ToString() + "ms", AppState.LogLevels.Timing);
 		num = stopwatch.ElapsedMilliseconds;
-		DoSetDisplayMode(myDisplayMode);
+		DoSetDisplayMode(myDisplayMode, false);
 		AppState.Log("TRANSITION TM->Player DoSetDisplayMode=" + checked(stopwatch.ElapsedMilliseconds - num).ToString() + "ms", AppState.LogLevels.Timing);
 		Application.UseWaitCursor = false;
 		Cursor.Current = Cursors.Default;
@@ -645,7 +645,7 @@ public partial class frmMain : Form
 		memoryStreamPro = new MemoryStream();
 		DockManager.SaveAsBinary(memoryStreamPro);
 		myDisplayMode = 0;
-		DoSetDisplayMode(myDisplayMode);
+		DoSetDisplayMode(myDisplayMode, false);
 		BeginInvoke((System.Action)delegate
 		{
 			DoRowDisplay();
@@ -922,7 +922,7 @@ public partial class frmMain : Form
 		}
 		else
 		{
-			DoNext(index, Publics.SongPlaying[index].State == SongPlayState.Playing, AdvanceEnum.Back, bSkipCountdownTimer: true);
+			DoNext(index, Publics.SongPlaying[index].State == SongPlayState.Playing, AdvanceEnum.Back, ManualSkip: true);
 		}
 	}
 

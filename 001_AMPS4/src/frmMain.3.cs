@@ -385,9 +385,9 @@ namespace AMPS4
           // Off the UI thread, the settings write is sent to the UI thread; the key in memory is
           // already set, so the JSON below uses it.
           if (this.InvokeRequired && this.IsHandleCreated)
-            this.BeginInvoke((Delegate) new MethodInvoker((MethodInvoker) (() => modReg.WriteSetting("Live", "LiveKey", (object) newKey))));
+            this.BeginInvoke((Delegate) new MethodInvoker((MethodInvoker) (() => modReg.WriteSetting("Live", "LiveKey", newKey))));
           else
-            modReg.WriteSetting("Live", "LiveKey", (object) newKey);
+            modReg.WriteSetting("Live", "LiveKey", newKey);
         }
         // Session and magic are only sent as a pair; if either is 0, both go out as 0 and online
         // is false.
@@ -649,7 +649,7 @@ namespace AMPS4
           return;
         }
       }
-      if (Conversions.ToBoolean(modReg.ReadSetting("Options", "ExitPrompt", (object) "1")))
+      if (Conversions.ToBoolean(modReg.ReadSetting("Options", "ExitPrompt", "1")))
       {
         DialogResult dialogResult;
         string sQuitProgram;
@@ -773,14 +773,14 @@ namespace AMPS4
       this.ShutdownStep("options", (Action) (() =>
       {
         if (this.bFastKeys)
-          modReg.WriteSetting("Options", "FastKeys", (object) "1");
+          modReg.WriteSetting("Options", "FastKeys", "1");
         else
-          modReg.WriteSetting("Options", "FastKeys", (object) "0");
-        modReg.WriteSetting("Options", "Language", (object) AppState.sDisplayLanguage);
+          modReg.WriteSetting("Options", "FastKeys", "0");
+        modReg.WriteSetting("Options", "Language", AppState.sDisplayLanguage);
         if (AppState.bHybridChoice)
-          modReg.WriteSetting("Options", "Hybrid", (object) "1");
+          modReg.WriteSetting("Options", "Hybrid", "1");
         else
-          modReg.WriteSetting("Options", "Hybrid", (object) "0");
+          modReg.WriteSetting("Options", "Hybrid", "0");
       }));
       this.ShutdownStep("settings file", (Action) (() => AppState.iniAMPS4.Commit()));
       this.ShutdownStep("column format", new Action(this.CommitLibraryColumnFormat));

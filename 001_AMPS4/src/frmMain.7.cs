@@ -546,7 +546,7 @@ public partial class frmMain : Form
 		colorCol.Width = 5;
 		colorCol.IncludeInSelect = false;
 
-		List<Field> libraryFields = Field.GetLibraryFields(false);
+		Collection libraryFields = Field.GetLibraryFields(false);
 		foreach (Field libField in libraryFields)
 		{
 			iGCol fieldCol = this.iGridLibrary.Cols.Add();

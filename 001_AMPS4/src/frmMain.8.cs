@@ -119,7 +119,7 @@ public partial class frmMain : Form
 	public void FillPlayListRow(iGRow drow, PlayListSong pls, Song s, IK_GridInfo dGridInfo)
 	{
 		drow.Cells["Name"].Value = s.GetField(FieldKeyValue.Artist);
-		object hebrewName = s.GetField(FieldKeyValue.nameHebrew);
+		object hebrewName = s.GetField(FieldKeyValue.NameHebrew);
 		// DBNull is detected by type name. A null or DBNull Hebrew name shows as an empty cell
 		// rather than throwing.
 		if (hebrewName != null && !hebrewName.GetType().Name.Equals("DBNull"))
@@ -261,7 +261,7 @@ public partial class frmMain : Form
 	public void FillPlayHistRow(iGRow drow, PlayListSong pls, Song s)
 	{
 		drow.Cells["Name"].Value = s.GetField(FieldKeyValue.Artist);
-		object hebrewName = s.GetField(FieldKeyValue.nameHebrew);
+		object hebrewName = s.GetField(FieldKeyValue.NameHebrew);
 		if (hebrewName != null && !hebrewName.GetType().Name.Equals("DBNull"))
 		{
 			drow.Cells["Name2"].Value = hebrewName.ToString().TrimEnd();
@@ -412,7 +412,7 @@ public partial class frmMain : Form
 		Grid.BeginUpdate();
 		try
 		{
-			List<PlayListSong> songs = playList.GetSongs();
+			Microsoft.VisualBasic.Collection songs = playList.GetSongs();
 			foreach (PlayListSong item in songs)
 			{
 				// Entries whose song has left the library are skipped here, since filling them

@@ -82,7 +82,7 @@ namespace AMPS4
 
                 // Write a VMM signal
                 Song snPlaying = Publics.SongPlaying[index].mSong ?? (searchSong != null ? searchSong.SongObj : null);
-                if (snPlaying != null) WriteVMMSignal(snPlaying, bStarted: true);
+                if (snPlaying != null) WriteVMMSignal(snPlaying, pushLiveJson: true);
 
                 SignalVMMStart(index);
             }
@@ -138,7 +138,7 @@ namespace AMPS4
         public void DoStopBtn(int index)
         {
             FocusGrid();
-            AppState.Log("Stop Button " + Publics.SongPlaying[index].SoundNum.ToString(), AppState.LogLevels.debug);
+            AppState.Log("Stop Button " + Publics.SongPlaying[index].SoundNum.ToString(), AppState.LogLevels.Debug);
             // SoundNum values below 10 are treated as no sound playing, so Stop does nothing for
             // them.
             if (Publics.SongPlaying[index].SoundNum < 10)
@@ -276,7 +276,7 @@ namespace AMPS4
                     DoSetGraphicsPlay(Publics.SongPlaying[index].playButton, true);
 
                     // Write a VMM signal
-                    WriteVMMSignal(nextSong.SongObj, bStarted: true);
+                    WriteVMMSignal(nextSong.SongObj, pushLiveJson: true);
                     SignalVMMStart(index);
                 }
                 else

@@ -159,7 +159,7 @@ namespace AMPS4
                 {
                     // Matches any extension ending in "mp3"; DoScan later drops every row that is
                     // not exactly ".mp3".
-                    var extension = xrow.Cells["#" + ((int)gEnums.Field.Extension).ToString()].Text.ToLower();
+                    var extension = xrow.Cells["#" + ((int)FieldKeyValue.FileExtension).ToString()].Text.ToLower();
                     // 1. Preliminary Check: Ensure it's an MP3 file.
                     if (!extension.EndsWith("mp3"))
                     {
@@ -172,10 +172,10 @@ namespace AMPS4
                     // The Song object is shared by reference; the trim step later finds the
                     // main-grid row by reference identity.
                     newRow.Cells[1].Value = xrow.Cells["SongObj"].Value;
-                    newRow.Cells["Fullpath"].Value = xrow.Cells["#" + (int)gEnums.Field.FullPath].Value;
+                    newRow.Cells["Fullpath"].Value = xrow.Cells["#" + (int)FieldKeyValue.FullPath].Value;
                     newRow.Cells["Scanned"].Value = "0";
-                    newRow.Cells["Filename"].Value = xrow.Cells["#" + (int)gEnums.Field.Filename].Value;
-                    newRow.Cells["FileExt"].Value = xrow.Cells["#" + (int)gEnums.Field.Extension].Value;
+                    newRow.Cells["Filename"].Value = xrow.Cells["#" + (int)FieldKeyValue.FileName].Value;
+                    newRow.Cells["FileExt"].Value = xrow.Cells["#" + (int)FieldKeyValue.FileExtension].Value;
                 }
             }
             // Apply a default sort by the song column

@@ -177,11 +177,11 @@ namespace AMPS4
                             {
                                 // Library cells are keyed by "#" followed by the numeric
                                 // FieldKeyDisplay value.
-                                title = Conversions.ToString(row.Cells["#" + Convert.ToString((int)FieldKeyDisplay.SongNameHebUni)].Value);
+                                title = Conversions.ToString(row.Cells["#" + Convert.ToString((int)FieldKeyValue.TitleHEB)].Value);
                             }
                             else
                             {
-                                title = Conversions.ToString(row.Cells["#" + Convert.ToString((int)FieldKeyDisplay.SongName)].Value);
+                                title = Conversions.ToString(row.Cells["#" + Convert.ToString((int)FieldKeyValue.Title)].Value);
                             }
 
                             var r = iGridStatus.Rows.Add();

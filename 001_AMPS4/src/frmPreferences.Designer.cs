@@ -222,7 +222,7 @@ namespace AMPS4
             RefactorAudioEditorLayout();
             RefactorAudioOutputLayout();
             RefactorTagImportLayout();
-            RefactorFontsLayout();
+            RefactorFontLayouts();
             RefactorMetadataLayout();
             RefactorSpecialLayout();
             UpdateModernTitle(null, null);

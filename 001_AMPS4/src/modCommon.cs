@@ -495,7 +495,7 @@ namespace AMPS4
 							writer.WriteLine("</AMPS>");
 						}
 					},
-					useBackup: true);
+					keepBackup: true);
 			}
 			catch (Exception ex)
 			{

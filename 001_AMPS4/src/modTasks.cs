@@ -717,7 +717,7 @@ namespace AMPS4
 				{
 					// A full scan rebuilds the whole list. A filtered scan refreshes only its own
 					// songs, so the rest of the grid stays as it was.
-					Publics.fMain.DoRestartWorld(bForcePrompt: false);
+					Publics.fMain.DoRestartWorld(ReBuild: false);
 				}
 				else
 				{
@@ -870,7 +870,7 @@ namespace AMPS4
 			}
 			fWorking.lblName.Text = "";
 			System.Windows.Forms.Application.DoEvents();
-			Publics.fMain.DoRestartWorld(bForcePrompt: false);
+			Publics.fMain.DoRestartWorld(ReBuild: false);
 			{
 				fWorking.bWorking = false;
 				if (fWorking.bCancel)
@@ -1034,7 +1034,7 @@ namespace AMPS4
 			}
 			fWorking.lblName.Text = "";
 			System.Windows.Forms.Application.DoEvents();
-			Publics.fMain.DoRestartWorld(bForcePrompt: false);
+			Publics.fMain.DoRestartWorld(ReBuild: false);
 			{
 				fWorking.bWorking = false;
 				if (fWorking.bCancel)
@@ -1643,7 +1643,7 @@ namespace AMPS4
 				case FieldKeyValue.DanceLable:
 				case FieldKeyValue.SourceFileModifiedDate:
 				case FieldKeyValue.Description:
-				case FieldKeyValue.LyricsHeb:
+				case FieldKeyValue.LyricsHEB:
 				case FieldKeyValue.LyricsHebFile:
 				case FieldKeyValue.TimeToPlay:
 				case FieldKeyValue.EventDate:
@@ -1740,7 +1740,7 @@ namespace AMPS4
 						RichText.Font = fnt;
 
 						// The Hebrew field opens right-to-left.
-						if (f.Key == FieldKeyValue.LyricsHeb)
+						if (f.Key == FieldKeyValue.LyricsHEB)
 						{
 							frmNote.RightToLeft = RightToLeft.Yes;
 							frmNote.Icon = AMPS4.Properties.Resources.document_RTL;
@@ -2112,7 +2112,7 @@ namespace AMPS4
 			}
 			fWorking.lblName.Text = "";
 			System.Windows.Forms.Application.DoEvents();
-			Publics.fMain.DoRestartWorld(bForcePrompt: false);
+			Publics.fMain.DoRestartWorld(ReBuild: false);
 			{
 				fWorking.bWorking = false;
 				if (fWorking.bCancel)
@@ -2253,7 +2253,7 @@ namespace AMPS4
 			}
 			fWorking.lblName.Text = "";
 			System.Windows.Forms.Application.DoEvents();
-			Publics.fMain.DoRestartWorld(bForcePrompt: false);
+			Publics.fMain.DoRestartWorld(ReBuild: false);
 			{
 				fWorking.bWorking = false;
 				if (fWorking.bCancel)
@@ -2380,7 +2380,7 @@ namespace AMPS4
 			}
 			fWorking.lblName.Text = "";
 			System.Windows.Forms.Application.DoEvents();
-			Publics.fMain.DoRestartWorld(bForcePrompt: false);
+			Publics.fMain.DoRestartWorld(ReBuild: false);
 			{
 				fWorking.bWorking = false;
 				if (fWorking.bCancel)

@@ -54,7 +54,34 @@ namespace ABX.VideoPlayer
         public static string ID3V2Artist => Tag(TagTypes.Id3v2)?.JoinedPerformers ?? "";
         public static string ID3V2Title => Tag(TagTypes.Id3v2)?.Title ?? "";
         public static string ID3V2Album => Tag(TagTypes.Id3v2)?.Album ?? "";
-        public static string ID3V2Year => Year(TagTypes.Id3v2);
+        /// <summary>The year frame (TYER); setting it keeps the other frames.</summary>
+        public static string ID3V2Year
+        {
+            get => Year(TagTypes.Id3v2);
+            set => Do(() => Id3v2(true).SetTextFrame("TYER", value));
+        }
+        /// <summary>The recording time frame of an ID3v2.4 tag (TDRC).</summary>
+        public static string ID3V2RecordingTime
+        {
+            get => Id3v2()?.GetTextAsString("TDRC") ?? "";
+            set => Do(() => Id3v2(true).SetTextFrame("TDRC", value));
+        }
+        /// <summary>The ID3v2 tag's major version (3 for ID3v2.3, 4 for ID3v2.4), 0 without one.</summary>
+        public static short ID3V2GetVersion() => (short)(Tag(TagTypes.Id3v2) is TagLib.Id3v2.Tag t ? t.Version : 0);
+        public static int AUDIOGetDurationMillis() => current == null ? 0 : (int)current.Properties.Duration.TotalMilliseconds;
+
+        /// <summary>Comment frame i (1 to ID3V2GetFrameCount(COMM)): its text, description and language.</summary>
+        public static string ID3V2GetComment(short i) => Comment(i)?.Text ?? "";
+        public static string ID3V2GetCommentDescription(short i) => Comment(i)?.Description ?? "";
+        public static string ID3V2GetCommentLanguage(short i) => Comment(i)?.Language ?? "";
+        public static void ID3V2AddComment(string language, string description, string text) => Do(() =>
+        {
+            var frame = new TagLib.Id3v2.CommentsFrame(description ?? "", language ?? "eng") { Text = text ?? "" };
+            Id3v2(true).AddFrame(frame);
+        });
+
+        private static TagLib.Id3v2.CommentsFrame Comment(short i) =>
+            Id3v2()?.GetFrames<TagLib.Id3v2.CommentsFrame>("COMM").ElementAtOrDefault(i - 1);
         public static string ID3V1Artist => Tag(TagTypes.Id3v1)?.JoinedPerformers ?? "";
         public static string ID3V1Title => Tag(TagTypes.Id3v1)?.Title ?? "";
         public static string ID3V1Album => Tag(TagTypes.Id3v1)?.Album ?? "";

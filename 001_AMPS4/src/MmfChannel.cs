@@ -1,0 +1,116 @@
+using System;
+using System.IO;
+using System.IO.MemoryMappedFiles;
+using System.Text;
+using System.Threading;
+
+namespace AMPS4
+{
+	/// <summary>
+	/// One direction of the message link between the player and LiveAgent: a memory-mapped slot
+	/// that holds one message at a time. The map is backed by a file in the temp folder named
+	/// after the channel, so that both programs open the same memory (Mono shares no named map
+	/// between processes).
+	/// Layout: Int32 length at 0 (0 = empty), then the message in UTF-8, up to 64 KiB in all.
+	/// A sender waits for the slot to be empty; the listener takes the message and empties it.
+	/// </summary>
+	public sealed class MmfChannel : IDisposable
+	{
+		private const int Capacity = 65536;
+		private const int PollMs = 10;
+		private readonly string name;
+		private MemoryMappedFile map;
+		private MemoryMappedViewAccessor view;
+		private Thread listener;
+		private volatile bool listening;
+
+		public MmfChannel(string name)
+		{
+			this.name = name;
+		}
+
+		private MemoryMappedViewAccessor View
+		{
+			get
+			{
+				if (view == null)
+				{
+					string path = Path.Combine(Path.GetTempPath(), name + ".mmf");
+					map = MemoryMappedFile.CreateFromFile(new FileStream(path, FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.ReadWrite), null, Capacity, MemoryMappedFileAccess.ReadWrite, HandleInheritability.None, false);
+					view = map.CreateViewAccessor(0, Capacity);
+				}
+				return view;
+			}
+		}
+
+		/// <summary>Puts a message in the slot; false when the slot stays full for the whole timeout.</summary>
+		public bool SendMessage(string message, int timeoutMs)
+		{
+			byte[] bytes = Encoding.UTF8.GetBytes(message ?? "");
+			if (bytes.Length == 0 || bytes.Length > Capacity - 4)
+				return false;
+			lock (this)
+			{
+				DateTime until = DateTime.UtcNow.AddMilliseconds(timeoutMs);
+				while (View.ReadInt32(0) != 0)
+				{
+					if (DateTime.UtcNow >= until)
+						return false;
+					Thread.Sleep(PollMs);
+				}
+				View.WriteArray(4, bytes, 0, bytes.Length);
+				Thread.MemoryBarrier();
+				View.Write(0, bytes.Length);
+				return true;
+			}
+		}
+
+		/// <summary>Hands each message that arrives to the callback, on a background thread.</summary>
+		public void StartListening(Action<string> onMessage)
+		{
+			if (listening)
+				return;
+			listening = true;
+			listener = new Thread(() =>
+			{
+				while (listening)
+				{
+					string message = null;
+					try
+					{
+						int length = View.ReadInt32(0);
+						if (length > 0 && length <= Capacity - 4)
+						{
+							var bytes = new byte[length];
+							View.ReadArray(4, bytes, 0, length);
+							View.Write(0, 0);
+							message = Encoding.UTF8.GetString(bytes);
+						}
+					}
+					catch (Exception ex)
+					{
+						AppState.Log(ex, AppState.LogLevels.Errors);
+					}
+					if (message != null)
+						onMessage(message);
+					else
+						Thread.Sleep(PollMs);
+				}
+			}) { IsBackground = true, Name = name };
+			listener.Start();
+		}
+
+		public void Dispose()
+		{
+			listening = false;
+			if (listener != null && listener != Thread.CurrentThread)
+				listener.Join(500);
+			if (view != null)
+				view.Dispose();
+			if (map != null)
+				map.Dispose();
+			view = null;
+			map = null;
+		}
+	}
+}

@@ -1,0 +1,81 @@
+using System;
+using System.ComponentModel;
+using System.Windows.Forms;
+using TenTec.Windows.iGridLib;
+
+namespace AMPS4
+{
+	/// <summary>
+	/// The main window's handlers and members that the designer and the code name and that later
+	/// issues write, with the jobs they belong to (see README, "AMPS4"). The hover and tooltip
+	/// handlers do nothing meanwhile; the others say that their job is not written yet.
+	/// </summary>
+	public partial class frmMain
+	{
+		private void iGridLibrary_ColHdrMouseEnter(object sender, iGColHdrMouseEnterLeaveEventArgs e)
+		{
+		}
+
+		private void iGridLibrary_ColHdrMouseLeave(object sender, iGColHdrMouseEnterLeaveEventArgs e)
+		{
+		}
+
+		private void igridCalendar_RequestCellToolTipText(object sender, iGRequestCellToolTipTextEventArgs e)
+		{
+		}
+
+		private void btSearch_Click(object sender, EventArgs e) { throw Pending.Job("btSearch_Click"); }
+		private void btVersionGroup_Click(object sender, EventArgs e) { throw Pending.Job("btVersionGroup_Click"); }
+		private void btnMoreInfo_Click(object sender, EventArgs e) { throw Pending.Job("btnMoreInfo_Click"); }
+		private void cmdPreviewPlay_Click(object sender, EventArgs e) { throw Pending.Job("cmdPreviewPlay_Click"); }
+		private void cmsLiveZoom_Opening(object sender, CancelEventArgs e) { throw Pending.Job("cmsLiveZoom_Opening"); }
+		private void iGridLive_MouseUp(object sender, MouseEventArgs e) { throw Pending.Job("iGridLive_MouseUp"); }
+		private void igridCalendar_DoubleClick(object sender, EventArgs e) { throw Pending.Job("igridCalendar_DoubleClick"); }
+		private void igridCalendar_MouseDown(object sender, MouseEventArgs e) { throw Pending.Job("igridCalendar_MouseDown"); }
+		private void liveGridFilterManager_FilterBoxClosed(object sender, EventArgs e) { throw Pending.Job("liveGridFilterManager_FilterBoxClosed"); }
+		private void LiveZoomMenu_Click(object sender, EventArgs e) { throw Pending.Job("LiveZoomMenu_Click"); }
+		private void mnuAudioBoxLive_Click(object sender, EventArgs e) { throw Pending.Job("mnuAudioBoxLive_Click"); }
+		private void mnuCmdAuto_Click(object sender, EventArgs e) { throw Pending.Job("mnuCmdAuto_Click"); }
+		private void mnuCmdBack_Click(object sender, EventArgs e) { throw Pending.Job("mnuCmdBack_Click"); }
+		private void mnuCmdNext_Click(object sender, EventArgs e) { throw Pending.Job("mnuCmdNext_Click"); }
+		private void mnuCmdPause_Click(object sender, EventArgs e) { throw Pending.Job("mnuCmdPause_Click"); }
+		private void mnuCmdPlayPause_Click(object sender, EventArgs e) { throw Pending.Job("mnuCmdPlayPause_Click"); }
+		private void mnuCmdPlay_Click(object sender, EventArgs e) { throw Pending.Job("mnuCmdPlay_Click"); }
+		private void mnuCmdStop_Click(object sender, EventArgs e) { throw Pending.Job("mnuCmdStop_Click"); }
+		private void mnuFileClearList_Click(object sender, EventArgs e) { throw Pending.Job("mnuFileClearList_Click"); }
+		private void mnuFileLoadList_Click(object sender, EventArgs e) { throw Pending.Job("mnuFileLoadList_Click"); }
+		private void mnuFileSaveHistory_Click(object sender, EventArgs e) { throw Pending.Job("mnuFileSaveHistory_Click"); }
+		private void mnuFileSaveList_Click(object sender, EventArgs e) { throw Pending.Job("mnuFileSaveList_Click"); }
+		private void mnuHelpSupport_Click(object sender, EventArgs e) { throw Pending.Job("mnuHelpSupport_Click"); }
+		private void mnuHelpTips_Click(object sender, EventArgs e) { throw Pending.Job("mnuHelpTips_Click"); }
+		private void mnuLiveSync_Click(object sender, EventArgs e) { throw Pending.Job("mnuLiveSync_Click"); }
+		private void mnuToolsDanceKeyBulk_Click(object sender, EventArgs e) { throw Pending.Job("mnuToolsDanceKeyBulk_Click"); }
+		private void mnuToolsDanceKeys_Click(object sender, EventArgs e) { throw Pending.Job("mnuToolsDanceKeys_Click"); }
+		private void mnuToolsDuplicates_Click(object sender, EventArgs e) { throw Pending.Job("mnuToolsDuplicates_Click"); }
+		private void mnuWinProCustom_Click(object sender, EventArgs e) { throw Pending.Job("mnuWinProCustom_Click"); }
+		private void txtLivePayload_KeyDown(object sender, KeyEventArgs e) { throw Pending.Job("txtLivePayload_KeyDown"); }
+		private void txtSearch_KeyDown(object sender, KeyEventArgs e) { throw Pending.Job("txtSearch_KeyDown"); }
+		private void txtSearch_TextChanged(object sender, EventArgs e) { throw Pending.Job("txtSearch_TextChanged"); }
+		private void IGridFields_RequestEdit(object sender, iGRequestEditEventArgs e) { throw Pending.Job("IGridFields_RequestEdit"); }
+
+		private void BlankCalendar() { throw Pending.Job("BlankCalendar"); }
+		private void DoAutoPreview() { throw Pending.Job("DoAutoPreview"); }
+		private void DoPlayPause() { throw Pending.Job("DoPlayPause"); }
+		private void DoPromptLoadList(int MyPlayListID) { throw Pending.Job("DoPromptLoadList"); }
+		private void DoPromptSaveList(int MyPlayListID) { throw Pending.Job("DoPromptSaveList"); }
+		private void DoSetFindMode() { throw Pending.Job("DoSetFindMode"); }
+		private void DoVisibleColumns() { throw Pending.Job("DoVisibleColumns"); }
+		private void GridHistory(int days, DateTime played) { throw Pending.Job("GridHistory"); }
+		private void PrepareRMenu() { throw Pending.Job("PrepareRMenu"); }
+		public void MarkAssociatedVersions(Song s) { throw Pending.Job("MarkAssociatedVersions"); }
+		public void RefreshAllGridColors() { throw Pending.Job("RefreshAllGridColors"); }
+		public void RefreshValidatedSong(Song s) { throw Pending.Job("RefreshValidatedSong"); }
+		public void SyncFileLocation(Song s) { throw Pending.Job("SyncFileLocation"); }
+	}
+
+	public partial class frmPreferences
+	{
+		private void InitializeFxFontsTab() { throw Pending.Job("InitializeFxFontsTab"); }
+		private void FxFonts_ValueChanged(object sender, EventArgs e) { throw Pending.Job("FxFonts_ValueChanged"); }
+	}
+}
