@@ -447,6 +447,8 @@ Public Class AmpsPlayerPanel
             _lblPitchBPlus, _lblPitchBMinus, _lblPitchBendZero
             })
 
+        InitializeVoiceControls()
+
         ' No layout pass is run here; every bound is assigned by the ApplyZoom call that follows
         ' in the constructor.
         ResumeLayout(False)
@@ -667,6 +669,8 @@ Public Class AmpsPlayerPanel
         _lblPitchBendZero.Size = New Size(SX(LBL_PITCHBENDZERO_W, sfX), SY(LBL_PITCHBENDZERO_H, sfY))
         _lblPitchBendZero.Font = sfAdj
 
+        LayoutVoiceControls(sfX, sfY)
+
         ' ── Nudge each slider value to force a redraw at the new size ─────────
         _refreshingSliders = True
         Try
@@ -706,6 +710,114 @@ Public Class AmpsPlayerPanel
         ' Notify the host form if the mode icon size changed so it can resize
         ' its own mode icons to match.
         If modeSizeChanged Then RaiseEvent ModeIconSizeChanged(Me, EventArgs.Empty)
+    End Sub
+
+    ' ─────────────────────────────────────────────────────────────────────────
+    '  Voice intros — the host plays a voiced intro (one of three voices) before
+    '  a song. Below the mode buttons: the auto toggle, a lamp per voice that is
+    '  lit when the loaded song has that voice's intro, and the settings button.
+    ' ─────────────────────────────────────────────────────────────────────────
+    Public Event VoiceAutoToggled As EventHandler
+    Public Event VoiceSettingsClicked As EventHandler
+    Private _chkVoiceAuto As CheckBox
+    Private _btnVoiceSettings As Button
+    Private ReadOnly _lblVoice(2) As Label
+    Private ReadOnly _voiceHas(2) As Boolean
+    Private _introLitBack As Color = Color.Gold
+    Private _introLitFore As Color = Color.Black
+    Private _introHighlight As Image
+
+    Private Sub InitializeVoiceControls()
+        _chkVoiceAuto = New CheckBox() With {.Name = "chkVoiceAuto", .Appearance = Appearance.Button, .Text = "A", .TextAlign = ContentAlignment.MiddleCenter, .FlatStyle = FlatStyle.Flat, .TabStop = False, .BackgroundImageLayout = ImageLayout.Stretch}
+        AddHandler _chkVoiceAuto.Click, Sub(s, e)
+                                            ShowVoiceAuto()
+                                            RaiseEvent VoiceAutoToggled(Me, e)
+                                        End Sub
+        _btnVoiceSettings = New Button() With {.Name = "btnVoiceSettings", .Text = "...", .FlatStyle = FlatStyle.Flat, .TabStop = False}
+        AddHandler _btnVoiceSettings.Click, Sub(s, e) RaiseEvent VoiceSettingsClicked(Me, e)
+        For i As Integer = 0 To 2
+            _lblVoice(i) = New Label() With {.Name = "lblVoice" & (i + 1), .Text = CStr(i + 1), .TextAlign = ContentAlignment.MiddleCenter, .BorderStyle = BorderStyle.FixedSingle}
+        Next
+        Controls.AddRange(New Control() {_chkVoiceAuto, _lblVoice(0), _lblVoice(1), _lblVoice(2), _btnVoiceSettings})
+        VoiceIntrosVisible = False
+        ShowVoiceLamps()
+    End Sub
+
+    ' One row at y 33 (base), below the mode buttons: toggle, three lamps, settings.
+    Private Sub LayoutVoiceControls(sfX As Double, sfY As Double)
+        Dim y As Integer = SY(33, sfY), h As Integer = SY(16, sfY)
+        _chkVoiceAuto.Bounds = New Rectangle(SX(223, sfX), y, SX(21, sfX), h)
+        For i As Integer = 0 To 2
+            _lblVoice(i).Bounds = New Rectangle(SX(245 + 14 * i, sfX), y, SX(14, sfX), h)
+        Next
+        _btnVoiceSettings.Bounds = New Rectangle(SX(288, sfX), y, SX(20, sfX), h)
+        Dim f As Font = ScaledFont(_voiceFont, CSng(Math.Max(1.0, FONT_STATUS * 1.333333F * Math.Min(sfX, sfY))))
+        _chkVoiceAuto.Font = f
+        _btnVoiceSettings.Font = f
+        For Each lbl As Label In _lblVoice
+            lbl.Font = f
+        Next
+    End Sub
+    Private _voiceFont As Font
+
+    ''' <summary>Voice intros play by themselves before each song.</summary>
+    Public Property VoiceAutoOn As Boolean
+        Get
+            Return _chkVoiceAuto.Checked
+        End Get
+        Set(value As Boolean)
+            _chkVoiceAuto.Checked = value
+            ShowVoiceAuto()
+        End Set
+    End Property
+
+    ''' <summary>The voice intro controls are shown (the licence and the option allow intros).</summary>
+    Public Property VoiceIntrosVisible As Boolean
+        Get
+            Return _chkVoiceAuto.Visible
+        End Get
+        Set(value As Boolean)
+            _chkVoiceAuto.Visible = value
+            _btnVoiceSettings.Visible = value
+            For Each lbl As Label In _lblVoice
+                lbl.Visible = value
+            Next
+        End Set
+    End Property
+
+    ''' <summary>Lights the lamp of each voice that has an intro for the loaded song.</summary>
+    Public Sub SetVoiceIntros(has1 As Boolean, has2 As Boolean, has3 As Boolean)
+        _voiceHas(0) = has1
+        _voiceHas(1) = has2
+        _voiceHas(2) = has3
+        ShowVoiceLamps()
+    End Sub
+
+    ''' <summary>The colours of a lit lamp and of the auto toggle when on (the deck's title colours).</summary>
+    Public Sub SetIntroLitColors(back As Color, fore As Color)
+        _introLitBack = back
+        _introLitFore = fore
+        ShowVoiceLamps()
+        ShowVoiceAuto()
+    End Sub
+
+    ''' <summary>The auto toggle, when on, wears the active mode button's highlight (Nothing for none).</summary>
+    Public Sub MatchIntroToModeButtons(highlight As Image)
+        _introHighlight = highlight
+        ShowVoiceAuto()
+    End Sub
+
+    Private Sub ShowVoiceLamps()
+        For i As Integer = 0 To 2
+            _lblVoice(i).BackColor = If(_voiceHas(i), _introLitBack, Color.Transparent)
+            _lblVoice(i).ForeColor = If(_voiceHas(i), _introLitFore, Color.Gray)
+        Next
+    End Sub
+
+    Private Sub ShowVoiceAuto()
+        _chkVoiceAuto.BackColor = If(_chkVoiceAuto.Checked, _introLitBack, Color.Silver)
+        _chkVoiceAuto.ForeColor = If(_chkVoiceAuto.Checked, _introLitFore, Color.Black)
+        _chkVoiceAuto.BackgroundImage = If(_chkVoiceAuto.Checked, _introHighlight, Nothing)
     End Sub
 
     ' ─────────────────────────────────────────────────────────────────────────

@@ -22,6 +22,13 @@ Namespace AMPS4.MP3Gain
 
         Private _initialized As Boolean = False
 
+        ''' <summary>The native engine started (MP3G_Init succeeded).</summary>
+        Public ReadOnly Property Initialized As Boolean
+            Get
+                Return _initialized
+            End Get
+        End Property
+
         ''' <summary>
         ''' A failed init does not throw here; each public method checks _initialized and throws
         ''' instead, so the object can exist without a usable engine.
