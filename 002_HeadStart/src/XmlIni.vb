@@ -3,6 +3,7 @@ Imports System.Xml
 Public Class XMLINI
     Dim doc As New Xml.XmlDocument
     Dim xmlfile As String
+    Dim bDirty As Boolean
     Public Sub New(ByVal Filename As String)
         Dim bError As Boolean = False
         xmlfile = Filename
@@ -46,12 +47,20 @@ Public Class XMLINI
         BuildXML()
     End Sub
 
+    ''' <summary>A setting was saved since the file was last written.</summary>
+    Public ReadOnly Property Dirty As Boolean
+        Get
+            Return bDirty
+        End Get
+    End Property
+
     Public Function Commit() As Boolean
 
         If xmlfile = "" Then
             Return False
         Else
             doc.Save(xmlfile)
+            bDirty = False
             Return True
         End If
 
@@ -183,6 +192,7 @@ Public Class XMLINI
                 nodeSetting.Attributes("value").Value = NewValue
 
             End If
+            bDirty = True
 
         Catch ex As Exception
 
