@@ -45,8 +45,9 @@ namespace AMPS4
 		public bool Found;
 		public bool m_id3v1;
 		public bool m_id3v2;
-		public int m_id3v1ver;
-		public int m_id3v2ver;
+		/// <summary>The tags' versions as "id3v" + version names them: "1", "2.3", "2.4".</summary>
+		public string m_id3v1ver = "";
+		public string m_id3v2ver = "";
 		/// <summary>The length in seconds, when the audio was analysed.</summary>
 		public int Length;
 		/// <summary>Title, Artist, Album, Track, Year, Genre and Comments ("" when the file has none).</summary>
@@ -70,8 +71,9 @@ namespace AMPS4
 				m_id3v2 = AudioGenie4.ID3V2Exists();
 				m_id3v1 = AudioGenie4.ID3V1Exists();
 				bool ape = AudioGenie4.APEExists();
-				m_id3v2ver = m_id3v2 ? AudioGenie4.ID3V2GetVersion() : 0;
-				m_id3v1ver = m_id3v1 ? 1 : 0;
+				string v2 = m_id3v2 ? AudioGenie4.ID3V2GetVersion() : "";
+				m_id3v2ver = v2.Length >= 3 ? v2.Substring(0, 3) : v2;
+				m_id3v1ver = m_id3v1 ? "1" : "";
 				Found = m_id3v1 || m_id3v2 || ape;
 				// ID3v2 is read first, then ID3v1, then APE: the first that has a value wins.
 				Items["Title"] = First(AudioGenie4.ID3V2Title, AudioGenie4.ID3V1Title, AudioGenie4.APETitle);

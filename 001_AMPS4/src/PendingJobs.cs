@@ -4,9 +4,9 @@ using System.Windows.Forms;
 namespace AMPS4
 {
 	/// <summary>
-	/// The jobs of the main window that later issues write (see README, "AMPS4"): each job's
-	/// screen that is in no part stands here with only the members its caller names, so that the
-	/// program builds; opening one says that it is not written yet.
+	/// The screens of the main window's jobs that are in no part and that later issues write (see
+	/// README, "AMPS4"): each stands here with only the members its caller names, so that the
+	/// program builds; opening one says that its job is not written yet.
 	/// </summary>
 	internal static class Pending
 	{
@@ -26,6 +26,7 @@ namespace AMPS4
 
 	public class frmEntryAdd : Form
 	{
+		public bool bSuccess;
 		public frmEntryAdd()
 		{
 			throw Pending.Job("frmEntryAdd");
@@ -34,6 +35,7 @@ namespace AMPS4
 
 	public class frmDataValidate : Form
 	{
+		internal CheckBox chkFileDir, chkFileExt, chkRecursive, chkPlayLength, chkPlayModf;
 		public frmDataValidate()
 		{
 			throw Pending.Job("frmDataValidate");
@@ -42,6 +44,8 @@ namespace AMPS4
 
 	public class frmFI_any : Form
 	{
+		public string myPath;
+		public void ReadFile() { }
 		public frmFI_any()
 		{
 			throw Pending.Job("frmFI_any");
@@ -50,6 +54,8 @@ namespace AMPS4
 
 	public class frmFI_mp3 : Form
 	{
+		public string myPath;
+		public void ReadFile() { }
 		public frmFI_mp3()
 		{
 			throw Pending.Job("frmFI_mp3");
@@ -58,6 +64,7 @@ namespace AMPS4
 
 	public class frmCustSkin : Form
 	{
+		public bool bRestart;
 		public frmCustSkin()
 		{
 			throw Pending.Job("frmCustSkin");
@@ -74,6 +81,8 @@ namespace AMPS4
 
 	public class frmPickCategories : Form
 	{
+		public Microsoft.VisualBasic.Collection cats;
+		public void Initialize(Song s, bool bSingle) { }
 		public frmPickCategories()
 		{
 			throw Pending.Job("frmPickCategories");
@@ -90,6 +99,9 @@ namespace AMPS4
 
 	public class frmPickColor : Form
 	{
+		public bool IsTextMode;
+		internal Label lblSample;
+		internal Infragistics.Win.UltraWinEditors.UltraColorPicker UltraColorPicker;
 		public frmPickColor()
 		{
 			throw Pending.Job("frmPickColor");
@@ -98,6 +110,8 @@ namespace AMPS4
 
 	public class frmCustLogo : Form
 	{
+		public bool bDirty;
+		internal TextBox txtLogoPath;
 		public frmCustLogo()
 		{
 			throw Pending.Job("frmCustLogo");
@@ -114,6 +128,9 @@ namespace AMPS4
 
 	public class frmToolsOptions : Form
 	{
+		public bool bUDFDirty, bTypeDirty, bCatsDirty, bGroupDirty;
+		internal TenTec.Windows.iGridLib.iGrid iGridUDF, iGridTypes, iGridCats, iGridPaths;
+		internal Infragistics.Win.UltraWinTabControl.UltraTabControl uTabOptions;
 		public frmToolsOptions()
 		{
 			throw Pending.Job("frmToolsOptions");
@@ -130,6 +147,7 @@ namespace AMPS4
 
 	public class frmLoadLayout : Form
 	{
+		public string myLayout;
 		public frmLoadLayout()
 		{
 			throw Pending.Job("frmLoadLayout");
@@ -138,6 +156,7 @@ namespace AMPS4
 
 	public class frmSaveLayout : Form
 	{
+		internal TextBox txtName;
 		public frmSaveLayout()
 		{
 			throw Pending.Job("frmSaveLayout");
@@ -146,6 +165,7 @@ namespace AMPS4
 
 	public class frmPrint : Form
 	{
+		internal RadioButton rbHistory0, rbHistory2, rbPlaylist2;
 		public frmPrint()
 		{
 			throw Pending.Job("frmPrint");
@@ -154,6 +174,7 @@ namespace AMPS4
 
 	public class frmPlayHistoryNew : Form
 	{
+		internal TenTec.Windows.iGridLib.iGrid iGridHistory;
 		public frmPlayHistoryNew()
 		{
 			throw Pending.Job("frmPlayHistoryNew");
@@ -162,6 +183,8 @@ namespace AMPS4
 
 	public class frmLive : Form
 	{
+		internal CheckBox TogglePower;
+		public void ResetSessionOnError() { }
 		public frmLive()
 		{
 			throw Pending.Job("frmLive");
@@ -170,6 +193,7 @@ namespace AMPS4
 
 	public class frmTips : Form
 	{
+		public static void CheckForNewTips(string file) { throw Pending.Job("frmTips"); }
 		public frmTips()
 		{
 			throw Pending.Job("frmTips");
@@ -178,6 +202,7 @@ namespace AMPS4
 
 	public class frmFileWizard : Form
 	{
+		public static string FormatText(ID3Tag tag) { throw Pending.Job("frmFileWizard"); }
 		public frmFileWizard()
 		{
 			throw Pending.Job("frmFileWizard");
@@ -186,7 +211,9 @@ namespace AMPS4
 
 	public class frmDancebookFieldSelect : Form
 	{
-		public frmDancebookFieldSelect()
+		public class BeforeValues { public string SongID, Title, TitleHe, Year, Id3Title, Id3Artist, Id3Year; }
+		public bool ApplySongID, ApplyTitle, ApplyTitleHebrew, ApplyYear, ApplyId3Title, ApplyId3Artist, ApplyId3Year;
+		public frmDancebookFieldSelect(DancebookRecord record, BeforeValues before)
 		{
 			throw Pending.Job("frmDancebookFieldSelect");
 		}
@@ -226,6 +253,7 @@ namespace AMPS4
 
 	public class frmRandomAdd : Form
 	{
+		internal Button btnOK, btnCancel;
 		public frmRandomAdd()
 		{
 			throw Pending.Job("frmRandomAdd");
@@ -234,6 +262,9 @@ namespace AMPS4
 
 	public class frmParamsWizard : Form
 	{
+		public int GroupCount;
+		public int TargetGroupID;
+		public string action = "";
 		public frmParamsWizard()
 		{
 			throw Pending.Job("frmParamsWizard");
@@ -258,7 +289,7 @@ namespace AMPS4
 
 	public class frmMetadataLevel : Form
 	{
-		public frmMetadataLevel()
+		public frmMetadataLevel(bool firstUse)
 		{
 			throw Pending.Job("frmMetadataLevel");
 		}
@@ -266,6 +297,9 @@ namespace AMPS4
 
 	public class frmLyricsWiz : Form
 	{
+		internal SplitContainer SplitContainer1;
+		internal Panel pnlEnglish, pnlHebrew;
+		internal RichTextBox rTextLyrics1, rTextNotes1, rTextNotes2;
 		public frmLyricsWiz()
 		{
 			throw Pending.Job("frmLyricsWiz");
@@ -274,6 +308,8 @@ namespace AMPS4
 
 	public class frmHistory : Form
 	{
+		internal Button btnOK;
+		public string strPlayHistory;
 		public frmHistory()
 		{
 			throw Pending.Job("frmHistory");
@@ -290,6 +326,11 @@ namespace AMPS4
 
 	public class frmCustMiniFx : Form
 	{
+		public int index;
+		public string sFullPath, sDisplayName;
+		public int mCount;
+		public bool bLocked;
+		internal CheckBox chkLock;
 		public frmCustMiniFx()
 		{
 			throw Pending.Job("frmCustMiniFx");
@@ -298,6 +339,8 @@ namespace AMPS4
 
 	public class frmConfirm1 : Form
 	{
+		internal Label lblInfo;
+		internal CheckBox chkHideDialog;
 		public frmConfirm1()
 		{
 			throw Pending.Job("frmConfirm1");
@@ -314,6 +357,9 @@ namespace AMPS4
 
 	public class frmAnalyticsNew : Form
 	{
+		public bool bReady;
+		public void PrepareGrid() { }
+		public void GridAddRow(object dbKey, object name, object playHistory) { }
 		public frmAnalyticsNew()
 		{
 			throw Pending.Job("frmAnalyticsNew");
@@ -322,6 +368,9 @@ namespace AMPS4
 
 	public class frmVMMCatalog : Form
 	{
+		public bool bReady;
+		public void PrepareGrid() { }
+		public void GridAddRow(TenTec.Windows.iGridLib.iGRow row) { }
 		public frmVMMCatalog()
 		{
 			throw Pending.Job("frmVMMCatalog");
@@ -346,6 +395,9 @@ namespace AMPS4
 
 	public class frmNotes : Form
 	{
+		public string sTargetString, sTargetTitle;
+		public bool bReadOnly, bSaved;
+		internal RichTextBox RichText;
 		public frmNotes()
 		{
 			throw Pending.Job("frmNotes");
@@ -354,6 +406,7 @@ namespace AMPS4
 
 	public class frmMoreInfo : Form
 	{
+		internal Label lblFileName;
 		public frmMoreInfo()
 		{
 			throw Pending.Job("frmMoreInfo");
@@ -362,6 +415,8 @@ namespace AMPS4
 
 	public class frmLyricsBrowse : Form
 	{
+		public string sTargetString, sTargetTitle, sTargetPath;
+		public bool bSavePath;
 		public frmLyricsBrowse()
 		{
 			throw Pending.Job("frmLyricsBrowse");
@@ -370,6 +425,7 @@ namespace AMPS4
 
 	public class frmLyrics : Form
 	{
+		public string sTargetTitle, sTargetPath;
 		public frmLyrics()
 		{
 			throw Pending.Job("frmLyrics");

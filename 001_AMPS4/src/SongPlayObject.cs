@@ -1273,9 +1273,9 @@ namespace AMPS4
                 if (ID != 1)
                 {
                     if (mPls == null)
-                        Publics.fMain.iGridHistoryAll.AddSong(new PlayListSong(mSong), false);
+                        IK_GridManagersHelper.AddSong(Publics.fMain.iGridHistoryAll, new PlayListSong(mSong), false);
                     else
-                        Publics.fMain.iGridHistoryAll.AddSong(mPls, false);
+                        IK_GridManagersHelper.AddSong(Publics.fMain.iGridHistoryAll, mPls, false);
                 }
 
                 try

@@ -703,7 +703,7 @@ namespace AMPS4
         {
             // Retrieve by field ID. Fallback handled by callers.
             Field f = null;
-            foreach (var field in Field.GetAll(false))
+            foreach (Field field in Field.GetAll(false))
             {
                 var val = field.GetColumn("ID");
                 // The ID column is compared after conversion to an integer; the first field with

@@ -300,7 +300,7 @@ public partial class frmMain : Form
 			this.uTabsTop.Tabs.Add("All", "All");
 		}
 
-		foreach(var tSongType in SongType.GetAll())
+		foreach(SongType tSongType in SongType.GetAll())
 		{
 			TypeDrop.Items.Add(new iGDropDownListItem(Conversions.ToInteger(tSongType.GetColumn("ID")), tSongType.GetColumn("Name").ToString()));
 			string hebName = tSongType.GetColumn("AltLangName").ToString();

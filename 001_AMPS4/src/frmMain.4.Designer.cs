@@ -314,7 +314,7 @@ namespace AMPS4
 		{
 			VoiceDeck vd = _voiceDecks[deck];
 			SongPlayObject spo = Publics.SongPlaying[deck];
-			Song song = ((spo != null) && (spo.State != SongPlayState.Stopped)) ? spo.mSong : null;
+			Song song = ((spo != null) && (spo.State != SongPlayState.Empty)) ? spo.mSong : null;
 			int songId = (song == null) ? 0 : song.ID;
 			if (songId != vd.SongId)
 			{

@@ -444,7 +444,7 @@ namespace AMPS4
                     // The next song is row 1.
                     return rows > 1 && !isStop(1);
 
-                case PlayListModeEnum.Pointer:
+                case PlayListModeEnum.Sequential:
                 case PlayListModeEnum.Looping:
                     {
                         // ItemLocked is taken as the row now playing. A negative value, or one at

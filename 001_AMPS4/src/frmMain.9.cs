@@ -806,7 +806,6 @@ private void CommitSelRowsGridValues(string colkey, object value)
 					switch (currentFlag)
 					{
 						case modCommon.LetterFlag.Clear:
-						case modCommon.LetterFlag.Black:
 							SelectFlag(e.RowIndex, modCommon.LetterFlag.Red, true);
 							break;
 						default:

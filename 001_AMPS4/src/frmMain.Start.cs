@@ -338,8 +338,8 @@ namespace AMPS4
 		{
 			bool heb = AppState.sDisplayLanguage == "HEB";
 			BooleanDrop = new iGDropDownList();
-			BooleanDrop.Items.Add(true, heb ? "כן" : "Yes");
-			BooleanDrop.Items.Add(false, heb ? "לא" : "No");
+			BooleanDrop.Items.Add(true, heb ? "כן" : "Yes", -1);
+			BooleanDrop.Items.Add(false, heb ? "לא" : "No", -1);
 
 			// Sub-tabs split the top tab's songs by the values of one field; the first entry is none.
 			string selected = cmbSubTab.Text;

@@ -123,7 +123,7 @@ namespace AMPS4
         {
             // Translation runs before the guard below, so it is applied on every Load, even when
             // the columns already exist.
-            modTranslation.ApplyTranslation((Control)this);
+            modTranslation.ApplyTranslation(this);
 
             iGridVersions.BringToFront();
 

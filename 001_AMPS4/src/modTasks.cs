@@ -519,7 +519,7 @@ namespace AMPS4
 						// match the path..
 						if (matchPath is null && bPathScan && !bValid && LocationReachable(sFullPath))
 						{
-							foreach (var mrow in MusicPath.GetAll())
+							foreach (MusicPath mrow in MusicPath.GetAll())
 							{
 								// Once a path has matched, the remaining music paths are passed
 								// over without searching.
@@ -1571,7 +1571,7 @@ namespace AMPS4
 			var xmlDoc = new System.Xml.XmlDocument();
 			var root = xmlDoc.CreateElement("VMM");
 			xmlDoc.AppendChild(root);
-			foreach (var fld in Field.GetAll(false))
+			foreach (Field fld in Field.GetAll(false))
 			{
 			switch (fld.Key)
 			{

@@ -251,7 +251,7 @@ namespace AMPS4
 
             // Reached when ABX was asked for or when ABX5 threw; a failure here is not caught, so
             // Create throws only when ABX itself cannot be made.
-            TalsaLio.AbxAudio created2 = (TalsaLio.AbxAudio)Activator.CreateInstance(Type.GetTypeFromCLSID(AbxClsid));
+            TalsaLio.AbxAudio created2 = (TalsaLio.AbxAudio)Microsoft.VisualBasic.Interaction.CreateObject("TalsaLio.AbxAudio");
             Active = EngineAbx;
             return created2;
         }

@@ -66,8 +66,8 @@ namespace ABX.VideoPlayer
             get => Id3v2()?.GetTextAsString("TDRC") ?? "";
             set => Do(() => Id3v2(true).SetTextFrame("TDRC", value));
         }
-        /// <summary>The ID3v2 tag's major version (3 for ID3v2.3, 4 for ID3v2.4), 0 without one.</summary>
-        public static short ID3V2GetVersion() => (short)(Tag(TagTypes.Id3v2) is TagLib.Id3v2.Tag t ? t.Version : 0);
+        /// <summary>The ID3v2 tag's version as text ("2.3.0", "2.4.0"), "" without one.</summary>
+        public static string ID3V2GetVersion() => Tag(TagTypes.Id3v2) is TagLib.Id3v2.Tag t ? "2." + t.Version + ".0" : "";
         public static int AUDIOGetDurationMillis() => current == null ? 0 : (int)current.Properties.Duration.TotalMilliseconds;
 
         /// <summary>Comment frame i (1 to ID3V2GetFrameCount(COMM)): its text, description and language.</summary>
