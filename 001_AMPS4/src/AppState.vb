@@ -29,7 +29,9 @@ Public Module AppState
     Public bCatalogUpdatesFile As Boolean = False
     Public bCatalogUpdatesDatabase As Boolean = False
 
-    Public iniAMPS4 As XMLINI
+    ' The program reads its root path (modReg) before its start opens the settings files, so this
+    ' one is open from the first use, on the file the start opens again.
+    Public iniAMPS4 As XMLINI = New XMLINI("C:\AMPS\xml\SettingsAMPS4.xml")
     Public iniLibrary As XMLINI
     Public iniMiniFx As XMLINI
     Public iniABCS As XMLINI
