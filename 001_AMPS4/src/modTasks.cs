@@ -8,7 +8,6 @@ using System.Drawing;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using TenTec.Windows.iGridLib;
-using AMPS.Files;
 using System.Drawing.Text;
 
 namespace AMPS4
@@ -520,7 +519,7 @@ namespace AMPS4
 						// match the path..
 						if (matchPath is null && bPathScan && !bValid && LocationReachable(sFullPath))
 						{
-							foreach (var mrow in MusicPath.GetAll())
+							foreach (MusicPath mrow in MusicPath.GetAll())
 							{
 								// Once a path has matched, the remaining music paths are passed
 								// over without searching.
@@ -718,7 +717,7 @@ namespace AMPS4
 				{
 					// A full scan rebuilds the whole list. A filtered scan refreshes only its own
 					// songs, so the rest of the grid stays as it was.
-					Publics.fMain.DoRestartWorld(bForcePrompt: false);
+					Publics.fMain.DoRestartWorld(ReBuild: false);
 				}
 				else
 				{
@@ -871,7 +870,7 @@ namespace AMPS4
 			}
 			fWorking.lblName.Text = "";
 			System.Windows.Forms.Application.DoEvents();
-			Publics.fMain.DoRestartWorld(bForcePrompt: false);
+			Publics.fMain.DoRestartWorld(ReBuild: false);
 			{
 				fWorking.bWorking = false;
 				if (fWorking.bCancel)
@@ -1035,7 +1034,7 @@ namespace AMPS4
 			}
 			fWorking.lblName.Text = "";
 			System.Windows.Forms.Application.DoEvents();
-			Publics.fMain.DoRestartWorld(bForcePrompt: false);
+			Publics.fMain.DoRestartWorld(ReBuild: false);
 			{
 				fWorking.bWorking = false;
 				if (fWorking.bCancel)
@@ -1572,7 +1571,7 @@ namespace AMPS4
 			var xmlDoc = new System.Xml.XmlDocument();
 			var root = xmlDoc.CreateElement("VMM");
 			xmlDoc.AppendChild(root);
-			foreach (var fld in Field.GetAll(false))
+			foreach (Field fld in Field.GetAll(false))
 			{
 			switch (fld.Key)
 			{
@@ -1644,7 +1643,7 @@ namespace AMPS4
 				case FieldKeyValue.DanceLable:
 				case FieldKeyValue.SourceFileModifiedDate:
 				case FieldKeyValue.Description:
-				case FieldKeyValue.LyricsHeb:
+				case FieldKeyValue.LyricsHEB:
 				case FieldKeyValue.LyricsHebFile:
 				case FieldKeyValue.TimeToPlay:
 				case FieldKeyValue.EventDate:
@@ -1741,7 +1740,7 @@ namespace AMPS4
 						RichText.Font = fnt;
 
 						// The Hebrew field opens right-to-left.
-						if (f.Key == FieldKeyValue.LyricsHeb)
+						if (f.Key == FieldKeyValue.LyricsHEB)
 						{
 							frmNote.RightToLeft = RightToLeft.Yes;
 							frmNote.Icon = AMPS4.Properties.Resources.document_RTL;
@@ -2113,7 +2112,7 @@ namespace AMPS4
 			}
 			fWorking.lblName.Text = "";
 			System.Windows.Forms.Application.DoEvents();
-			Publics.fMain.DoRestartWorld(bForcePrompt: false);
+			Publics.fMain.DoRestartWorld(ReBuild: false);
 			{
 				fWorking.bWorking = false;
 				if (fWorking.bCancel)
@@ -2254,7 +2253,7 @@ namespace AMPS4
 			}
 			fWorking.lblName.Text = "";
 			System.Windows.Forms.Application.DoEvents();
-			Publics.fMain.DoRestartWorld(bForcePrompt: false);
+			Publics.fMain.DoRestartWorld(ReBuild: false);
 			{
 				fWorking.bWorking = false;
 				if (fWorking.bCancel)
@@ -2381,7 +2380,7 @@ namespace AMPS4
 			}
 			fWorking.lblName.Text = "";
 			System.Windows.Forms.Application.DoEvents();
-			Publics.fMain.DoRestartWorld(bForcePrompt: false);
+			Publics.fMain.DoRestartWorld(ReBuild: false);
 			{
 				fWorking.bWorking = false;
 				if (fWorking.bCancel)
