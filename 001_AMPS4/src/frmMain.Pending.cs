@@ -49,9 +49,6 @@ namespace AMPS4
 		private void mnuHelpSupport_Click(object sender, EventArgs e) { throw Pending.Job("mnuHelpSupport_Click"); }
 		private void mnuHelpTips_Click(object sender, EventArgs e) { throw Pending.Job("mnuHelpTips_Click"); }
 		private void mnuLiveSync_Click(object sender, EventArgs e) { throw Pending.Job("mnuLiveSync_Click"); }
-		private void mnuToolsDanceKeyBulk_Click(object sender, EventArgs e) { throw Pending.Job("mnuToolsDanceKeyBulk_Click"); }
-		private void mnuToolsDanceKeys_Click(object sender, EventArgs e) { throw Pending.Job("mnuToolsDanceKeys_Click"); }
-		private void mnuToolsDuplicates_Click(object sender, EventArgs e) { throw Pending.Job("mnuToolsDuplicates_Click"); }
 		private void mnuWinProCustom_Click(object sender, EventArgs e) { throw Pending.Job("mnuWinProCustom_Click"); }
 		private void txtLivePayload_KeyDown(object sender, KeyEventArgs e) { throw Pending.Job("txtLivePayload_KeyDown"); }
 		private void txtSearch_KeyDown(object sender, KeyEventArgs e) { throw Pending.Job("txtSearch_KeyDown"); }
