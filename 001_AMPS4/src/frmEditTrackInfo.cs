@@ -323,7 +323,7 @@ namespace AMPS4
         /// integer pixel values - padding, margins, explicit sizes and locations - as raw
         /// pixels, which on a high-DPI screen shrinks them.
         /// </summary>
-        private int S(int px) { return (int)Math.Round(px * DeviceDpi / 96f); }
+        private int S(int px) { return (int)Math.Round(px * ScreenDpi.Value / 96f); }
 
         /// <summary>True when the string contains any Hebrew codepoint.</summary>
         static bool HasHebrew(string text)
@@ -2244,7 +2244,7 @@ namespace AMPS4
                 g.SmoothingMode = SmoothingMode.AntiAlias;
                 // The half-pixel inset keeps the 1-pixel border inside the control so it is not
                 // clipped; the 6 pixel radius is scaled to the current DPI.
-                using (GraphicsPath path = RoundedRect(new RectangleF(0.5f, 0.5f, this.Width - 1f, this.Height - 1f), 6f * this.DeviceDpi / 96f))
+                using (GraphicsPath path = RoundedRect(new RectangleF(0.5f, 0.5f, this.Width - 1f, this.Height - 1f), 6f * ScreenDpi.Value / 96f))
                 {
                     using (var fill = new SolidBrush(CardBack))
                         g.FillPath(fill, path);

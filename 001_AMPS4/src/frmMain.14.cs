@@ -304,14 +304,14 @@ public partial class frmMain : Form
 			RichTextNotePad.BackColor = frmPickColor.UltraColorPicker.Color;
 			rTextLiveNotes.BackColor = frmPickColor.UltraColorPicker.Color;
 			rTextLiveLyrics.BackColor = rTextLiveNotes.BackColor;
-			Properties.Settings.Default["MyNotesBackColor"] = RichTextNotePad.BackColor;
+			Properties.Settings.Default["myNotesBackColor"] = RichTextNotePad.BackColor;
 		}
 		frmPickColor.Dispose();
 	}
 
 	private void PrepareNotepad()
 	{
-		Color color = (Color)Properties.Settings.Default["MyNotesBackColor"];
+		Color color = (Color)Properties.Settings.Default["myNotesBackColor"];
 		RichTextNotePad.BackColor = color;
 		rTextLiveNotes.BackColor = color;
 		Color color2 = (Color)Properties.Settings.Default["myNotesFontColor"];

@@ -20,9 +20,6 @@ namespace AMPS4
 		{
 		}
 
-		private void igridCalendar_RequestCellToolTipText(object sender, iGRequestCellToolTipTextEventArgs e)
-		{
-		}
 
 		private void btSearch_Click(object sender, EventArgs e) { throw Pending.Job("btSearch_Click"); }
 		private void btVersionGroup_Click(object sender, EventArgs e) { throw Pending.Job("btVersionGroup_Click"); }
@@ -58,14 +55,12 @@ namespace AMPS4
 		private void txtSearch_TextChanged(object sender, EventArgs e) { throw Pending.Job("txtSearch_TextChanged"); }
 		private void IGridFields_RequestEdit(object sender, iGRequestEditEventArgs e) { throw Pending.Job("IGridFields_RequestEdit"); }
 
-		private void BlankCalendar() { throw Pending.Job("BlankCalendar"); }
 		private void DoAutoPreview() { throw Pending.Job("DoAutoPreview"); }
 		private void DoPlayPause() { throw Pending.Job("DoPlayPause"); }
 		private void DoPromptLoadList(int MyPlayListID) { throw Pending.Job("DoPromptLoadList"); }
 		private void DoPromptSaveList(int MyPlayListID) { throw Pending.Job("DoPromptSaveList"); }
 		private void DoSetFindMode() { throw Pending.Job("DoSetFindMode"); }
 		private void DoVisibleColumns() { throw Pending.Job("DoVisibleColumns"); }
-		private void GridHistory(int days, DateTime played) { throw Pending.Job("GridHistory"); }
 		private void PrepareRMenu() { throw Pending.Job("PrepareRMenu"); }
 		public void MarkAssociatedVersions(Song s) { throw Pending.Job("MarkAssociatedVersions"); }
 		public void RefreshAllGridColors() { throw Pending.Job("RefreshAllGridColors"); }

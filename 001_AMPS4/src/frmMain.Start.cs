@@ -421,6 +421,42 @@ namespace AMPS4
 			return heb ? modCommon.fTranslate.lblEndTimeHeb.Text : "End Time";
 		}
 
+		// ---- The play-history calendar (FillCalendar lays out its last six weeks) ------------------
+
+		/// <summary>Clears the plays of the song shown before: every date in its plain colours, today in blue.</summary>
+		private void BlankCalendar()
+		{
+			modCalendar.CalHistory = new string[7, 7];
+			string today = Conversions.ToString(modCommon.dtToday.Date);
+			for (int r = 1; r <= 6; r++)
+			{
+				for (int c = 0; c <= 6; c++)
+				{
+					bool isToday = modCalendar.CalCells[c, r] == today;
+					igridCalendar.Cells[r, c].Style.BackColor = isToday ? Color.Blue : Color.Empty;
+					igridCalendar.Cells[r, c].Style.ForeColor = isToday ? Color.White : Color.Empty;
+				}
+			}
+		}
+
+		/// <summary>Marks the day of a play (days before today) in red; its tooltip lists the day's plays.</summary>
+		private void GridHistory(int days, DateTime played)
+		{
+			modCalendar.CalSquare day = modCalendar.PlotDate(days);
+			if (day.Col < 0)
+				return;
+			igridCalendar.Cells[day.Row, day.Col].Style.BackColor = Publics.cMarkRed;
+			igridCalendar.Cells[day.Row, day.Col].Style.ForeColor = Color.White;
+			string before = modCalendar.CalHistory[day.Col, day.Row];
+			modCalendar.CalHistory[day.Col, day.Row] = (string.IsNullOrEmpty(before) ? "" : before + "\r\n") + played.ToString("g");
+		}
+
+		private void igridCalendar_RequestCellToolTipText(object sender, iGRequestCellToolTipTextEventArgs e)
+		{
+			if (modCalendar.CalHistory != null && e.RowIndex >= 0 && e.RowIndex < 7 && e.ColIndex >= 0 && e.ColIndex < 7)
+				e.Text = modCalendar.CalHistory[e.ColIndex, e.RowIndex];
+		}
+
 		// ---- Deck layout and deferred work -----------------------------------------------------
 
 		/// <summary>Checks a moment later that each deck's player still fills its panel.</summary>

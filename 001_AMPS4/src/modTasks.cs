@@ -1731,7 +1731,7 @@ namespace AMPS4
 				case DataSource.RichText:
 					{
 						var frmNote = new frmNotes();
-						System.Drawing.Color sc = (System.Drawing.Color)AMPS4.Properties.Settings.Default["MyNotesBackColor"];
+						System.Drawing.Color sc = (System.Drawing.Color)AMPS4.Properties.Settings.Default["myNotesBackColor"];
 						System.Drawing.Color fc = (System.Drawing.Color)AMPS4.Properties.Settings.Default["myNotesFontColor"];
 						System.Drawing.Font fnt = (System.Drawing.Font)AMPS4.Properties.Settings.Default["myNotesFont"];
 						var RichText = frmNote.RichText;

@@ -44,7 +44,7 @@ namespace AMPS4
                 if (heb) { dlg.RightToLeft = RightToLeft.Yes; dlg.RightToLeftLayout = true; }
                 // The label's MaximumSize and the bar's size are given in DIPs,
                 // scaled to this monitor's DPI.
-                float scale = (float)(dlg.DeviceDpi / 96.0);
+                float scale = (float)(ScreenDpi.Value / 96.0);
                 // A single auto-sized column stacks the label, bar and button, and the dialog
                 // grows to fit them.
                 var stack = new TableLayoutPanel { AutoSize = true, ColumnCount = 1, Dock = DockStyle.Fill };

@@ -41,7 +41,7 @@ namespace TenTec.Windows.iGridLib
         public iGrid()
         {
             SetStyle(ControlStyles.AllPaintingInWmPaint | ControlStyles.UserPaint | ControlStyles.OptimizedDoubleBuffer |
-                     ControlStyles.ResizeRedraw | ControlStyles.Selectable, true);
+                     ControlStyles.ResizeRedraw | ControlStyles.Selectable | ControlStyles.SupportsTransparentBackColor, true);
             Cols = new iGColCollection(this);
             Rows = new iGRowCollection(this);
             Cells = new iGCellCollection(this);

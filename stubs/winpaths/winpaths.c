@@ -214,3 +214,49 @@ unsigned int GetShortPathName(const char *path, char *out, unsigned int n)
     memcpy(out, path, k + 1);
     return k;
 }
+
+/* kernel32's wide-string file calls of AMPS4's start (modCommon: GetFileAttributesW, DeleteFileW)
+ * and SetThreadErrorMode, found here like GetShortPathName. The UTF-16 name is turned into UTF-8
+ * and handed to stat/unlink above, which map it. */
+static void utf8_of(const unsigned short *w, char *out, size_t n)
+{
+    size_t o = 0;
+    for (; w && *w && o + 4 < n; w++) {
+        unsigned int c = *w;
+        if (c >= 0xD800 && c < 0xDC00 && w[1] >= 0xDC00 && w[1] < 0xE000) {
+            c = 0x10000 + ((c - 0xD800) << 10) + (w[1] - 0xDC00);
+            w++;
+        }
+        if (c < 0x80) out[o++] = c;
+        else if (c < 0x800) { out[o++] = 0xC0 | c >> 6; out[o++] = 0x80 | (c & 0x3F); }
+        else if (c < 0x10000) { out[o++] = 0xE0 | c >> 12; out[o++] = 0x80 | (c >> 6 & 0x3F); out[o++] = 0x80 | (c & 0x3F); }
+        else { out[o++] = 0xF0 | c >> 18; out[o++] = 0x80 | (c >> 12 & 0x3F); out[o++] = 0x80 | (c >> 6 & 0x3F); out[o++] = 0x80 | (c & 0x3F); }
+    }
+    out[o] = 0;
+}
+
+/* INVALID_FILE_ATTRIBUTES for a missing name (as for an NTFS stream, "file:stream", which Linux
+ * has not), else FILE_ATTRIBUTE_DIRECTORY, READONLY or NORMAL. */
+unsigned int GetFileAttributesW(const unsigned short *name)
+{
+    char p[PATH_MAX];
+    struct stat st;
+    utf8_of(name, p, sizeof p);
+    if (stat(p, &st)) return 0xFFFFFFFFu;
+    if (S_ISDIR(st.st_mode)) return 0x10;
+    return access(p, W_OK) ? 0x01 : 0x80;
+}
+
+int DeleteFileW(const unsigned short *name)
+{
+    char p[PATH_MAX];
+    utf8_of(name, p, sizeof p);
+    return unlink(p) == 0;
+}
+
+/* Linux shows no critical-error boxes: the mode is taken and the old one reads 0. */
+int SetThreadErrorMode(unsigned int mode, unsigned int *old)
+{
+    if (old) *old = 0;
+    return 1;
+}

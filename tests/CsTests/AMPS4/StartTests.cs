@@ -1,0 +1,144 @@
+// AMPS4's start (AppMain.Main): its two checks, each of which starts a tool and ends the program, and,
+// behind the licence check, the main window with its library (see MainWindow). tests/run preloads the
+// Windows-paths stand-in, so C:\ is $WINDRIVES/c/.
+using System;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Threading;
+using AMPS4;
+using TenTec.Windows.iGridLib;
+using Xunit;
+
+namespace CsTests.AMPS4Tests
+{
+    public class StartTests
+    {
+        /// <summary>The suite's bin/, where the programs are installed side by side (AMPS4 starts the others from its folder).</summary>
+        private static string Bin
+        {
+            get
+            {
+                string root = AppDomain.CurrentDomain.BaseDirectory;
+                while (!File.Exists(Path.Combine(root, "Suite.slnx")))
+                    root = Path.GetDirectoryName(root.TrimEnd('/'));
+                return Path.Combine(root, "bin");
+            }
+        }
+
+        /// <summary>Runs AMPS4.exe to its end and gives the ID of the program it started, by name.</summary>
+        private static int RunUntilItStarts(string tool)
+        {
+            var before = Processes(tool);
+            var psi = new ProcessStartInfo("mono", "\"" + Path.Combine(Bin, "AMPS4.exe") + "\"") { UseShellExecute = false };
+            using (Process p = Process.Start(psi))
+            {
+                Assert.True(p.WaitForExit(60000), "AMPS4 did not end");
+                Assert.Equal(0, p.ExitCode);
+            }
+            for (int i = 0; i < 100; i++)
+            {
+                int started = Processes(tool).Except(before).FirstOrDefault();
+                if (started != 0)
+                    return started;
+                Thread.Sleep(100);
+            }
+            return 0;
+        }
+
+        /// <summary>The processes running the program (Mono runs an .exe as "mono ... name.exe").</summary>
+        private static int[] Processes(string exe)
+        {
+            return Directory.GetDirectories("/proc").Select(d => Path.GetFileName(d)).Where(n => n.All(char.IsDigit))
+                .Where(n =>
+                {
+                    try { return File.ReadAllText("/proc/" + n + "/cmdline").Contains(exe); }
+                    catch (Exception) { return false; }
+                }).Select(int.Parse).ToArray();
+        }
+
+        private static void Kill(int pid)
+        {
+            try { Process.GetProcessById(pid).Kill(); } catch (Exception) { }
+        }
+
+        [Fact]
+        public void WithoutARegistrationTheStartRunsTheKeyProgramAndEnds()
+        {
+            File.Delete(@"C:\AMPS_47\Registration.txt");
+            int welrivel = RunUntilItStarts("welrivel.exe");
+            Assert.NotEqual(0, welrivel);
+            Kill(welrivel);
+        }
+
+        [Fact]
+        public void WithoutTheLibraryDatabaseTheStartRunsTheDatabaseManagerAndEnds()
+        {
+            const string Settings = @"C:\AMPS\xml\SettingsLibrary.xml";
+            byte[] settings = File.Exists(Settings) ? File.ReadAllBytes(Settings) : null;
+            Directory.CreateDirectory(@"C:\AMPS_47");
+            Directory.CreateDirectory(@"C:\AMPS\xml");
+            File.WriteAllText(@"C:\AMPS_47\Registration.txt", "Name=Test\r\n");
+            try
+            {
+                // The settings name a library that is not there.
+                var library = new HeadStart.XMLINI(@"C:\AMPS\xml\SettingsLibrary.xml");
+                library.SaveSetting("General", "Database", "NoSuchLibrary");
+                library.Commit();
+                int dbmngr = RunUntilItStarts("dbmngr.exe");
+                Assert.NotEqual(0, dbmngr);
+                Kill(dbmngr);
+            }
+            finally
+            {
+                File.Delete(@"C:\AMPS_47\Registration.txt");
+                if (settings == null)
+                    File.Delete(Settings);
+                else
+                    File.WriteAllBytes(Settings, settings);
+            }
+        }
+
+        [Fact]
+        public void TheMainWindowShowsTheLibraryAndThePlaylists()
+        {
+            AmpsDb.Open();
+            BackgroundWriter.Flush();
+            PooledConnection.ExecuteUpdates("delete from PlayListSongs", "delete from PlayLists", "delete from FieldData", "delete from SongGroup", "delete from History", "delete from Songs");
+            Song hora = AmpsDb.NewSong("hora");
+            Song debka = AmpsDb.NewSong("debka");
+            Song waltz = AmpsDb.NewSong("waltz");
+            hora.SetField(FieldKeyValue.Title, "Hora Medura");
+            debka.SetField(FieldKeyValue.Title, "Debka Gilboa");
+            waltz.SetField(FieldKeyValue.Title, "Tsadik Katamar");
+            PlayList first = PlayList.GetOrCreate("Default");
+            PlayListSong.MakeNew(first, waltz);
+            PlayListSong.MakeNew(first, hora);
+            PlayListSong.MakeNew(PlayList.GetOrCreate("Default2"), debka);
+            BackgroundWriter.Flush();
+
+            frmMain f = MainWindow.Start();
+            try
+            {
+                Assert.True(f.Visible);
+                Assert.Equal(1.0, f.Opacity);
+                iGrid library = f.iGridLibrary;
+                Assert.Equal(3, library.Rows.Count);
+                Assert.Equal(new[] { "Debka Gilboa", "Hora Medura", "Tsadik Katamar" },
+                    library.Rows.Cast<iGRow>().Select(r => (string)r.Cells["#1"].Value).OrderBy(t => t).ToArray());
+                Assert.Equal(new[] { waltz.ID, hora.ID }, SongIds(f.iGridPlayList1));
+                Assert.Equal(new[] { debka.ID }, SongIds(f.iGridPlayList2));
+                Assert.Equal("3 tracks displayed", f.lblStatus.Text);
+            }
+            finally
+            {
+                MainWindow.Stop(f);
+            }
+        }
+
+        private static int[] SongIds(iGrid list)
+        {
+            return list.Rows.Cast<iGRow>().Select(r => ((PlayListSong)r.Cells["SongObj"].Value).SongObj.ID).ToArray();
+        }
+    }
+}
