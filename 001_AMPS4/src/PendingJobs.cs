@@ -219,14 +219,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmNotify4 : Form
-	{
-		public frmNotify4()
-		{
-			throw Pending.Job("frmNotify4");
-		}
-	}
-
 	public class frmVolumeScan : Form
 	{
 		public frmVolumeScan()

@@ -76,6 +76,9 @@ namespace AMPS4
             {
                 DoLoadTracks();
                 DoLoadDictionary();
+                // The review panel, and the current track matched now that the catalog is there.
+                RenderRightColumnState();
+                DoRowDisplay();
             }));
         }
 

@@ -422,7 +422,7 @@ namespace AMPS4
             };
 
             // Populate the right column state
-            if (recVk != null && dk != "-1" && _pnlRightState != null)
+            if (_pnlRightState != null)
             {
                 RenderRightColumnState();
             }
