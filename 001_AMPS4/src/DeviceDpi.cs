@@ -45,5 +45,10 @@ namespace AMPS4
 	public partial class frmCatalogLookup
 	{
 		private new int DeviceDpi => ScreenDpi.Value;
+
+		private sealed partial class FluentTextHost
+		{
+			private new int DeviceDpi => ScreenDpi.Value;
+		}
 	}
 }

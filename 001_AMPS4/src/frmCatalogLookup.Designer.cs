@@ -346,7 +346,7 @@ namespace AMPS4
         /// <summary>
         /// A borderless TextBox hosted in a drawn 1 px frame (Fluent style).
         /// </summary>
-        private sealed class FluentTextHost : global::System.Windows.Forms.Panel
+        private sealed partial class FluentTextHost : global::System.Windows.Forms.Panel
         {
             private static readonly global::System.Drawing.Color Border = global::System.Drawing.Color.FromArgb(0xFF, 0xE5, 0xE5, 0xE5);
             private static readonly global::System.Drawing.Color BorderBottom = global::System.Drawing.Color.FromArgb(0xFF, 0x8A, 0x8A, 0x8A);

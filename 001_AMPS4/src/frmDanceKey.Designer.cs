@@ -113,7 +113,7 @@ namespace AMPS4
             this.pnlTop.Name = "pnlTop";
             this.pnlTop.Padding = new System.Windows.Forms.Padding(4);
             this.pnlTop.Size = new System.Drawing.Size(1280, 42);
-            this.pnlTop.WrapContents = false;
+            this.pnlTop.AutoSize = true;
             this.btScan.Name = "btScan";
             this.btScan.Size = new System.Drawing.Size(90, 28);
             this.btScan.Text = "Scan Files";
@@ -200,7 +200,7 @@ namespace AMPS4
             this.pnlColumn1.Controls.Add(this.txtFileTitle);
             this.pnlColumn1.Dock = System.Windows.Forms.DockStyle.Left;
             this.pnlColumn1.Name = "pnlColumn1";
-            this.pnlColumn1.Size = new System.Drawing.Size(560, 690);
+            this.pnlColumn1.Size = new System.Drawing.Size(420, 690);
             this.iGridTracks.DefaultCol.CellStyle = this.IGrid1DefaultCellStyle;
             this.iGridTracks.DefaultCol.ColHdrStyle = this.IGrid1DefaultColHdrStyle;
             this.iGridTracks.Dock = System.Windows.Forms.DockStyle.Fill;
@@ -237,7 +237,7 @@ namespace AMPS4
             this.pnlReviewControls.Controls.Add(this.lblRemoteKeys);
             this.pnlReviewControls.Dock = System.Windows.Forms.DockStyle.Right;
             this.pnlReviewControls.Name = "pnlReviewControls";
-            this.pnlReviewControls.Size = new System.Drawing.Size(430, 690);
+            this.pnlReviewControls.Size = new System.Drawing.Size(560, 690);
             this.lblRemoteKeys.Dock = System.Windows.Forms.DockStyle.Top;
             this.lblRemoteKeys.Name = "lblRemoteKeys";
             this.lblRemoteKeys.Padding = new System.Windows.Forms.Padding(6, 6, 6, 0);
@@ -292,7 +292,7 @@ namespace AMPS4
             // frmDanceKey
             // 
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
-            this.ClientSize = new System.Drawing.Size(1280, 760);
+            this.ClientSize = new System.Drawing.Size(1440, 800);
             this.Controls.Add(this.pnlDictionary);
             this.Controls.Add(this.SplitterCol2);
             this.Controls.Add(this.pnlReviewControls);

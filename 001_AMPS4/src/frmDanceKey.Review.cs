@@ -79,6 +79,7 @@ namespace AMPS4
                 // The review panel, and the current track matched now that the catalog is there.
                 RenderRightColumnState();
                 DoRowDisplay();
+                UpdateReviewProgress();
             }));
         }
 
@@ -434,21 +435,21 @@ namespace AMPS4
                 if (matched)
                 {
                     bool he = grid == iGridReviewHe;
-                    AddReviewRow(grid, he ? "שם" : "Title", row.Cells[he ? "TitleHEB" : "Title"].Text, he ? titleHe : title, he == _isEn2HeLoaded ? false : (bool?)null);
-                    AddReviewRow(grid, he ? "English Title" : "Title (Hebrew)", row.Cells[he ? "Title" : "TitleHEB"].Text, he ? title : titleHe, he == _isEn2HeLoaded ? (bool?)null : false);
-                    AddReviewRow(grid, he ? _yotzer144Name : _chor108Name, row.Cells[he ? "Yotzer" : "Choreographer"].Text, he ? chorHe : chor, null);
-                    AddReviewRow(grid, he ? _chor108Name : _yotzer144Name, row.Cells[he ? "Choreographer" : "Yotzer"].Text, he ? chor : chorHe, null);
-                    AddReviewRow(grid, he ? "סוג" : "Type", row.Cells[he ? "TypeHEB" : "Type"].Text, he ? typeHe : type, null);
-                    AddReviewRow(grid, he ? "שנה" : "Year", row.Cells["FOYear"].Text, year, null);
-                    AddReviewRow(grid, "IdDk", row.Cells["IdDk"].Text, dk, null);
-                    AddReviewRow(grid, "IdVk", row.Cells["IdVk"].Text, vk, null);
+                    AddReviewRow(grid, he ? "שם" : "Title", row.Cells[he ? "TitleHEB" : "Title"].Text, he ? titleHe : title, he != _isEn2HeLoaded);
+                    AddReviewRow(grid, he ? "English Title" : "Title (Hebrew)", row.Cells[he ? "Title" : "TitleHEB"].Text, he ? title : titleHe, he == _isEn2HeLoaded);
+                    AddReviewRow(grid, he ? _yotzer144Name : _chor108Name, row.Cells[he ? "Yotzer" : "Choreographer"].Text, he ? chorHe : chor, false);
+                    AddReviewRow(grid, he ? _chor108Name : _yotzer144Name, row.Cells[he ? "Choreographer" : "Yotzer"].Text, he ? chor : chorHe, false);
+                    AddReviewRow(grid, he ? "סוג" : "Type", row.Cells[he ? "TypeHEB" : "Type"].Text, he ? typeHe : type, false);
+                    AddReviewRow(grid, he ? "שנה" : "Year", row.Cells["FOYear"].Text, year, false);
+                    AddReviewRow(grid, "IdDk", row.Cells["IdDk"].Text, dk, false);
+                    AddReviewRow(grid, "IdVk", row.Cells["IdVk"].Text, vk, false);
                 }
                 grid.EndUpdate();
             }
         }
 
-        /// <param name="sourceTitle">false for the title in the catalog's language (ticked only with "Update source"), null otherwise.</param>
-        private void AddReviewRow(iGrid grid, string field, string before, string catalog, bool? sourceTitle)
+        /// <param name="sourceTitle">The title in the catalog's language: ticked only with "Update source".</param>
+        private void AddReviewRow(iGrid grid, string field, string before, string catalog, bool sourceTitle)
         {
             iGRow r = grid.Rows.Add();
             r.Cells["Field"].Value = field;
@@ -456,7 +457,7 @@ namespace AMPS4
             r.Cells["Catalog"].Value = catalog;
             r.Cells["After"].Value = catalog;
             bool differs = !string.IsNullOrEmpty(catalog) && !string.Equals((before ?? "").Trim(), catalog.Trim(), StringComparison.OrdinalIgnoreCase);
-            r.Cells["Update"].Value = differs && (sourceTitle == null || chkUpdateSource.Checked) ? 1 : 0;
+            r.Cells["Update"].Value = differs && (!sourceTitle || chkUpdateSource.Checked) ? 1 : 0;
         }
 
         /// <summary>

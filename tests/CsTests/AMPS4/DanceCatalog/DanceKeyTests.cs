@@ -126,6 +126,7 @@ namespace CsTests.AMPS4Tests
                 Song saved = Song.MakeNew(songs[0].ID);
                 Assert.Equal(101, saved.ID_DK);
                 Assert.Equal(101, saved.ID_VK);
+                Assert.Equal("ערב בא", saved.GetField(FieldKeyValue.TitleHEB));
                 Assert.Equal(0L, Song.MakeNew(songs[1].ID).ID_DK);
             }
             finally
