@@ -1,0 +1,134 @@
+// The Duplicate Finder (Tools > Duplicate Finder; the designer leaves the menu item disabled, so
+// its handler is called as the click would), behind the licence check.
+using System;
+using System.Linq;
+using System.Reflection;
+using System.Runtime.ExceptionServices;
+using System.Windows.Forms;
+using AMPS4;
+using TenTec.Windows.iGridLib;
+using Xunit;
+
+namespace CsTests.AMPS4Tests
+{
+    public class DuplicatesTests
+    {
+        private static Song Track(string file, string title, int plays)
+        {
+            Song s = AmpsDb.NewSong(file);
+            s.SetField(FieldKeyValue.Title, title);
+            for (int i = 0; i < plays; i++)
+                s.SetLastPlayed(DateTime.Now.AddDays(-1 - i), false, true);
+            return s;
+        }
+
+        private static int Count(string sql)
+        {
+            BackgroundWriter.Flush();
+            return PooledConnection.ExecuteInteger(sql);
+        }
+
+        private static T Find<T>(Control parent, string text) where T : Control
+        {
+            foreach (Control c in parent.Controls)
+            {
+                if (c is T && c.Text == text)
+                    return (T)c;
+                T inner = Find<T>(c, text);
+                if (inner != null)
+                    return inner;
+            }
+            return null;
+        }
+
+        /// <summary>Clicks once the timer's tick is over: a tick that opens a modal window stops the timer until it closes.</summary>
+        private static void Click(Button b)
+        {
+            b.BeginInvoke((Action)b.PerformClick);
+        }
+
+
+        [Fact]
+        public void TwoDuplicatesMergeIntoOneThatKeepsTheirHistory()
+        {
+            AmpsDb.Open();
+            BackgroundWriter.Flush();
+            PooledConnection.ExecuteUpdates("delete from PlayListSongs", "delete from PlayLists", "delete from FieldData", "delete from SongGroup", "delete from History", "delete from Songs");
+            Song often = Track("hora", "Hora Medura", 2);
+            Song once = Track("hora (1)", "Hora Medura", 1);
+            Song other = Track("debka", "Debka Dalia", 1);
+            BackgroundWriter.Flush();
+
+            frmMain f = MainWindow.Start();
+            Exception failure = null;
+            var timer = new Timer { Interval = 50 };
+            int step = 0;
+            bool confirmed = false, reported = false;
+            timer.Tick += (s, e) =>
+            {
+                try
+                {
+                    frmFancyMsgBox box = Application.OpenForms.OfType<frmFancyMsgBox>().FirstOrDefault();
+                    frmDuplicates dlg = Application.OpenForms.OfType<frmDuplicates>().FirstOrDefault();
+                    if (box != null)
+                    {
+                        if ("answered".Equals(box.Tag))
+                            return;
+                        box.Tag = "answered";
+                        // The confirmation, then the report; any other box is a refusal.
+                        Button yes = Find<Button>(box, "Yes");
+                        if (yes == null && !confirmed)
+                            throw new InvalidOperationException(string.Join(" ", box.Controls[0].Controls.Cast<Control>().Select(c => c.Text)));
+                        confirmed = true;
+                        reported = yes == null;
+                        Click(yes ?? Find<Button>(box, "OK"));
+                    }
+                    else if (dlg == null)
+                        return;
+                    else if (step == 0)
+                    {
+                        step = 1;
+                        Click(Find<Button>(dlg, "Find Duplicates"));
+                    }
+                    else if (step == 1 && Find<Button>(dlg, "Apply to checked").Enabled)
+                    {
+                        // The two Hora Medura are the group of the current track; the one played
+                        // more is the target, the other is merged into it and removed.
+                        step = 2;
+                        Click(Find<Button>(dlg, "Apply to checked"));
+                    }
+                    else if (reported)
+                    {
+                        timer.Stop();
+                        dlg.Close();
+                    }
+                }
+                catch (Exception ex)
+                {
+                    failure = ex;
+                    timer.Stop();
+                    Application.OpenForms.OfType<Form>().LastOrDefault(x => x.Modal)?.Close();
+                }
+            };
+            try
+            {
+                // Removing tracks needs the Track Manager mode.
+                MainWindow.Call(f, "DoSetModeUtility");
+                timer.Start();
+                MainWindow.Call(f, "mnuToolsDuplicates_Click", f.mnuToolsDuplicates, EventArgs.Empty);
+                if (failure != null)
+                    ExceptionDispatchInfo.Capture(failure).Throw();
+                Assert.Equal(0, Count("select count(*) from Songs where ID=" + once.ID));
+                Assert.Equal(3, Count("select count(*) from History where SongID=" + often.ID));
+                Assert.Equal(3, Count("select TotalPlays from SongGroup where SongID=" + often.ID));
+                Assert.Equal(1, Count("select count(*) from History where SongID=" + other.ID));
+                Assert.Null(f.library.FindGridRowByID(once.ID));
+            }
+            finally
+            {
+                timer.Dispose();
+                MainWindow.Stop(f);
+            }
+        }
+    }
+}
