@@ -287,17 +287,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmLyricsWiz : Form
-	{
-		internal SplitContainer SplitContainer1;
-		internal Panel pnlEnglish, pnlHebrew;
-		internal RichTextBox rTextLyrics1, rTextNotes1, rTextNotes2;
-		public frmLyricsWiz()
-		{
-			throw Pending.Job("frmLyricsWiz");
-		}
-	}
-
 	public class frmHistory : Form
 	{
 		internal Button btnOK;

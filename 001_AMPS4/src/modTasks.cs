@@ -1831,7 +1831,7 @@ namespace AMPS4
 
 			// The type name is made filename-safe, and an empty type leaves the path ending at the
 			// language folder.
-			lfType = SafeFileName(LyricsTypeName(SongType.GetSongTypeByID(Conversions.ToInteger(Conversions.ToString(s.GetField("#" + Conversions.ToString((int)FieldKeyValue.SongType))))), sLang));
+			lfType = SafeFileName(LyricsTypeName(SongType.GetSongTypeByID(Conversions.ToInteger(Conversions.ToString(s.GetField("#" + Conversions.ToString((int)FieldKeyValue.TypeID))))), sLang));
 
 			if (Operators.CompareString(sLang, "HEB", false) == 0)
 			{
