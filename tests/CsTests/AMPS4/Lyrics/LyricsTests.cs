@@ -65,6 +65,34 @@ namespace CsTests.AMPS4Tests
         }
 
         [Fact]
+        public void WithoutTheBrowserRuntimeTheLyricsPaneShowsThePlayingTracksLyrics()
+        {
+            Song song = Library("Erev Ba")[0];
+            Directory.CreateDirectory(@"C:\Music");
+            File.WriteAllText(@"C:\Music\erev.rtf", @"{\rtf1\ansi Erev ba, erev ba\par}");
+            song.SetField(Field.GetByKeyValue("#17"), @"C:\Music\erev.rtf");
+            BackgroundWriter.Flush();
+            frmMain f = MainWindow.Start();
+            try
+            {
+                // The live panes are a Pro licence's (PrepareProductType), which the tests begin behind.
+                modCommon.bProPanels = true;
+                var pane = (LyricsWebPane)MainWindow.Get(f, "livePane");
+                MainWindow.Until(() => pane.Failed);
+                Publics.SongPlaying[1].mSong = Song.MakeNew(song.ID);
+                f.RefreshLyricsAndNotes();
+                // The RTF file in the text box in place of the browser's page.
+                MainWindow.Until(() => f.rTextLiveLyrics.Text.Contains("Erev ba, erev ba"));
+            }
+            finally
+            {
+                modCommon.bProPanels = false;
+                Publics.SongPlaying[1].mSong = null;
+                MainWindow.Stop(f);
+            }
+        }
+
+        [Fact]
         public void TheVmmSignalCarriesTheTimedLyricsOfTheFieldAndOfTheLyricsFolder()
         {
             Song[] songs = Library("Erev Ba");
