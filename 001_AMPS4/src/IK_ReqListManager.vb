@@ -49,7 +49,7 @@ Public Class IK_ReqListManager
 
     Private Sub EventSub_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         Select Case e.KeyCode
-            Case Keys.Escape : m_grid.PerformAction(iGActions.Cancel) : frmMain.FocusGrid()
+            Case Keys.Escape : m_grid.PerformAction(iGActions.Cancel) : fMain.FocusGrid()
             ' Stops are reprocessed on this grid after each delete, not on the playlist.
             Case Keys.Delete : IK_GridManagersHelper.DelSelItems(m_grid) : IK_GridManagersHelper.ProcessStops(m_grid)
         End Select

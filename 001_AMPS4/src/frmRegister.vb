@@ -33,7 +33,7 @@ Public Class frmRegister
                 TabControl1.SelectTab("Method")
             Case "Sending"
                 TabControl1.SelectTab("Receiving")
-                Setting("RegistrationTab") = "Receiving"
+                Setting.Set("RegistrationTab", "Receiving")
             Case "Recieving"
                 ValidateRegistration()
             Case "Paste"
@@ -139,7 +139,7 @@ Public Class frmRegister
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        Setting("RegistrationTab") = "Sending"
+        Setting.Set("RegistrationTab", "Sending")
         Application.Exit()
     End Sub
 
@@ -191,11 +191,11 @@ Public Class frmRegister
         End If
     End Sub
     Private Sub ShowRegistration()
-        txtProduct.Text = SongPlayObject.Registration("LicenseType")
-        txtLicense.Text = SongPlayObject.Registration("LicenseKey")
-        txtUser.Text = SongPlayObject.Registration("Name")
-        txtEmail.Text = SongPlayObject.Registration("Email")
-        txtDesc.Text = SongPlayObject.Registration("Description")
+        txtProduct.Text = SongPlayObject.get_Registration("LicenseType")
+        txtLicense.Text = SongPlayObject.get_Registration("LicenseKey")
+        txtUser.Text = SongPlayObject.get_Registration("Name")
+        txtEmail.Text = SongPlayObject.get_Registration("Email")
+        txtDesc.Text = SongPlayObject.get_Registration("Description")
     End Sub
 
     Private Sub cmdPaste_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPaste.Click

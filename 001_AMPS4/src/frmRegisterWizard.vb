@@ -56,12 +56,12 @@ Public Class frmRegisterWizard
     Private Sub frmRegisterWizard_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If e.CloseReason = CloseReason.UserClosing Then
             If iStage < 10 Then
-                End
+                Environment.Exit(0)
             End If
         End If
         If e.CloseReason = CloseReason.WindowsShutDown Then
             If iStage < 10 Then
-                End
+                Environment.Exit(0)
             End If
         End If
     End Sub
@@ -476,15 +476,15 @@ Public Class frmRegisterWizard
 
     End Function
     Private Sub ShowRegistration()
-        txtProduct.Text = SongPlayObject.Registration("LicenseType")
+        txtProduct.Text = SongPlayObject.get_Registration("LicenseType")
         sProductName = txtProduct.Text
 
-        txtLicense.Text = SongPlayObject.Registration("LicenseKey")
-        txtUser.Text = SongPlayObject.Registration("Name")
-        txtEmail.Text = SongPlayObject.Registration("Email")
-        txtDesc.Text = SongPlayObject.Registration("Description")
+        txtLicense.Text = SongPlayObject.get_Registration("LicenseKey")
+        txtUser.Text = SongPlayObject.get_Registration("Name")
+        txtEmail.Text = SongPlayObject.get_Registration("Email")
+        txtDesc.Text = SongPlayObject.get_Registration("Description")
 
-        sExpirationDate = SongPlayObject.Registration("Expires")
+        sExpirationDate = SongPlayObject.get_Registration("Expires")
         Try
             sExpirationDate = sExpirationDate.Replace("\:", ":")
             sExpirationDate = Format(sExpirationDate, "Long Date")
@@ -631,7 +631,7 @@ Public Class frmRegisterWizard
         sQuery = ""
 
         sBrowser = "http://www2.altenorinc.example/AlteNor/Registration/Activate.jsp?Key="
-        sQuery = SongPlayObject.Registration("ActivationKey")
+        sQuery = SongPlayObject.get_Registration("ActivationKey")
 
         Try
             System.Diagnostics.Process.Start(sBrowser & sQuery)

@@ -80,6 +80,7 @@ namespace CsTests.AMPS4Tests
             if (AppState.bUseSplashScreen)
                 modCommon.fSplash.Show();
             Publics.fMain = f;
+            hooks = Array.ConvertAll(typeof(LibraryHooks).GetFields(), h => h.GetValue(null));
             Library library = f.library;
             LibraryHooks.FindSongByID = id => library.FindSongByID(id);
             LibraryHooks.ForEachSong = action => library.ForEachSong(s => action(s));
@@ -247,10 +248,17 @@ namespace CsTests.AMPS4Tests
             return deck;
         }
 
+        /// <summary>The model's hooks before the window set its own: the other tests' library has no window.</summary>
+        private static object[] hooks;
+
         public static void Stop(frmMain f)
         {
             SongPlayObject.Kill();
             f.Dispose();
+            FieldInfo[] fields = typeof(LibraryHooks).GetFields();
+            for (int i = 0; i < fields.Length; i++)
+                fields[i].SetValue(null, hooks[i]);
+            Publics.fMain = null;
             modCommon.fSplash = new frmSplash();
         }
 

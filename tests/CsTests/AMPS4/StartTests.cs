@@ -30,11 +30,15 @@ namespace CsTests.AMPS4Tests
         private static int RunUntilItStarts(string tool)
         {
             var before = Processes(tool);
-            var psi = new ProcessStartInfo("mono", "\"" + Path.Combine(Bin, "AMPS4.exe") + "\"") { UseShellExecute = false };
+            var psi = new ProcessStartInfo("mono", "\"" + Path.Combine(Bin, "AMPS4.exe") + "\"") { UseShellExecute = false, RedirectStandardError = true };
+            var errors = new System.Text.StringBuilder();
             using (Process p = Process.Start(psi))
             {
+                // Read as it comes: the started tool inherits the stream and keeps it open.
+                p.ErrorDataReceived += (s, e) => errors.AppendLine(e.Data);
+                p.BeginErrorReadLine();
                 Assert.True(p.WaitForExit(60000), "AMPS4 did not end");
-                Assert.Equal(0, p.ExitCode);
+                Assert.True(p.ExitCode == 0, errors.ToString());
             }
             for (int i = 0; i < 100; i++)
             {
@@ -104,7 +108,9 @@ namespace CsTests.AMPS4Tests
         {
             AmpsDb.Open();
             BackgroundWriter.Flush();
-            PooledConnection.ExecuteUpdates("delete from PlayListSongs", "delete from PlayLists", "delete from FieldData", "delete from SongGroup", "delete from History", "delete from Songs");
+            // The tests share one library (AmpsDb): this one starts it with no songs, as a first start would (no
+            // LastStartVersion, so no migration).
+            PooledConnection.ExecuteUpdates("delete from PlayListSongs", "delete from FieldData", "delete from MemoData", "delete from SongGroup", "delete from History", "delete from Songs", "delete from Settings where Name='LastStartVersion'");
             Song hora = AmpsDb.NewSong("hora");
             Song debka = AmpsDb.NewSong("debka");
             Song waltz = AmpsDb.NewSong("waltz");
