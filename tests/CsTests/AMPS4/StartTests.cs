@@ -26,8 +26,8 @@ namespace CsTests.AMPS4Tests
             }
         }
 
-        /// <summary>Runs AMPS4.exe to its end and gives the ID of the program it started, by name.</summary>
-        private static int RunUntilItStarts(string tool)
+        /// <summary>Runs AMPS4.exe to its end and gives the IDs of the programs it started, by name.</summary>
+        private static int[] RunUntilItStarts(string tool)
         {
             var before = Processes(tool);
             var psi = new ProcessStartInfo("mono", "\"" + Path.Combine(Bin, "AMPS4.exe") + "\"") { UseShellExecute = false, RedirectStandardError = true };
@@ -42,36 +42,45 @@ namespace CsTests.AMPS4Tests
             }
             for (int i = 0; i < 100; i++)
             {
-                int started = Processes(tool).Except(before).FirstOrDefault();
-                if (started != 0)
+                int[] started = Processes(tool).Except(before).ToArray();
+                if (started.Length != 0)
                     return started;
                 Thread.Sleep(100);
             }
-            return 0;
+            return new int[0];
         }
 
-        /// <summary>The processes running the program (Mono runs an .exe as "mono ... name.exe").</summary>
+        /// <summary>The processes running the program from this suite's bin/ with this run's drives (Mono runs an
+        /// .exe as "mono ... /path/name.exe"; other runs of the suite on the machine are left alone).</summary>
         private static int[] Processes(string exe)
         {
+            string path = Path.Combine(Bin, exe);
+            string windrives = Environment.GetEnvironmentVariable("WINDRIVES");
+            string drives = windrives == null ? "" : "WINDRIVES=" + windrives + "\0";
             return Directory.GetDirectories("/proc").Select(d => Path.GetFileName(d)).Where(n => n.All(char.IsDigit))
                 .Where(n =>
                 {
-                    try { return File.ReadAllText("/proc/" + n + "/cmdline").Contains(exe); }
+                    try
+                    {
+                        return File.ReadAllText("/proc/" + n + "/cmdline").Contains(path)
+                            && File.ReadAllText("/proc/" + n + "/environ").Contains(drives);
+                    }
                     catch (Exception) { return false; }
                 }).Select(int.Parse).ToArray();
         }
 
-        private static void Kill(int pid)
+        private static void Kill(int[] pids)
         {
-            try { Process.GetProcessById(pid).Kill(); } catch (Exception) { }
+            foreach (int pid in pids)
+                try { Process.GetProcessById(pid).Kill(); } catch (Exception) { }
         }
 
         [Fact]
         public void WithoutARegistrationTheStartRunsTheKeyProgramAndEnds()
         {
             File.Delete(@"C:\AMPS_47\Registration.txt");
-            int welrivel = RunUntilItStarts("welrivel.exe");
-            Assert.NotEqual(0, welrivel);
+            int[] welrivel = RunUntilItStarts("welrivel.exe");
+            Assert.NotEmpty(welrivel);
             Kill(welrivel);
         }
 
@@ -89,8 +98,8 @@ namespace CsTests.AMPS4Tests
                 var library = new HeadStart.XMLINI(@"C:\AMPS\xml\SettingsLibrary.xml");
                 library.SaveSetting("General", "Database", "NoSuchLibrary");
                 library.Commit();
-                int dbmngr = RunUntilItStarts("dbmngr.exe");
-                Assert.NotEqual(0, dbmngr);
+                int[] dbmngr = RunUntilItStarts("dbmngr.exe");
+                Assert.NotEmpty(dbmngr);
                 Kill(dbmngr);
             }
             finally
