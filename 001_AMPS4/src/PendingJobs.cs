@@ -97,17 +97,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmPickColor : Form
-	{
-		public bool IsTextMode;
-		internal Label lblSample;
-		internal Infragistics.Win.UltraWinEditors.UltraColorPicker UltraColorPicker;
-		public frmPickColor()
-		{
-			throw Pending.Job("frmPickColor");
-		}
-	}
-
 	public class frmCustLogo : Form
 	{
 		public bool bDirty;
@@ -251,15 +240,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmRandomAdd : Form
-	{
-		internal Button btnOK, btnCancel;
-		public frmRandomAdd()
-		{
-			throw Pending.Job("frmRandomAdd");
-		}
-	}
-
 	public class frmParamsWizard : Form
 	{
 		public int GroupCount;
@@ -303,16 +283,6 @@ namespace AMPS4
 		public frmLyricsWiz()
 		{
 			throw Pending.Job("frmLyricsWiz");
-		}
-	}
-
-	public class frmHistory : Form
-	{
-		internal Button btnOK;
-		public string strPlayHistory;
-		public frmHistory()
-		{
-			throw Pending.Job("frmHistory");
 		}
 	}
 
@@ -382,14 +352,6 @@ namespace AMPS4
 		public frmTagScan()
 		{
 			throw Pending.Job("frmTagScan");
-		}
-	}
-
-	public class frmPlayMedia : Form
-	{
-		public frmPlayMedia()
-		{
-			throw Pending.Job("frmPlayMedia");
 		}
 	}
 

@@ -1,3 +1,4 @@
+using System;
 using System.Drawing;
 using System.Windows.Forms;
 using SharpLibrary.WinControls;
@@ -39,6 +40,52 @@ namespace AMPS4
 			slPitchSlider = AddSlider(2, 150, 75, out lblPitchStatus);
 			PanelPlayer.Controls.Add(panelPlayControls);
 			Controls.Add(PanelPlayer);
+
+			// The sliders set the preview deck's volume, speed and pitch as the decks' do; a
+			// click on the bar moves the play position there.
+			slVolSlider.ValueChange += (s, e) => { if (!showingDeck) Publics.SongPlaying[0].Volume = slVolSlider.Value; ShowValues(); };
+			slSpeedSlider.ValueChange += (s, e) => { if (!showingDeck) Publics.SongPlaying[0].SetSpeed(slSpeedSlider.Value + (AppState.iUseSsDSP > 0 ? 75 : 90), true); ShowValues(); };
+			slPitchSlider.ValueChange += (s, e) =>
+			{
+				if (showingDeck)
+					return;
+				SongPlayObject deck = Publics.SongPlaying[0];
+				deck.PitchAdjust = slPitchSlider.Value * 2 - 150;
+				deck.PitchDelta = deck.PitchAdjust + deck.PitchBend;
+				ShowValues();
+			};
+			PlayProgressBar1.MouseDown += (s, e) =>
+				Publics.SongPlaying[0].PlayPosition = (int)Math.Round(e.X / (double)PlayProgressBar1.Width * Publics.SongPlaying[0].Length);
+			// Closing the window stops the preview; the window stays for the next one.
+			FormClosing += (s, e) =>
+			{
+				if (e.CloseReason != CloseReason.UserClosing)
+					return;
+				e.Cancel = true;
+				DoHidePreview();
+			};
+		}
+
+		private bool showingDeck;
+
+		/// <summary>The sliders take the values of the track the preview deck has readied.</summary>
+		public void ShowDeck()
+		{
+			SongPlayObject deck = Publics.SongPlaying[0];
+			showingDeck = true;
+			modCommon.SetSliderRange(slVolSlider, 200, deck.Volume);
+			UpdateSpeedSliderModes();
+			modCommon.SetSliderRange(slPitchSlider, 150, (deck.PitchAdjust + 150) / 2);
+			showingDeck = false;
+			ShowValues();
+		}
+
+		private void ShowValues()
+		{
+			SongPlayObject deck = Publics.SongPlaying[0];
+			lblVolumeStatus.Text = deck.VisualVolume;
+			lblSpeedStatus.Text = deck.VisualSpeed;
+			lblPitchStatus.Text = deck.VisualPitch;
 		}
 
 		private VSkinnedSlider AddSlider(int column, int maximum, int value, out Label status)

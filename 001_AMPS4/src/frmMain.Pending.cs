@@ -24,25 +24,11 @@ namespace AMPS4
 		private void btSearch_Click(object sender, EventArgs e) { throw Pending.Job("btSearch_Click"); }
 		private void btVersionGroup_Click(object sender, EventArgs e) { throw Pending.Job("btVersionGroup_Click"); }
 		private void btnMoreInfo_Click(object sender, EventArgs e) { throw Pending.Job("btnMoreInfo_Click"); }
-		private void cmdPreviewPlay_Click(object sender, EventArgs e) { throw Pending.Job("cmdPreviewPlay_Click"); }
 		private void cmsLiveZoom_Opening(object sender, CancelEventArgs e) { throw Pending.Job("cmsLiveZoom_Opening"); }
 		private void iGridLive_MouseUp(object sender, MouseEventArgs e) { throw Pending.Job("iGridLive_MouseUp"); }
-		private void igridCalendar_DoubleClick(object sender, EventArgs e) { throw Pending.Job("igridCalendar_DoubleClick"); }
-		private void igridCalendar_MouseDown(object sender, MouseEventArgs e) { throw Pending.Job("igridCalendar_MouseDown"); }
 		private void liveGridFilterManager_FilterBoxClosed(object sender, EventArgs e) { throw Pending.Job("liveGridFilterManager_FilterBoxClosed"); }
 		private void LiveZoomMenu_Click(object sender, EventArgs e) { throw Pending.Job("LiveZoomMenu_Click"); }
 		private void mnuAudioBoxLive_Click(object sender, EventArgs e) { throw Pending.Job("mnuAudioBoxLive_Click"); }
-		private void mnuCmdAuto_Click(object sender, EventArgs e) { throw Pending.Job("mnuCmdAuto_Click"); }
-		private void mnuCmdBack_Click(object sender, EventArgs e) { throw Pending.Job("mnuCmdBack_Click"); }
-		private void mnuCmdNext_Click(object sender, EventArgs e) { throw Pending.Job("mnuCmdNext_Click"); }
-		private void mnuCmdPause_Click(object sender, EventArgs e) { throw Pending.Job("mnuCmdPause_Click"); }
-		private void mnuCmdPlayPause_Click(object sender, EventArgs e) { throw Pending.Job("mnuCmdPlayPause_Click"); }
-		private void mnuCmdPlay_Click(object sender, EventArgs e) { throw Pending.Job("mnuCmdPlay_Click"); }
-		private void mnuCmdStop_Click(object sender, EventArgs e) { throw Pending.Job("mnuCmdStop_Click"); }
-		private void mnuFileClearList_Click(object sender, EventArgs e) { throw Pending.Job("mnuFileClearList_Click"); }
-		private void mnuFileLoadList_Click(object sender, EventArgs e) { throw Pending.Job("mnuFileLoadList_Click"); }
-		private void mnuFileSaveHistory_Click(object sender, EventArgs e) { throw Pending.Job("mnuFileSaveHistory_Click"); }
-		private void mnuFileSaveList_Click(object sender, EventArgs e) { throw Pending.Job("mnuFileSaveList_Click"); }
 		private void mnuHelpSupport_Click(object sender, EventArgs e) { throw Pending.Job("mnuHelpSupport_Click"); }
 		private void mnuHelpTips_Click(object sender, EventArgs e) { throw Pending.Job("mnuHelpTips_Click"); }
 		private void mnuLiveSync_Click(object sender, EventArgs e) { throw Pending.Job("mnuLiveSync_Click"); }
@@ -55,10 +41,6 @@ namespace AMPS4
 		private void txtSearch_TextChanged(object sender, EventArgs e) { throw Pending.Job("txtSearch_TextChanged"); }
 		private void IGridFields_RequestEdit(object sender, iGRequestEditEventArgs e) { throw Pending.Job("IGridFields_RequestEdit"); }
 
-		private void DoAutoPreview() { throw Pending.Job("DoAutoPreview"); }
-		private void DoPlayPause() { throw Pending.Job("DoPlayPause"); }
-		private void DoPromptLoadList(int MyPlayListID) { throw Pending.Job("DoPromptLoadList"); }
-		private void DoPromptSaveList(int MyPlayListID) { throw Pending.Job("DoPromptSaveList"); }
 		private void DoSetFindMode() { throw Pending.Job("DoSetFindMode"); }
 		private void DoVisibleColumns() { throw Pending.Job("DoVisibleColumns"); }
 		private void PrepareRMenu() { throw Pending.Job("PrepareRMenu"); }

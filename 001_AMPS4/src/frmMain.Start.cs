@@ -270,6 +270,9 @@ namespace AMPS4
 			modCommon.bLoadSuccessful = !library.LoadFailed;
 			LoadEnable(true);
 			_liveReady = true;
+			// With a request list per group, the group's own list comes in (at the start and after a group switch).
+			if (modCommon.bAutoLoadRequestListsPerGroup && _groupRequestsLoadedFor != AppState.GroupID)
+				LoadGroupRequestList(AppState.GroupID);
 			DoViewFilter();
 		}
 

@@ -177,6 +177,8 @@ namespace TenTec.Windows.iGridLib
             try
             {
                 dirty = false;
+                // Painting reads the rows' indexes, which an insert above them has left stale.
+                Rows.Reindex();
                 vcols = Cols.order.Where(c => c.Visible).ToList();
                 vrows = Rows.list.Where(r => r.Visible).ToList();
                 int y = 0;
