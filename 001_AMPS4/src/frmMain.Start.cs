@@ -426,9 +426,10 @@ namespace AMPS4
 
 		// ---- The play-history calendar (FillCalendar lays out its last six weeks) ------------------
 
-		/// <summary>Clears the plays of the song shown before: every date in its plain colours, today in blue.</summary>
+		/// <summary>Clears the plays of the song shown before: its list, and every date in its plain colours, today in blue.</summary>
 		private void BlankCalendar()
 		{
+			iGridDateList.Rows.Clear();
 			modCalendar.CalHistory = new string[7, 7];
 			string today = Conversions.ToString(modCommon.dtToday.Date);
 			for (int r = 1; r <= 6; r++)

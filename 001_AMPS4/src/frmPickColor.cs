@@ -23,7 +23,7 @@ namespace AMPS4
 			MaximizeBox = false;
 			MinimizeBox = false;
 			ShowInTaskbar = false;
-			StartPosition = FormStartPosition.CenterParent;
+			StartPosition = FormStartPosition.CenterScreen;
 			ClientSize = new Size(300, 150);
 			if (heb)
 				RightToLeft = RightToLeft.Yes;

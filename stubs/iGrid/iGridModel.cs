@@ -14,8 +14,11 @@ namespace TenTec.Windows.iGridLib
 {
     public class iGStyleBase
     {
-        public Color ForeColor { get; set; }
-        public Color BackColor { get; set; }
+        Color fore, back;
+        /// <summary>A cell's own style repaints the cell's grid when its colours change.</summary>
+        internal Action changed;
+        public Color ForeColor { get => fore; set { fore = value; changed?.Invoke(); } }
+        public Color BackColor { get => back; set { back = value; changed?.Invoke(); } }
         public iGContentAlignment TextAlign { get; set; }
         public iGContentAlignment ImageAlign { get; set; }
         public ImageList ImageList { get; set; }
@@ -241,7 +244,7 @@ namespace TenTec.Windows.iGridLib
         internal int ColIndex => col?.index ?? -1;
         public string ColKey => col?.Key;
         /// <summary>The cell's own style; its settings win over the row's and the column's.</summary>
-        public iGCellStyle Style => style ?? (style = new iGCellStyle());
+        public iGCellStyle Style => style ?? (style = new iGCellStyle { changed = () => row.grid?.Changed(false) });
         internal iGCellStyle OwnStyle => style;
         public Color BackColor { get => style?.BackColor ?? Color.Empty; set => Style.BackColor = value; }
         public Color ForeColor { get => style?.ForeColor ?? Color.Empty; set => Style.ForeColor = value; }
