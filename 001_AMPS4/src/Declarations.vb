@@ -133,7 +133,7 @@ Public Enum FieldKeyValue
     PlayButton = 52
     IsAmpsUrl = 53
     Items = 54
-    DateStarted = 55
+    DateStarted = LastPlayed
     TimeToPlay = 56
     Description = 57
     LyricsHebFile = 58
