@@ -1,0 +1,96 @@
+// AMPS4's playlists behind the licence check (MainWindow): stored in the library and as .m3u files.
+using System;
+using System.IO;
+using System.Linq;
+using AMPS4;
+using TenTec.Windows.iGridLib;
+using Xunit;
+
+namespace CsTests.AMPS4Tests
+{
+    public class PlayListTests
+    {
+        [Fact]
+        public void PlaylistSavedAndLoadedKeepsItsOrderAndStops()
+        {
+            Tracks.Reset();
+            Song a = Tracks.Add("Zemer Atik", 30), b = Tracks.Add("Hava Nagila", 30), c = Tracks.Add("Erev Shel Shoshanim", 30);
+            Tracks.OnList("Default", c, a, b);
+            frmMain f = MainWindow.Start();
+            try
+            {
+                iGrid list = f.iGridPlayList1;
+                list.Rows[1].Selected = true;
+                MainWindow.Call(f, "cmdAddStop1_Click", null, EventArgs.Empty);
+                string[] shown = { "Erev Shel Shoshanim", "Zemer Atik", "STOP", "Hava Nagila" };
+                Assert.Equal(shown, Tracks.Titles(list));
+
+                f.SavePlayList(list, "Friday");
+                f.DoClearList(list);
+                Assert.Empty(Tracks.Titles(list));
+                f.LoadPlayList(PlayList.FindByName("Friday"), list);
+                Assert.Equal(shown, Tracks.Titles(list));
+                // The deck's own list holds the loaded songs in the same order.
+                Assert.Equal(new[] { c.ID, a.ID, b.ID }, PlayList.FindByName("Default").GetSongs().Cast<PlayListSong>().Select(p => p.SongObj.ID).ToArray());
+
+                // An .m3u file keeps the order; a line the library lacks is counted.
+                f.SaveM3u(list, @"C:\Music\friday.m3u");
+                File.AppendAllText(@"C:\Music\friday.m3u", "#EXTINF:10,Unknown\r\nC:\\Music\\Unknown.mp3\r\n");
+                f.DoClearList(list);
+                Assert.Equal(1, f.LoadM3u(@"C:\Music\friday.m3u", list));
+                Assert.Equal(new[] { "Erev Shel Shoshanim", "Zemer Atik", "Hava Nagila" }, Tracks.Titles(list));
+            }
+            finally
+            {
+                MainWindow.Stop(f);
+            }
+        }
+
+        [Fact]
+        public void PlayHistoryIsSavedInTheOrderPlayed()
+        {
+            Tracks.Reset();
+            Song a = Tracks.Add("Mayim Mayim", 30), b = Tracks.Add("Tzadik Katamar", 30);
+            frmMain f = MainWindow.Start();
+            try
+            {
+                // The history shows the latest play first.
+                IK_GridManagersHelper.AddSong(f.iGridHistoryAll, new PlayListSong(a), false);
+                IK_GridManagersHelper.AddSong(f.iGridHistoryAll, new PlayListSong(b), false);
+                Assert.Equal(new[] { "Tzadik Katamar", "Mayim Mayim" }, Tracks.Titles(f.iGridHistoryAll));
+                f.SavePlayList(f.ListGrid(0), "Tonight");
+                Assert.Equal(new[] { a.ID, b.ID }, PlayList.FindByName("Tonight").GetSongs().Cast<PlayListSong>().Select(p => p.SongObj.ID).ToArray());
+                Assert.True(frmPlayLists.IsOwnList("Default2") && frmPlayLists.IsOwnList("group-3-requests") && !frmPlayLists.IsOwnList("Tonight"));
+            }
+            finally
+            {
+                MainWindow.Stop(f);
+            }
+        }
+
+        [Fact]
+        public void RandomAddTakesOnlyUnmarkedTracksOfTheLibrary()
+        {
+            Tracks.Reset();
+            Song played = Tracks.Add("Hora Medura", 30), listed = Tracks.Add("Mayim Mayim", 30);
+            Tracks.Add("Zemer Atik", 30);
+            Tracks.Add("Hava Nagila", 30);
+            played.SetLastPlayed(DateTime.Now);
+            Tracks.OnList("Default", listed);
+            frmMain f = MainWindow.Start();
+            using (var random = new frmRandomAdd())
+            {
+                try
+                {
+                    random.numCount.Value = 5;
+                    Assert.Equal(2, random.AddTracks(new Random(1)));
+                    Assert.Equal(new[] { "Hava Nagila", "Mayim Mayim", "Zemer Atik" }, Tracks.Titles(f.iGridPlayList1).OrderBy(t => t).ToArray());
+                }
+                finally
+                {
+                    MainWindow.Stop(f);
+                }
+            }
+        }
+    }
+}
