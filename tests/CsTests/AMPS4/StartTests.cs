@@ -118,8 +118,9 @@ namespace CsTests.AMPS4Tests
             AmpsDb.Open();
             BackgroundWriter.Flush();
             // The tests share one library (AmpsDb): this one starts it with no songs, as a first start would (no
-            // LastStartVersion, so no migration).
-            PooledConnection.ExecuteUpdates("delete from PlayListSongs", "delete from FieldData", "delete from MemoData", "delete from SongGroup", "delete from History", "delete from Songs", "delete from Settings where Name='LastStartVersion'");
+            // LastStartVersion, so no migration; set through Setting, whose cache other tests filled).
+            PooledConnection.ExecuteUpdates("delete from PlayListSongs", "delete from FieldData", "delete from MemoData", "delete from SongGroup", "delete from History", "delete from Songs");
+            Setting.Set("LastStartVersion", "");
             Song hora = AmpsDb.NewSong("hora");
             Song debka = AmpsDb.NewSong("debka");
             Song waltz = AmpsDb.NewSong("waltz");
