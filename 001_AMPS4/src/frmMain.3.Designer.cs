@@ -1,5 +1,4 @@
 using AMPS4;
-using AMPS4.Controls;
 using Infragistics.Win;
 using Infragistics.Win.Misc;
 using Infragistics.Win.UltraWinTabControl;
@@ -432,7 +431,7 @@ public partial class frmMain : Form
 		RefreshStatus();
 		PrepareSearchCollection();
 		sQueryLast = "***";
-		DoFilterRequest(bForceRefresh: false);
+		DoFilterRequest(force: false);
 	}
 
 	/// <summary>
@@ -500,7 +499,7 @@ public partial class frmMain : Form
 		RefreshStatus();
 		PrepareSearchCollection();
 		sQueryLast = "***";
-		DoFilterRequest(bForceRefresh: false);
+		DoFilterRequest(force: false);
 		return true;
 	}
 
@@ -571,7 +570,7 @@ public partial class frmMain : Form
 		RefreshStatus();
 		PrepareSearchCollection();
 		sQueryLast = "***";
-		DoFilterRequest(bForceRefresh: false);
+		DoFilterRequest(force: false);
 	}
 
 	private void FocusOnNearestRow(int row)
@@ -629,7 +628,7 @@ public partial class frmMain : Form
 		PanelsLoad();
 		AppState.Log("TRANSITION TM->Player PanelsLoad=" + checked(stopwatch.ElapsedMilliseconds - num).ToString() + "ms", AppState.LogLevels.Timing);
 		num = stopwatch.ElapsedMilliseconds;
-		DoSetDisplayMode(myDisplayMode);
+		DoSetDisplayMode(myDisplayMode, false);
 		AppState.Log("TRANSITION TM->Player DoSetDisplayMode=" + checked(stopwatch.ElapsedMilliseconds - num).ToString() + "ms", AppState.LogLevels.Timing);
 		Application.UseWaitCursor = false;
 		Cursor.Current = Cursors.Default;
@@ -646,7 +645,7 @@ public partial class frmMain : Form
 		memoryStreamPro = new MemoryStream();
 		DockManager.SaveAsBinary(memoryStreamPro);
 		myDisplayMode = 0;
-		DoSetDisplayMode(myDisplayMode);
+		DoSetDisplayMode(myDisplayMode, false);
 		BeginInvoke((System.Action)delegate
 		{
 			DoRowDisplay();
@@ -923,7 +922,7 @@ public partial class frmMain : Form
 		}
 		else
 		{
-			DoNext(index, Publics.SongPlaying[index].State == SongPlayState.Playing, AdvanceEnum.Back, bSkipCountdownTimer: true);
+			DoNext(index, Publics.SongPlaying[index].State == SongPlayState.Playing, AdvanceEnum.Back, ManualSkip: true);
 		}
 	}
 
