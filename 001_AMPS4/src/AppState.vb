@@ -13,8 +13,6 @@ Public Module AppState
     Public bComplexLanguage As Boolean = False
     Public bForceEnglishUI As Boolean = False
     Public bUseSplashScreen As Boolean = True
-    Public HebrewData As Boolean = False
-    Public HybridData As Boolean = False
     Public bDanceDatabase As Boolean = False
     Public GroupID As Integer = 1   'Holds Group ID for working operations.
     Public iUseSsDSP As Integer = 0
@@ -35,6 +33,20 @@ Public Module AppState
     Public iniLibrary As XMLINI
     Public iniMiniFx As XMLINI
     Public iniABCS As XMLINI
+
+    ''' <summary>The library's data shows in Hebrew: the display language is Hebrew.</summary>
+    Public ReadOnly Property HebrewData As Boolean
+        Get
+            Return sDisplayLanguage = "HEB"
+        End Get
+    End Property
+
+    ''' <summary>The library's data shows in both languages: hybrid language mode (a dance database only).</summary>
+    Public ReadOnly Property HybridData As Boolean
+        Get
+            Return bHybridLanguage
+        End Get
+    End Property
 
     ''' <summary>
     ''' Log compares these numerically, so higher values are more verbose. The names after Debug

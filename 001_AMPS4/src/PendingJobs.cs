@@ -16,49 +16,12 @@ namespace AMPS4
 		}
 	}
 
-	public class frmScanWiz : Form
-	{
-		public frmScanWiz()
-		{
-			throw Pending.Job("frmScanWiz");
-		}
-	}
-
-	public class frmEntryAdd : Form
-	{
-		public bool bSuccess;
-		public frmEntryAdd()
-		{
-			throw Pending.Job("frmEntryAdd");
-		}
-	}
-
 	public class frmDataValidate : Form
 	{
 		internal CheckBox chkFileDir, chkFileExt, chkRecursive, chkPlayLength, chkPlayModf;
 		public frmDataValidate()
 		{
 			throw Pending.Job("frmDataValidate");
-		}
-	}
-
-	public class frmFI_any : Form
-	{
-		public string myPath;
-		public void ReadFile() { }
-		public frmFI_any()
-		{
-			throw Pending.Job("frmFI_any");
-		}
-	}
-
-	public class frmFI_mp3 : Form
-	{
-		public string myPath;
-		public void ReadFile() { }
-		public frmFI_mp3()
-		{
-			throw Pending.Job("frmFI_mp3");
 		}
 	}
 
@@ -76,16 +39,6 @@ namespace AMPS4
 		public frmAbout()
 		{
 			throw Pending.Job("frmAbout");
-		}
-	}
-
-	public class frmPickCategories : Form
-	{
-		public Microsoft.VisualBasic.Collection cats;
-		public void Initialize(Song s, bool bSingle) { }
-		public frmPickCategories()
-		{
-			throw Pending.Job("frmPickCategories");
 		}
 	}
 
@@ -209,16 +162,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmDancebookFieldSelect : Form
-	{
-		public class BeforeValues { public string SongID, Title, TitleHe, Year, Id3Title, Id3Artist, Id3Year; }
-		public bool ApplySongID, ApplyTitle, ApplyTitleHebrew, ApplyYear, ApplyId3Title, ApplyId3Artist, ApplyId3Year;
-		public frmDancebookFieldSelect(DancebookRecord record, BeforeValues before)
-		{
-			throw Pending.Job("frmDancebookFieldSelect");
-		}
-	}
-
 	public class frmNotify4 : Form
 	{
 		public frmNotify4()
@@ -287,14 +230,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmMetadataLevel : Form
-	{
-		public frmMetadataLevel(bool firstUse)
-		{
-			throw Pending.Job("frmMetadataLevel");
-		}
-	}
-
 	public class frmLyricsWiz : Form
 	{
 		internal SplitContainer SplitContainer1;
@@ -334,16 +269,6 @@ namespace AMPS4
 		public frmCustMiniFx()
 		{
 			throw Pending.Job("frmCustMiniFx");
-		}
-	}
-
-	public class frmConfirm1 : Form
-	{
-		internal Label lblInfo;
-		internal CheckBox chkHideDialog;
-		public frmConfirm1()
-		{
-			throw Pending.Job("frmConfirm1");
 		}
 	}
 
@@ -401,15 +326,6 @@ namespace AMPS4
 		public frmNotes()
 		{
 			throw Pending.Job("frmNotes");
-		}
-	}
-
-	public class frmMoreInfo : Form
-	{
-		internal Label lblFileName;
-		public frmMoreInfo()
-		{
-			throw Pending.Job("frmMoreInfo");
 		}
 	}
 

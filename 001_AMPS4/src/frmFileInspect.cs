@@ -26,7 +26,7 @@ public partial class frmFileInspect : Form
 
 	// ---- Fields ------------------------------------------------------------------
 
-	private readonly string _fullPath;
+	protected string _fullPath;
 	private readonly Dictionary<string, Label> _values = new();
 	private bool _busy;
 	private bool _closePending;

@@ -906,7 +906,7 @@ namespace AMPS4
             BlankCalendar();
             s.ProcessHistory(ProcessHistory);
             sSelectedHistoryString = s.HistoryString;
-            txtFileInfo.Text = Conversions.ToString(s.GetField(FieldKeyValue.FileName));
+            txtFileInfo.Text = Conversions.ToString(s.GetField(FieldKeyValue.FullPath));
         }
 
         private void ProcessHistory(DateTime d)

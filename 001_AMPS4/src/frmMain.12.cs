@@ -884,15 +884,7 @@ namespace AMPS4
 
         private void ClickCategory(object sender, EventArgs e)
         {
-            Infragistics.Win.UltraWinEditors.UltraCheckEditor ck = (Infragistics.Win.UltraWinEditors.UltraCheckEditor)sender;
-            if (ck.Checked)
-            {
-                ck.Checked = false;
-            }
-            else
-            {
-                ck.Checked = true;
-            }
+            // The check editor has turned itself on or off by the time its Click is raised.
             FocusGrid();
             MatrixProcess();
         }

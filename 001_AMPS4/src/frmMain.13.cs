@@ -160,8 +160,8 @@ namespace AMPS4
 
 			foreach (Infragistics.Win.UltraWinEditors.UltraCheckEditor chk in panelCats.Controls)
 			{
-                // The Any, All and Clear buttons are mode buttons and keep their own state.
-                if (chk.Name == "chkCatAny" || chk.Name == "chkCatAll" || chk.Name == "chkCatClear") continue;
+                // The And, Or and Clear buttons are mode buttons and keep their own state.
+                if (chk.Name == "chkCatAnd" || chk.Name == "chkCatOr" || chk.Name == "chkCatClear") continue;
                 if (chk.Checked)
 				{
 					chk.Checked = false;

@@ -394,7 +394,8 @@ public partial class frmMain : Form
 							{
 								try
 								{
-									Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(text, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin);
+									// In the platform's separators (the library keeps "\"), as the file system's path checks need.
+									Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(text.Replace('\\', Path.DirectorySeparatorChar), Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin);
 								}
 								catch (Exception ex)
 								{

@@ -555,7 +555,6 @@ public partial class frmMain
         mnuEdit.Name = "mnuEdit";
         mnuEdit.Size = new global::System.Drawing.Size(39, 20);
         mnuEdit.Text = "Edit";
-        mnuEditAdd.Enabled = false;
         mnuEditAdd.Name = "mnuEditAdd";
         mnuEditAdd.ShortcutKeys = global::System.Windows.Forms.Keys.LButton | global::System.Windows.Forms.Keys.MButton | global::System.Windows.Forms.Keys.Back | global::System.Windows.Forms.Keys.Space | global::System.Windows.Forms.Keys.Shift;
         mnuEditAdd.Size = new global::System.Drawing.Size(279, 22);
@@ -564,7 +563,6 @@ public partial class frmMain
         mnuEditDelete.ShortcutKeys = global::System.Windows.Forms.Keys.RButton | global::System.Windows.Forms.Keys.MButton | global::System.Windows.Forms.Keys.Back | global::System.Windows.Forms.Keys.Space | global::System.Windows.Forms.Keys.Shift;
         mnuEditDelete.Size = new global::System.Drawing.Size(279, 22);
         mnuEditDelete.Text = "Remove Track";
-        mnuEditDelete2.Enabled = false;
         mnuEditDelete2.Name = "mnuEditDelete2";
         mnuEditDelete2.ShortcutKeys = global::System.Windows.Forms.Keys.RButton | global::System.Windows.Forms.Keys.MButton | global::System.Windows.Forms.Keys.Back | global::System.Windows.Forms.Keys.Space | global::System.Windows.Forms.Keys.Control;
         mnuEditDelete2.Size = new global::System.Drawing.Size(279, 22);
@@ -576,7 +574,6 @@ public partial class frmMain
         mnuEditSelectAll.Text = "Select All Tracks";
         ToolStripSeparator26.Name = "ToolStripSeparator26";
         ToolStripSeparator26.Size = new global::System.Drawing.Size(276, 6);
-        mnuEditScanWizard.Enabled = false;
         mnuEditScanWizard.Name = "mnuEditScanWizard";
         mnuEditScanWizard.Size = new global::System.Drawing.Size(279, 22);
         mnuEditScanWizard.Text = "Music Scan Wizard";

@@ -12,18 +12,6 @@ namespace AMPS4
 	/// </summary>
 	public partial class frmMain
 	{
-		private void iGridLibrary_ColHdrMouseEnter(object sender, iGColHdrMouseEnterLeaveEventArgs e)
-		{
-		}
-
-		private void iGridLibrary_ColHdrMouseLeave(object sender, iGColHdrMouseEnterLeaveEventArgs e)
-		{
-		}
-
-
-		private void btSearch_Click(object sender, EventArgs e) { throw Pending.Job("btSearch_Click"); }
-		private void btVersionGroup_Click(object sender, EventArgs e) { throw Pending.Job("btVersionGroup_Click"); }
-		private void btnMoreInfo_Click(object sender, EventArgs e) { throw Pending.Job("btnMoreInfo_Click"); }
 		private void cmdPreviewPlay_Click(object sender, EventArgs e) { throw Pending.Job("cmdPreviewPlay_Click"); }
 		private void cmsLiveZoom_Opening(object sender, CancelEventArgs e) { throw Pending.Job("cmsLiveZoom_Opening"); }
 		private void iGridLive_MouseUp(object sender, MouseEventArgs e) { throw Pending.Job("iGridLive_MouseUp"); }
@@ -51,21 +39,12 @@ namespace AMPS4
 		private void mnuToolsDuplicates_Click(object sender, EventArgs e) { throw Pending.Job("mnuToolsDuplicates_Click"); }
 		private void mnuWinProCustom_Click(object sender, EventArgs e) { throw Pending.Job("mnuWinProCustom_Click"); }
 		private void txtLivePayload_KeyDown(object sender, KeyEventArgs e) { throw Pending.Job("txtLivePayload_KeyDown"); }
-		private void txtSearch_KeyDown(object sender, KeyEventArgs e) { throw Pending.Job("txtSearch_KeyDown"); }
-		private void txtSearch_TextChanged(object sender, EventArgs e) { throw Pending.Job("txtSearch_TextChanged"); }
-		private void IGridFields_RequestEdit(object sender, iGRequestEditEventArgs e) { throw Pending.Job("IGridFields_RequestEdit"); }
 
 		private void DoAutoPreview() { throw Pending.Job("DoAutoPreview"); }
 		private void DoPlayPause() { throw Pending.Job("DoPlayPause"); }
 		private void DoPromptLoadList(int MyPlayListID) { throw Pending.Job("DoPromptLoadList"); }
 		private void DoPromptSaveList(int MyPlayListID) { throw Pending.Job("DoPromptSaveList"); }
-		private void DoSetFindMode() { throw Pending.Job("DoSetFindMode"); }
 		private void DoVisibleColumns() { throw Pending.Job("DoVisibleColumns"); }
-		private void PrepareRMenu() { throw Pending.Job("PrepareRMenu"); }
-		public void MarkAssociatedVersions(Song s) { throw Pending.Job("MarkAssociatedVersions"); }
-		public void RefreshAllGridColors() { throw Pending.Job("RefreshAllGridColors"); }
-		public void RefreshValidatedSong(Song s) { throw Pending.Job("RefreshValidatedSong"); }
-		public void SyncFileLocation(Song s) { throw Pending.Job("SyncFileLocation"); }
 	}
 
 	public partial class frmPreferences
