@@ -140,7 +140,8 @@ namespace AMPS4
 			if (iLength > 0)
 			{
 				s.SetField(FieldKeyValue.FileLength, iLength.ToString());
-				row.Cells["#" + Conversions.ToString((int)FieldKeyValue.FileLength)].Value = DisplayFormat.PlayTimeFormat(iLength);
+				// In seconds, as the library's length column holds them (sorted by value, shown as m:ss).
+				row.Cells["#" + Conversions.ToString((int)FieldKeyValue.FileLength)].Value = iLength;
 				s.SetField(FieldKeyValue.SourceFileModifiedDate, lastWrite);
 			}
 			s.SetField(FieldKeyValue.MissingFile, "0");
