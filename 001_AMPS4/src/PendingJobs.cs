@@ -16,49 +16,12 @@ namespace AMPS4
 		}
 	}
 
-	public class frmScanWiz : Form
-	{
-		public frmScanWiz()
-		{
-			throw Pending.Job("frmScanWiz");
-		}
-	}
-
-	public class frmEntryAdd : Form
-	{
-		public bool bSuccess;
-		public frmEntryAdd()
-		{
-			throw Pending.Job("frmEntryAdd");
-		}
-	}
-
 	public class frmDataValidate : Form
 	{
 		internal CheckBox chkFileDir, chkFileExt, chkRecursive, chkPlayLength, chkPlayModf;
 		public frmDataValidate()
 		{
 			throw Pending.Job("frmDataValidate");
-		}
-	}
-
-	public class frmFI_any : Form
-	{
-		public string myPath;
-		public void ReadFile() { }
-		public frmFI_any()
-		{
-			throw Pending.Job("frmFI_any");
-		}
-	}
-
-	public class frmFI_mp3 : Form
-	{
-		public string myPath;
-		public void ReadFile() { }
-		public frmFI_mp3()
-		{
-			throw Pending.Job("frmFI_mp3");
 		}
 	}
 
@@ -79,32 +42,11 @@ namespace AMPS4
 		}
 	}
 
-	public class frmPickCategories : Form
-	{
-		public Microsoft.VisualBasic.Collection cats;
-		public void Initialize(Song s, bool bSingle) { }
-		public frmPickCategories()
-		{
-			throw Pending.Job("frmPickCategories");
-		}
-	}
-
 	public class frmDTWizard : Form
 	{
 		public frmDTWizard()
 		{
 			throw Pending.Job("frmDTWizard");
-		}
-	}
-
-	public class frmPickColor : Form
-	{
-		public bool IsTextMode;
-		internal Label lblSample;
-		internal Infragistics.Win.UltraWinEditors.UltraColorPicker UltraColorPicker;
-		public frmPickColor()
-		{
-			throw Pending.Job("frmPickColor");
 		}
 	}
 
@@ -209,16 +151,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmDancebookFieldSelect : Form
-	{
-		public class BeforeValues { public string SongID, Title, TitleHe, Year, Id3Title, Id3Artist, Id3Year; }
-		public bool ApplySongID, ApplyTitle, ApplyTitleHebrew, ApplyYear, ApplyId3Title, ApplyId3Artist, ApplyId3Year;
-		public frmDancebookFieldSelect(DancebookRecord record, BeforeValues before)
-		{
-			throw Pending.Job("frmDancebookFieldSelect");
-		}
-	}
-
 	public class frmVolumeScan : Form
 	{
 		public frmVolumeScan()
@@ -240,15 +172,6 @@ namespace AMPS4
 		public frmTranscodeBatch()
 		{
 			throw Pending.Job("frmTranscodeBatch");
-		}
-	}
-
-	public class frmRandomAdd : Form
-	{
-		internal Button btnOK, btnCancel;
-		public frmRandomAdd()
-		{
-			throw Pending.Job("frmRandomAdd");
 		}
 	}
 
@@ -279,24 +202,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmMetadataLevel : Form
-	{
-		public frmMetadataLevel(bool firstUse)
-		{
-			throw Pending.Job("frmMetadataLevel");
-		}
-	}
-
-	public class frmHistory : Form
-	{
-		internal Button btnOK;
-		public string strPlayHistory;
-		public frmHistory()
-		{
-			throw Pending.Job("frmHistory");
-		}
-	}
-
 	public class frmDateWiz : Form
 	{
 		public frmDateWiz()
@@ -315,16 +220,6 @@ namespace AMPS4
 		public frmCustMiniFx()
 		{
 			throw Pending.Job("frmCustMiniFx");
-		}
-	}
-
-	public class frmConfirm1 : Form
-	{
-		internal Label lblInfo;
-		internal CheckBox chkHideDialog;
-		public frmConfirm1()
-		{
-			throw Pending.Job("frmConfirm1");
 		}
 	}
 
@@ -366,14 +261,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmPlayMedia : Form
-	{
-		public frmPlayMedia()
-		{
-			throw Pending.Job("frmPlayMedia");
-		}
-	}
-
 	public class frmNotes : Form
 	{
 		public string sTargetString, sTargetTitle;
@@ -382,15 +269,6 @@ namespace AMPS4
 		public frmNotes()
 		{
 			throw Pending.Job("frmNotes");
-		}
-	}
-
-	public class frmMoreInfo : Form
-	{
-		internal Label lblFileName;
-		public frmMoreInfo()
-		{
-			throw Pending.Job("frmMoreInfo");
 		}
 	}
 
