@@ -24,14 +24,9 @@ namespace CsTests.AMPS4Tests
         /// <summary>A library with the choreographer fields of a dance library, the songs named, and the catalog as the tool last downloaded it.</summary>
         private static Song[] Library(params string[] titles)
         {
-            AmpsDb.Open();
-            BackgroundWriter.Flush();
-            PooledConnection.ExecuteUpdates("delete from PlayListSongs", "delete from PlayLists", "delete from FieldData", "delete from SongGroup", "delete from History", "delete from Songs");
-            if (Field.GetByKeyValue("@Choreographer") == null)
-            {
-                Field.MakeNew("Choreographer", "ENG");
-                Field.MakeNew("יוצר", "HEB");
-            }
+            Tracks.Reset();
+            Field.MakeNew("Choreographer", "ENG");
+            Field.MakeNew("יוצר", "HEB");
             Song[] songs = titles.Select(t =>
             {
                 Song s = AmpsDb.NewSong(t.Split('|')[0].Replace(' ', '_'));
@@ -57,6 +52,13 @@ namespace CsTests.AMPS4Tests
                 "{\"Id\":1,\"EnName\":\"Dana Levi\",\"HeName\":\"דנה לוי\",\"AltNames\":[\"Dana Levy\"]}",
             });
             return songs;
+        }
+
+        /// <summary>The library's fields as they were: without the dance library's, and the year the saves add.</summary>
+        private static void DropDanceFields()
+        {
+            foreach (string name in new[] { "@Choreographer", "@יוצר", "@Year" })
+                Field.GetByKeyValue(name)?.Delete();
         }
 
         /// <summary>
@@ -132,6 +134,7 @@ namespace CsTests.AMPS4Tests
             finally
             {
                 MainWindow.Stop(f);
+                DropDanceFields();
             }
         }
 
@@ -169,6 +172,7 @@ namespace CsTests.AMPS4Tests
             finally
             {
                 MainWindow.Stop(f);
+                DropDanceFields();
             }
         }
     }

@@ -51,9 +51,7 @@ namespace CsTests.AMPS4Tests
         [Fact]
         public void TwoDuplicatesMergeIntoOneThatKeepsTheirHistory()
         {
-            AmpsDb.Open();
-            BackgroundWriter.Flush();
-            PooledConnection.ExecuteUpdates("delete from PlayListSongs", "delete from PlayLists", "delete from FieldData", "delete from SongGroup", "delete from History", "delete from Songs");
+            Tracks.Reset();
             Song often = Track("hora", "Hora Medura", 2);
             Song once = Track("hora (1)", "Hora Medura", 1);
             Song other = Track("debka", "Debka Dalia", 1);

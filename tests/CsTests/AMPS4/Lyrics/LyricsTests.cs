@@ -15,9 +15,7 @@ namespace CsTests.AMPS4Tests
     {
         private static Song[] Library(params string[] titles)
         {
-            AmpsDb.Open();
-            BackgroundWriter.Flush();
-            PooledConnection.ExecuteUpdates("delete from PlayListSongs", "delete from PlayLists", "delete from MemoData", "delete from FieldData", "delete from SongGroup", "delete from History", "delete from Songs");
+            Tracks.Reset();
             Song[] songs = titles.Select(t =>
             {
                 Song s = AmpsDb.NewSong(t.Replace(' ', '_'));
