@@ -49,6 +49,8 @@ namespace CsTests.AMPS4Tests
             {
                 AppState.iniAMPS4.SaveSetting("Options", "AutoLoadRequestListsPerGroup", "0");
                 MainWindow.Stop(f);
+                // Other tests' windows start with the one group (two active groups ask for one at the start).
+                PooledConnection.ExecuteUpdates("delete from SongGroup where GroupID<>1", "delete from Groups where ID<>1");
             }
         }
 
