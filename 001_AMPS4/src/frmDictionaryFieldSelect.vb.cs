@@ -3,12 +3,9 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
-using FolderGenieNet;
 using TenTec.Windows.iGridLib;
-using AMPS4.Core;
 using Switch;
 using PlayProgressBar4;
-using AMPS4.Controls;
 using static SharpLibrary.DB.SQLiteTableUtils;
 using Microsoft.VisualBasic.CompilerServices;
 using Microsoft.VisualBasic;
@@ -190,7 +187,7 @@ namespace AMPS4
 			string heTitleName = GetFieldNameById(40, "Title (Hebrew)");
 			string enChorName = GetChoreographerName(false);
 			string heChorName = GetChoreographerName(true);
-			string enTypeName = GetFieldNameByKey(FieldKeyValue.TYPE, "Type");
+			string enTypeName = GetFieldNameByKey(FieldKeyValue.Type, "Type");
 			string heTypeName = GetFieldNameByKey(FieldKeyValue.HEBREW_TYPE, "סוג");
 
 			string combinedKeys = string.Format("{0} / {1}", cat.DbKey, cat.VersionKey);
