@@ -19,5 +19,20 @@ namespace AMPS4
 				return System.IO.Path.GetFileNameWithoutExtension(System.Windows.Forms.Application.ExecutablePath);
 			}
 		}
+
+		/// <summary>The product name and the copyright notice, which Help > About shows.</summary>
+		public static string ProductName
+		{
+			get { return System.Windows.Forms.Application.ProductName; }
+		}
+
+		public static string Copyright
+		{
+			get
+			{
+				var copyright = (System.Reflection.AssemblyCopyrightAttribute)System.Attribute.GetCustomAttribute(System.Reflection.Assembly.GetExecutingAssembly(), typeof(System.Reflection.AssemblyCopyrightAttribute));
+				return copyright != null ? copyright.Copyright : "";
+			}
+		}
 	}
 }

@@ -62,23 +62,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmCustSkin : Form
-	{
-		public bool bRestart;
-		public frmCustSkin()
-		{
-			throw Pending.Job("frmCustSkin");
-		}
-	}
-
-	public class frmAbout : Form
-	{
-		public frmAbout()
-		{
-			throw Pending.Job("frmAbout");
-		}
-	}
-
 	public class frmPickCategories : Form
 	{
 		public Microsoft.VisualBasic.Collection cats;
@@ -108,16 +91,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmCustLogo : Form
-	{
-		public bool bDirty;
-		internal TextBox txtLogoPath;
-		public frmCustLogo()
-		{
-			throw Pending.Job("frmCustLogo");
-		}
-	}
-
 	public class frmTTCWizard : Form
 	{
 		public frmTTCWizard()
@@ -134,32 +107,6 @@ namespace AMPS4
 		public frmToolsOptions()
 		{
 			throw Pending.Job("frmToolsOptions");
-		}
-	}
-
-	public class frmExpertSettings : Form
-	{
-		public frmExpertSettings()
-		{
-			throw Pending.Job("frmExpertSettings");
-		}
-	}
-
-	public class frmLoadLayout : Form
-	{
-		public string myLayout;
-		public frmLoadLayout()
-		{
-			throw Pending.Job("frmLoadLayout");
-		}
-	}
-
-	public class frmSaveLayout : Form
-	{
-		internal TextBox txtName;
-		public frmSaveLayout()
-		{
-			throw Pending.Job("frmSaveLayout");
 		}
 	}
 
@@ -188,15 +135,6 @@ namespace AMPS4
 		public frmLive()
 		{
 			throw Pending.Job("frmLive");
-		}
-	}
-
-	public class frmTips : Form
-	{
-		public static void CheckForNewTips(string file) { throw Pending.Job("frmTips"); }
-		public frmTips()
-		{
-			throw Pending.Job("frmTips");
 		}
 	}
 
@@ -268,22 +206,6 @@ namespace AMPS4
 		public frmParamsWizard()
 		{
 			throw Pending.Job("frmParamsWizard");
-		}
-	}
-
-	public class frmPanelDesignerWarning : Form
-	{
-		public frmPanelDesignerWarning()
-		{
-			throw Pending.Job("frmPanelDesignerWarning");
-		}
-	}
-
-	public class frmPanelDesign : Form
-	{
-		public frmPanelDesign()
-		{
-			throw Pending.Job("frmPanelDesign");
 		}
 	}
 

@@ -43,13 +43,10 @@ namespace AMPS4
 		private void mnuFileLoadList_Click(object sender, EventArgs e) { throw Pending.Job("mnuFileLoadList_Click"); }
 		private void mnuFileSaveHistory_Click(object sender, EventArgs e) { throw Pending.Job("mnuFileSaveHistory_Click"); }
 		private void mnuFileSaveList_Click(object sender, EventArgs e) { throw Pending.Job("mnuFileSaveList_Click"); }
-		private void mnuHelpSupport_Click(object sender, EventArgs e) { throw Pending.Job("mnuHelpSupport_Click"); }
-		private void mnuHelpTips_Click(object sender, EventArgs e) { throw Pending.Job("mnuHelpTips_Click"); }
 		private void mnuLiveSync_Click(object sender, EventArgs e) { throw Pending.Job("mnuLiveSync_Click"); }
 		private void mnuToolsDanceKeyBulk_Click(object sender, EventArgs e) { throw Pending.Job("mnuToolsDanceKeyBulk_Click"); }
 		private void mnuToolsDanceKeys_Click(object sender, EventArgs e) { throw Pending.Job("mnuToolsDanceKeys_Click"); }
 		private void mnuToolsDuplicates_Click(object sender, EventArgs e) { throw Pending.Job("mnuToolsDuplicates_Click"); }
-		private void mnuWinProCustom_Click(object sender, EventArgs e) { throw Pending.Job("mnuWinProCustom_Click"); }
 		private void txtLivePayload_KeyDown(object sender, KeyEventArgs e) { throw Pending.Job("txtLivePayload_KeyDown"); }
 		private void txtSearch_KeyDown(object sender, KeyEventArgs e) { throw Pending.Job("txtSearch_KeyDown"); }
 		private void txtSearch_TextChanged(object sender, EventArgs e) { throw Pending.Job("txtSearch_TextChanged"); }
@@ -60,17 +57,10 @@ namespace AMPS4
 		private void DoPromptLoadList(int MyPlayListID) { throw Pending.Job("DoPromptLoadList"); }
 		private void DoPromptSaveList(int MyPlayListID) { throw Pending.Job("DoPromptSaveList"); }
 		private void DoSetFindMode() { throw Pending.Job("DoSetFindMode"); }
-		private void DoVisibleColumns() { throw Pending.Job("DoVisibleColumns"); }
 		private void PrepareRMenu() { throw Pending.Job("PrepareRMenu"); }
 		public void MarkAssociatedVersions(Song s) { throw Pending.Job("MarkAssociatedVersions"); }
 		public void RefreshAllGridColors() { throw Pending.Job("RefreshAllGridColors"); }
 		public void RefreshValidatedSong(Song s) { throw Pending.Job("RefreshValidatedSong"); }
 		public void SyncFileLocation(Song s) { throw Pending.Job("SyncFileLocation"); }
-	}
-
-	public partial class frmPreferences
-	{
-		private void InitializeFxFontsTab() { throw Pending.Job("InitializeFxFontsTab"); }
-		private void FxFonts_ValueChanged(object sender, EventArgs e) { throw Pending.Job("FxFonts_ValueChanged"); }
 	}
 }

@@ -248,6 +248,7 @@ namespace AMPS4
             this.pbMonoL = new PictureBox();
             this.rbMonoL = new RadioButton();
             this.cmbAudioDevice = new ComboBox();
+            this.cmbAudioDevice.SelectedIndexChanged += new EventHandler(this.cmbAudioDevice_SelectedIndexChanged);
             this.txtStereo = new TextBox();
             this.txtMono = new TextBox();
             this.pbStereo = new PictureBox();

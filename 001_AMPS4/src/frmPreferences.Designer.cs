@@ -222,7 +222,7 @@ namespace AMPS4
             RefactorAudioEditorLayout();
             RefactorAudioOutputLayout();
             RefactorTagImportLayout();
-            RefactorFontLayouts();
+            RefactorFontsLayout();
             RefactorMetadataLayout();
             RefactorSpecialLayout();
             UpdateModernTitle(null, null);

@@ -27,7 +27,7 @@ namespace AMPS4
         private static Bitmap bmpTemp;
         private static Color cTemp;
         private static string strSkin;
-        private static string strPath = @"C:\AMPS\custom\4800\skins";
+        internal static string strPath = @"C:\AMPS\custom\4800\skins";
         private static Dictionary<string, object> DefaultValues = new Dictionary<string, object>();
 
         /// <summary>Maps the button style setting to an Infragistics button style.</summary>

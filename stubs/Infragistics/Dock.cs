@@ -161,7 +161,18 @@ namespace Infragistics.Win.UltraWinDock
         internal Form FloatingForm { get; set; }
 
         public Control Control { get; set; }
-        public string Text { get; set; }
+        string text;
+        /// <summary>The caption: a new one shows at once on the pane's window (and its floating window).</summary>
+        public string Text
+        {
+            get => text;
+            set
+            {
+                text = value;
+                Window?.Invalidate();
+                if (FloatingForm != null) FloatingForm.Text = value;
+            }
+        }
         public Size FlyoutSize { get; set; }
         public Rectangle OriginalControlBounds { get; set; }
         public DockedState DockedState => FloatingForm != null ? DockedState.Floating : DockedState.Docked;
@@ -398,12 +409,15 @@ namespace Infragistics.Win.UltraWinDock
             l == DockedLocation.DockedRight ? DockStyle.Right : l == DockedLocation.DockedTop ? DockStyle.Top :
             l == DockedLocation.DockedBottom ? DockStyle.Bottom : DockStyle.Left;
 
-        /// <summary>A double click on a caption floats a docked pane in its own window, or docks a floating one again.</summary>
-        internal void ToggleDockState(DockableControlPane pane)
+        /// <summary>
+        /// A double click on a caption floats a docked pane in its own window, or docks a floating one again; a
+        /// layout being loaded does so without asking (no events, whatever the pane allows).
+        /// </summary>
+        internal void ToggleDockState(DockableControlPane pane, bool byUser = true)
         {
             var args = new CancelablePaneEventArgs(pane);
-            BeforeToggleDockState?.Invoke(this, args);
-            if (args.Cancel || pane.Window == null || !pane.Allows(s => s.AllowFloating)) return;
+            if (byUser) BeforeToggleDockState?.Invoke(this, args);
+            if (args.Cancel || pane.Window == null || byUser && !pane.Allows(s => s.AllowFloating)) return;
             var w = pane.Window;
             if (pane.FloatingForm == null)
             {
@@ -438,7 +452,7 @@ namespace Infragistics.Win.UltraWinDock
             }
             w.UpdateCaption();
             foreach (var t in TabAreas) t.UpdateTabs();
-            AfterDockChange?.Invoke(this, new PaneEventArgs(pane));
+            if (byUser) AfterDockChange?.Invoke(this, new PaneEventArgs(pane));
         }
 
         public void SaveAsXML(Stream stream)
@@ -461,6 +475,12 @@ namespace Infragistics.Win.UltraWinDock
                     x.WriteAttributeString("closed", XmlConvert.ToString(p.Closed));
                     x.WriteAttributeString("pinned", XmlConvert.ToString(p.Pinned));
                     x.WriteAttributeString("floating", XmlConvert.ToString(p.DockedState == DockedState.Floating));
+                    if (p.Text != null) x.WriteAttributeString("text", p.Text);
+                    if (p.FloatingForm != null)
+                    {
+                        x.WriteAttributeString("x", XmlConvert.ToString(p.FloatingForm.Left));
+                        x.WriteAttributeString("y", XmlConvert.ToString(p.FloatingForm.Top));
+                    }
                     WriteSize(x, p.Size);
                     x.WriteEndElement();
                 }
@@ -496,7 +516,10 @@ namespace Infragistics.Win.UltraWinDock
                     if (p == null) continue;
                     p.Size = size;
                     p.Pinned = XmlConvert.ToBoolean(e.GetAttribute("pinned"));
-                    if (XmlConvert.ToBoolean(e.GetAttribute("floating")) != (p.DockedState == DockedState.Floating)) ToggleDockState(p);
+                    if (e.HasAttribute("text")) p.Text = e.GetAttribute("text");
+                    if (XmlConvert.ToBoolean(e.GetAttribute("floating")) != (p.DockedState == DockedState.Floating)) ToggleDockState(p, false);
+                    if (p.FloatingForm != null && e.HasAttribute("x"))
+                        p.FloatingForm.Location = new Point(XmlConvert.ToInt32(e.GetAttribute("x")), XmlConvert.ToInt32(e.GetAttribute("y")));
                     if (XmlConvert.ToBoolean(e.GetAttribute("closed"))) p.Close(); else p.Show();
                 }
             }
