@@ -597,7 +597,9 @@ namespace Infragistics.Win.UltraWinDock
                 total += sizes[i];
                 if (p != null) crossMin = Math.Max(crossMin, Across ? p.MinimumSize.Height : p.MinimumSize.Width);
             }
-            if (total > room) Shrink(sizes, room);
+            // Panes cut for want of room keep the size they ask for, and get it back once there is room.
+            bool cut = total > room;
+            if (cut) Shrink(sizes, room);
             // Room left over goes to the panes below their maximum, in proportion to their sizes.
             total = 0;
             foreach (int v in sizes) total += v;
@@ -622,7 +624,7 @@ namespace Infragistics.Win.UltraWinDock
             {
                 var w = stacked[i];
                 w.Bounds = Across ? new Rectangle(pos, lead, sizes[i], cross) : new Rectangle(lead, pos, cross, sizes[i]);
-                w.Pane?.StoreSize(w.PaneSize);
+                if (!cut) w.Pane?.StoreSize(w.PaneSize);
                 pos += sizes[i] + bar;
             }
             // The area is kept as large as its dock area's minimum and its panes' minimum across.
