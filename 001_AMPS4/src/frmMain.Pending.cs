@@ -17,21 +17,10 @@ namespace AMPS4
 		private void liveGridFilterManager_FilterBoxClosed(object sender, EventArgs e) { throw Pending.Job("liveGridFilterManager_FilterBoxClosed"); }
 		private void LiveZoomMenu_Click(object sender, EventArgs e) { throw Pending.Job("LiveZoomMenu_Click"); }
 		private void mnuAudioBoxLive_Click(object sender, EventArgs e) { throw Pending.Job("mnuAudioBoxLive_Click"); }
-		private void mnuHelpSupport_Click(object sender, EventArgs e) { throw Pending.Job("mnuHelpSupport_Click"); }
-		private void mnuHelpTips_Click(object sender, EventArgs e) { throw Pending.Job("mnuHelpTips_Click"); }
 		private void mnuLiveSync_Click(object sender, EventArgs e) { throw Pending.Job("mnuLiveSync_Click"); }
 		private void mnuToolsDanceKeyBulk_Click(object sender, EventArgs e) { throw Pending.Job("mnuToolsDanceKeyBulk_Click"); }
 		private void mnuToolsDanceKeys_Click(object sender, EventArgs e) { throw Pending.Job("mnuToolsDanceKeys_Click"); }
 		private void mnuToolsDuplicates_Click(object sender, EventArgs e) { throw Pending.Job("mnuToolsDuplicates_Click"); }
-		private void mnuWinProCustom_Click(object sender, EventArgs e) { throw Pending.Job("mnuWinProCustom_Click"); }
 		private void txtLivePayload_KeyDown(object sender, KeyEventArgs e) { throw Pending.Job("txtLivePayload_KeyDown"); }
-
-		private void DoVisibleColumns() { throw Pending.Job("DoVisibleColumns"); }
-	}
-
-	public partial class frmPreferences
-	{
-		private void InitializeFxFontsTab() { throw Pending.Job("InitializeFxFontsTab"); }
-		private void FxFonts_ValueChanged(object sender, EventArgs e) { throw Pending.Job("FxFonts_ValueChanged"); }
 	}
 }
