@@ -10,7 +10,6 @@ using Infragistics.Win.UltraWinTabControl;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using MiniFxMediaObject;
-using PlayProgressBar;
 using TenTec.Windows.iGridLib;
 using static AMPS4.modCommon;
 
@@ -244,7 +243,7 @@ public partial class frmMain : Form
 	private void InitColumnSearch()
 	{
 		this.cmbSearch.Items.Clear();
-		if (Operators.CompareString(this.AppState.sDisplayLanguage, "HEB", false) == 0)
+		if (Operators.CompareString(AppState.sDisplayLanguage, "HEB", false) == 0)
 		{
 			this.cmbSearch.Text = "Title";
 			this.cmbFind.Items[0] = fTranslate.lblFindHeb.Text;
@@ -264,7 +263,7 @@ public partial class frmMain : Form
 
 	private void InitializeTypes()
     {
-        this._songTypeCache.Clear();
+        _songTypeCache.Clear();
         this.TypeDrop = new iGDropDownList();
 
 		TypeDrop.MaxVisibleRowCount = LiveEventsPerTick;
@@ -292,7 +291,7 @@ public partial class frmMain : Form
 			img.Dispose();
 		}
 
-		if (Operators.CompareString(this.AppState.sDisplayLanguage, "HEB", false) == 0)
+		if (Operators.CompareString(AppState.sDisplayLanguage, "HEB", false) == 0)
 		{
 			this.uTabsTop.Tabs.Add("All", fTranslate.lblHakol.Text);
 		}
@@ -301,7 +300,7 @@ public partial class frmMain : Form
 			this.uTabsTop.Tabs.Add("All", "All");
 		}
 
-		foreach(var tSongType in SongType.GetAll())
+		foreach(SongType tSongType in SongType.GetAll())
 		{
 			TypeDrop.Items.Add(new iGDropDownListItem(Conversions.ToInteger(tSongType.GetColumn("ID")), tSongType.GetColumn("Name").ToString()));
 			string hebName = tSongType.GetColumn("AltLangName").ToString();
@@ -340,7 +339,7 @@ public partial class frmMain : Form
 
 		if (this.uTabsLive.Tabs.Exists("UltraTabLiveAll"))
 		{
-			if (this.AppState.sDisplayLanguage == "HEB")
+			if (AppState.sDisplayLanguage == "HEB")
 			{
 				((UltraTabControlBase)this.uTabsLive).Tabs["UltraTabLiveAll"].Text = fTranslate.lblHakol.Text;
 			}
