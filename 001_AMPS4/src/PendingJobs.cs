@@ -33,15 +33,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmDataValidate : Form
-	{
-		internal CheckBox chkFileDir, chkFileExt, chkRecursive, chkPlayLength, chkPlayModf;
-		public frmDataValidate()
-		{
-			throw Pending.Job("frmDataValidate");
-		}
-	}
-
 	public class frmFI_any : Form
 	{
 		public string myPath;
@@ -89,14 +80,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmDTWizard : Form
-	{
-		public frmDTWizard()
-		{
-			throw Pending.Job("frmDTWizard");
-		}
-	}
-
 	public class frmPickColor : Form
 	{
 		public bool IsTextMode;
@@ -115,25 +98,6 @@ namespace AMPS4
 		public frmCustLogo()
 		{
 			throw Pending.Job("frmCustLogo");
-		}
-	}
-
-	public class frmTTCWizard : Form
-	{
-		public frmTTCWizard()
-		{
-			throw Pending.Job("frmTTCWizard");
-		}
-	}
-
-	public class frmToolsOptions : Form
-	{
-		public bool bUDFDirty, bTypeDirty, bCatsDirty, bGroupDirty;
-		internal TenTec.Windows.iGridLib.iGrid iGridUDF, iGridTypes, iGridCats, iGridPaths;
-		internal Infragistics.Win.UltraWinTabControl.UltraTabControl uTabOptions;
-		public frmToolsOptions()
-		{
-			throw Pending.Job("frmToolsOptions");
 		}
 	}
 
@@ -160,24 +124,6 @@ namespace AMPS4
 		public frmSaveLayout()
 		{
 			throw Pending.Job("frmSaveLayout");
-		}
-	}
-
-	public class frmPrint : Form
-	{
-		internal RadioButton rbHistory0, rbHistory2, rbPlaylist2;
-		public frmPrint()
-		{
-			throw Pending.Job("frmPrint");
-		}
-	}
-
-	public class frmPlayHistoryNew : Form
-	{
-		internal TenTec.Windows.iGridLib.iGrid iGridHistory;
-		public frmPlayHistoryNew()
-		{
-			throw Pending.Job("frmPlayHistoryNew");
 		}
 	}
 
@@ -235,14 +181,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmVMMTitles : Form
-	{
-		public frmVMMTitles()
-		{
-			throw Pending.Job("frmVMMTitles");
-		}
-	}
-
 	public class frmTranscodeBatch : Form
 	{
 		public frmTranscodeBatch()
@@ -257,17 +195,6 @@ namespace AMPS4
 		public frmRandomAdd()
 		{
 			throw Pending.Job("frmRandomAdd");
-		}
-	}
-
-	public class frmParamsWizard : Form
-	{
-		public int GroupCount;
-		public int TargetGroupID;
-		public string action = "";
-		public frmParamsWizard()
-		{
-			throw Pending.Job("frmParamsWizard");
 		}
 	}
 
@@ -316,14 +243,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmDateWiz : Form
-	{
-		public frmDateWiz()
-		{
-			throw Pending.Job("frmDateWiz");
-		}
-	}
-
 	public class frmCustMiniFx : Form
 	{
 		public int index;
@@ -352,28 +271,6 @@ namespace AMPS4
 		public frmBulkFile()
 		{
 			throw Pending.Job("frmBulkFile");
-		}
-	}
-
-	public class frmAnalyticsNew : Form
-	{
-		public bool bReady;
-		public void PrepareGrid() { }
-		public void GridAddRow(object dbKey, object name, object playHistory) { }
-		public frmAnalyticsNew()
-		{
-			throw Pending.Job("frmAnalyticsNew");
-		}
-	}
-
-	public class frmVMMCatalog : Form
-	{
-		public bool bReady;
-		public void PrepareGrid() { }
-		public void GridAddRow(TenTec.Windows.iGridLib.iGRow row) { }
-		public frmVMMCatalog()
-		{
-			throw Pending.Job("frmVMMCatalog");
 		}
 	}
 

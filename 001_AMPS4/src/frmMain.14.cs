@@ -796,7 +796,7 @@ public partial class frmMain : Form
 
 	private void mnuToolsPlayHistory_Click(object sender, EventArgs e)
 	{
-		frmPlayHistoryNew frmPlayHistoryNew = new frmPlayHistoryNew();
+		frmPlayHistoryReport frmPlayHistoryNew = new frmPlayHistoryReport();
 		if (!string.IsNullOrEmpty(AppState.sDisplayLanguage) && AppState.sDisplayLanguage == "HEB")
 		{
 			frmPlayHistoryNew.iGridHistory.RightToLeft = RightToLeft.Yes;
