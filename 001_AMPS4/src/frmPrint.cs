@@ -24,12 +24,12 @@ namespace AMPS4
 			MaximizeBox = MinimizeBox = ShowInTaskbar = false;
 			StartPosition = FormStartPosition.CenterParent;
 			ClientSize = new Size(340, 262);
-			var y = 10;
+			// The choices stand one under the other; those hidden for the standard panels leave no gap.
+			var choices = new FlowLayoutPanel { Location = new Point(12, 8), Size = new Size(316, 150), FlowDirection = FlowDirection.TopDown, WrapContents = false };
 			RadioButton Choice(string text)
 			{
-				var rb = new RadioButton { Location = new Point(12, y), Size = new Size(316, 22), Text = text };
-				y += 24;
-				Controls.Add(rb);
+				var rb = new RadioButton { Size = new Size(300, 22), Text = text };
+				choices.Controls.Add(rb);
 				return rb;
 			}
 			rbLibrary = Choice("Library (the tracks shown)");
@@ -39,12 +39,12 @@ namespace AMPS4
 			rbHistory2 = Choice("Play History 2");
 			rbHistory0 = Choice("Play History (all)");
 			rbPlaylist1.Checked = true;
-			var lblHeader = new Label { Location = new Point(12, y + 8), Size = new Size(60, 20), Text = "Header:" };
-			txtHeader = new TextBox { Location = new Point(74, y + 4), Size = new Size(254, 24), Text = "AMPS" };
+			var lblHeader = new Label { Location = new Point(12, 176), Size = new Size(60, 20), Text = "Header:" };
+			txtHeader = new TextBox { Location = new Point(74, 172), Size = new Size(254, 24), Text = "AMPS" };
 			btnPreview = new Button { Location = new Point(142, 222), Size = new Size(90, 28), Text = "Preview" };
 			btnClose = new Button { Location = new Point(238, 222), Size = new Size(90, 28), Text = "Close", DialogResult = DialogResult.Cancel };
 			btnPreview.Click += btnPreview_Click;
-			Controls.AddRange(new Control[] { lblHeader, txtHeader, btnPreview, btnClose });
+			Controls.AddRange(new Control[] { choices, lblHeader, txtHeader, btnPreview, btnClose });
 			AcceptButton = btnPreview;
 			CancelButton = btnClose;
 		}

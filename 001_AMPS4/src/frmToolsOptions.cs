@@ -46,7 +46,6 @@ namespace AMPS4
 			pnlButtons.Controls.AddRange(new Control[] { cmdAdd, cmdRemove, cmdClose });
 			Controls.Add(uTabOptions);
 			Controls.Add(pnlButtons);
-			AcceptButton = cmdClose;
 			FormClosing += (s, e) => DialogResult = DialogResult.OK;
 			Load += (s, e) => { FillAll(); uTabOptions.SelectedTab = uTabOptions.Tabs[0]; };
 		}

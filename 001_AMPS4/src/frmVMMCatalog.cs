@@ -44,7 +44,6 @@ namespace AMPS4
 			iGridCatalog.Cols.Clear();
 			iGridCatalog.Cols.Add("Title", "Title").Width = 300;
 			iGridCatalog.Cols.Add("Type", "Type").Width = 150;
-			iGridCatalog.Cols.Add("Length", "Length").Width = 80;
 		}
 
 		/// <summary>Takes a library row's track unless it is kept off the display.</summary>
@@ -56,7 +55,6 @@ namespace AMPS4
 			r.Tag = s;
 			r.Cells["Title"].Value = s.VMMTitle;
 			r.Cells["Type"].Value = s.GetField(FieldKeyValue.SongType);
-			r.Cells["Length"].Value = s.GetField(FieldKeyValue.Length);
 		}
 
 		private void cmdExport_Click(object sender, EventArgs e)

@@ -151,7 +151,7 @@ namespace TenTec.Windows.iGridLib.Printing
     public class iGPrintSection { public string Text { get; set; } }
     public class iGPrintPageBand { public iGPrintSection MiddleSection { get; } = new iGPrintSection(); }
 
-    /// <summary>Prints the grid's visible columns and rows as a table, with a header and footer line on each page.</summary>
+    /// <summary>Shows the grid's visible columns and rows as printed pages of a table, with a header and footer line on each page.</summary>
     public class iGPrintManager
     {
         public iGPrintPageBand PageHeader { get; } = new iGPrintPageBand();
@@ -163,42 +163,70 @@ namespace TenTec.Windows.iGridLib.Printing
             var cols = grid.Cols.order.Where(c => c.Visible).ToList();
             var rows = grid.Rows.Where(r => r.Visible).ToList();
             int next = 0;
-            using (var doc = new PrintDocument())
-            using (var dlg = new PrintPreviewDialog { Document = doc, Width = 900, Height = 700 })
+            // Draws the next page's rows within the margins m; true while rows are left for another page.
+            bool Page(Graphics g, Rectangle m)
             {
-                doc.BeginPrint += (s, e) => next = 0;
-                doc.PrintPage += (s, e) =>
+                var font = grid.Font;
+                float lh = font.GetHeight(g) + 4, total = Math.Max(1, cols.Sum(c => c.Width)), y = m.Top;
+                var center = new StringFormat { Alignment = StringAlignment.Center };
+                g.DrawString(PageHeader.MiddleSection.Text ?? "", font, Brushes.Black, new RectangleF(m.Left, m.Top - 2 * lh, m.Width, lh), center);
+                g.DrawString(PageFooter.MiddleSection.Text ?? "", font, Brushes.Black, new RectangleF(m.Left, m.Bottom + lh, m.Width, lh), center);
+                void Line(Func<iGCol, string> text, Font f)
                 {
-                    var g = e.Graphics;
-                    var m = e.MarginBounds;
-                    var font = grid.Font;
-                    float lh = font.GetHeight(g) + 4, total = Math.Max(1, cols.Sum(c => c.Width)), y = m.Top;
-                    var center = new StringFormat { Alignment = StringAlignment.Center };
-                    g.DrawString(PageHeader.MiddleSection.Text ?? "", font, Brushes.Black, new RectangleF(m.Left, m.Top - 2 * lh, m.Width, lh), center);
-                    g.DrawString(PageFooter.MiddleSection.Text ?? "", font, Brushes.Black, new RectangleF(m.Left, m.Bottom + lh, m.Width, lh), center);
-                    void Line(Func<iGCol, string> text, Font f)
+                    float x = m.Left;
+                    foreach (var c in cols)
                     {
-                        float x = m.Left;
-                        foreach (var c in cols)
-                        {
-                            float w = m.Width * c.Width / total;
-                            g.DrawString(text(c), f, Brushes.Black, new RectangleF(x, y, w - 4, lh), new StringFormat(StringFormatFlags.NoWrap) { Trimming = StringTrimming.EllipsisCharacter });
-                            x += w;
-                        }
-                        y += lh;
-                        g.DrawLine(Pens.LightGray, m.Left, y - 2, m.Right, y - 2);
+                        float w = m.Width * c.Width / total;
+                        g.DrawString(text(c), f, Brushes.Black, new RectangleF(x, y, w - 4, lh), new StringFormat(StringFormatFlags.NoWrap) { Trimming = StringTrimming.EllipsisCharacter });
+                        x += w;
                     }
-                    using (var bold = new Font(font, FontStyle.Bold)) Line(c => c.Text ?? "", bold);
-                    while (next < rows.Count && y + lh <= m.Bottom)
-                    {
-                        var r = rows[next++];
-                        if (r.Type == iGRowType.Normal) Line(c => r.Cells[c.Index].Text, font);
-                        else Line(c => c == cols[0] ? r.RowTextCell.Text : "", font);
-                    }
-                    e.HasMorePages = next < rows.Count;
-                };
-                dlg.ShowDialog(grid.FindForm());
+                    y += lh;
+                    g.DrawLine(Pens.LightGray, m.Left, y - 2, m.Right, y - 2);
+                }
+                using (var bold = new Font(font, FontStyle.Bold)) Line(c => c.Text ?? "", bold);
+                while (next < rows.Count && y + lh <= m.Bottom)
+                {
+                    var r = rows[next++];
+                    if (r.Type == iGRowType.Normal) Line(c => r.Cells[c.Index].Text, font);
+                    else Line(c => c == cols[0] ? r.RowTextCell.Text : "", font);
+                }
+                return next < rows.Count;
             }
+            using (var doc = new PrintDocument())
+            {
+                if (doc.PrinterSettings.IsValid)
+                {
+                    doc.BeginPrint += (s, e) => next = 0;
+                    doc.PrintPage += (s, e) => e.HasMorePages = Page(e.Graphics, e.MarginBounds);
+                    using (var dlg = new PrintPreviewDialog { Document = doc, Width = 900, Height = 700 })
+                        dlg.ShowDialog(grid.FindForm());
+                    return;
+                }
+            }
+            // Mono's preview needs an installed printer: without one the pages are drawn on letter-sized
+            // images (one-inch margins, 100 to the inch), shown one under the other.
+            var pages = new List<Bitmap>();
+            bool more;
+            do
+            {
+                var page = new Bitmap(850, 1100);
+                using (var g = Graphics.FromImage(page))
+                {
+                    g.Clear(Color.White);
+                    more = Page(g, new Rectangle(100, 100, 650, 900));
+                }
+                pages.Add(page);
+            } while (more);
+            using (var view = new Form { Text = "Print preview", Width = 900, Height = 700, StartPosition = FormStartPosition.CenterParent, KeyPreview = true })
+            {
+                view.KeyDown += (s, e) => { if (e.KeyCode == Keys.Escape) view.Close(); };
+                var list = new FlowLayoutPanel { Dock = DockStyle.Fill, AutoScroll = true, FlowDirection = FlowDirection.TopDown, WrapContents = false, BackColor = Color.Gray };
+                foreach (var page in pages)
+                    list.Controls.Add(new PictureBox { Image = page, SizeMode = PictureBoxSizeMode.AutoSize, Margin = new Padding(20) });
+                view.Controls.Add(list);
+                view.ShowDialog(grid.FindForm());
+            }
+            pages.ForEach(p => p.Dispose());
         }
     }
 }
