@@ -16,43 +16,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmScanWiz : Form
-	{
-		public frmScanWiz()
-		{
-			throw Pending.Job("frmScanWiz");
-		}
-	}
-
-	public class frmEntryAdd : Form
-	{
-		public bool bSuccess;
-		public frmEntryAdd()
-		{
-			throw Pending.Job("frmEntryAdd");
-		}
-	}
-
-	public class frmFI_any : Form
-	{
-		public string myPath;
-		public void ReadFile() { }
-		public frmFI_any()
-		{
-			throw Pending.Job("frmFI_any");
-		}
-	}
-
-	public class frmFI_mp3 : Form
-	{
-		public string myPath;
-		public void ReadFile() { }
-		public frmFI_mp3()
-		{
-			throw Pending.Job("frmFI_mp3");
-		}
-	}
-
 	public class frmCustSkin : Form
 	{
 		public bool bRestart;
@@ -67,27 +30,6 @@ namespace AMPS4
 		public frmAbout()
 		{
 			throw Pending.Job("frmAbout");
-		}
-	}
-
-	public class frmPickCategories : Form
-	{
-		public Microsoft.VisualBasic.Collection cats;
-		public void Initialize(Song s, bool bSingle) { }
-		public frmPickCategories()
-		{
-			throw Pending.Job("frmPickCategories");
-		}
-	}
-
-	public class frmPickColor : Form
-	{
-		public bool IsTextMode;
-		internal Label lblSample;
-		internal Infragistics.Win.UltraWinEditors.UltraColorPicker UltraColorPicker;
-		public frmPickColor()
-		{
-			throw Pending.Job("frmPickColor");
 		}
 	}
 
@@ -155,16 +97,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmDancebookFieldSelect : Form
-	{
-		public class BeforeValues { public string SongID, Title, TitleHe, Year, Id3Title, Id3Artist, Id3Year; }
-		public bool ApplySongID, ApplyTitle, ApplyTitleHebrew, ApplyYear, ApplyId3Title, ApplyId3Artist, ApplyId3Year;
-		public frmDancebookFieldSelect(DancebookRecord record, BeforeValues before)
-		{
-			throw Pending.Job("frmDancebookFieldSelect");
-		}
-	}
-
 	public class frmNotify4 : Form
 	{
 		public frmNotify4()
@@ -189,15 +121,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmRandomAdd : Form
-	{
-		internal Button btnOK, btnCancel;
-		public frmRandomAdd()
-		{
-			throw Pending.Job("frmRandomAdd");
-		}
-	}
-
 	public class frmPanelDesignerWarning : Form
 	{
 		public frmPanelDesignerWarning()
@@ -214,14 +137,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmMetadataLevel : Form
-	{
-		public frmMetadataLevel(bool firstUse)
-		{
-			throw Pending.Job("frmMetadataLevel");
-		}
-	}
-
 	public class frmLyricsWiz : Form
 	{
 		internal SplitContainer SplitContainer1;
@@ -230,16 +145,6 @@ namespace AMPS4
 		public frmLyricsWiz()
 		{
 			throw Pending.Job("frmLyricsWiz");
-		}
-	}
-
-	public class frmHistory : Form
-	{
-		internal Button btnOK;
-		public string strPlayHistory;
-		public frmHistory()
-		{
-			throw Pending.Job("frmHistory");
 		}
 	}
 
@@ -253,16 +158,6 @@ namespace AMPS4
 		public frmCustMiniFx()
 		{
 			throw Pending.Job("frmCustMiniFx");
-		}
-	}
-
-	public class frmConfirm1 : Form
-	{
-		internal Label lblInfo;
-		internal CheckBox chkHideDialog;
-		public frmConfirm1()
-		{
-			throw Pending.Job("frmConfirm1");
 		}
 	}
 
@@ -282,14 +177,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmPlayMedia : Form
-	{
-		public frmPlayMedia()
-		{
-			throw Pending.Job("frmPlayMedia");
-		}
-	}
-
 	public class frmNotes : Form
 	{
 		public string sTargetString, sTargetTitle;
@@ -298,15 +185,6 @@ namespace AMPS4
 		public frmNotes()
 		{
 			throw Pending.Job("frmNotes");
-		}
-	}
-
-	public class frmMoreInfo : Form
-	{
-		internal Label lblFileName;
-		public frmMoreInfo()
-		{
-			throw Pending.Job("frmMoreInfo");
 		}
 	}
 
