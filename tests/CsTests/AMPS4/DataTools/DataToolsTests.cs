@@ -327,5 +327,29 @@ namespace CsTests.AMPS4Tests
                 Stop(f);
             }
         }
+
+        [Fact]
+        public void PrintPreviewsTheChosenList()
+        {
+            Library("Hora", "Debka");
+            frmMain f = Start();
+            try
+            {
+                Run(f, "mnuFilePrint_Click",
+                    On<frmPrint>(p => { p.rbLibrary.Checked = true; return p.Chosen == f.iGridLibrary && Press(p, "Preview"); }),
+                    w => w.Text == "Print preview" && w.Controls[0].Controls.Count == 1 && Close(w),
+                    On<frmPrint>(p => Press(p, "Close")));
+            }
+            finally
+            {
+                Stop(f);
+            }
+        }
+
+        private static bool Close(Form w)
+        {
+            w.BeginInvoke((Action)w.Close);
+            return true;
+        }
     }
 }
