@@ -19,10 +19,10 @@ namespace CsTests.AMPS4Tests
         /// <summary>A fresh library of songs with these titles (files in C:\Music\ for those not marked "gone:").</summary>
         private static Song[] Library(params string[] titles)
         {
-            AmpsDb.Open();
-            BackgroundWriter.Flush();
-            PooledConnection.ExecuteUpdates("delete from PlayListSongs", "delete from PlayLists", "delete from FieldData", "delete from SongGroup",
-                "delete from History", "delete from Songs", "delete from Categories");
+            // The tests share one library and the program's globals: a first start on an empty library.
+            Tracks.Reset();
+            PooledConnection.ExecuteUpdate("delete from Categories");
+            Setting.Set("LastStartVersion", "");
             Directory.CreateDirectory(@"C:\Music");
             var songs = new List<Song>();
             foreach (string t in titles)
