@@ -102,16 +102,12 @@ namespace AMPS4
 				return;
 			string key = FieldKey;
 			foreach (iGRow p in iGridPreview.Rows)
-			{
-				var r = (iGRow)p.Tag;
-				modTasks.AdjustFieldValue(r, key, Conversions.ToString(p.Cells["New"].Value));
-				// The library's own cell shows the new title as an edit in the grid would.
-				if (r.Grid.Cols.KeyExists(key))
-					r.Cells[key].Value = p.Cells["New"].Value;
-			}
+				modTasks.AdjustFieldValue((iGRow)p.Tag, key, Conversions.ToString(p.Cells["New"].Value));
 			lblStatus.Text = iGridPreview.Rows.Count + " titles cleaned.";
 			iGridPreview.Rows.Clear();
 			cmdApply.Enabled = false;
+			// The library shows the new values, as after the other bulk changes.
+			Publics.fMain.DoRestartWorld(ReBuild: false);
 		}
 	}
 }

@@ -141,6 +141,7 @@ namespace CsTests.AMPS4Tests
                     On<frmTTCWizard>(w => w.cmdApply.Enabled && Press(w, "Apply")),
                     On<frmFancyMsgBox>(b => Press(b, "Yes")),
                     On<frmTTCWizard>(w => !w.cmdApply.Enabled && Press(w, "Close")));
+                Until(() => !f.library.Loading);
                 Assert.Equal(new[] { "hora medura", "Debka Gilboa", "Mayim Mayim" }, s.Select(x => InLibrary(f, x).GetField(FieldKeyValue.Title)).ToArray());
                 Assert.Equal("Debka Gilboa", f.library.FindGridRowByID(s[1].ID).Cells["#1"].Value);
             }
@@ -194,6 +195,7 @@ namespace CsTests.AMPS4Tests
                     On<frmDTWizard>(w => w.iGridPreview.Rows.Count == 2 && Press(w, "Apply")),
                     On<frmFancyMsgBox>(b => Press(b, "Yes")),
                     On<frmDTWizard>(w => !w.cmdApply.Enabled && Press(w, "Close")));
+                Until(() => !f.library.Loading);
                 Assert.Equal(new[] { "Hora", "Kept", "Waltz" }, s.Select(x => InLibrary(f, x).GetField(FieldKeyValue.ID3Title)).ToArray());
             }
             finally
