@@ -16,60 +16,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmDataValidate : Form
-	{
-		internal CheckBox chkFileDir, chkFileExt, chkRecursive, chkPlayLength, chkPlayModf;
-		public frmDataValidate()
-		{
-			throw Pending.Job("frmDataValidate");
-		}
-	}
-
-	public class frmDTWizard : Form
-	{
-		public frmDTWizard()
-		{
-			throw Pending.Job("frmDTWizard");
-		}
-	}
-
-	public class frmTTCWizard : Form
-	{
-		public frmTTCWizard()
-		{
-			throw Pending.Job("frmTTCWizard");
-		}
-	}
-
-	public class frmToolsOptions : Form
-	{
-		public bool bUDFDirty, bTypeDirty, bCatsDirty, bGroupDirty;
-		internal TenTec.Windows.iGridLib.iGrid iGridUDF, iGridTypes, iGridCats, iGridPaths;
-		internal Infragistics.Win.UltraWinTabControl.UltraTabControl uTabOptions;
-		public frmToolsOptions()
-		{
-			throw Pending.Job("frmToolsOptions");
-		}
-	}
-
-	public class frmPrint : Form
-	{
-		internal RadioButton rbHistory0, rbHistory2, rbPlaylist2;
-		public frmPrint()
-		{
-			throw Pending.Job("frmPrint");
-		}
-	}
-
-	public class frmPlayHistoryNew : Form
-	{
-		internal TenTec.Windows.iGridLib.iGrid iGridHistory;
-		public frmPlayHistoryNew()
-		{
-			throw Pending.Job("frmPlayHistoryNew");
-		}
-	}
-
 	public class frmLive : Form
 	{
 		internal CheckBox TogglePower;
@@ -105,30 +51,11 @@ namespace AMPS4
 		}
 	}
 
-	public class frmVMMTitles : Form
-	{
-		public frmVMMTitles()
-		{
-			throw Pending.Job("frmVMMTitles");
-		}
-	}
-
 	public class frmTranscodeBatch : Form
 	{
 		public frmTranscodeBatch()
 		{
 			throw Pending.Job("frmTranscodeBatch");
-		}
-	}
-
-	public class frmParamsWizard : Form
-	{
-		public int GroupCount;
-		public int TargetGroupID;
-		public string action = "";
-		public frmParamsWizard()
-		{
-			throw Pending.Job("frmParamsWizard");
 		}
 	}
 
@@ -140,14 +67,6 @@ namespace AMPS4
 		public frmLyricsWiz()
 		{
 			throw Pending.Job("frmLyricsWiz");
-		}
-	}
-
-	public class frmDateWiz : Form
-	{
-		public frmDateWiz()
-		{
-			throw Pending.Job("frmDateWiz");
 		}
 	}
 
@@ -169,28 +88,6 @@ namespace AMPS4
 		public frmBulkFile()
 		{
 			throw Pending.Job("frmBulkFile");
-		}
-	}
-
-	public class frmAnalyticsNew : Form
-	{
-		public bool bReady;
-		public void PrepareGrid() { }
-		public void GridAddRow(object dbKey, object name, object playHistory) { }
-		public frmAnalyticsNew()
-		{
-			throw Pending.Job("frmAnalyticsNew");
-		}
-	}
-
-	public class frmVMMCatalog : Form
-	{
-		public bool bReady;
-		public void PrepareGrid() { }
-		public void GridAddRow(TenTec.Windows.iGridLib.iGRow row) { }
-		public frmVMMCatalog()
-		{
-			throw Pending.Job("frmVMMCatalog");
 		}
 	}
 
