@@ -46,7 +46,7 @@ namespace AMPS4
 				foreach (var item in section.Value)
 					sb.Append(item.Key).Append("=").Append(item.Value).Append("\r\n");
 			}
-			Directory.CreateDirectory(Path.GetDirectoryName(path));
+			Directory.CreateDirectory(path.Substring(0, System.Math.Max(0, path.LastIndexOfAny(new[] { '\\', '/' }))));
 			File.WriteAllText(path, sb.ToString());
 		}
 
