@@ -16,113 +16,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmDataValidate : Form
-	{
-		internal CheckBox chkFileDir, chkFileExt, chkRecursive, chkPlayLength, chkPlayModf;
-		public frmDataValidate()
-		{
-			throw Pending.Job("frmDataValidate");
-		}
-	}
-
-	public class frmCustSkin : Form
-	{
-		public bool bRestart;
-		public frmCustSkin()
-		{
-			throw Pending.Job("frmCustSkin");
-		}
-	}
-
-	public class frmAbout : Form
-	{
-		public frmAbout()
-		{
-			throw Pending.Job("frmAbout");
-		}
-	}
-
-	public class frmDTWizard : Form
-	{
-		public frmDTWizard()
-		{
-			throw Pending.Job("frmDTWizard");
-		}
-	}
-
-	public class frmCustLogo : Form
-	{
-		public bool bDirty;
-		internal TextBox txtLogoPath;
-		public frmCustLogo()
-		{
-			throw Pending.Job("frmCustLogo");
-		}
-	}
-
-	public class frmTTCWizard : Form
-	{
-		public frmTTCWizard()
-		{
-			throw Pending.Job("frmTTCWizard");
-		}
-	}
-
-	public class frmToolsOptions : Form
-	{
-		public bool bUDFDirty, bTypeDirty, bCatsDirty, bGroupDirty;
-		internal TenTec.Windows.iGridLib.iGrid iGridUDF, iGridTypes, iGridCats, iGridPaths;
-		internal Infragistics.Win.UltraWinTabControl.UltraTabControl uTabOptions;
-		public frmToolsOptions()
-		{
-			throw Pending.Job("frmToolsOptions");
-		}
-	}
-
-	public class frmExpertSettings : Form
-	{
-		public frmExpertSettings()
-		{
-			throw Pending.Job("frmExpertSettings");
-		}
-	}
-
-	public class frmLoadLayout : Form
-	{
-		public string myLayout;
-		public frmLoadLayout()
-		{
-			throw Pending.Job("frmLoadLayout");
-		}
-	}
-
-	public class frmSaveLayout : Form
-	{
-		internal TextBox txtName;
-		public frmSaveLayout()
-		{
-			throw Pending.Job("frmSaveLayout");
-		}
-	}
-
-	public class frmPrint : Form
-	{
-		internal RadioButton rbHistory0, rbHistory2, rbPlaylist2;
-		public frmPrint()
-		{
-			throw Pending.Job("frmPrint");
-		}
-	}
-
-	public class frmPlayHistoryNew : Form
-	{
-		internal TenTec.Windows.iGridLib.iGrid iGridHistory;
-		public frmPlayHistoryNew()
-		{
-			throw Pending.Job("frmPlayHistoryNew");
-		}
-	}
-
 	public class frmLive : Form
 	{
 		internal CheckBox TogglePower;
@@ -130,15 +23,6 @@ namespace AMPS4
 		public frmLive()
 		{
 			throw Pending.Job("frmLive");
-		}
-	}
-
-	public class frmTips : Form
-	{
-		public static void CheckForNewTips(string file) { throw Pending.Job("frmTips"); }
-		public frmTips()
-		{
-			throw Pending.Job("frmTips");
 		}
 	}
 
@@ -159,54 +43,11 @@ namespace AMPS4
 		}
 	}
 
-	public class frmVMMTitles : Form
-	{
-		public frmVMMTitles()
-		{
-			throw Pending.Job("frmVMMTitles");
-		}
-	}
-
 	public class frmTranscodeBatch : Form
 	{
 		public frmTranscodeBatch()
 		{
 			throw Pending.Job("frmTranscodeBatch");
-		}
-	}
-
-	public class frmParamsWizard : Form
-	{
-		public int GroupCount;
-		public int TargetGroupID;
-		public string action = "";
-		public frmParamsWizard()
-		{
-			throw Pending.Job("frmParamsWizard");
-		}
-	}
-
-	public class frmPanelDesignerWarning : Form
-	{
-		public frmPanelDesignerWarning()
-		{
-			throw Pending.Job("frmPanelDesignerWarning");
-		}
-	}
-
-	public class frmPanelDesign : Form
-	{
-		public frmPanelDesign()
-		{
-			throw Pending.Job("frmPanelDesign");
-		}
-	}
-
-	public class frmDateWiz : Form
-	{
-		public frmDateWiz()
-		{
-			throw Pending.Job("frmDateWiz");
 		}
 	}
 
@@ -228,28 +69,6 @@ namespace AMPS4
 		public frmBulkFile()
 		{
 			throw Pending.Job("frmBulkFile");
-		}
-	}
-
-	public class frmAnalyticsNew : Form
-	{
-		public bool bReady;
-		public void PrepareGrid() { }
-		public void GridAddRow(object dbKey, object name, object playHistory) { }
-		public frmAnalyticsNew()
-		{
-			throw Pending.Job("frmAnalyticsNew");
-		}
-	}
-
-	public class frmVMMCatalog : Form
-	{
-		public bool bReady;
-		public void PrepareGrid() { }
-		public void GridAddRow(TenTec.Windows.iGridLib.iGRow row) { }
-		public frmVMMCatalog()
-		{
-			throw Pending.Job("frmVMMCatalog");
 		}
 	}
 
