@@ -200,15 +200,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmFileWizard : Form
-	{
-		public static string FormatText(ID3Tag tag) { throw Pending.Job("frmFileWizard"); }
-		public frmFileWizard()
-		{
-			throw Pending.Job("frmFileWizard");
-		}
-	}
-
 	public class frmDancebookFieldSelect : Form
 	{
 		public class BeforeValues { public string SongID, Title, TitleHe, Year, Id3Title, Id3Artist, Id3Year; }
@@ -227,27 +218,11 @@ namespace AMPS4
 		}
 	}
 
-	public class frmVolumeScan : Form
-	{
-		public frmVolumeScan()
-		{
-			throw Pending.Job("frmVolumeScan");
-		}
-	}
-
 	public class frmVMMTitles : Form
 	{
 		public frmVMMTitles()
 		{
 			throw Pending.Job("frmVMMTitles");
-		}
-	}
-
-	public class frmTranscodeBatch : Form
-	{
-		public frmTranscodeBatch()
-		{
-			throw Pending.Job("frmTranscodeBatch");
 		}
 	}
 
@@ -374,14 +349,6 @@ namespace AMPS4
 		public frmVMMCatalog()
 		{
 			throw Pending.Job("frmVMMCatalog");
-		}
-	}
-
-	public class frmTagScan : Form
-	{
-		public frmTagScan()
-		{
-			throw Pending.Job("frmTagScan");
 		}
 	}
 

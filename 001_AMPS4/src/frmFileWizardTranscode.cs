@@ -109,7 +109,7 @@ namespace AMPS4
         {
             modTranslation.ApplyTranslation(this);
 
-            _sourcePath = FieldText(_song, FieldKeyValue.Path);
+            _sourcePath = FieldText(_song, FieldKeyValue.FullPath);
             lblSourceFile.Text = Path.GetFileName(_sourcePath);
             ToolTip1.SetToolTip(lblSourceFile, _sourcePath);
 
@@ -157,7 +157,7 @@ namespace AMPS4
                 var other = row.Cells["SongObj"].Value as Song;
                 if (other == null || object.ReferenceEquals(other, _song)) continue;
                 // Paths are compared without regard to case, as Windows file names are.
-                if (string.Equals(FieldText(other, FieldKeyValue.Path), _sourcePath, StringComparison.OrdinalIgnoreCase)) _otherLinked.Add(other);
+                if (string.Equals(FieldText(other, FieldKeyValue.FullPath), _sourcePath, StringComparison.OrdinalIgnoreCase)) _otherLinked.Add(other);
             }
             if (_otherLinked.Count > 0)
             {
@@ -408,7 +408,7 @@ namespace AMPS4
                 // A track with no grid row is skipped and not counted as relinked.
                 if (row == null) continue;
                 // saveNow is false, so the relink is not saved here.
-                if (modTasks.RelinkSongFile(s, row, target, saveNow: false)) RelinkedSongs.Add(s);
+                if (modTasks.RelinkSongFile(s, row, target, confirm: false)) RelinkedSongs.Add(s);
             }
 
             if (RelinkedSongs.Count == 0)
@@ -434,7 +434,7 @@ namespace AMPS4
                 {
                     var s = row.Cells["SongObj"].Value as Song;
                     if (s == null) continue;
-                    if (string.Equals(FieldText(s, FieldKeyValue.Path), _sourcePath, StringComparison.OrdinalIgnoreCase))
+                    if (string.Equals(FieldText(s, FieldKeyValue.FullPath), _sourcePath, StringComparison.OrdinalIgnoreCase))
                     {
                         stillInUse = true;
                         break;
