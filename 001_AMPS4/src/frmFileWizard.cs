@@ -85,10 +85,9 @@ namespace AMPS4
                 var song = xrow.Cells["SongObj"].Value as Song;
                 if (!xrow.Visible || song == null)
                     continue;
-                string path = Convert.ToString(song.GetField(FieldKeyValue.FullPath));
                 iGRow row = _grid.Rows.Add();
                 row.Tag = song;
-                FillRow(row, path);
+                FillRow(row);
             }
             if (AppState.sDisplayLanguage == "HEB")
                 RightToLeft = RightToLeft.Yes;
@@ -96,11 +95,13 @@ namespace AMPS4
                 _grid.SetCurRow(0);
         }
 
-        private static void FillRow(iGRow row, string path)
+        private static void FillRow(iGRow row)
         {
-            row.Cells["File"].Value = Path.GetFileName(path);
-            row.Cells["Type"].Value = Path.GetExtension(path).TrimStart('.').ToUpperInvariant();
-            row.Cells["Folder"].Value = Path.GetDirectoryName(path);
+            var song = (Song)row.Tag;
+            string ext = Convert.ToString(song.GetField(FieldKeyValue.FileExtension));
+            row.Cells["File"].Value = Convert.ToString(song.GetField(FieldKeyValue.FileName)) + "." + ext;
+            row.Cells["Type"].Value = ext.ToUpperInvariant();
+            row.Cells["Folder"].Value = Convert.ToString(song.GetField(FieldKeyValue.FilePath));
         }
 
         /// <summary>Reads the chosen file's format and tags off the window's thread and shows them.</summary>
@@ -152,7 +153,7 @@ namespace AMPS4
                 if (dlg.ShowDialog(this) != DialogResult.OK)
                     return;
             }
-            FillRow(row, Convert.ToString(song.GetField(FieldKeyValue.FullPath)));
+            FillRow(row);
             ShowCurrent();
         }
     }

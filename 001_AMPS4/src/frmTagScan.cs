@@ -103,11 +103,10 @@ namespace AMPS4
                 var song = xrow.Cells["SongObj"].Value as Song;
                 if (!xrow.Visible || song == null)
                     continue;
-                string path = Convert.ToString(song.GetField(FieldKeyValue.FullPath));
                 iGRow row = _grid.Rows.Add();
                 row.Tag = song;
-                row.Cells["File"].Value = Path.GetFileName(path);
-                row.Cells["Folder"].Value = Path.GetDirectoryName(path);
+                row.Cells["File"].Value = Convert.ToString(song.GetField(FieldKeyValue.FileName)) + "." + Convert.ToString(song.GetField(FieldKeyValue.FileExtension));
+                row.Cells["Folder"].Value = Convert.ToString(song.GetField(FieldKeyValue.FilePath));
             }
             _sbText.Text = _grid.Rows.Count + " " + L(modCommon.fTranslate.lblTracksToProcess, "files to process. Click Scan to start.");
             if (AppState.sDisplayLanguage == "HEB")

@@ -59,11 +59,11 @@ namespace AMPS4
             _lblCount.Location = new Point(8, 54);
             _btnConvert.Text = T("btnConvert", "Convert");
             _btnClose.Text = T("btnClose", "Close");
-            _btnConvert.Anchor = _btnClose.Anchor = AnchorStyles.Right | AnchorStyles.Bottom;
-            _btnClose.Location = new Point(ClientSize.Width - 128, 36);
-            _btnConvert.Location = new Point(ClientSize.Width - 256, 36);
+            var buttons = new FlowLayoutPanel { Dock = DockStyle.Right, Width = 270, FlowDirection = FlowDirection.RightToLeft, Padding = new Padding(0, 28, 0, 0) };
+            buttons.Controls.Add(_btnClose);
+            buttons.Controls.Add(_btnConvert);
             _btnConvert.Click += async (s, e) => await ConvertChecked();
-            bottom.Controls.AddRange(new Control[] { _rbKeep, _rbRecycle, _lblCount, _btnConvert, _btnClose });
+            bottom.Controls.AddRange(new Control[] { _rbKeep, _rbRecycle, _lblCount, buttons });
 
             _grid.Dock = DockStyle.Fill;
             Controls.Add(_grid);
@@ -95,15 +95,23 @@ namespace AMPS4
                     continue;
                 iGRow row = _grid.Rows.Add();
                 row.Cells["Check"].Value = true;
-                row.Cells["File"].Value = Path.GetFileName(path);
-                row.Cells["Type"].Value = Path.GetExtension(path).TrimStart('.').ToUpperInvariant();
-                row.Cells["Folder"].Value = Path.GetDirectoryName(path);
                 row.Cells["SongObj"].Value = song;
+                ShowFile(row);
             }
             _lblCount.Text = string.Format(T("lblCount", "{0} files"), _grid.Rows.Count);
             ShowFormat();
             if (TranscodeRtl.Hebrew)
                 RightToLeft = RightToLeft.Yes;
+        }
+
+        /// <summary>The track's file name, type and folder as the library keeps them.</summary>
+        internal static void ShowFile(iGRow row)
+        {
+            var song = (Song)row.Cells["SongObj"].Value;
+            string ext = Convert.ToString(song.GetField(FieldKeyValue.FileExtension));
+            row.Cells["File"].Value = Convert.ToString(song.GetField(FieldKeyValue.FileName)) + "." + ext;
+            row.Cells["Type"].Value = ext.ToUpperInvariant();
+            row.Cells["Folder"].Value = Convert.ToString(song.GetField(FieldKeyValue.FilePath));
         }
 
         /// <summary>The chosen format's name and one drop-down for each of its options.</summary>
@@ -164,7 +172,7 @@ namespace AMPS4
                 {
                     var song = (Song)rows[i].Cells["SongObj"].Value;
                     string source = Convert.ToString(song.GetField(FieldKeyValue.FullPath));
-                    progressForm.SetBatch(i, rows.Count, Path.GetFileName(source));
+                    progressForm.SetBatch(i, rows.Count, Convert.ToString(rows[i].Cells["File"].Value));
                     var progress = new Progress<double>(f => { if (!progressForm.IsDisposed) progressForm.SetFile((int)Math.Round(f * 100)); });
                     string problem = await ConvertOne(ffmpeg, song, source, progress, _cancel.Token);
                     if (problem == null)
@@ -177,7 +185,7 @@ namespace AMPS4
                         AppState.Log("Transcode: " + source + ": " + problem, AppState.LogLevels.Warning);
                     }
                     rows[i].Cells["Check"].Value = false;
-                    rows[i].Cells["File"].Value = Path.GetFileName(Convert.ToString(song.GetField(FieldKeyValue.FullPath)));
+                    ShowFile(rows[i]);
                 }
             }
             finally

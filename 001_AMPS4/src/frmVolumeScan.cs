@@ -124,7 +124,7 @@ namespace AMPS4
                     break;
                 var song = (Song)row.Tag;
                 string path = Convert.ToString(song.GetField(FieldKeyValue.FullPath));
-                _sbText.Text = Path.GetFileName(path);
+                _sbText.Text = Convert.ToString(row.Cells["Filename"].Value);
                 string status = await Task.Run(() => Process(song, path, gain, target, row));
                 row.Cells["Status"].Value = status;
                 _sbProgress.Value = ++done;

@@ -11,6 +11,7 @@
  * Each returns 0 on success; MP3G_GetLastError gives the message of the last failure.
  */
 #include <errno.h>
+#include <fcntl.h>
 #include <math.h>
 #include <stdio.h>
 #include <stdlib.h>
@@ -40,6 +41,8 @@ static int run_mp3gain(char *const argv[], char *out, size_t size)
         return -1;
     if (pid == 0) {
         dup2(fd[1], 1);
+        int null = open("/dev/null", O_WRONLY);
+        dup2(null, 2);
         close(fd[0]);
         close(fd[1]);
         execvp("mp3gain", argv);
