@@ -81,7 +81,8 @@ namespace AMPS4
             _grid.Cols["Check"].Width = 22;
             _grid.Cols.Add("File", T("colFile", "File")).Width = 300;
             _grid.Cols.Add("Type", T("colType", "Type")).Width = 60;
-            _grid.Cols.Add("Folder", T("colFolder", "Folder")).Width = 340;
+            _grid.Cols.Add("Folder", T("colFolder", "Folder")).Width = 200;
+            _grid.Cols.Add("Result", T("colResult", "Result")).Width = 260;
             _grid.Cols.Add("SongObj", "").Visible = false;
             // The tracks of the library's current view whose file is there, one row a file.
             var seen = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
@@ -184,6 +185,8 @@ namespace AMPS4
                         failed++;
                         AppState.Log("Transcode: " + source + ": " + problem, AppState.LogLevels.Warning);
                     }
+                    rows[i].Cells["Result"].Value = problem == null ? T("msgSkipped", "Skipped: already in this format, or the new name is taken")
+                        : problem.Length == 0 ? T("msgConverted", "Converted") : problem;
                     rows[i].Cells["Check"].Value = false;
                     ShowFile(rows[i]);
                 }

@@ -147,27 +147,40 @@ int statvfs(const char *path, struct statvfs *st)
 int inotify_add_watch(int fd, const char *path, uint32_t mask)
 { REAL(int, inotify_add_watch, int, const char *, uint32_t); MAPPED(path); return real_inotify_add_watch(fd, path, mask); }
 
-/* An argument with "\" that names a file once mapped is mapped too: Mono starts a .exe as "mono <path>",
- * and the started runtime takes the program's folder from that path by itself. */
-#define ARGS 16
-#define MAPPED_ARGS(argv) char *a_[ARGS], b_[ARGS][PATH_MAX]; argv = map_args(argv, a_, b_)
-static char *const *map_args(char *const argv[], char **out, char (*b)[PATH_MAX])
+/* An argument with "\" that names a file once mapped, or a file to be made in a folder that is there
+ * once mapped (ffmpeg's output), is mapped too: Mono starts a .exe as "mono <path>", and the started
+ * runtime takes the program's folder from that path by itself. The mapped list lives until exec. */
+static int in_folder(const char *p)
 {
-    int i;
-    for (i = 0; argv && argv[i]; i++) {
-        if (i == ARGS - 1) return argv;
-        const char *m = strchr(argv[i], '\\') ? map(argv[i], b[i]) : argv[i];
-        out[i] = (char *)(m != argv[i] && exists(m) ? m : argv[i]);
+    char d[PATH_MAX];
+    struct stat st;
+    snprintf(d, sizeof d, "%s", p);
+    char *s = strrchr(d, '/');
+    if (!s || s == d) return 0;
+    *s = 0;
+    return stat(d, &st) == 0 && S_ISDIR(st.st_mode);
+}
+static char *const *map_args(char *const argv[], char ***keep)
+{
+    int n = 0;
+    while (argv && argv[n]) n++;
+    char **out = malloc((n + 1) * sizeof(char *) + (size_t)n * PATH_MAX);
+    if (!out) return argv;
+    char *b = (char *)(out + n + 1);
+    for (int i = 0; i < n; i++) {
+        const char *m = strchr(argv[i], '\\') ? map(argv[i], b + (size_t)i * PATH_MAX) : argv[i];
+        out[i] = (char *)(m != argv[i] && (exists(m) || in_folder(m)) ? m : argv[i]);
     }
-    if (!argv) return argv;
-    out[i] = NULL;
+    out[n] = NULL;
+    *keep = out;
     return out;
 }
+#define MAPPED_ARGS(argv) char **k_ = NULL; argv = map_args(argv, &k_)
 
 int execve(const char *path, char *const argv[], char *const envp[])
-{ REAL(int, execve, const char *, char *const *, char *const *); MAPPED(path); MAPPED_ARGS(argv); return real_execve(path, argv, envp); }
+{ REAL(int, execve, const char *, char *const *, char *const *); MAPPED(path); MAPPED_ARGS(argv); int r = real_execve(path, argv, envp); free(k_); return r; }
 int execv(const char *path, char *const argv[])
-{ REAL(int, execv, const char *, char *const *); MAPPED(path); MAPPED_ARGS(argv); return real_execv(path, argv); }
+{ REAL(int, execv, const char *, char *const *); MAPPED(path); MAPPED_ARGS(argv); int r = real_execv(path, argv); free(k_); return r; }
 
 /* Windows' CreateDirectory of a path whose folders Mono did not see (they were joined with "\")
  * gets them made here. */
