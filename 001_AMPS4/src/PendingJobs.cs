@@ -181,16 +181,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmLive : Form
-	{
-		internal CheckBox TogglePower;
-		public void ResetSessionOnError() { }
-		public frmLive()
-		{
-			throw Pending.Job("frmLive");
-		}
-	}
-
 	public class frmTips : Form
 	{
 		public static void CheckForNewTips(string file) { throw Pending.Job("frmTips"); }

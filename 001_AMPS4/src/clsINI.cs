@@ -46,7 +46,10 @@ namespace AMPS4
 				foreach (var item in section.Value)
 					sb.Append(item.Key).Append("=").Append(item.Value).Append("\r\n");
 			}
-			Directory.CreateDirectory(Path.GetDirectoryName(path));
+			// The folder of a Windows path is "" where "\" is no separator (Mono on Linux): it is made by the caller there.
+			string folder = Path.GetDirectoryName(path);
+			if (!string.IsNullOrEmpty(folder))
+				Directory.CreateDirectory(folder);
 			File.WriteAllText(path, sb.ToString());
 		}
 
@@ -69,6 +72,26 @@ namespace AMPS4
 		public void WriteBoolean(string section, string key, bool value)
 		{
 			WriteString(section, key, value ? "1" : "0");
+		}
+
+		public string ReadString(string section, string key, string defaultValue)
+		{
+			foreach (var item in Section(section))
+				if (string.Equals(item.Key, key, System.StringComparison.OrdinalIgnoreCase))
+					return item.Value;
+			return defaultValue;
+		}
+
+		public int ReadInteger(string section, string key, int defaultValue)
+		{
+			int value;
+			return int.TryParse(ReadString(section, key, ""), out value) ? value : defaultValue;
+		}
+
+		public bool ReadBoolean(string section, string key, bool defaultValue)
+		{
+			string value = ReadString(section, key, "");
+			return value.Length == 0 ? defaultValue : value == "1" || string.Equals(value, "true", System.StringComparison.OrdinalIgnoreCase);
 		}
 
 		private List<KeyValuePair<string, string>> Section(string name)

@@ -150,7 +150,7 @@ namespace AMPS4
           modCommon.liveExtraCredential = "";
           try
           {
-            clsINI clsIni = new clsINI("C:\\ProgramData\\AlteNor\\Live\\live.ini");
+            clsINI clsIni = new clsINI(modCommon.sLiveIniFile);
             clsIni.Load();
             clsIni.WriteInteger("Live", "Session", 0);
             clsIni.WriteInteger("Live", "Magic", 0);
@@ -622,7 +622,7 @@ namespace AMPS4
         modCommon.bLiveBroadcast = false;
         modCommon.bLiveSubscriberLAN = false;
         modCommon.bLivePublisherLAN = false;
-        clsINI clsIni = new clsINI("C:\\ProgramData\\AlteNor\\Live\\live.ini");
+        clsINI clsIni = new clsINI(modCommon.sLiveIniFile);
         clsIni.Load();
         clsIni.WriteBoolean("Live", "LiveOnAir", false);
         clsIni.WriteBoolean("Live", "LivePublisher", false);

@@ -25,13 +25,8 @@ namespace AMPS4
 		private void btVersionGroup_Click(object sender, EventArgs e) { throw Pending.Job("btVersionGroup_Click"); }
 		private void btnMoreInfo_Click(object sender, EventArgs e) { throw Pending.Job("btnMoreInfo_Click"); }
 		private void cmdPreviewPlay_Click(object sender, EventArgs e) { throw Pending.Job("cmdPreviewPlay_Click"); }
-		private void cmsLiveZoom_Opening(object sender, CancelEventArgs e) { throw Pending.Job("cmsLiveZoom_Opening"); }
-		private void iGridLive_MouseUp(object sender, MouseEventArgs e) { throw Pending.Job("iGridLive_MouseUp"); }
 		private void igridCalendar_DoubleClick(object sender, EventArgs e) { throw Pending.Job("igridCalendar_DoubleClick"); }
 		private void igridCalendar_MouseDown(object sender, MouseEventArgs e) { throw Pending.Job("igridCalendar_MouseDown"); }
-		private void liveGridFilterManager_FilterBoxClosed(object sender, EventArgs e) { throw Pending.Job("liveGridFilterManager_FilterBoxClosed"); }
-		private void LiveZoomMenu_Click(object sender, EventArgs e) { throw Pending.Job("LiveZoomMenu_Click"); }
-		private void mnuAudioBoxLive_Click(object sender, EventArgs e) { throw Pending.Job("mnuAudioBoxLive_Click"); }
 		private void mnuCmdAuto_Click(object sender, EventArgs e) { throw Pending.Job("mnuCmdAuto_Click"); }
 		private void mnuCmdBack_Click(object sender, EventArgs e) { throw Pending.Job("mnuCmdBack_Click"); }
 		private void mnuCmdNext_Click(object sender, EventArgs e) { throw Pending.Job("mnuCmdNext_Click"); }
@@ -45,12 +40,10 @@ namespace AMPS4
 		private void mnuFileSaveList_Click(object sender, EventArgs e) { throw Pending.Job("mnuFileSaveList_Click"); }
 		private void mnuHelpSupport_Click(object sender, EventArgs e) { throw Pending.Job("mnuHelpSupport_Click"); }
 		private void mnuHelpTips_Click(object sender, EventArgs e) { throw Pending.Job("mnuHelpTips_Click"); }
-		private void mnuLiveSync_Click(object sender, EventArgs e) { throw Pending.Job("mnuLiveSync_Click"); }
 		private void mnuToolsDanceKeyBulk_Click(object sender, EventArgs e) { throw Pending.Job("mnuToolsDanceKeyBulk_Click"); }
 		private void mnuToolsDanceKeys_Click(object sender, EventArgs e) { throw Pending.Job("mnuToolsDanceKeys_Click"); }
 		private void mnuToolsDuplicates_Click(object sender, EventArgs e) { throw Pending.Job("mnuToolsDuplicates_Click"); }
 		private void mnuWinProCustom_Click(object sender, EventArgs e) { throw Pending.Job("mnuWinProCustom_Click"); }
-		private void txtLivePayload_KeyDown(object sender, KeyEventArgs e) { throw Pending.Job("txtLivePayload_KeyDown"); }
 		private void txtSearch_KeyDown(object sender, KeyEventArgs e) { throw Pending.Job("txtSearch_KeyDown"); }
 		private void txtSearch_TextChanged(object sender, EventArgs e) { throw Pending.Job("txtSearch_TextChanged"); }
 		private void IGridFields_RequestEdit(object sender, iGRequestEditEventArgs e) { throw Pending.Job("IGridFields_RequestEdit"); }

@@ -272,6 +272,7 @@ namespace AMPS4
 			modCommon.bLoadSuccessful = !library.LoadFailed;
 			LoadEnable(true);
 			_liveReady = true;
+			RestoreLiveSession();
 			DoViewFilter();
 		}
 
