@@ -36,7 +36,11 @@ namespace AMPS4
 				if (view == null)
 				{
 					string path = Path.Combine(Path.GetTempPath(), name + ".mmf");
-					map = MemoryMappedFile.CreateFromFile(new FileStream(path, FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.ReadWrite), null, Capacity, MemoryMappedFileAccess.ReadWrite, HandleInheritability.None, false);
+					var stream = new FileStream(path, FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.ReadWrite);
+					// Mono maps no more than the file holds: a new file is given the slot's size first.
+					if (stream.Length < Capacity)
+						stream.SetLength(Capacity);
+					map = MemoryMappedFile.CreateFromFile(stream, null, Capacity, MemoryMappedFileAccess.ReadWrite, HandleInheritability.None, false);
 					view = map.CreateViewAccessor(0, Capacity);
 				}
 				return view;

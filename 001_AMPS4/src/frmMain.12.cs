@@ -231,9 +231,9 @@ namespace AMPS4
                 doc.Save(fi2.FullName);
                 AppState.Log("VMM signal written: " + fi2.Name, AppState.LogLevels.Debug);
                 fi2 = null;
-                // The rename takes a bare file name, not a path, so the file stays in the VMM
-                // inbox.
-                FileSystem.RenameFile(fi.FullName, sSignalFilename);
+                // The .txt becomes the .signal in the VMM inbox (a move within the folder: Mono's
+                // FileSystem.RenameFile fails on a drive path).
+                File.Move(fi.FullName, sPendingSignalPath);
                 fi = null;
             }
             catch (Exception ex)
