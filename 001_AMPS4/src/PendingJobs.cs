@@ -289,19 +289,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmCustMiniFx : Form
-	{
-		public int index;
-		public string sFullPath, sDisplayName;
-		public int mCount;
-		public bool bLocked;
-		internal CheckBox chkLock;
-		public frmCustMiniFx()
-		{
-			throw Pending.Job("frmCustMiniFx");
-		}
-	}
-
 	public class frmConfirm1 : Form
 	{
 		internal Label lblInfo;
@@ -309,14 +296,6 @@ namespace AMPS4
 		public frmConfirm1()
 		{
 			throw Pending.Job("frmConfirm1");
-		}
-	}
-
-	public class frmBulkFile : Form
-	{
-		public frmBulkFile()
-		{
-			throw Pending.Job("frmBulkFile");
 		}
 	}
 
