@@ -52,14 +52,14 @@ namespace AMPS4
             StartPosition = FormStartPosition.CenterParent;
             ShowInTaskbar = false;
             MinimizeBox = false;
-            ClientSize = new Size(900, 560);
+            ClientSize = new Size(960, 560);
 
             _tools.Items.Add(L(h.lblScan, "Scan"), null, (s, e) => Scan());
             _tools.Items.Add(new ToolStripSeparator());
-            _tools.Items.Add(L(h.lblCopyFileToDatabase, "Copy the file tags to the database"), null, (s, e) => ForSelected(CopyFileToDatabase));
-            _tools.Items.Add(L(h.lblCopyDatabaseToFile, "Copy the database tags to the file"), null, (s, e) => ForSelected(CopyDatabaseToFile));
-            _tools.Items.Add(L(h.lblEraseDatabaseTag, "Erase the database tags"), null, (s, e) => ForSelected(EraseDatabaseTags));
-            _tools.Items.Add(L(h.lblEraseFileTag, "Erase the file tags"), null, (s, e) => ForSelected(EraseFileTags));
+            _tools.Items.Add(L(h.lblCopyFileToDatabase, "File tags to database"), null, (s, e) => ForSelected(CopyFileToDatabase));
+            _tools.Items.Add(L(h.lblCopyDatabaseToFile, "Database tags to file"), null, (s, e) => ForSelected(CopyDatabaseToFile));
+            _tools.Items.Add(L(h.lblEraseDatabaseTag, "Erase database tags"), null, (s, e) => ForSelected(EraseDatabaseTags));
+            _tools.Items.Add(L(h.lblEraseFileTag, "Erase file tags"), null, (s, e) => ForSelected(EraseFileTags));
             _tools.Items.Add(new ToolStripSeparator());
             _tools.Items.Add(L(h.lblBatchFix, "Fix Files"), null, (s, e) => FixFiles());
             foreach (ToolStripItem item in _tools.Items)
@@ -173,16 +173,24 @@ namespace AMPS4
                     return;
             }
             _sbProgress.Visible = false;
+            ShowCurrent();
+        }
+
+        private void ShowCounts()
+        {
             int[] counts = new int[5];
             foreach (iGRow row in _grid.Rows)
-                counts[(int)(TagStatus)row.Cells["Result"].AuxValue]++;
+            {
+                if (row.Cells["Result"].AuxValue is TagStatus status)
+                    counts[(int)status]++;
+            }
             _sbText.Text = string.Format("{0} in sync, {1} one side only, {2} different, {3} without tags, {4} unreadable",
                 counts[1], counts[2], counts[3], counts[0], counts[4]);
-            ShowCurrent();
         }
 
         private void ShowCurrent()
         {
+            ShowCounts();
             var song = _grid.CurRow?.Tag as Song;
             if (song == null)
                 return;

@@ -273,3 +273,24 @@ int SetThreadErrorMode(unsigned int mode, unsigned int *old)
     if (old) *old = 0;
     return 1;
 }
+
+/* kernel32's SetThreadExecutionState (AMPS4's trim keeps the machine awake through a batch):
+ * there is no sleep to hold off here; the state is taken and the previous one reads ES_CONTINUOUS. */
+unsigned int SetThreadExecutionState(unsigned int flags)
+{
+    (void)flags;
+    return 0x80000000u;
+}
+
+/* kernel32's MoveFileEx (AMPS4's tag copier swaps a finished copy in): a rename within the folder,
+ * which replaces an existing target only with MOVEFILE_REPLACE_EXISTING (1); WRITE_THROUGH is the
+ * file system's. */
+int MoveFileExW(const unsigned short *from, const unsigned short *to, unsigned int flags)
+{
+    char a[PATH_MAX], b[PATH_MAX];
+    struct stat st;
+    utf8_of(from, a, sizeof a);
+    utf8_of(to, b, sizeof b);
+    if (!(flags & 1) && stat(b, &st) == 0) return 0;
+    return rename(a, b) == 0;
+}
