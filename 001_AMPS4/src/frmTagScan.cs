@@ -184,6 +184,8 @@ namespace AMPS4
                 if (row.Cells["Result"].AuxValue is TagStatus status)
                     counts[(int)status]++;
             }
+            if (counts.Sum() == 0)
+                return;
             _sbText.Text = string.Format("{0} in sync, {1} one side only, {2} different, {3} without tags, {4} unreadable",
                 counts[1], counts[2], counts[3], counts[0], counts[4]);
         }
