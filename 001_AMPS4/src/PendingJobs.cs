@@ -97,17 +97,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmPickColor : Form
-	{
-		public bool IsTextMode;
-		internal Label lblSample;
-		internal Infragistics.Win.UltraWinEditors.UltraColorPicker UltraColorPicker;
-		public frmPickColor()
-		{
-			throw Pending.Job("frmPickColor");
-		}
-	}
-
 	public class frmCustLogo : Form
 	{
 		public bool bDirty;
@@ -216,12 +205,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmRandomAdd : Form
-	{
-		internal Button btnOK, btnCancel;
-		public frmRandomAdd()
-		{
-			throw Pending.Job("frmRandomAdd");
 		}
 	}
 
@@ -271,16 +254,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmHistory : Form
-	{
-		internal Button btnOK;
-		public string strPlayHistory;
-		public frmHistory()
-		{
-			throw Pending.Job("frmHistory");
-		}
-	}
-
 	public class frmDateWiz : Form
 	{
 		public frmDateWiz()
@@ -321,11 +294,6 @@ namespace AMPS4
 		}
 	}
 
-	public class frmPlayMedia : Form
-	{
-		public frmPlayMedia()
-		{
-			throw Pending.Job("frmPlayMedia");
 		}
 	}
 
