@@ -205,9 +205,6 @@ namespace AMPS4
 		}
 	}
 
-		}
-	}
-
 	public class frmParamsWizard : Form
 	{
 		public int GroupCount;
@@ -291,9 +288,6 @@ namespace AMPS4
 		public frmVMMCatalog()
 		{
 			throw Pending.Job("frmVMMCatalog");
-		}
-	}
-
 		}
 	}
 
