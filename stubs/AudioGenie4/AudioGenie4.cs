@@ -108,8 +108,14 @@ namespace ABX.VideoPlayer
         public static string ID3V2GetTextFrame(Enum frame) => Id3v2()?.GetTextAsString(FrameId(frame)) ?? "";
         public static void ID3V2SetTextFrame(Enum frame, string text) => Do(() => Id3v2(true).SetTextFrame(FrameId(frame), text));
         public static void ID3V2DeleteAllFrames(Enum frame) => Do(() => Id3v2()?.RemoveFrames(FrameId(frame)));
-        /// <summary>Saves the current file's changed tags in place; 0 on failure.</summary>
-        public static short ID3V2SaveChanges() => (short)(Do(() => current.Save()) ? 1 : 0);
+        /// <summary>Saves the current file's changed ID3v2 tag in place; 0 on failure. TagLib keeps an
+        /// ID3v1 tag beside it in memory: one the file did not have is not written.</summary>
+        public static short ID3V2SaveChanges() => (short)(Do(() =>
+        {
+            if ((current.TagTypesOnDisk & TagTypes.Id3v1) == 0)
+                current.RemoveTags(TagTypes.Id3v1);
+            current.Save();
+        }) ? 1 : 0);
 
         /// <summary>The current file's tag of that kind, if the file holds one (TagLib keeps empty ones for some formats).</summary>
         private static TagLib.Tag Tag(TagTypes type) =>

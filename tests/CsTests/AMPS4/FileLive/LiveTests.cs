@@ -1,0 +1,190 @@
+// AMPS4's AudioBox.Live, VMM signal and Mini FX behind the licence check (MainWindow). LiveAgent
+// is another program: the tests speak its side of the message slot (MmfChannel) and write its
+// event files themselves.
+using System;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using AMPS4;
+using TenTec.Windows.iGridLib;
+using Xunit;
+
+namespace CsTests.AMPS4Tests
+{
+    public class LiveTests
+    {
+        private const int Session = 654321;
+        private const string Events = @"C:\ProgramData\Audio Box\LiveAgent\Events\654321";
+        private const string History = @"C:\AMPS\live\session\654321";
+
+        private static void Live(int session, bool subscriber)
+        {
+            modCommon.PrepareLiveDataFolder();
+            modCommon.liveSession = session;
+            modCommon.liveMagic = session == 0 ? 0 : 7;
+            modCommon.bLiveSubscriber = subscriber;
+            modCommon.bLiveOnAir = modCommon.bLivePublisher = modCommon.bLiveBroadcast = false;
+        }
+
+        /// <summary>The start's window once the library is in (the live session is restored then).</summary>
+        private static frmMain Start()
+        {
+            frmMain f = MainWindow.Start();
+            MainWindow.Until(() => (bool)MainWindow.Get(f, "_liveReady"));
+            return f;
+        }
+
+        private static string[] LiveNames(frmMain f)
+        {
+            return ((iGrid)MainWindow.Get(f, "iGridLive")).Rows.Cast<iGRow>().Select(r => Convert.ToString(r.Cells["name"].Value)).ToArray();
+        }
+
+        [Fact]
+        public void AnEventFromLiveAgentBecomesALiveRowAndAHistoryLine()
+        {
+            Tracks.Reset();
+            Tracks.Add("Hora Medura", 30);
+            if (Directory.Exists(History))
+                Directory.Delete(History, true);
+            Directory.CreateDirectory(Events);
+            File.WriteAllText(Path.Combine(Events, "ev1.json"),
+                "{\"name\":\"Mayim Mayim\",\"type\":\"Circle\",\"trackingId\":\"remote-ev1\",\"idMachine\":\"machineB\",\"Now\":\"" + DateTime.Now.ToString("s") + "\"}");
+            frmMain f = Start();
+            var agent = new MmfChannel("LiveAgent_To_AMPS4_MMF");
+            try
+            {
+                Live(Session, true);
+                f.SwitchLiveSession(Session);
+                f.ConnectToLiveAgent();
+                Assert.True(agent.SendMessage("Event: ev1", 2000));
+                MainWindow.Until(() => LiveNames(f).Length == 1);
+                Assert.Equal(new[] { "Mayim Mayim" }, LiveNames(f));
+                string day = Path.Combine(History, DateTime.Now.ToString("yyyy-MM-dd") + ".jsonl");
+                Assert.Contains("remote-ev1", File.ReadAllLines(day).Single());
+            }
+            finally
+            {
+                agent.Dispose();
+                MainWindow.Call(f, "StopLiveAgentListener");
+                Live(0, false);
+                MainWindow.Stop(f);
+            }
+        }
+
+        [Fact]
+        public void TheSavedSessionsHistoryIsBackAtTheStartAndGoesWithASwitch()
+        {
+            Tracks.Reset();
+            if (Directory.Exists(History))
+                Directory.Delete(History, true);
+            var store = new LiveHistoryStore();
+            store.SetSession(Session);
+            store.AppendEvent(new LiveSongItem { Source = LiveSongSource.Remote, TimeAdded = DateTime.Now, TrackingId = "t1",
+                Payload = "{\"name\":\"Zemer Atik\",\"trackingId\":\"t1\",\"idMachine\":\"machineB\"}", MatchRule = "Missed Match - No match found" });
+            Live(Session, true);
+            frmLive.SaveSettings();
+            Live(0, false);
+            frmMain f = Start();
+            try
+            {
+                Assert.Equal(Session, modCommon.liveSession);
+                Assert.Equal(new[] { "Zemer Atik" }, LiveNames(f));
+                f.SwitchLiveSession(0);
+                Assert.Empty(LiveNames(f));
+                f.SwitchLiveSession(Session);
+                Assert.Equal(new[] { "Zemer Atik" }, LiveNames(f));
+            }
+            finally
+            {
+                Live(0, false);
+                frmLive.SaveSettings();
+                MainWindow.Stop(f);
+            }
+        }
+
+        [Fact]
+        public void LiveSettingsKeepASessionOnlyWithItsNumberAfterTheDash()
+        {
+            Live(Session, true);
+            modCommon.liveMagic = 0;
+            frmLive.SaveSettings();
+            Live(0, false);
+            frmLive.LoadSettings();
+            Assert.Equal(0, modCommon.liveSession);
+            Assert.True(modCommon.bLiveSubscriber);
+
+            Live(Session, false);
+            frmLive.SaveSettings();
+            Live(0, true);
+            frmLive.LoadSettings();
+            Assert.Equal(Session, modCommon.liveSession);
+            Assert.Equal(7, modCommon.liveMagic);
+            Assert.False(modCommon.bLiveSubscriber);
+            Live(0, false);
+            frmLive.SaveSettings();
+        }
+
+        [Fact]
+        public void PlayingASongWritesTheVmmSignal()
+        {
+            Tracks.Reset();
+            Song hora = Tracks.Add("Hora Medura", 30);
+            Tracks.OnList("Default", hora);
+            AppState.iniAMPS4.SaveSetting("Options", "UseVMM", "1");
+            frmMain f = MainWindow.Start();
+            try
+            {
+                // The deferred VMM timer of the start: the signal is on and its inbox emptied.
+                MainWindow.Call(f, "tmrDeferredVMM_Tick", null, EventArgs.Empty);
+                Assert.Empty(Directory.GetFiles(@"C:\AMPS\vmmplay"));
+                MainWindow.Call(f, "mnuCmdPlay_Click", null, EventArgs.Empty);
+                MainWindow.Until(() => Directory.GetFiles(@"C:\AMPS\vmmplay", "*.signal").Length == 1);
+                string signal = Directory.GetFiles(@"C:\AMPS\vmmplay", "*.signal").Single();
+                string xml = signal.Substring(0, signal.Length - ".signal".Length) + ".xml";
+                Assert.Contains("<Title>Hora Medura</Title>", File.ReadAllText(xml));
+            }
+            finally
+            {
+                AppState.iniAMPS4.SaveSetting("Options", "UseVMM", "0");
+                MainWindow.Stop(f);
+            }
+        }
+
+        [Fact]
+        public void AMiniFxPadEditedThenPlays()
+        {
+            Tracks.Reset();
+            Tracks.Add("Applause", 5);
+            frmMain f = MainWindow.Start();
+            EventHandler answer = (s, e) =>
+            {
+                var dlg = Application.OpenForms.OfType<frmCustMiniFx>().FirstOrDefault(d => d.Visible);
+                if (dlg == null)
+                    return;
+                ((TextBox)MainWindow.Get(dlg, "_txtPath")).Text = @"C:\Music\Applause.wav";
+                ((TextBox)MainWindow.Get(dlg, "_txtName")).Text = "Applause";
+                ((NumericUpDown)MainWindow.Get(dlg, "_numCount")).Value = 4;
+                MainWindow.Call(dlg, "Accept");
+            };
+            Application.Idle += answer;
+            try
+            {
+                MainWindow.Call(f, "DoEditFx", 0);
+                Application.Idle -= answer;
+                Assert.Equal(@"C:\Music\Applause.wav", modCommon.FxBoss.Tracks[0].FullPath);
+                Assert.Equal("Applause", modCommon.FxBoss.Tracks[0].DisplayName);
+                Assert.Equal(4, modCommon.iFXMiniPlayerCount);
+                Assert.Equal(4, f.pnlMiniFxCanvas.Controls.Count);
+
+                var pad = (global::MiniFxMediaObject.MiniFxMediaObject)f.pnlMiniFxCanvas.Controls[0];
+                MainWindow.Call(f, "MiniFx_ClickPlay", pad, EventArgs.Empty);
+                Assert.Equal(FXPlayState.isPlaying, modCommon.FxBoss.Tracks[0].PlayStatus);
+            }
+            finally
+            {
+                Application.Idle -= answer;
+                MainWindow.Stop(f);
+            }
+        }
+    }
+}
