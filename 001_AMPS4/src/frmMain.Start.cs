@@ -272,11 +272,11 @@ namespace AMPS4
 			modCommon.bLoadSuccessful = !library.LoadFailed;
 			LoadEnable(true);
 			_liveReady = true;
-			RestoreLiveSession();
 			// With a request list per group, the group's own list comes in (at the start and after a group switch).
 			if (modCommon.bAutoLoadRequestListsPerGroup && _groupRequestsLoadedFor != AppState.GroupID)
 				LoadGroupRequestList(AppState.GroupID);
 			DoViewFilter();
+			RestoreLiveSession();
 		}
 
 		// ---- Start settings --------------------------------------------------------------------
