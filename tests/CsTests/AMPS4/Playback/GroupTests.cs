@@ -49,6 +49,8 @@ namespace CsTests.AMPS4Tests
             {
                 AppState.iniAMPS4.SaveSetting("Options", "AutoLoadRequestListsPerGroup", "0");
                 MainWindow.Stop(f);
+                // One group again: a later start with two asks which to use (a modal window).
+                Tracks.Reset();
             }
         }
 
