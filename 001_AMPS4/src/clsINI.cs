@@ -71,6 +71,26 @@ namespace AMPS4
 			WriteString(section, key, value ? "1" : "0");
 		}
 
+		public string ReadString(string section, string key, string defaultValue)
+		{
+			foreach (var item in Section(section))
+				if (string.Equals(item.Key, key, System.StringComparison.OrdinalIgnoreCase))
+					return item.Value;
+			return defaultValue;
+		}
+
+		public int ReadInteger(string section, string key, int defaultValue)
+		{
+			int value;
+			return int.TryParse(ReadString(section, key, ""), out value) ? value : defaultValue;
+		}
+
+		public bool ReadBoolean(string section, string key, bool defaultValue)
+		{
+			string value = ReadString(section, key, "");
+			return value.Length == 0 ? defaultValue : value == "1" || string.Equals(value, "true", System.StringComparison.OrdinalIgnoreCase);
+		}
+
 		private List<KeyValuePair<string, string>> Section(string name)
 		{
 			foreach (var section in sections)

@@ -256,6 +256,8 @@ namespace AMPS4
 			uTabsTop.Enabled = enabled;
 			uTabsBtm.Enabled = enabled;
 			iGridLibrary.Enabled = enabled;
+			// The file tools and Live (off in the designer) work on the loaded library.
+			mnuToolsTagScan.Enabled = mnuToolsFileWizard.Enabled = mnuAudioBoxLive.Enabled = enabled;
 		}
 
 		/// <summary>
@@ -274,6 +276,7 @@ namespace AMPS4
 			if (modCommon.bAutoLoadRequestListsPerGroup && _groupRequestsLoadedFor != AppState.GroupID)
 				LoadGroupRequestList(AppState.GroupID);
 			DoViewFilter();
+			RestoreLiveSession();
 		}
 
 		// ---- Start settings --------------------------------------------------------------------
