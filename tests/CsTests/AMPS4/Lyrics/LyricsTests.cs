@@ -1,5 +1,5 @@
 // Lyrics: the Lyrics Helper (Tools > Lyrics Helper, shown to a VMM licence only, so its handler is
-// called as the click would) and the timed lyrics (LRC) that the VMM signal carries, behind the
+// called as the click would), a track's notes from the details panel, and the timed lyrics (LRC) that the VMM signal carries, behind the
 // licence check.
 using System;
 using System.IO;
@@ -55,6 +55,36 @@ namespace CsTests.AMPS4Tests
                 Assert.Equal("Erev ba, erev ba", saved.GetExtendedField("#17"));
                 Assert.Equal("Slow start", saved.GetExtendedField("#16"));
                 Assert.Equal("", saved.GetField(FieldKeyValue.LyricsHEB) ?? "");
+            }
+            finally
+            {
+                MainWindow.Stop(f);
+            }
+        }
+
+        [Fact]
+        public void TheNotesButtonOpensTheTracksNotesAndSavesWhatIsTyped()
+        {
+            Song song = Library("Erev Ba")[0];
+            frmMain f = MainWindow.Start();
+            try
+            {
+                f.iGridLibrary.SetCurRow(f.library.FindGridRowByID(song.ID).Index);
+                var timer = new System.Windows.Forms.Timer { Interval = 50 };
+                timer.Tick += (s, e) =>
+                {
+                    frmNotes dlg = Application.OpenForms.OfType<frmNotes>().FirstOrDefault();
+                    if (dlg == null)
+                        return;
+                    timer.Stop();
+                    dlg.RichText.Text = "Slow start, then faster";
+                    dlg.btnSave.PerformClick();
+                };
+                timer.Start();
+                MainWindow.Call(f, "btNotes_Click", f.btNotes, EventArgs.Empty);
+                timer.Dispose();
+
+                Assert.Equal("Slow start, then faster", Song.MakeNew(song.ID).GetExtendedField("#16"));
             }
             finally
             {
