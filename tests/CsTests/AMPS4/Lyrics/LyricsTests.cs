@@ -84,6 +84,7 @@ namespace CsTests.AMPS4Tests
                 MainWindow.Call(f, "btNotes_Click", f.btNotes, EventArgs.Empty);
                 timer.Dispose();
 
+                BackgroundWriter.Flush();
                 Assert.Equal("Slow start, then faster", Song.MakeNew(song.ID).GetExtendedField("#16"));
             }
             finally
