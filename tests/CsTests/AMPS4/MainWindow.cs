@@ -222,8 +222,9 @@ namespace CsTests.AMPS4Tests
             f.VMMline.Visible = vmm;
             if (!vmm)
                 f.mnuToolsVMM.Visible = f.mnuToolsLyrics.Visible = false;
-            // The window shows at the end of the first filter pass, which the library's load starts.
-            Until(() => (bool)Get(f, "bStartupComplete"), 30000);
+            // The window shows at the end of the first filter pass; the library's rows are counted once its load
+            // completes (LoadComplete, on the load timer), whose filter pass follows.
+            Until(() => (bool)Get(f, "bStartupComplete") && (bool)Get(f, "_liveReady") && !(bool)Get(f, "bWorkerBusy"), 30000);
             return f;
         }
 

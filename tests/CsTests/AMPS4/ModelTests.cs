@@ -107,11 +107,12 @@ namespace CsTests.AMPS4Tests
         [Fact]
         public void SettingIsKept()
         {
-            Setting.Set("LastStartVersion", "4.1.0");
-            Setting.Set("LastStartVersion", "4.2.7");
-            Assert.Equal("4.2.7", Setting.Get("LastStartVersion"));
+            // A name of the test's own: the window tests' starts migrate from LastStartVersion.
+            Setting.Set("ModelTestsVersion", "4.1.0");
+            Setting.Set("ModelTestsVersion", "4.2.7");
+            Assert.Equal("4.2.7", Setting.Get("ModelTestsVersion"));
             Assert.Equal("none", Setting.Get("NoSuchSetting", "none"));
-            Assert.Equal(1, PooledConnection.ExecuteInteger("select count(*) from Settings where Name='LastStartVersion'"));
+            Assert.Equal(1, PooledConnection.ExecuteInteger("select count(*) from Settings where Name='ModelTestsVersion'"));
         }
 
         [Fact]
