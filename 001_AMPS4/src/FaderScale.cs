@@ -22,15 +22,7 @@ namespace AMPS4
 		/// <summary>System DPI over 96, e.g. 1.5 at 144 DPI.</summary>
 		public static float FaderDpiScale()
 		{
-			try
-			{
-				using (Graphics g = Graphics.FromHwnd(IntPtr.Zero))
-					return g.DpiX / 96f;
-			}
-			catch (Exception)
-			{
-				return 1f;
-			}
+			return ScreenDpi.Value / 96f;
 		}
 
 		/// <summary>

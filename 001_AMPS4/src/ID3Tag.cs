@@ -128,7 +128,7 @@ namespace AMPS4
 				foreach (string tag in new[] { "Title", "Genre", "Year", "Artist", "Album", "Comments" })
 				{
 					string field = Setting.Get("ID3Adv_" + tag, "");
-					string value = tag == "Comments" ? Items["Comments"] : Items[tag];
+					string value = Items[tag];
 					if (!string.IsNullOrEmpty(field) && value.Length > 0 && Field.GetByKeyValue(field) != null)
 						s.SetField(Field.GetByKeyValue(field), value);
 				}
@@ -173,7 +173,7 @@ namespace AMPS4
 
 		/// <summary>
 		/// Writes the keys the user confirmed in the catalog: always the IDs, and with "update
-		/// file from catalog selections" the song's title and artist (in the side's language) too.
+		/// file from catalog selections" the song's title (in the side's language) too.
 		/// </summary>
 		public static void ApplyConfirmedDanceKey(Song s, bool hebrew)
 		{

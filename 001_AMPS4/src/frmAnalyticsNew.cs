@@ -49,8 +49,7 @@ namespace AMPS4
 
 		public void GridAddRow(object dbKey, object name, object playHistory)
 		{
-			DateTime[] plays = Convert.ToString(playHistory).Split(new[] { '@' }, StringSplitOptions.RemoveEmptyEntries)
-				.Select(p => DateTime.FromOADate(double.Parse(p))).ToArray();
+			DateTime[] plays = frmHistory.Plays(Convert.ToString(playHistory)).ToArray();
 			if (plays.Length == 0)
 				return;
 			iGRow r = iGridAnalytics.Rows.Add();

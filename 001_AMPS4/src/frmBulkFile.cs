@@ -100,8 +100,6 @@ namespace AMPS4
                 row.Cells["Path"].Value = Convert.ToString(song.GetField(FieldKeyValue.FullPath));
             }
             _lblCount.Text = _grid.Rows.Count + " " + T("lblTracks", "tracks");
-            if (AppState.sDisplayLanguage == "HEB")
-                RightToLeft = RightToLeft.Yes;
         }
 
         private void Browse()

@@ -94,7 +94,6 @@ namespace AMPS4
             // More than ten pads come in whole banks of ten, as the main window lays them out.
             int count = (int)_numCount.Value;
             mCount = count > 10 ? Math.Min(100, (count + 9) / 10 * 10) : count;
-            bLocked = chkLock.Checked;
             DialogResult = DialogResult.OK;
         }
     }

@@ -50,10 +50,6 @@ namespace AMPS4
         private int iCountYellow;
         private int iCountVisible;
 
-        public frmDanceKey() : this(false)
-        {
-        }
-
         /// <param name="bulk">The batch update: every track the library shows, rather than the selected ones.</param>
         public frmDanceKey(bool bulk)
         {
@@ -76,8 +72,7 @@ namespace AMPS4
             {
                 DoLoadTracks();
                 DoLoadDictionary();
-                // The review panel, and the current track matched now that the catalog is there.
-                RenderRightColumnState();
+                // The current track matched now that the catalog is there.
                 DoRowDisplay();
                 UpdateReviewProgress();
             }));
@@ -309,8 +304,7 @@ namespace AMPS4
             if (_catalogRecords == null || _catalogRecords.Count == 0)
                 return;
             string title = _isEn2HeLoaded ? row.Cells["Title"].Text : row.Cells["TitleHEB"].Text;
-            TitleSuffix suffix = null;
-            title = StripSuffix(title, ref suffix);
+            title = StripSuffix(title);
             string exactName = M3uPlaylist.NormalizeText(title);
             string looseName = M3uPlaylist.StripName(title);
             if (exactName.Length == 0)
@@ -365,7 +359,7 @@ namespace AMPS4
             }
         }
 
-        private static string StripSuffix(string title, ref TitleSuffix matched)
+        private static string StripSuffix(string title)
         {
             string trimmed = (title ?? "").Trim();
             foreach (TitleSuffix pair in _titleSuffixes)
@@ -376,10 +370,7 @@ namespace AMPS4
                         continue;
                     string rest = trimmed.Substring(0, trimmed.Length - suffix.Length).TrimEnd();
                     if (rest.Length > 0 && "-–—".IndexOf(rest[rest.Length - 1]) >= 0)
-                    {
-                        matched = pair;
                         return rest.Substring(0, rest.Length - 1).TrimEnd();
-                    }
                 }
             }
             return trimmed;

@@ -422,10 +422,7 @@ namespace AMPS4
             };
 
             // Populate the right column state
-            if (_pnlRightState != null)
-            {
-                RenderRightColumnState();
-            }
+            RenderRightColumnState();
 
             // Populate review section
             PopulateReviewGrid(row, actTitle, actChor, actType, actTitleHe, actChorHe, actTypeHe, actYear);

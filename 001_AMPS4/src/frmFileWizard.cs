@@ -87,21 +87,10 @@ namespace AMPS4
                     continue;
                 iGRow row = _grid.Rows.Add();
                 row.Tag = song;
-                FillRow(row);
+                frmTranscodeBatch.ShowFile(row, song);
             }
-            if (AppState.sDisplayLanguage == "HEB")
-                RightToLeft = RightToLeft.Yes;
             if (_grid.Rows.Count > 0)
                 _grid.SetCurRow(0);
-        }
-
-        private static void FillRow(iGRow row)
-        {
-            var song = (Song)row.Tag;
-            string ext = Convert.ToString(song.GetField(FieldKeyValue.FileExtension));
-            row.Cells["File"].Value = Convert.ToString(song.GetField(FieldKeyValue.FileName)) + "." + ext;
-            row.Cells["Type"].Value = ext.ToUpperInvariant();
-            row.Cells["Folder"].Value = Convert.ToString(song.GetField(FieldKeyValue.FilePath));
         }
 
         /// <summary>Reads the chosen file's format and tags off the window's thread and shows them.</summary>
@@ -153,7 +142,7 @@ namespace AMPS4
                 if (dlg.ShowDialog(this) != DialogResult.OK)
                     return;
             }
-            FillRow(row);
+            frmTranscodeBatch.ShowFile(row, (Song)row.Tag);
             ShowCurrent();
         }
     }

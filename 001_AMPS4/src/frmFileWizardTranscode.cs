@@ -407,7 +407,7 @@ namespace AMPS4
                 var row = Publics.fMain.library.FindGridRowByID(s.ID);
                 // A track with no grid row is skipped and not counted as relinked.
                 if (row == null) continue;
-                // saveNow is false, so the relink is not saved here.
+                // confirm is false: no prompt for each track.
                 if (modTasks.RelinkSongFile(s, row, target, confirm: false)) RelinkedSongs.Add(s);
             }
 

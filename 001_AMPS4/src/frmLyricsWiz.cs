@@ -66,11 +66,6 @@ namespace AMPS4
             return o == null || o is DBNull ? "" : o.ToString();
         }
 
-        private static Field FieldOf(FieldKeyValue key)
-        {
-            return Field.GetByKeyValue("#" + ((int)key).ToString());
-        }
-
         private void iGridSongs_CurRowChanged(object sender, EventArgs e)
         {
             SaveSong();
@@ -83,12 +78,12 @@ namespace AMPS4
             _song = s;
             for (int i = 0; i < 2; i++)
             {
-                string path = s == null ? "" : TextOf(s.GetField(FieldOf(LyricsKeys[i])));
+                string path = s == null ? "" : TextOf(s.GetField(LyricsKeys[i]));
                 if (s != null && path.Length == 0)
                     path = modTasks.DoGetLyricsTarget(s, Languages[i]);
                 _paths[i] = path;
-                LyricsBoxes[i].Text = File.Exists(path) ? File.ReadAllText(path) : "";
-                NotesBoxes[i].Text = s == null ? "" : TextOf(s.GetExtendedField(FieldOf(NotesKeys[i])));
+                LyricsBoxes[i].Text = File.Exists(path) ? LrcLyrics.ReadTextFile(path) : "";
+                NotesBoxes[i].Text = s == null ? "" : TextOf(s.GetExtendedField("#" + (int)NotesKeys[i]));
             }
             lblEnglish.Text = "Lyrics: " + _paths[0] + "\r\nNotes below";
             lblHebrew.Text = "מילים: " + _paths[1] + "\r\nהערות למטה";
@@ -108,11 +103,10 @@ namespace AMPS4
                 {
                     modTasks.CheckMakePath(_paths[i].Substring(0, _paths[i].LastIndexOf('\\') + 1));
                     File.WriteAllText(_paths[i], text, Encoding.UTF8);
-                    Field lyrics = FieldOf(LyricsKeys[i]);
-                    if (TextOf(_song.GetField(lyrics)) != _paths[i])
-                        _song.SetField(lyrics, _paths[i]);
+                    if (TextOf(_song.GetField(LyricsKeys[i])) != _paths[i])
+                        _song.SetField(LyricsKeys[i], _paths[i]);
                 }
-                _song.SetField(FieldOf(NotesKeys[i]), NotesBoxes[i].Text);
+                _song.SetField(NotesKeys[i], NotesBoxes[i].Text);
             }
             iGRow row = Publics.fMain.library.FindGridRowByID(_song.ID);
             if (row != null)

@@ -503,7 +503,7 @@ namespace AMPS4
 		/// <summary>The tip of the day, when the tips file for the language is there (&lt;RootPath&gt;tips\).</summary>
 		private void DoShowTips()
 		{
-			string tips = modReg.ReadSetting("General", "RootPath", @"C:\AMPS\") + @"tips\" + (AppState.sDisplayLanguage == "HEB" ? "TOTD4heb.xml" : "TOTD4.xml");
+			string tips = frmTips.TipsPath(AppState.sDisplayLanguage == "HEB" ? "TOTD4heb.xml" : "TOTD4.xml");
 			if (File.Exists(tips))
 				new frmTips().Show(this);
 		}

@@ -109,8 +109,6 @@ namespace AMPS4
                 row.Cells["Folder"].Value = Convert.ToString(song.GetField(FieldKeyValue.FilePath));
             }
             _sbText.Text = _grid.Rows.Count + " " + L(modCommon.fTranslate.lblTracksToProcess, "files to process. Click Scan to start.");
-            if (AppState.sDisplayLanguage == "HEB")
-                RightToLeft = RightToLeft.Yes;
         }
 
         /// <summary>The song's tags as the database holds them.</summary>

@@ -23,7 +23,7 @@ namespace AMPS4
             InitializeComponent();
         }
 
-        private static string TipsPath(string file)
+        internal static string TipsPath(string file)
         {
             return modReg.ReadSetting("General", "RootPath", @"C:\AMPS\") + @"tips\" + file;
         }

@@ -97,7 +97,7 @@ namespace AMPS4
                 iGRow row = _grid.Rows.Add();
                 row.Cells["Check"].Value = true;
                 row.Cells["SongObj"].Value = song;
-                ShowFile(row);
+                ShowFile(row, song);
             }
             _lblCount.Text = string.Format(T("lblCount", "{0} files"), _grid.Rows.Count);
             ShowFormat();
@@ -106,9 +106,8 @@ namespace AMPS4
         }
 
         /// <summary>The track's file name, type and folder as the library keeps them.</summary>
-        internal static void ShowFile(iGRow row)
+        internal static void ShowFile(iGRow row, Song song)
         {
-            var song = (Song)row.Cells["SongObj"].Value;
             string ext = Convert.ToString(song.GetField(FieldKeyValue.FileExtension));
             row.Cells["File"].Value = Convert.ToString(song.GetField(FieldKeyValue.FileName)) + "." + ext;
             row.Cells["Type"].Value = ext.ToUpperInvariant();
@@ -188,7 +187,7 @@ namespace AMPS4
                     rows[i].Cells["Result"].Value = problem == null ? T("msgSkipped", "Skipped: already in this format, or the new name is taken")
                         : problem.Length == 0 ? T("msgConverted", "Converted") : problem;
                     rows[i].Cells["Check"].Value = false;
-                    ShowFile(rows[i]);
+                    ShowFile(rows[i], (Song)rows[i].Cells["SongObj"].Value);
                 }
             }
             finally

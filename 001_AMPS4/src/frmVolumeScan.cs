@@ -93,8 +93,6 @@ namespace AMPS4
                 row.Cells["Filename"].Value = Convert.ToString(song.GetField(FieldKeyValue.FileName));
             }
             _sbText.Text = string.Format(T("msgCount", "{0} MP3 tracks. Click Scan to start."), _grid.Rows.Count);
-            if (AppState.sDisplayLanguage == "HEB")
-                RightToLeft = RightToLeft.Yes;
         }
 
         /// <summary>Scans every file, or gains the selected files (all of them when none is selected).</summary>

@@ -192,9 +192,7 @@ internal static class modCommon
     public static string GetSafePath(string sourcePath)
     {
         StringBuilder stringBuilder = new StringBuilder(MAX_PATH);
-        int num;
-        // kernel32 is not there on Mono: the path then stays as it is.
-        try { num = GetShortPathName(sourcePath, stringBuilder, MAX_PATH); } catch (TypeLoadException) { num = 0; }
+        int num = GetShortPathName(sourcePath, stringBuilder, MAX_PATH);
         string text;
         if (num > 0 && num <= MAX_PATH)
             text = stringBuilder.ToString(0, num);

@@ -44,6 +44,9 @@ Public Class AudioProcessor
     Private Const MOVEFILE_REPLACE_EXISTING As Integer = &H1
     Private Const MOVEFILE_WRITE_THROUGH As Integer = &H8
 
+    <DllImport("kernel32.dll", CharSet:=CharSet.Unicode, SetLastError:=True)>
+    Private Shared Function MoveFileEx(existingFileName As String, newFileName As String, flags As Integer) As Boolean
+    End Function
 
     ''' <summary>
     ''' The field order and sizes must match the Win32 BY_HANDLE_FILE_INFORMATION structure, because

@@ -26,6 +26,11 @@ Public Module Mp3TagClone
     Private Const MOVEFILE_REPLACE_EXISTING As Integer = 1
     Private Const MOVEFILE_WRITE_THROUGH As Integer = 8
 
+    <System.Runtime.InteropServices.DllImport("kernel32.dll", CharSet:=System.Runtime.InteropServices.CharSet.Unicode, SetLastError:=True)>
+    Private Function MoveFileEx(existingFileName As String,
+                                newFileName As String,
+                                flags As Integer) As Boolean
+    End Function
 
     '' The APE items that are gain data a converting encode throws away.
     Private ReadOnly GainKeys As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {

@@ -19,25 +19,6 @@ Public Module modCommon
         Return System.IO.Path.Combine(baseDir, "ffmpeg", exeName)
     End Function
 
-    ''' <summary>
-    ''' kernel32's MoveFileEx, which Mono on Linux lacks, for the moves AudioProcessor and
-    ''' Mp3TagClone make in one folder: a rename, which replaces an existing target only with
-    ''' MOVEFILE_REPLACE_EXISTING (1); MOVEFILE_WRITE_THROUGH (8) is left to the file system.
-    ''' Returns False when the move fails.
-    ''' </summary>
-    Public Function MoveFileEx(existingFileName As String, newFileName As String, flags As Integer) As Boolean
-        Try
-            If (flags And 1) <> 0 AndAlso System.IO.File.Exists(newFileName) Then
-                System.IO.File.Replace(existingFileName, newFileName, Nothing)
-            Else
-                System.IO.File.Move(existingFileName, newFileName)
-            End If
-            Return True
-        Catch ex As Exception When TypeOf ex Is System.IO.IOException OrElse TypeOf ex Is UnauthorizedAccessException
-            Return False
-        End Try
-    End Function
-
     ' App defaults
     Public g_transformChannels As String = "Copy"
     Public g_pitchFactor As Double = 1.0

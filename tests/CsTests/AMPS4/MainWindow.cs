@@ -32,7 +32,7 @@ namespace CsTests.AMPS4Tests
             AppState.bUseSplashScreen = Conversions.ToBoolean(Option("Options", "Splash", "1"));
             AppState.bComplexLanguage = Conversions.ToBoolean(Option("Options", "MultiLanguage", "0"));
             AppState.sDisplayLanguage = "ENG";
-            modTranslation.LoadTranslations(Path.Combine(AppInfo.DirectoryPath, "heb-txt.csv"));
+            modTranslation.LoadTranslations(Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "heb-txt.csv"));
 
             // OnCreateMainForm
             var f = new frmMain();

@@ -15,7 +15,7 @@ namespace CsTests.AMPS4Tests
     public class StartTests
     {
         /// <summary>The suite's bin/, where the programs are installed side by side (AMPS4 starts the others from its folder).</summary>
-        private static string Bin
+        internal static string Bin
         {
             get
             {

@@ -16,18 +16,6 @@ namespace CsTests.AMPS4Tests
 {
     public class FileToolTests
     {
-        /// <summary>The suite's own folder (bin/ holds the programs, ffmpeg among them).</summary>
-        internal static string Root
-        {
-            get
-            {
-                string root = AppDomain.CurrentDomain.BaseDirectory;
-                while (!File.Exists(Path.Combine(root, "Suite.slnx")))
-                    root = Path.GetDirectoryName(root.TrimEnd('/'));
-                return root;
-            }
-        }
-
         private static string Run(string tool, string args)
         {
             var psi = new ProcessStartInfo(tool, args) { UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardError = true };
@@ -76,14 +64,14 @@ namespace CsTests.AMPS4Tests
                     batch.Show(f);
                     Song shown = f.library.FindSongByID(hora.ID);
                     // frmTranscodeBatch's step for one file, with the suite's ffmpeg (the program looks beside itself).
-                    var done = (Task<string>)MainWindow.Call(batch, "ConvertOne", Path.Combine(Root, "bin", "ffmpeg", "ffmpeg.exe"), shown,
+                    var done = (Task<string>)MainWindow.Call(batch, "ConvertOne", Path.Combine(StartTests.Bin, "ffmpeg", "ffmpeg.exe"), shown,
                         @"C:\Music\hora.mp3", new Progress<double>(), CancellationToken.None);
                     MainWindow.Until(() => done.IsCompleted, 30000);
                     Assert.True(File.Exists(@"C:\Music\hora.flac"));
                     Assert.Contains("codec_name=flac", Run("ffprobe", "-v error -show_entries stream=codec_name -of default=nw=1 \"C:\\Music\\hora.flac\""));
                     Assert.Equal(@"C:\Music\hora.flac", Convert.ToString(shown.GetField(FieldKeyValue.FullPath)));
                     // Already in the format: skipped.
-                    var again = (Task<string>)MainWindow.Call(batch, "ConvertOne", Path.Combine(Root, "bin", "ffmpeg", "ffmpeg.exe"), shown,
+                    var again = (Task<string>)MainWindow.Call(batch, "ConvertOne", Path.Combine(StartTests.Bin, "ffmpeg", "ffmpeg.exe"), shown,
                         @"C:\Music\hora.flac", new Progress<double>(), CancellationToken.None);
                     Assert.Null(again.Result);
                 }
