@@ -812,20 +812,27 @@ namespace BELVEDOR
             CatchKey(ref e);
         }
 
+        // The key of the last key-down message, until its key-up.
+        private System.Windows.Forms.Keys heldKey;
+
         /// <summary>
-        /// Windows sets bit 30 of lParam when a key is already down. Held digit keys are swallowed
+        /// A held key sends its key-down again with no key-up between. Held digit keys are swallowed
         /// so a held key does not retrigger a slot. Other repeated keys pass through.
         /// </summary>
         private bool IsHotkeyRepeat(ref System.Windows.Forms.Message m)
         {
-            // WM_KEYDOWN (0x100) and WM_SYSKEYDOWN (0x104); bit 30 set = auto-repeat
+            System.Windows.Forms.Keys k = (System.Windows.Forms.Keys)m.WParam.ToInt32();
+            // WM_KEYUP (0x101) and WM_SYSKEYUP (0x105) end the hold. Bit 30 of lParam can't tell a repeat:
+            // Mono sets it on a first press too.
+            if ((m.Msg == 0x101 || m.Msg == 0x105) && k == heldKey) heldKey = System.Windows.Forms.Keys.None;
+            // WM_KEYDOWN (0x100) and WM_SYSKEYDOWN (0x104); the key held = auto-repeat
             if (m.Msg == 0x100 || m.Msg == 0x104)
             {
-                if ((m.LParam.ToInt64() & 0x40000000L) != 0L)
+                if (k == heldKey)
                 {
-                    System.Windows.Forms.Keys k = (System.Windows.Forms.Keys)m.WParam.ToInt32();
                     return (k >= System.Windows.Forms.Keys.D0 && k <= System.Windows.Forms.Keys.D9) || (k >= System.Windows.Forms.Keys.NumPad0 && k <= System.Windows.Forms.Keys.NumPad9);
                 }
+                heldKey = k;
             }
             return false;
         }

@@ -119,10 +119,22 @@ namespace CsTests
         public void DigitKeyPlaysASlotAndCtrlDigitStopsIt()
         {
             Board.Drop(board.lblTrack2, Board.Wav("wind.wav", 5));
-            Board.Raise(board, "OnKeyDown", new KeyEventArgs(Keys.NumPad2));
-            Assert.True(Convert.ToInt32(board.iGridFX.Cells[2, "SoundNumb"].Value) > 0);
-            Board.Raise(board, "OnKeyDown", new KeyEventArgs(Keys.D2 | Keys.Control));
-            Assert.Equal(0, Convert.ToInt32(board.iGridFX.Cells[2, "SoundNumb"].Value));
+            Func<int> sound = () => Convert.ToInt32(board.iGridFX.Cells[2, "SoundNumb"].Value);
+            int chars = 0;
+            board.KeyPress += (s, e) => chars++;
+            // Real key presses (xdotool); with no window manager they go to the window under the pointer.
+            Action<string> xdo = args => Assert.True(System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo("xdotool", args) { UseShellExecute = false }).WaitForExit(20000));
+            xdo("mousemove 1279 1023");
+            xdo("mousemove --window " + board.Handle + " 300 300");
+            // A held digit plays its slot once: the auto-repeats (each with its character) do not retrigger it.
+            xdo("keydown 2");
+            Board.Until(() => sound() > 0);
+            int first = sound();
+            Board.Until(() => chars >= 3);
+            xdo("keyup 2");
+            Assert.Equal(first, sound());
+            xdo("key ctrl+2");
+            Board.Until(() => sound() == 0);
             Assert.Equal("Stop wind", Board.LastEvent(board));
             board.Button2.PerformClick();
             board.Stop2.PerformClick();
