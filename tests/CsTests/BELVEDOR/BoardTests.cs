@@ -209,6 +209,10 @@ namespace CsTests
             {
                 Assert.Equal("steps", f.txtName.Text);
                 Assert.True(f.btnPlay.Enabled);
+                // The volume slider can be seen: its track (top) and tracker (at 100 of 200, mid-way) in colours of their own.
+                var shown = new System.Drawing.Bitmap(f.slVolSlider.Width, f.slVolSlider.Height);
+                f.slVolSlider.DrawToBitmap(shown, new System.Drawing.Rectangle(System.Drawing.Point.Empty, shown.Size));
+                Assert.Equal(3, new[] { f.slVolSlider.BackColor, shown.GetPixel(shown.Width / 2, 2), shown.GetPixel(shown.Width / 2, shown.Height / 2) }.Select(c => c.ToArgb()).Distinct().Count());
                 f.txtName.Text = "Footsteps";
                 f.chkLoop.Checked = true;
                 f.slVolSlider.Value = 150;
