@@ -53,9 +53,13 @@ Module Module1
         ' ProcessName has no .exe extension, and LCase lets "AMPS4" match in any case.
         For Each processinstance As Process In Process.GetProcesses
             'Select each instance of each process
-            If LCase(processinstance.ProcessName) = "amps4" Then
-                bFound = True
-            End If
+            ' Under Mono ProcessName throws for a process that ended since the list was made: it runs no more.
+            Try
+                If LCase(processinstance.ProcessName) = "amps4" Then
+                    bFound = True
+                End If
+            Catch ex As InvalidOperationException
+            End Try
         Next processinstance
         Return bFound
     End Function

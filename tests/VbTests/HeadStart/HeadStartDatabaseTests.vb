@@ -39,7 +39,7 @@ Public Class HeadStartDatabaseTests
 
     ''' <summary>Runs the action; each modal form that opens meanwhile (a dialog or a message box) is
     ''' handed once to answer, as a user would meet it. Returns their captions.</summary>
-    Private Shared Function Answering(action As Action, answer As Action(Of Form)) As List(Of String)
+    Friend Shared Function Answering(action As Action, answer As Action(Of Form)) As List(Of String)
         Dim captions As New List(Of String)
         Dim seen As New HashSet(Of Form)
         Using t As New Timer With {.Interval = 100}

@@ -80,28 +80,47 @@ Public Class HeadStartTests
         End Using
     End Sub
 
-    ' AMPS4.exe is a script of the test's, in the working folder, where Shell looks for it.
+    ' The suite's bin/ (the tests run from tests/VbTests/bin/Debug/net48/), where the build puts AMPS4.exe.
+    Private Shared ReadOnly bin As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "bin"))
+
+    ''' <summary>The processes that run welrivel.exe from bin/ (Mono runs an .exe as "mono path").</summary>
+    Private Shared Function Welrivel() As Integer()
+        Return Directory.GetDirectories("/proc").Select(AddressOf Path.GetFileName).Where(
+            Function(n)
+                Try
+                    Return n.All(AddressOf Char.IsDigit) AndAlso File.ReadAllText("/proc/" & n & "/cmdline").Contains(Path.Combine(bin, "welrivel.exe"))
+                Catch ex As Exception
+                    Return False
+                End Try
+            End Function).Select(AddressOf Integer.Parse).ToArray()
+    End Function
+
+    ' The built AMPS4.exe, started with bin/ as the working folder, goes on to its licence check: without a
+    ' registration it starts welrivel.exe beside it and ends.
     <Fact>
     Public Sub LaunchSkipVmmStartsAmps4FromTheWorkingFolderAndCloses()
-        Dim dir As String = Path.Combine(Path.GetTempPath(), "headstart-" & Guid.NewGuid().ToString("N"))
-        Dim marker As String = Path.Combine(dir, "marker")
-        Directory.CreateDirectory(dir)
-        File.WriteAllText(Path.Combine(dir, "AMPS4.exe"), "#!/bin/sh" & vbLf & "echo ""$@"" > """ & marker & ".tmp""; mv """ & marker & ".tmp"" """ & marker & """" & vbLf)
-        Process.Start("chmod", "+x """ & Path.Combine(dir, "AMPS4.exe") & """").WaitForExit()
+        File.Delete("C:\AMPS_47\Registration.txt")
+        Dim before As Integer() = Welrivel()
         Dim f = Start()
         Dim cwd As String = Environment.CurrentDirectory
+        Dim errors As List(Of String)
         Try
-            Environment.CurrentDirectory = dir
-            Find(Of Button)(f, "cmdLaunchAMPSSkip").PerformClick()
+            Environment.CurrentDirectory = bin
+            errors = HeadStartDatabaseTests.Answering(Sub() Find(Of Button)(f, "cmdLaunchAMPSSkip").PerformClick(), Sub(box) box.DialogResult = DialogResult.OK)
         Finally
             Environment.CurrentDirectory = cwd
         End Try
-        For i As Integer = 1 To 50
-            If File.Exists(marker) Then Exit For
+        Assert.Empty(errors)
+        Assert.True(f.IsDisposed)
+        Dim started As Integer() = {}
+        For i As Integer = 1 To 600
+            started = Welrivel().Except(before).ToArray()
+            If started.Length <> 0 Then Exit For
             Threading.Thread.Sleep(100)
         Next
-        Assert.Equal("/skipvmm", File.ReadAllText(marker).Trim())
-        Assert.True(f.IsDisposed)
-        Directory.Delete(dir, True)
+        Assert.NotEmpty(started)
+        For Each pid As Integer In started
+            Process.GetProcessById(pid).Kill()
+        Next
     End Sub
 End Class

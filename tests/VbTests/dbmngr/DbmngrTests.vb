@@ -286,7 +286,7 @@ Public Class DbmngrTests
         Return dir
     End Function
 
-    Private Shared Function Xdo(args As String) As String
+    Friend Shared Function Xdo(args As String) As String
         Using p As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
             Dim output As String = p.StandardOutput.ReadToEnd()
             Assert.True(p.WaitForExit(20000))
