@@ -166,7 +166,8 @@ namespace WeltaRel
                 : kind.Equals("id3v2", StringComparison.OrdinalIgnoreCase) ? TagLib.TagTypes.Id3v2 : TagLib.TagTypes.Ape;
             using (TagLib.File file = TagLib.File.Create(myPath))
             {
-                file.RemoveTags(type);
+                // An ID3v1 tag that the file does not have is not made (TagLib keeps one at hand).
+                file.RemoveTags(type | (TagLib.TagTypes.Id3v1 & ~file.TagTypesOnDisk));
                 file.Save();
             }
         }

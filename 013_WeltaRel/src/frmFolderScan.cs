@@ -134,7 +134,8 @@ namespace WeltaRel
                 bool bReadable = false;
                 try
                 {
-                    oFileInfo = new System.IO.FileInfo(sFile);
+                    // in the platform's separators, so the folder and name split where they join
+                    oFileInfo = new System.IO.FileInfo(sFile.Replace('\\', Path.DirectorySeparatorChar));
                     backgroundfile.GetFSO(oFileInfo);
                     bReadable = true;
                 }

@@ -262,9 +262,9 @@ internal static class modTasks
 
     public static string BuildFullPath(string sPath, string sFile)
     {
-        if (!sPath.EndsWith("\\"))
+        if (!sPath.EndsWith(Path.DirectorySeparatorChar.ToString()))
         {
-            sPath += "\\";
+            sPath += Path.DirectorySeparatorChar;
         }
 
         return sPath + sFile;
