@@ -55,7 +55,8 @@ namespace AMPS4
 
 		public static void MarkClean()
 		{
-			Directory.CreateDirectory(Path.GetDirectoryName(CleanFile));
+			// The folder ends at either separator: Mono's Path.GetDirectoryName does not split a "\" path.
+			Directory.CreateDirectory(CleanFile.Substring(0, CleanFile.LastIndexOfAny(new[] { '\\', '/' })));
 			File.WriteAllText(CleanFile, DateTime.Now.ToString("o"));
 		}
 
@@ -103,7 +104,7 @@ namespace AMPS4
 				}
 				songs.Add(new object[] { values, user.ToArray() });
 			}
-			Directory.CreateDirectory(Path.GetDirectoryName(CacheFile));
+			Directory.CreateDirectory(CacheFile.Substring(0, CacheFile.LastIndexOfAny(new[] { '\\', '/' })));
 			using (var stream = File.Create(CacheFile))
 			{
 				new BinaryFormatter().Serialize(stream, new object[] { AppState.GroupID, File.GetLastWriteTimeUtc(DatabaseFile).Ticks, columns, songs.ToArray() });

@@ -5,7 +5,7 @@ using AMPS4;
 namespace CsTests.AMPS4Tests
 {
     /// <summary>
-    /// The library database the model opens (&lt;RootPath&gt;database\4\&lt;name&gt;.mdb), copied once per run from
+    /// The library database the model opens (&lt;RootPath&gt;database\4\&lt;name&gt;.mdb), copied once per drives folder from
     /// the template that the build makes from the shipped schema (bin/Templates/Standard.mdb). tests/run
     /// preloads the Windows-paths stand-in, so D:\ is $WINDRIVES/d/. The hooks are those the main form sets
     /// for the library window, which the tests stand in for.
@@ -25,7 +25,8 @@ namespace CsTests.AMPS4Tests
             AppState.iniAMPS4.SaveSetting("General", "RootPath", @"D:\AmpsTests\");
             AppState.iniLibrary.SaveSetting("General", "Database", "CsTests");
             Directory.CreateDirectory(@"D:\AmpsTests\database\4");
-            File.Copy(Path.Combine(root, "bin", "Templates", "Standard.mdb"), @"D:\AmpsTests\database\4\CsTests.mdb", true);
+            if (!File.Exists(@"D:\AmpsTests\database\4\CsTests.mdb"))
+                File.Copy(Path.Combine(root, "bin", "Templates", "Standard.mdb"), @"D:\AmpsTests\database\4\CsTests.mdb");
             LibraryHooks.FindSongByID = Song.MakeNew;
             LibraryHooks.LibraryInstanceOf = s => s;
             LibraryHooks.ColorizeRow = s => { };

@@ -152,6 +152,58 @@ namespace CsTests.AMPS4Tests
             }
         }
 
+        /// <summary>
+        /// File > Exit (DoShutDown, which ends the process) saves the library's fast-load cache and the next start reads
+        /// the library from it. Each start runs in a process of its own: this test again, on drives of its own.
+        /// </summary>
+        [Fact]
+        public void AfterFileExitTheNextStartReadsTheLibraryFromTheCache()
+        {
+            string phase = Environment.GetEnvironmentVariable("AMPS4_CACHE_TEST");
+            if (phase == "exit")
+            {
+                Tracks.Reset();
+                AmpsDb.NewSong("cached");
+                BackgroundWriter.Flush();
+                MainWindow.Start().DoShutDown();
+            }
+            else if (phase == "start")
+            {
+                frmMain f = MainWindow.Start();
+                // A load from the cache runs its follow-up at once; a read of the database waits 150 ms.
+                Assert.Equal(1, f.tmrLoadDelay.Interval);
+                Assert.Equal(1, f.iGridLibrary.Rows.Count);
+                MainWindow.Stop(f);
+            }
+            else
+            {
+                string drives = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName;
+                try
+                {
+                    foreach (string step in new[] { "exit", "start" })
+                    {
+                        var psi = new ProcessStartInfo("mono", string.Join(" ", new[] { Environment.GetCommandLineArgs()[0],
+                            typeof(StartTests).Assembly.Location, "-noshadow", "-method", typeof(StartTests).FullName + "." + nameof(AfterFileExitTheNextStartReadsTheLibraryFromTheCache) }
+                            .Select(a => "\"" + a + "\""))) { UseShellExecute = false, RedirectStandardOutput = true };
+                        psi.EnvironmentVariables["WINDRIVES"] = drives;
+                        psi.EnvironmentVariables["AMPS4_CACHE_TEST"] = step;
+                        using (Process p = Process.Start(psi))
+                        {
+                            string output = p.StandardOutput.ReadToEnd();
+                            Assert.True(p.WaitForExit(120000), step + " did not end");
+                            Assert.True(p.ExitCode == 0, step + ": " + output);
+                        }
+                        if (step == "exit")
+                            Assert.True(File.Exists(Path.Combine(drives, "d/AmpsTests/xml/cache/CsTests.songs.clean")), "no clean cache");
+                    }
+                }
+                finally
+                {
+                    Directory.Delete(drives, true);
+                }
+            }
+        }
+
         private static int[] SongIds(iGrid list)
         {
             return list.Rows.Cast<iGRow>().Select(r => ((PlayListSong)r.Cells["SongObj"].Value).SongObj.ID).ToArray();
