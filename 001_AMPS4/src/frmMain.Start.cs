@@ -256,8 +256,8 @@ namespace AMPS4
 			uTabsTop.Enabled = enabled;
 			uTabsBtm.Enabled = enabled;
 			iGridLibrary.Enabled = enabled;
-			// The file tools and Live (off in the designer) work on the loaded library.
-			mnuToolsTagScan.Enabled = mnuToolsFileWizard.Enabled = mnuAudioBoxLive.Enabled = enabled;
+			// The file tools, Track Title Cleanup, Duplicate Finder and Live (off in the designer) work on the loaded library.
+			mnuToolsTagScan.Enabled = mnuToolsFileWizard.Enabled = mnuAudioBoxLive.Enabled = mnuToolsTTC.Enabled = mnuToolsDuplicates.Enabled = enabled;
 		}
 
 		/// <summary>

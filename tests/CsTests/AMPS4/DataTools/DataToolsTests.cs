@@ -46,7 +46,7 @@ namespace CsTests.AMPS4Tests
 
         private static Song InLibrary(frmMain f, Song s) => f.library.FindSongByID(s.ID);
 
-        /// <summary>Runs a menu handler; each step works the window on top once it shows, in turn. Steps still left
+        /// <summary>Clicks a menu handler's item; each step works the window on top once it shows, in turn. Steps still left
         /// after 20 s fail the test, their windows closed so that the handler returns.</summary>
         private static void Run(frmMain f, string handler, params Func<Form, bool>[] steps)
         {
@@ -64,7 +64,8 @@ namespace CsTests.AMPS4Tests
             timer.Start();
             try
             {
-                Call(f, handler, f, EventArgs.Empty);
+                // A click on the handler's menu item (a disabled item does nothing).
+                ((ToolStripMenuItem)Get(f, handler.Replace("_Click", ""))).PerformClick();
                 Until(() => left.Count == 0, 20000);
             }
             finally

@@ -1,5 +1,4 @@
-// The Duplicate Finder (Tools > Duplicate Finder; the designer leaves the menu item disabled, so
-// its handler is called as the click would), behind the licence check.
+// The Duplicate Finder (Tools > Duplicate Finder, clicked), behind the licence check.
 using System;
 using System.Linq;
 using System.Reflection;
@@ -113,7 +112,7 @@ namespace CsTests.AMPS4Tests
                 // Removing tracks needs the Track Manager mode.
                 MainWindow.Call(f, "DoSetModeUtility");
                 timer.Start();
-                MainWindow.Call(f, "mnuToolsDuplicates_Click", f.mnuToolsDuplicates, EventArgs.Empty);
+                f.mnuToolsDuplicates.PerformClick();
                 if (failure != null)
                     ExceptionDispatchInfo.Capture(failure).Throw();
                 Assert.Equal(0, Count("select count(*) from Songs where ID=" + once.ID));
