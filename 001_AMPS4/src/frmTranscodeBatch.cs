@@ -240,7 +240,7 @@ namespace AMPS4
             {
                 string reason = "";
                 if (AudioTranscoder.RemoveOriginal(source, ref reason) == AudioTranscoder.OriginalRemoval.Failed)
-                    AppState.Log("Transcode: original kept: " + source + " | " + reason, AppState.LogLevels.Warning);
+                    return T("msgOriginalKept", "Converted, but the original was kept:") + " " + reason;
             }
             return "";
         }

@@ -829,8 +829,8 @@ namespace AMPS4
             {
                 string root = Path.GetPathRoot(Path.GetFullPath(filePath));
                 // UNC paths are treated as having no Recycle Bin, as are all drive types other
-                // than Fixed.
-                if (root.StartsWith("\\\\")) return false;
+                // than Fixed, and Linux's root "/" (Linux has no Recycle Bin).
+                if (root.StartsWith("\\\\") || root == "/") return false;
                 return new DriveInfo(root).DriveType == DriveType.Fixed;
             }
             catch (Exception ex) when (ex is ArgumentException || ex is IOException || ex is NotSupportedException || ex is UnauthorizedAccessException)

@@ -49,7 +49,7 @@ namespace CsTests.AMPS4Tests
         }
 
         [Fact]
-        public void TranscodeWritesTheTargetFormatAndTheTrackUsesIt()
+        public void TranscodeWritesTheTargetFormatAndTheTrackUsesItWithoutTheOriginal()
         {
             Tracks.Reset();
             Song hora = Mp3("hora");
@@ -62,11 +62,15 @@ namespace CsTests.AMPS4Tests
                 try
                 {
                     batch.Show(f);
+                    // "Move the original files to the Recycle Bin": Linux has none, so the original is deleted.
+                    ((RadioButton)MainWindow.Get(batch, "_rbRecycle")).Checked = true;
                     Song shown = f.library.FindSongByID(hora.ID);
                     // frmTranscodeBatch's step for one file, with the suite's ffmpeg (the program looks beside itself).
                     var done = (Task<string>)MainWindow.Call(batch, "ConvertOne", Path.Combine(StartTests.Bin, "ffmpeg", "ffmpeg.exe"), shown,
                         @"C:\Music\hora.mp3", new Progress<double>(), CancellationToken.None);
                     MainWindow.Until(() => done.IsCompleted, 30000);
+                    Assert.Equal("", done.Result);
+                    Assert.False(File.Exists(@"C:\Music\hora.mp3"));
                     Assert.True(File.Exists(@"C:\Music\hora.flac"));
                     Assert.Contains("codec_name=flac", Run("ffprobe", "-v error -show_entries stream=codec_name -of default=nw=1 \"C:\\Music\\hora.flac\""));
                     Assert.Equal(@"C:\Music\hora.flac", Convert.ToString(shown.GetField(FieldKeyValue.FullPath)));
