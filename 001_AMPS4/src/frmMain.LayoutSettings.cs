@@ -43,8 +43,8 @@ namespace AMPS4
 
 		/// <summary>
 		/// Select Library Columns: a check list of the library's field columns at the mouse. Each
-		/// click shows or hides its column; the fields keep the choice (LibraryHide) when the list
-		/// closes. Fields that are always hidden are not offered.
+		/// click shows or hides its column, and the fields keep the choice (LibraryHide) and the
+		/// search box's column list follows. Fields that are always hidden are not offered.
 		/// </summary>
 		private void DoVisibleColumns()
 		{
@@ -63,15 +63,16 @@ namespace AMPS4
 					CheckOnClick = true,
 					Tag = col
 				};
-				item.CheckedChanged += (s, e) => ((iGCol)((ToolStripMenuItem)s).Tag).Visible = ((ToolStripMenuItem)s).Checked;
+				// Each tick is kept at once: Mono raises no Closed after an item click whose closing was cancelled.
+				item.CheckedChanged += (s, e) =>
+				{
+					((iGCol)((ToolStripMenuItem)s).Tag).Visible = ((ToolStripMenuItem)s).Checked;
+					CommitLibraryColumnFormat();
+					PrepareSearchCombo();
+				};
 				menu.Items.Add(item);
 			}
 			menu.Closing += (s, e) => e.Cancel = e.CloseReason == ToolStripDropDownCloseReason.ItemClicked;
-			menu.Closed += (s, e) =>
-			{
-				CommitLibraryColumnFormat();
-				PrepareSearchCombo();
-			};
 			menu.Show(Cursor.Position);
 		}
 
