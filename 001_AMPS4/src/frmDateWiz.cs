@@ -39,12 +39,28 @@ namespace AMPS4
 			Load += (s, e) => ShowCount();
 		}
 
-		/// <summary>The condition on History of the choices made; the date is its one parameter.</summary>
-		private string Where => " where [At] < ?" + (rbGroup.Checked ? " and GroupID=" + AppState.GroupID : "");
+		/// <summary>Runs the statement on the plays of the choices made: before the date, of the current group or all.</summary>
+		private object Run(string sql, bool scalar)
+		{
+			PooledConnection cn = PooledConnection.MakeNew();
+			try
+			{
+				OleDbCommand cmd = cn.GetCommand();
+				cmd.CommandText = sql + " where [At] < ?" + (rbGroup.Checked ? " and GroupID=?" : "");
+				cmd.Parameters.Add("@p1", OleDbType.Date).Value = dtpBefore.Value.Date;
+				if (rbGroup.Checked)
+					cmd.Parameters.Add("@p2", OleDbType.Integer).Value = AppState.GroupID;
+				return scalar ? cmd.ExecuteScalar() : cmd.ExecuteNonQuery();
+			}
+			finally
+			{
+				cn.Release();
+			}
+		}
 
 		private void ShowCount()
 		{
-			int n = PooledConnection.ExecuteInteger("select count(*) from History" + Where, dtpBefore.Value.Date, OleDbType.Date);
+			int n = Convert.ToInt32(Run("select count(*) from History", true));
 			lblCount.Text = n + " plays were recorded before " + dtpBefore.Value.ToShortDateString() + ".";
 			cmdRemove.Enabled = n > 0;
 		}
@@ -55,7 +71,7 @@ namespace AMPS4
 				return;
 			// Plays still queued for writing go in first, so that none is added after the cleanup.
 			BackgroundWriter.Flush();
-			PooledConnection.ExecuteUpdate("delete from History" + Where, dtpBefore.Value.Date, OleDbType.Date);
+			Run("delete from History", false);
 			ShowCount();
 			Publics.fMain.DoRestartWorld(ReBuild: false);
 		}

@@ -119,8 +119,19 @@ namespace AMPS4
 					bTypeDirty = true;
 					break;
 				case Category c:
-					PooledConnection.ExecuteUpdate("update Categories set [" + col + "]=? where ID=" + c.GetColumn("ID"), value,
-						value is int ? OleDbType.Integer : OleDbType.VarWChar);
+					PooledConnection cn = PooledConnection.MakeNew();
+					try
+					{
+						OleDbCommand cmd = cn.GetCommand();
+						cmd.CommandText = "update Categories set [" + col + "]=? where ID=?";
+						cmd.Parameters.Add("@p1", value is int ? OleDbType.Integer : OleDbType.VarWChar).Value = value;
+						cmd.Parameters.Add("@p2", OleDbType.Integer).Value = c.GetColumn("ID");
+						cmd.ExecuteNonQuery();
+					}
+					finally
+					{
+						cn.Release();
+					}
 					bCatsDirty = true;
 					break;
 				case Group g:
@@ -190,7 +201,7 @@ namespace AMPS4
 				case Field f: f.Remove(); bUDFDirty = true; break;
 				case SongType st: st.Delete(); bTypeDirty = true; break;
 				case Category c:
-					PooledConnection.ExecuteUpdate("delete from Categories where ID=" + c.GetColumn("ID"));
+					PooledConnection.ExecuteUpdate("delete from Categories where ID=?", c.GetColumn("ID"), OleDbType.Integer);
 					bCatsDirty = true;
 					break;
 				case Group gr: gr.Delete(); bGroupDirty = true; break;
