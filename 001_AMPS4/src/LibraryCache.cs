@@ -90,8 +90,9 @@ namespace AMPS4
 				if (fields.Count != columns.Length)
 					return false;
 				var values = new object[columns.Length];
+				// By name: an edit puts its field at the end of the song's collection.
 				for (int i = 0; i < values.Length; i++)
-					values[i] = fields[i + 1];
+					values[i] = fields[columns[i]];
 				var user = new List<object>();
 				Collection userFields = s.GetUserFieldsCollection();
 				foreach (string key in userKeys)

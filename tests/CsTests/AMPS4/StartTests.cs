@@ -163,16 +163,19 @@ namespace CsTests.AMPS4Tests
             if (phase == "exit")
             {
                 Tracks.Reset();
-                AmpsDb.NewSong("cached");
+                Song song = AmpsDb.NewSong("cached");
                 BackgroundWriter.Flush();
-                MainWindow.Start().DoShutDown();
+                frmMain f = MainWindow.Start();
+                // A track edited in the session is saved as edited.
+                f.library.FindSongByID(song.ID).SetField(FieldKeyValue.Length, "240");
+                f.DoShutDown();
             }
             else if (phase == "start")
             {
                 frmMain f = MainWindow.Start();
                 // A load from the cache runs its follow-up at once; a read of the database waits 150 ms.
                 Assert.Equal(1, f.tmrLoadDelay.Interval);
-                Assert.Equal(1, f.iGridLibrary.Rows.Count);
+                Assert.Equal(240, Convert.ToInt32(((Song)f.iGridLibrary.Rows[0].Cells["SongObj"].Value).GetField(FieldKeyValue.Length)));
                 MainWindow.Stop(f);
             }
             else
