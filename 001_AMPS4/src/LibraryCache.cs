@@ -55,7 +55,8 @@ namespace AMPS4
 
 		public static void MarkClean()
 		{
-			Directory.CreateDirectory(Path.GetDirectoryName(CleanFile));
+			// The folder ends at either separator: Mono's Path.GetDirectoryName does not split a "\" path.
+			Directory.CreateDirectory(CleanFile.Substring(0, CleanFile.LastIndexOfAny(new[] { '\\', '/' })));
 			File.WriteAllText(CleanFile, DateTime.Now.ToString("o"));
 		}
 
@@ -89,8 +90,9 @@ namespace AMPS4
 				if (fields.Count != columns.Length)
 					return false;
 				var values = new object[columns.Length];
+				// By name: an edit puts its field at the end of the song's collection.
 				for (int i = 0; i < values.Length; i++)
-					values[i] = fields[i + 1];
+					values[i] = fields[columns[i]];
 				var user = new List<object>();
 				Collection userFields = s.GetUserFieldsCollection();
 				foreach (string key in userKeys)
@@ -103,7 +105,7 @@ namespace AMPS4
 				}
 				songs.Add(new object[] { values, user.ToArray() });
 			}
-			Directory.CreateDirectory(Path.GetDirectoryName(CacheFile));
+			Directory.CreateDirectory(CacheFile.Substring(0, CacheFile.LastIndexOfAny(new[] { '\\', '/' })));
 			using (var stream = File.Create(CacheFile))
 			{
 				new BinaryFormatter().Serialize(stream, new object[] { AppState.GroupID, File.GetLastWriteTimeUtc(DatabaseFile).Ticks, columns, songs.ToArray() });
