@@ -395,6 +395,9 @@ namespace AMPS4
         int num1 = flag1 ? modCommon.liveSession : 0;
         int num2 = flag1 ? modCommon.liveMagic : 0;
         bool flag2 = flag1 && modCommon.bLiveOnAir;
+        // Only an agent that runs now is told to shut down: one started after this is decided
+        // would read the shutdown first.
+        bool flag3 = this.IsProcessRunning("LiveAgent", true);
         StringBuilder sb = new StringBuilder();
         sb.Append("CONFIG:{");
         sb.Append("\"session\":").Append(num1).Append(",");
@@ -418,7 +421,7 @@ namespace AMPS4
           flag = true;
         }
         // The agent is woken when this player is online or broadcasting and is told to shut down
-        // otherwise.
+        // otherwise, when it runs.
         if (flag2 || modCommon.bLiveBroadcast)
         {
           if (this.PlayerToAgent != null)
@@ -429,7 +432,7 @@ namespace AMPS4
         }
         else
         {
-          if (this.PlayerToAgent != null)
+          if (this.PlayerToAgent != null && flag3)
             this.PlayerToAgent.SendMessage("shutdown", 250);
         }
       }

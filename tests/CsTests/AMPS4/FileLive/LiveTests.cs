@@ -1,7 +1,8 @@
 // AMPS4's AudioBox.Live, VMM signal and Mini FX behind the licence check (MainWindow). LiveAgent
-// is another program: the tests speak its side of the message slot (MmfChannel) and write its
-// event files themselves.
+// is another program: one test starts its stand-in, the others speak its side of the message slot
+// (MmfChannel) and write its event files themselves.
 using System;
+using System.Diagnostics;
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
@@ -67,6 +68,46 @@ namespace CsTests.AMPS4Tests
                 agent.Dispose();
                 MainWindow.Call(f, "StopLiveAgentListener");
                 Live(0, false);
+                MainWindow.Stop(f);
+            }
+        }
+
+        [Fact]
+        public void SwitchingLiveOnConnectsLiveAgentAtOnceAndPublishesTheFirstPlay()
+        {
+            const string Relay = @"C:\ProgramData\Audio Box\LiveAgent\Relay\654321-7";
+            Tracks.Reset();
+            Tracks.OnList("Default", Tracks.Add("Hora Medura", 30));
+            if (Directory.Exists(Relay))
+                Directory.Delete(Relay, true);
+            Live(0, false);
+            frmLive.SaveSettings();
+            File.WriteAllText(modCommon.sLiveSessionsFile, "[{\"Session\":654321,\"Magic\":7}]");
+            frmMain f = Start();
+            Process agent = null;
+            try
+            {
+                MainWindow.Call(f, "mnuAudioBoxLive_Click", null, EventArgs.Empty);
+                var live = (frmLive)MainWindow.Get(f, "fLiveSingleton");
+                // Live is off and no LiveAgent runs while the session is chosen and publishing ticked.
+                ((ComboBox)MainWindow.Get(live, "_cmbSession")).SelectedIndex = 0;
+                ((CheckBox)MainWindow.Get(live, "_chkPublisher")).Checked = true;
+                // Live on starts LiveAgent\LiveAgent.exe from the program's folder, which is the test
+                // runner's here: the test starts the stand-in in its place, as a start under way.
+                MainWindow.Set(f, "_startingLiveAgent", true);
+                live.TogglePower.Checked = true;
+                agent = Process.Start(Path.Combine(StartTests.Bin, "LiveAgent", "LiveAgent.exe"));
+                MainWindow.Until(() => f.LiveAgentAwake, 30000);
+                MainWindow.Call(f, "mnuCmdPlay_Click", null, EventArgs.Empty);
+                MainWindow.Until(() => Directory.Exists(Relay) && Directory.GetFiles(Relay).Length == 1, 30000);
+            }
+            finally
+            {
+                if (agent != null && !agent.HasExited)
+                    agent.Kill();
+                MainWindow.Call(f, "StopLiveAgentListener");
+                Live(0, false);
+                frmLive.SaveSettings();
                 MainWindow.Stop(f);
             }
         }
