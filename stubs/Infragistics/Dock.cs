@@ -1,8 +1,9 @@
 // Stand-in for the Infragistics WinForms controls (Infragistics.Win.UltraWinDock): the dock manager. The form's
 // designer code builds the docking areas (WindowDockingArea, docked to the form's edges) holding the dockable
 // windows that hold the panes' controls; the manager lays the windows out inside their areas within the panes'
-// sizes, closes and shows panes, moves unpinned panes to the flyout behind the unpinned tab areas, floats and
-// docks them, lets the splitter bars be dragged, and saves and loads that layout. See the README.
+// sizes, closes and shows panes, moves unpinned panes to the flyout behind the unpinned tab areas (flown out when
+// the pointer rests on a pane's tab or it is clicked), floats and docks them, lets the splitter bars be dragged,
+// and saves and loads that layout. See the README.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -817,7 +818,7 @@ namespace Infragistics.Win.UltraWinDock
         }
     }
 
-    /// <summary>The tabs, along one edge of the form, of the unpinned panes docked at that edge; a click flies the pane out.</summary>
+    /// <summary>The tabs, along one edge of the form, of the unpinned panes docked at that edge; the pointer resting on a tab, or a click on it, flies the pane out.</summary>
     public class UnpinnedTabArea : Control
     {
         UltraDockManager owner;
@@ -873,6 +874,14 @@ namespace Infragistics.Win.UltraWinDock
             base.OnMouseClick(e);
             foreach (var t in tabs)
                 if (t.Value.Contains(e.Location)) owner.AutoHide?.Flyout(t.Key, this);
+        }
+
+        protected override void OnMouseHover(EventArgs e)
+        {
+            base.OnMouseHover(e);
+            Point p = PointToClient(MousePosition);
+            foreach (var t in tabs)
+                if (t.Value.Contains(p)) owner.AutoHide?.Flyout(t.Key, this);
         }
     }
 

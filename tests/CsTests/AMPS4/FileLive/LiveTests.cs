@@ -192,6 +192,36 @@ namespace CsTests.AMPS4Tests
         }
 
         [Fact]
+        public void TheMiniFxPlayerOfTheWindowMenuShowsItsPadsWhenThePointerRestsOnItsTab()
+        {
+            Tracks.Reset();
+            Tracks.Add("Applause", 5);
+            Directory.CreateDirectory(@"C:\AMPS\xml");
+            var fx = new HeadStart.XMLINI(@"C:\AMPS\xml\SettingsMiniFx.xml");
+            fx.SaveSetting("Player1", "FullPath", @"C:\Music\Applause.wav");
+            fx.Commit();
+            frmMain f = MainWindow.Start();
+            // Behind the licence check: a pro licence gives the pro panels. Their default layout keeps
+            // Mini FX unpinned: shown, it waits behind its tab at the left edge.
+            modCommon.bProPanels = true;
+            try
+            {
+                f.mnuWinProShowPlayerFx.PerformClick();
+                var pad = (global::MiniFxMediaObject.MiniFxMediaObject)f.pnlMiniFxCanvas.Controls[0];
+                Assert.False(pad.Visible);
+                Cursor.Position = f._frmMainUnpinnedTabAreaLeft.PointToScreen(new System.Drawing.Point(f._frmMainUnpinnedTabAreaLeft.Width / 2, 20));
+                MainWindow.Until(() => pad.Visible);
+                ((Infragistics.Win.Misc.UltraButton)MainWindow.Get(pad, "btnPlay")).PerformClick();
+                Assert.Equal(FXPlayState.isPlaying, modCommon.FxBoss.Tracks[0].PlayStatus);
+            }
+            finally
+            {
+                modCommon.bProPanels = false;
+                MainWindow.Stop(f);
+            }
+        }
+
+        [Fact]
         public void AMiniFxPadEditedThenPlays()
         {
             Tracks.Reset();
