@@ -556,8 +556,9 @@ namespace TenTec.Windows.iGridLib
         #endregion
 
         #region Current row and selection
-        /// <summary>Makes a row current; with only set, it becomes the one selected row.</summary>
-        void SetCurrent(iGRow row, iGCol col, bool only)
+        /// <summary>Makes a row current; with only set, it becomes the one selected row, else select changes the
+        /// selection; CurRowChanged follows the new selection.</summary>
+        void SetCurrent(iGRow row, iGCol col, bool only, Action select = null)
         {
             if (row == null || row.grid != this) return;
             EndEditing(true);
@@ -565,6 +566,7 @@ namespace TenTec.Windows.iGridLib
             cur = row;
             curCol = col ?? (curCol != null && curCol.grid == this && Cols.list.Contains(curCol) ? curCol : vcols.FirstOrDefault() ?? Cols.order.FirstOrDefault());
             if (only) SelectOnly(row);
+            select?.Invoke();
             EnsureVisible(row);
             Invalidate();
             if (old != row) CurRowChanged?.Invoke(this, EventArgs.Empty);
@@ -934,7 +936,7 @@ namespace TenTec.Windows.iGridLib
             }
             e.Handled = true;
             if (to == null) return;
-            if (e.Shift && SelectionMode == iGSelectionMode.MultiExtended) { SetCurrent(to, null, false); SelectRange(anchor, to); }
+            if (e.Shift && SelectionMode == iGSelectionMode.MultiExtended) SetCurrent(to, null, false, () => SelectRange(anchor, to));
             else { SetCurrent(to, null, true); anchor = to; }
         }
 
@@ -996,12 +998,10 @@ namespace TenTec.Windows.iGridLib
             bool ctrl = (ModifierKeys & Keys.Control) != 0, shift = (ModifierKeys & Keys.Shift) != 0;
             if (SelectionMode == iGSelectionMode.MultiSimple || SelectionMode == iGSelectionMode.MultiExtended && ctrl)
             {
-                SetCurrent(row, col, false);
-                row.SetSelected(!row.Selected);
-                OnSelectionChanged(EventArgs.Empty);
+                SetCurrent(row, col, false, () => { row.SetSelected(!row.Selected); OnSelectionChanged(EventArgs.Empty); });
                 anchor = row;
             }
-            else if (SelectionMode == iGSelectionMode.MultiExtended && shift) { SetCurrent(row, col, false); SelectRange(anchor, row); }
+            else if (SelectionMode == iGSelectionMode.MultiExtended && shift) SetCurrent(row, col, false, () => SelectRange(anchor, row));
             else { SetCurrent(row, col, true); anchor = row; }
             if (e.Button != MouseButtons.Left || col == null || e.Clicks > 1) return;
             var type = Eff(cell, s => s.type, iGCellType.Text);
@@ -1044,7 +1044,7 @@ namespace TenTec.Windows.iGridLib
                 }
             }
             if (dragging && row != null && PressedMouseMoveMode == iGPressedMouseMoveMode.MarqueeSelection && SelectionMode == iGSelectionMode.MultiExtended)
-            { SetCurrent(row, col, false); SelectRange(pressRow, row); }
+                SetCurrent(row, col, false, () => SelectRange(pressRow, row));
         }
 
         void SetHot(iGCell cell)

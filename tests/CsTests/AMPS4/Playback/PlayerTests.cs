@@ -1,6 +1,8 @@
 // AMPS4's decks behind the licence check (MainWindow), on the audio engine stand-in.
 using System;
 using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
 using AMPS4;
 using TenTec.Windows.iGridLib;
 using Xunit;
@@ -73,6 +75,38 @@ namespace CsTests.AMPS4Tests
             {
                 MainWindow.Stop(f);
             }
+        }
+
+        [Fact]
+        public void AutoPreviewPlaysTheRowMovedToButNotWhenShiftSelectsASecondRow()
+        {
+            Tracks.Reset();
+            Tracks.Add("Debka Gilboa", 30);
+            Tracks.Add("Hora Medura", 30);
+            frmMain f = MainWindow.Start();
+            try
+            {
+                f.btnTrackMngr.PerformClick();
+                f.chkAutoPreview.Checked = true;
+                iGrid grid = f.iGridLibrary;
+                grid.SetCurRow(0);
+                SongPlayObject preview = Publics.SongPlaying[0];
+                Key(grid, Keys.Down);
+                Song second = (Song)grid.Rows[1].Cells["SongObj"].Value;
+                Assert.Same(second, preview.mSong);
+                Key(grid, Keys.Up | Keys.Shift);
+                Assert.Equal(2, grid.SelectedRows.Count);
+                Assert.Same(second, preview.mSong);
+            }
+            finally
+            {
+                MainWindow.Stop(f);
+            }
+        }
+
+        private static void Key(Control c, Keys key)
+        {
+            typeof(Control).GetMethod("OnKeyDown", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(c, new object[] { new KeyEventArgs(key) });
         }
 
         /// <summary>
