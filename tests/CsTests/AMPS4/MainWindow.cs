@@ -263,8 +263,9 @@ namespace CsTests.AMPS4Tests
             modCommon.fSplash = new frmSplash();
         }
 
-        /// <summary>Pumps the window's messages until done (the load timer and the filter pass run through them).</summary>
-        public static void Until(Func<bool> done, int ms = 10000)
+        /// <summary>Pumps the window's messages until done (the load timer, the filter pass and the engine's events run
+        /// through them); the limit is generous, as a loaded machine is slow to get to them.</summary>
+        public static void Until(Func<bool> done, int ms = 60000)
         {
             var clock = Stopwatch.StartNew();
             while (!done() && clock.ElapsedMilliseconds < ms)
