@@ -823,6 +823,18 @@ namespace Infragistics.Win.UltraWinDock
     {
         UltraDockManager owner;
         readonly List<KeyValuePair<DockableControlPane, Rectangle>> tabs = new List<KeyValuePair<DockableControlPane, Rectangle>>();
+        readonly Timer rest = new Timer();
+
+        public UnpinnedTabArea()
+        {
+            rest.Tick += (s, e) =>
+            {
+                rest.Stop();
+                Point p = PointToClient(MousePosition);
+                foreach (var t in tabs)
+                    if (t.Value.Contains(p)) owner.AutoHide?.Flyout(t.Key, this);
+            };
+        }
 
         public UltraDockManager Owner
         {
@@ -876,12 +888,13 @@ namespace Infragistics.Win.UltraWinDock
                 if (t.Value.Contains(e.Location)) owner.AutoHide?.Flyout(t.Key, this);
         }
 
-        protected override void OnMouseHover(EventArgs e)
+        /// <summary>The pointer resting on a tab after a move (Mono raises MouseHover once a visit to the area, wherever it rests).</summary>
+        protected override void OnMouseMove(MouseEventArgs e)
         {
-            base.OnMouseHover(e);
-            Point p = PointToClient(MousePosition);
-            foreach (var t in tabs)
-                if (t.Value.Contains(p)) owner.AutoHide?.Flyout(t.Key, this);
+            base.OnMouseMove(e);
+            rest.Stop();
+            rest.Interval = SystemInformation.MouseHoverTime;
+            rest.Start();
         }
     }
 

@@ -21,7 +21,8 @@ namespace CsTests.AMPS4Tests
 {
     internal static class MainWindow
     {
-        public static frmMain Start()
+        /// <summary>The window; <paramref name="pro"/>: as a pro licence starts it for the first time (no saved layout).</summary>
+        public static frmMain Start(bool pro = false)
         {
             // AppMain.OnStartup after its two checks (the library is the tests' one, see AmpsDb).
             AmpsDb.Open();
@@ -122,6 +123,13 @@ namespace CsTests.AMPS4Tests
 
             // behind the licence check (SongPlayObject.Valid)
             Call(f, "PrepareProductType");
+            if (pro)
+            {
+                // PrepareProductType for a pro licence, with no PanelMode or PanelLayout saved yet.
+                modCommon.bProPanels = true;
+                Set(f, "iPanelMode", 0);
+                Set(f, "sPanelLayout", "");
+            }
             f.ApplyVoiceIntroFlag();
             f.mnuWin.Visible = !modCommon.bProPanels;
             f.mnuWinPro.Visible = modCommon.bProPanels;

@@ -192,7 +192,7 @@ namespace CsTests.AMPS4Tests
         }
 
         [Fact]
-        public void TheMiniFxPlayerOfTheWindowMenuShowsItsPadsWhenThePointerRestsOnItsTab()
+        public void OnAFirstProStartTheMiniFxPlayerOfTheWindowMenuShowsItsPadsWhenThePointerRestsOnItsTab()
         {
             Tracks.Reset();
             Tracks.Add("Applause", 5);
@@ -200,12 +200,23 @@ namespace CsTests.AMPS4Tests
             var fx = new HeadStart.XMLINI(@"C:\AMPS\xml\SettingsMiniFx.xml");
             fx.SaveSetting("Player1", "FullPath", @"C:\Music\Applause.wav");
             fx.Commit();
-            frmMain f = MainWindow.Start();
-            // Behind the licence check: a pro licence gives the pro panels. Their default layout keeps
-            // Mini FX unpinned: shown, it waits behind its tab at the left edge.
-            modCommon.bProPanels = true;
+            // No pro layout is saved yet: the start says so and resets the panels to the default
+            // layout, which keeps Mini FX unpinned (shown, it waits behind its tab at the left edge).
+            var boxes = new System.Collections.Generic.List<string>();
+            EventHandler answer = (s, e) =>
+            {
+                var box = Application.OpenForms.OfType<frmFancyMsgBox>().FirstOrDefault(b => b.Visible);
+                if (box == null)
+                    return;
+                boxes.Add(box.Controls[0].Controls[0].Text);
+                ((Button)box.AcceptButton).PerformClick();
+            };
+            Application.Idle += answer;
+            frmMain f = null;
             try
             {
+                f = MainWindow.Start(pro: true);
+                Assert.StartsWith("Panel layout not defined", boxes[0]);
                 f.mnuWinProShowPlayerFx.PerformClick();
                 var pad = (global::MiniFxMediaObject.MiniFxMediaObject)f.pnlMiniFxCanvas.Controls[0];
                 Assert.False(pad.Visible);
@@ -216,8 +227,10 @@ namespace CsTests.AMPS4Tests
             }
             finally
             {
+                Application.Idle -= answer;
                 modCommon.bProPanels = false;
-                MainWindow.Stop(f);
+                if (f != null)
+                    MainWindow.Stop(f);
             }
         }
 
