@@ -34,9 +34,15 @@ namespace System.Data.OleDb
         public new OleDbParameter CreateParameter() { return new OleDbParameter(); }
         protected override DbParameter CreateDbParameter() { return CreateParameter(); }
 
+        /// <summary>The connection's open readers read their rest ahead first, so that the write is not
+        /// refused for their stale snapshot, as Jet writes beside an open reader.</summary>
         public override int ExecuteNonQuery()
         {
-            using (SqliteCommand c = Build()) return JetSql.Run(c.ExecuteNonQuery);
+            using (SqliteCommand c = Build())
+            {
+                lock (Connection.OpenReaders) foreach (OleDbDataReader r in Connection.OpenReaders) r.ReadAhead();
+                return JetSql.Run(c.ExecuteNonQuery);
+            }
         }
 
         /// <summary>First column of the first row, converted as the reader converts it; null when no row.</summary>

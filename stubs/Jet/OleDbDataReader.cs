@@ -1,6 +1,7 @@
 // Stand-in for System.Data.OleDb's data reader over the Jet 4.0 provider: reads SQLite rows through
 // Mono.Data.Sqlite and hands each value on in the .NET type Jet gives its column type (JetSql).
 using System.Collections;
+using System.Collections.Generic;
 using System.Data.Common;
 using Mono.Data.Sqlite;
 
@@ -11,6 +12,10 @@ namespace System.Data.OleDb
         private readonly SqliteDataReader r;
         private readonly SqliteCommand command;
         private readonly OleDbConnection connection;
+        private bool onRow, hasRows;
+        /// <summary>Once read ahead: the current row and the rows after it, in Jet's types.</summary>
+        private object[] row;
+        private Queue<object[]> ahead;
 
         internal OleDbDataReader(SqliteDataReader reader, SqliteCommand command, OleDbConnection connection)
         {
@@ -24,11 +29,39 @@ namespace System.Data.OleDb
         public override object this[string name] { get { return GetValue(GetOrdinal(name)); } }
         public override int Depth { get { return 0; } }
         public override int FieldCount { get { return r.FieldCount; } }
-        public override bool HasRows { get { return r.HasRows; } }
+        public override bool HasRows { get { return ahead != null ? hasRows : r.HasRows; } }
         public override bool IsClosed { get { return r.IsClosed; } }
         public override int RecordsAffected { get { return r.RecordsAffected; } }
 
-        public override bool Read() { return JetSql.Run(r.Read); }
+        public override bool Read()
+        {
+            if (ahead == null) return onRow = JetSql.Run(r.Read);
+            row = ahead.Count > 0 ? ahead.Dequeue() : null;
+            return row != null;
+        }
+
+        /// <summary>Reads the rest of the rows into memory, so that SQLite's statement ends and no
+        /// longer holds the read snapshot that would refuse a write on this connection once another
+        /// connection has committed (Jet has no such rule).</summary>
+        internal void ReadAhead()
+        {
+            if (ahead != null || r.IsClosed) return;
+            hasRows = r.HasRows;
+            if (onRow)
+            {
+                row = new object[FieldCount];
+                GetValues(row);
+            }
+            var rows = new Queue<object[]>();
+            while (JetSql.Run(r.Read))
+            {
+                var v = new object[FieldCount];
+                GetValues(v);
+                rows.Enqueue(v);
+            }
+            ahead = rows;
+        }
+
         public override bool NextResult() { return JetSql.Run(r.NextResult); }
 
         public override void Close()
@@ -38,12 +71,12 @@ namespace System.Data.OleDb
             lock (connection.OpenReaders) connection.OpenReaders.Remove(this);
         }
 
-        public override object GetValue(int ordinal) { return JetSql.FromSqlite(r.GetValue(ordinal), r.GetDataTypeName(ordinal)); }
+        public override object GetValue(int ordinal) { return ahead != null ? row[ordinal] : JetSql.FromSqlite(r.GetValue(ordinal), r.GetDataTypeName(ordinal)); }
         public override Type GetFieldType(int ordinal) { return JetSql.JetType(r.GetDataTypeName(ordinal)) ?? r.GetFieldType(ordinal); }
         public override string GetDataTypeName(int ordinal) { return r.GetDataTypeName(ordinal); }
         public override string GetName(int ordinal) { return r.GetName(ordinal); }
         public override int GetOrdinal(string name) { return r.GetOrdinal(name); }
-        public override bool IsDBNull(int ordinal) { return r.IsDBNull(ordinal); }
+        public override bool IsDBNull(int ordinal) { return ahead != null ? row[ordinal] is DBNull : r.IsDBNull(ordinal); }
 
         public override int GetValues(object[] values)
         {
