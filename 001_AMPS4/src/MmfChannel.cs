@@ -10,7 +10,7 @@ namespace AMPS4
 	/// One direction of the message link between the player and LiveAgent: a memory-mapped slot
 	/// that holds one message at a time. The map is backed by a file in the temp folder named
 	/// after the channel, so that both programs open the same memory (Mono shares no named map
-	/// between processes).
+	/// between processes); it starts empty when no other program holds it.
 	/// Layout: Int32 length at 0 (0 = empty), then the message in UTF-8, up to 64 KiB in all.
 	/// A sender waits for the slot to be empty; the listener takes the message and empties it.
 	/// </summary>
@@ -18,11 +18,15 @@ namespace AMPS4
 	{
 		private const int Capacity = 65536;
 		private const int PollMs = 10;
+		private const int LOCK_SH = 1, LOCK_EX = 2, LOCK_NB = 4;
 		private readonly string name;
 		private MemoryMappedFile map;
 		private MemoryMappedViewAccessor view;
 		private Thread listener;
 		private volatile bool listening;
+
+		[System.Runtime.InteropServices.DllImport("libc")]
+		private static extern int flock(int fd, int operation);
 
 		public MmfChannel(string name)
 		{
@@ -37,6 +41,12 @@ namespace AMPS4
 				{
 					string path = Path.Combine(Path.GetTempPath(), name + ".mmf");
 					var stream = new FileStream(path, FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.ReadWrite);
+					// A named map that no process holds is new, as on Windows: each holder keeps a shared lock on the
+					// file, and the first one empties what a program that ended left in it.
+					int fd = (int)stream.SafeFileHandle.DangerousGetHandle();
+					if (flock(fd, LOCK_EX | LOCK_NB) == 0)
+						stream.SetLength(0);
+					flock(fd, LOCK_SH);
 					// Mono maps no more than the file holds: a new file is given the slot's size first.
 					if (stream.Length < Capacity)
 						stream.SetLength(Capacity);

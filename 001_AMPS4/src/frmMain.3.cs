@@ -389,15 +389,15 @@ namespace AMPS4
           else
             modReg.WriteSetting("Live", "LiveKey", newKey);
         }
+        // Only an agent that runs before the Live flags are read is told to shut down: one started
+        // later, when Live was switched on, would read the shutdown first.
+        bool flag3 = this.IsProcessRunning("LiveAgent", true);
         // Session and magic are only sent as a pair; if either is 0, both go out as 0 and online
         // is false.
         bool flag1 = modCommon.liveSession != 0 && modCommon.liveMagic != 0;
         int num1 = flag1 ? modCommon.liveSession : 0;
         int num2 = flag1 ? modCommon.liveMagic : 0;
         bool flag2 = flag1 && modCommon.bLiveOnAir;
-        // Only an agent that runs now is told to shut down: one started after this is decided
-        // would read the shutdown first.
-        bool flag3 = this.IsProcessRunning("LiveAgent", true);
         StringBuilder sb = new StringBuilder();
         sb.Append("CONFIG:{");
         sb.Append("\"session\":").Append(num1).Append(",");

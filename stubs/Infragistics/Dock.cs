@@ -842,6 +842,12 @@ namespace Infragistics.Win.UltraWinDock
             set { owner = value; if (!value.TabAreas.Contains(this)) value.TabAreas.Add(this); }
         }
 
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing) rest.Dispose();
+            base.Dispose(disposing);
+        }
+
         bool Vertical => Dock == DockStyle.Left || Dock == DockStyle.Right;
 
         internal void UpdateTabs()

@@ -20,6 +20,7 @@
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
+#include <sys/file.h>
 #include <sys/mman.h>
 #include <sys/stat.h>
 #include <unistd.h>
@@ -40,6 +41,10 @@ static volatile int *slot(const char *name)
     snprintf(path, sizeof path, "%s/%s.mmf", tmp && *tmp ? tmp : "/tmp", name);
     int fd = open(path, O_RDWR | O_CREAT, 0666);
     struct stat st;
+    /* As AMPS4's MmfChannel: a slot that no other program holds starts empty; holders keep a shared lock. */
+    if (fd >= 0 && flock(fd, LOCK_EX | LOCK_NB) == 0 && ftruncate(fd, 0) != 0)
+        exit(1);
+    flock(fd, LOCK_SH);
     if (fd < 0 || fstat(fd, &st) != 0 || (st.st_size < CAPACITY && ftruncate(fd, CAPACITY) != 0))
         exit(1);
     void *map = mmap(NULL, CAPACITY, PROT_READ | PROT_WRITE, MAP_SHARED, fd, 0);

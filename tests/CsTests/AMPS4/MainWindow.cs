@@ -263,6 +263,8 @@ namespace CsTests.AMPS4Tests
         public static void Stop(frmMain f)
         {
             SongPlayObject.Kill();
+            // As the program's shutdown does: a window's LiveAgent listener ends with it.
+            Call(f, "StopLiveAgentListener");
             f.Dispose();
             FieldInfo[] fields = typeof(LibraryHooks).GetFields();
             for (int i = 0; i < fields.Length; i++)

@@ -66,7 +66,6 @@ namespace CsTests.AMPS4Tests
             finally
             {
                 agent.Dispose();
-                MainWindow.Call(f, "StopLiveAgentListener");
                 Live(0, false);
                 MainWindow.Stop(f);
             }
@@ -92,6 +91,12 @@ namespace CsTests.AMPS4Tests
                 // Live is off and no LiveAgent runs while the session is chosen and publishing ticked.
                 ((ComboBox)MainWindow.Get(live, "_cmbSession")).SelectedIndex = 0;
                 ((CheckBox)MainWindow.Get(live, "_chkPublisher")).Checked = true;
+                // Live is switched on while the window's first message to the agent waits unread in its slot.
+                MainWindow.Until(() =>
+                {
+                    using (var slot = new FileStream(Path.Combine(Path.GetTempPath(), "AMPS4_To_LiveAgent_MMF.mmf"), FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+                        return new BinaryReader(slot).ReadInt32() != 0;
+                });
                 // Live on starts LiveAgent\LiveAgent.exe from the program's folder, which is the test
                 // runner's here: the test starts the stand-in in its place, as a start under way.
                 MainWindow.Set(f, "_startingLiveAgent", true);
@@ -105,7 +110,6 @@ namespace CsTests.AMPS4Tests
             {
                 if (agent != null && !agent.HasExited)
                     agent.Kill();
-                MainWindow.Call(f, "StopLiveAgentListener");
                 Live(0, false);
                 frmLive.SaveSettings();
                 MainWindow.Stop(f);
@@ -229,6 +233,8 @@ namespace CsTests.AMPS4Tests
             {
                 Application.Idle -= answer;
                 modCommon.bProPanels = false;
+                // The pointer leaves the tab strip, so that no later window flies a pane out under it.
+                Cursor.Position = new System.Drawing.Point(Screen.PrimaryScreen.Bounds.Right - 1, Screen.PrimaryScreen.Bounds.Bottom - 1);
                 if (f != null)
                     MainWindow.Stop(f);
             }
