@@ -84,6 +84,8 @@ namespace CsTests.AMPS4Tests
             timer.Dispose();
             if (failure != null)
                 ExceptionDispatchInfo.Capture(failure).Throw();
+            // The saves reach the database through the background writer.
+            BackgroundWriter.Flush();
         }
 
         private static void Click(Control c)
