@@ -263,6 +263,9 @@ namespace CsTests.AMPS4Tests
         public static void Stop(frmMain f)
         {
             SongPlayObject.Kill();
+            // A library load still running completes on this window, not on the next test's.
+            var bgwData = (System.ComponentModel.BackgroundWorker)Get(f, "bgwData");
+            Until(() => !bgwData.IsBusy);
             // As the program's shutdown does: a window's LiveAgent listener ends with it.
             Call(f, "StopLiveAgentListener");
             f.Dispose();
