@@ -29,6 +29,13 @@ namespace System.Data.OleDb
             if (State == ConnectionState.Open) throw new InvalidOperationException("The connection is already open.");
             var cn = new SqliteConnection(SqliteString(DataSource, true));
             JetSql.Run(() => { cn.Open(); return 0; });
+            // Jet writes its file as it commits, so the file's write time is that of the last write: each
+            // commit is copied from the log into the file at once, and a close leaves the file as it is.
+            using (var cmd = cn.CreateCommand())
+            {
+                cmd.CommandText = "PRAGMA wal_autocheckpoint = 1";
+                cmd.ExecuteNonQuery();
+            }
             Inner = cn;
         }
 

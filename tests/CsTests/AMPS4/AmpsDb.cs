@@ -17,7 +17,7 @@ namespace CsTests.AMPS4Tests
         public static void Open()
         {
             if (open) return;
-            string root = AppDomain.CurrentDomain.BaseDirectory;
+            string root = Path.GetDirectoryName(typeof(AmpsDb).Assembly.Location);
             while (!File.Exists(Path.Combine(root, "Suite.slnx")))
                 root = Path.GetDirectoryName(root.TrimEnd('/'));
             AppState.iniAMPS4 = new HeadStart.XMLINI();

@@ -2,10 +2,13 @@
 // behind the licence check, the main window with its library (see MainWindow). tests/run preloads the
 // Windows-paths stand-in, so C:\ is $WINDRIVES/c/.
 using System;
+using System.Data.OleDb;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Threading;
+using System.Windows.Forms;
 using AMPS4;
 using TenTec.Windows.iGridLib;
 using Xunit;
@@ -153,8 +156,11 @@ namespace CsTests.AMPS4Tests
         }
 
         /// <summary>
-        /// File > Exit (DoShutDown, which ends the process) saves the library's fast-load cache and the next start reads
-        /// the library from it. Each start runs in a process of its own: this test again, on drives of its own.
+        /// File > Exit after a session that wrote to the library (a play, a title edited in the library grid) saves the
+        /// library's fast-load cache, and the next start reads the library from it; after a change that another program
+        /// makes to the library once the cache is saved, the next start reads the database. Each start runs in a process of its
+        /// own (File > Exit ends it): this test again, on drives of its own, in the runner's first application domain, so
+        /// that the process ends as the program's does (Mono closes the open connections at its end).
         /// </summary>
         [Fact]
         public void AfterFileExitTheNextStartReadsTheLibraryFromTheCache()
@@ -163,19 +169,30 @@ namespace CsTests.AMPS4Tests
             if (phase == "exit")
             {
                 Tracks.Reset();
-                Song song = AmpsDb.NewSong("cached");
-                BackgroundWriter.Flush();
+                Tracks.OnList("Default", Tracks.Add("Cached", 2));
                 frmMain f = MainWindow.Start();
-                // A track edited in the session is saved as edited.
-                f.library.FindSongByID(song.ID).SetField(FieldKeyValue.Length, "240");
-                f.DoShutDown();
+                SongPlayObject deck = Publics.SongPlaying[1];
+                MainWindow.Call(f, "mnuCmdPlay_Click", null, EventArgs.Empty);
+                MainWindow.Until(() => f.iGridHistoryList1.Rows.Count == 1 && deck.State != SongPlayState.Playing);
+                MainWindow.Call(f, "DoSetModeUtility");
+                f.iGridLibrary.SetCurCell(0, f.iGridLibrary.Cols["#1"].Index);
+                MethodInfo keyDown = typeof(Control).GetMethod("OnKeyDown", BindingFlags.Instance | BindingFlags.NonPublic);
+                keyDown.Invoke(f.iGridLibrary, new object[] { new KeyEventArgs(Keys.F2) });
+                TextBox editor = f.iGridLibrary.Controls.OfType<TextBox>().Single();
+                editor.Text = "Cached Edit";
+                keyDown.Invoke(editor, new object[] { new KeyEventArgs(Keys.Enter) });
+                // File > Exit, answered Yes.
+                var answer = new System.Windows.Forms.Timer { Interval = 200 };
+                answer.Tick += (o, e) => Application.OpenForms.OfType<frmExitPrompt>().ToList().ForEach(x => x.DialogResult = DialogResult.Yes);
+                answer.Start();
+                f.mnuFileExit.PerformClick();
             }
-            else if (phase == "start")
+            else if (phase != null)
             {
                 frmMain f = MainWindow.Start();
                 // A load from the cache runs its follow-up at once; a read of the database waits 150 ms.
-                Assert.Equal(1, f.tmrLoadDelay.Interval);
-                Assert.Equal(240, Convert.ToInt32(((Song)f.iGridLibrary.Rows[0].Cells["SongObj"].Value).GetField(FieldKeyValue.Length)));
+                Assert.Equal(phase == "cache" ? 1 : 150, f.tmrLoadDelay.Interval);
+                Assert.Equal("Cached Edit", ((Song)f.iGridLibrary.Rows[0].Cells["SongObj"].Value).Title);
                 MainWindow.Stop(f);
             }
             else
@@ -183,10 +200,19 @@ namespace CsTests.AMPS4Tests
                 string drives = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName;
                 try
                 {
-                    foreach (string step in new[] { "exit", "start" })
+                    foreach (string step in new[] { "exit", "cache", "exit", "changed", "database" })
                     {
+                        if (step == "changed")
+                        {
+                            using (var cn = new OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Path.Combine(drives, "d/AmpsTests/database/4/CsTests.mdb")))
+                            {
+                                cn.Open();
+                                new OleDbCommand("delete from History", cn).ExecuteNonQuery();
+                            }
+                            continue;
+                        }
                         var psi = new ProcessStartInfo("mono", string.Join(" ", new[] { Environment.GetCommandLineArgs()[0],
-                            typeof(StartTests).Assembly.Location, "-noshadow", "-method", typeof(StartTests).FullName + "." + nameof(AfterFileExitTheNextStartReadsTheLibraryFromTheCache) }
+                            typeof(StartTests).Assembly.Location, "-noshadow", "-appdomains", "denied", "-method", typeof(StartTests).FullName + "." + nameof(AfterFileExitTheNextStartReadsTheLibraryFromTheCache) }
                             .Select(a => "\"" + a + "\""))) { UseShellExecute = false, RedirectStandardOutput = true };
                         psi.EnvironmentVariables["WINDRIVES"] = drives;
                         psi.EnvironmentVariables["AMPS4_CACHE_TEST"] = step;
