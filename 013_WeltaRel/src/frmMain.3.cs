@@ -183,8 +183,8 @@ namespace WeltaRel
 				}
 				// Runs even when nothing was selected, so the status and the search list always
 				// reflect the current grid.
-				this.RefreshStatus();
 				this.PrepareSearchCollection();
+				this.RefreshStatus();
 			}
 		}
 

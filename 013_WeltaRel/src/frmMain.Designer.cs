@@ -130,11 +130,7 @@ namespace WeltaRel
             {
                 if (row.Visible & row.Type == iGRowType.Normal)
                 {
-                    var filenameFull = Conversions.ToString(row.Cells["FilePath"].Value);
-                    if (!filenameFull.EndsWith("\\"))
-                        filenameFull = filenameFull + @"\";
-                    filenameFull = Conversions.ToString(Operators.ConcatenateObject(filenameFull, row.Cells["FileName"].Value));
-                    scFile.Add(filenameFull);
+                    scFile.Add(modTasks.BuildFullPath(row.Cells["FilePath"].Text, row.Cells["FileName"].Text));
                     bEmpty = false;
                 }
             }
