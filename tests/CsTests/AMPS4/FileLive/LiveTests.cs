@@ -92,9 +92,13 @@ namespace CsTests.AMPS4Tests
                 ((ComboBox)MainWindow.Get(live, "_cmbSession")).SelectedIndex = 0;
                 ((CheckBox)MainWindow.Get(live, "_chkPublisher")).Checked = true;
                 // Live is switched on while the window's first message to the agent waits unread in its slot.
+                // In a new temp folder the slot's file comes with that send (off the window's thread).
+                string path = Path.Combine(Path.GetTempPath(), "AMPS4_To_LiveAgent_MMF.mmf");
                 MainWindow.Until(() =>
                 {
-                    using (var slot = new FileStream(Path.Combine(Path.GetTempPath(), "AMPS4_To_LiveAgent_MMF.mmf"), FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+                    if (!File.Exists(path) || new FileInfo(path).Length < 4)
+                        return false;
+                    using (var slot = new FileStream(path, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
                         return new BinaryReader(slot).ReadInt32() != 0;
                 });
                 // Live on starts LiveAgent\LiveAgent.exe from the program's folder, which is the test
