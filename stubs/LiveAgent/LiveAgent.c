@@ -6,7 +6,8 @@
  *   0, 0 = empty, then the message in UTF-8): AMPS4_To_LiveAgent_MMF from the player,
  *   LiveAgent_To_AMPS4_MMF to it;
  * - "Wake up!" is answered "I am awake"; "CONFIG:{...}" sets the session and roles; "shutdown" ends
- *   it; "JSON:{...}" is a play of this player;
+ *   it; "JSON:{...}" is a play of this player (one that comes before the first CONFIG: is kept, up
+ *   to MAXPENDING, and published once that CONFIG: joins a relay);
  * - an event for the player is written to C:\ProgramData\Audio Box\LiveAgent\Events\<session>\<id>.json
  *   and announced as "Event: <id>".
  * The service is a folder: C:\ProgramData\Audio Box\LiveAgent\Relay\<session>-<magic>\ (Relay\LAN\
@@ -28,11 +29,14 @@
 #define CAPACITY 65536
 #define ROOT "C:\\ProgramData\\Audio Box\\LiveAgent"
 #define MAXSEEN 4096
+#define MAXPENDING 16
 
 static volatile int *from_player, *to_player;
 static char config[4096], joined[1024];
 static char seen[MAXSEEN][80];
 static int nseen;
+static char pending[MAXPENDING][CAPACITY];
+static int npending;
 
 static volatile int *slot(const char *name)
 {
@@ -169,6 +173,8 @@ static void publish(const char *json)
 {
     const char *p = strstr(json, "\"trackingId\":\"");
     char path[2048];
+    if (!config[0] && npending < MAXPENDING)
+        snprintf(pending[npending++], sizeof pending[0], "%s", json);
     if (!p || !joined[0] || !(flag("publisher") || flag("publisherLAN") || flag("broadcast")))
         return;
     p += 14;
@@ -200,6 +206,9 @@ int main(void)
         else if (strncmp(message, "CONFIG:", 7) == 0) {
             snprintf(config, sizeof config, "%s", message + 7);
             join();
+            for (int i = 0; i < npending; i++)
+                publish(pending[i]);
+            npending = 0;
         } else if (strncmp(message, "JSON:", 5) == 0)
             publish(message + 5);
     }

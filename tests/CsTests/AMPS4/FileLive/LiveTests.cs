@@ -1,10 +1,11 @@
 // AMPS4's AudioBox.Live, VMM signal and Mini FX behind the licence check (MainWindow). LiveAgent
-// is another program: one test starts its stand-in, the others speak its side of the message slot
-// (MmfChannel) and write its event files themselves.
+// is another program: two tests run its stand-in (one starts it, the window's start starts it in the
+// other), the others speak its side of the message slot (MmfChannel) and write its event files themselves.
 using System;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
+using System.Runtime.InteropServices;
 using System.Windows.Forms;
 using AMPS4;
 using TenTec.Windows.iGridLib;
@@ -17,6 +18,7 @@ namespace CsTests.AMPS4Tests
         private const int Session = 654321;
         private const string Events = @"C:\ProgramData\Audio Box\LiveAgent\Events\654321";
         private const string History = @"C:\AMPS\live\session\654321";
+        private const string Relay = @"C:\ProgramData\Audio Box\LiveAgent\Relay\654321-7";
 
         private static void Live(int session, bool subscriber)
         {
@@ -74,7 +76,6 @@ namespace CsTests.AMPS4Tests
         [Fact]
         public void SwitchingLiveOnConnectsLiveAgentAtOnceAndPublishesTheFirstPlay()
         {
-            const string Relay = @"C:\ProgramData\Audio Box\LiveAgent\Relay\654321-7";
             Tracks.Reset();
             Tracks.OnList("Default", Tracks.Add("Hora Medura", 30));
             if (Directory.Exists(Relay))
@@ -117,6 +118,46 @@ namespace CsTests.AMPS4Tests
                 Live(0, false);
                 frmLive.SaveSettings();
                 MainWindow.Stop(f);
+            }
+        }
+
+        /// <summary>Mono's command line, whose first item names the program (Application.StartupPath is its folder).</summary>
+        [DllImport("__Internal")]
+        private static extern int mono_runtime_set_main_args(int argc, string[] argv);
+
+        [Fact]
+        public void APlayAtOnceAfterAStartWithLiveOnIsPublished()
+        {
+            Tracks.Reset();
+            Tracks.OnList("Default", Tracks.Add("Hora Medura", 30));
+            if (Directory.Exists(Relay))
+                Directory.Delete(Relay, true);
+            // The last run exited with Live on, publishing in the session.
+            Live(Session, false);
+            modCommon.bLiveOnAir = modCommon.bLivePublisher = true;
+            frmLive.SaveSettings();
+            Live(0, false);
+            // The start starts LiveAgent\LiveAgent.exe from the program's folder: the suite's bin/, not the runner's.
+            string[] args = Environment.GetCommandLineArgs();
+            mono_runtime_set_main_args(1, new[] { Path.Combine(StartTests.Bin, "AMPS4.exe") });
+            frmMain f = null;
+            try
+            {
+                f = Start();
+                MainWindow.Call(f, "mnuCmdPlay_Click", null, EventArgs.Empty);
+                MainWindow.Until(() => Directory.Exists(Relay) && Directory.GetFiles(Relay).Length == 1, 30000);
+            }
+            finally
+            {
+                mono_runtime_set_main_args(args.Length, args);
+                // Live switched off: the window tells the LiveAgent it started to shut down.
+                Live(0, false);
+                frmLive.SaveSettings();
+                if (f != null)
+                {
+                    f.SendConfigToLiveAgent();
+                    MainWindow.Stop(f);
+                }
             }
         }
 
