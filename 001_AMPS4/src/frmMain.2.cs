@@ -214,6 +214,7 @@ namespace AMPS4
 		private bool _bResolutionScaled = false;
 		private bool bStartupComplete  = false;
 		private bool bStartupLoadArmed = false;
+		private bool bStartupLoadDone = false;
 
 		private bool _bSearchPanelScaled = false;
 		private float _subTabFontSize = 9.0f;

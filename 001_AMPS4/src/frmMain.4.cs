@@ -627,6 +627,11 @@ namespace AMPS4
                         mnuToolsLyrics.Visible = false;
                     }
 
+                    bStartupLoadDone = true;
+                    // A first filter pass that ended within the Load (a box runs the messages) left the form
+                    // to be shown after it.
+                    if (bStartupComplete)
+                        this.BeginInvoke(new Action(() => Visible = true));
                 }
             }
             catch (Exception ex)

@@ -244,7 +244,11 @@ namespace AMPS4
                     catch (Exception ex) { }
                 }
                 this.Opacity = 1;
-                this.Visible = true;
+                // A box of frmMain_Load runs the messages, so a first pass can end within the Load; under Mono
+                // a maximized form made visible there, inside its own first showing, waits for ever, so the
+                // Load has it shown after it ends.
+                if (bStartupLoadDone)
+                    this.Visible = true;
 
                 tmrDeferredVMM.Start();
 

@@ -2,7 +2,8 @@
 // checks of AppMain.OnStartup and frmMain_Load (registration file, library database, SmartScreen zone,
 // engine security and licence), which stay in force; this begins behind them: it opens the settings
 // as OnStartup does after its checks, creates frmMain as OnCreateMainForm does, takes frmMain_Load off
-// the form and runs its steps in order, leaving the SmartScreen and licence checks out.
+// the form and runs its steps in order in its place as the form is shown, leaving the SmartScreen and
+// licence checks out.
 using System;
 using System.Diagnostics;
 using System.Drawing;
@@ -40,9 +41,25 @@ namespace CsTests.AMPS4Tests
             f.Load -= (EventHandler)Delegate.CreateDelegate(typeof(EventHandler), f, "frmMain_Load");
             // Closing the window shuts the program down (DoShutDown ends the process).
             f.FormClosing -= (FormClosingEventHandler)Delegate.CreateDelegate(typeof(FormClosingEventHandler), f, "frmMain_FormClosing");
+            // frmMain_Load runs as the form is first shown; a failure in it fails the start (not Mono's dialog).
+            Exception failed = null;
+            f.Load += (s, e) =>
+            {
+                try { Load(f, pro); }
+                catch (Exception x) { failed = x; }
+            };
             f.Show();
+            if (failed != null)
+                ExceptionDispatchInfo.Capture(failed).Throw();
+            // The window shows at the end of the first filter pass; the library's rows are counted once its load
+            // completes (LoadComplete, on the load timer), whose filter pass follows.
+            Until(() => (bool)Get(f, "bStartupComplete") && (bool)Get(f, "_liveReady") && !(bool)Get(f, "bWorkerBusy"), 30000);
+            return f;
+        }
 
-            // frmMain_Load
+        /// <summary>frmMain_Load behind the licence check.</summary>
+        private static void Load(frmMain f, bool pro)
+        {
             Mp3TagClone.TempCreated = AudioTranscoder.TrackTemp;
             Mp3TagClone.TempFinished = p => AudioTranscoder.UntrackTemp(p, false);
             Call(f, "DoValidateConfig");
@@ -230,10 +247,9 @@ namespace CsTests.AMPS4Tests
             f.VMMline.Visible = vmm;
             if (!vmm)
                 f.mnuToolsVMM.Visible = f.mnuToolsLyrics.Visible = false;
-            // The window shows at the end of the first filter pass; the library's rows are counted once its load
-            // completes (LoadComplete, on the load timer), whose filter pass follows.
-            Until(() => (bool)Get(f, "bStartupComplete") && (bool)Get(f, "_liveReady") && !(bool)Get(f, "bWorkerBusy"), 30000);
-            return f;
+            Set(f, "bStartupLoadDone", true);
+            if ((bool)Get(f, "bStartupComplete"))
+                f.BeginInvoke((Action)(() => f.Visible = true));
         }
 
         /// <summary>A setting as modReg reads it: the default for a missing or empty value.</summary>

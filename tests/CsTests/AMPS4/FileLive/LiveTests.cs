@@ -206,6 +206,7 @@ namespace CsTests.AMPS4Tests
             fx.Commit();
             // No pro layout is saved yet: the start says so and resets the panels to the default
             // layout, which keeps Mini FX unpinned (shown, it waits behind its tab at the left edge).
+            // Its boxes come while frmMain_Load runs, as the window is first shown.
             var boxes = new System.Collections.Generic.List<string>();
             EventHandler answer = (s, e) =>
             {
@@ -215,26 +216,36 @@ namespace CsTests.AMPS4Tests
                 boxes.Add(box.Controls[0].Controls[0].Text);
                 ((Button)box.AcceptButton).PerformClick();
             };
+            // The real pointer (xdotool); with no window manager it acts on the window under it.
+            Action<string> xdo = args => Assert.True(Process.Start(new ProcessStartInfo("xdotool", args) { UseShellExecute = false }).WaitForExit(20000));
             Application.Idle += answer;
             frmMain f = null;
             try
             {
                 f = MainWindow.Start(pro: true);
                 Assert.StartsWith("Panel layout not defined", boxes[0]);
+                var pane = f.DockManager.ControlPanes[f.pnlMiniFx];
+                Assert.True(pane.Closed);
+                Assert.False(f.mnuWinProShowPlayerFx.Checked);
                 f.mnuWinProShowPlayerFx.PerformClick();
+                Assert.False(pane.Closed);
+                Assert.True(f.mnuWinProShowPlayerFx.Checked);
                 var pad = (global::MiniFxMediaObject.MiniFxMediaObject)f.pnlMiniFxCanvas.Controls[0];
                 Assert.False(pad.Visible);
-                Cursor.Position = f._frmMainUnpinnedTabAreaLeft.PointToScreen(new System.Drawing.Point(f._frmMainUnpinnedTabAreaLeft.Width / 2, 20));
+                xdo("mousemove 1279 1023");
+                xdo("mousemove --window " + f._frmMainUnpinnedTabAreaLeft.Handle + " " + f._frmMainUnpinnedTabAreaLeft.Width / 2 + " 20");
                 MainWindow.Until(() => pad.Visible);
-                ((Infragistics.Win.Misc.UltraButton)MainWindow.Get(pad, "btnPlay")).PerformClick();
-                Assert.Equal(FXPlayState.isPlaying, modCommon.FxBoss.Tracks[0].PlayStatus);
+                var play = (Infragistics.Win.Misc.UltraButton)MainWindow.Get(pad, "btnPlay");
+                xdo("mousemove --window " + play.Handle + " " + play.Width / 2 + " " + play.Height / 2);
+                xdo("click 1");
+                MainWindow.Until(() => modCommon.FxBoss.Tracks[0].PlayStatus == FXPlayState.isPlaying);
             }
             finally
             {
                 Application.Idle -= answer;
                 modCommon.bProPanels = false;
                 // The pointer leaves the tab strip, so that no later window flies a pane out under it.
-                Cursor.Position = new System.Drawing.Point(Screen.PrimaryScreen.Bounds.Right - 1, Screen.PrimaryScreen.Bounds.Bottom - 1);
+                xdo("mousemove 1279 1023");
                 if (f != null)
                     MainWindow.Stop(f);
             }
