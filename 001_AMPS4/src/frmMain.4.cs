@@ -626,12 +626,6 @@ namespace AMPS4
                         mnuToolsVMM.Visible = false;
                         mnuToolsLyrics.Visible = false;
                     }
-
-                    bStartupLoadDone = true;
-                    // A first filter pass that ended within the Load (a box runs the messages) left the form
-                    // to be shown after it.
-                    if (bStartupComplete)
-                        this.BeginInvoke(new Action(() => Visible = true));
                 }
             }
             catch (Exception ex)
@@ -672,6 +666,14 @@ namespace AMPS4
                 // Exit code 1 marks a failed start, unlike the zero exits used for deliberate
                 // shutdowns.
                 Environment.Exit(1);
+            }
+            finally
+            {
+                bStartupLoadDone = true;
+                // A first filter pass that ended within the Load (a box runs the messages) left the form
+                // to be shown after it.
+                if (bStartupComplete)
+                    this.BeginInvoke(new Action(() => Visible = true));
             }
         }
         

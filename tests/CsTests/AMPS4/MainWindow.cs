@@ -279,6 +279,9 @@ namespace CsTests.AMPS4Tests
         public static void Stop(frmMain f)
         {
             SongPlayObject.Kill();
+            // The window's timers (the load timer's filter pass among them) end with it, as a designer's Dispose ends
+            // them; the program's window lives until the process ends and has no Dispose of its own.
+            ((System.ComponentModel.IContainer)Get(f, "components")).Dispose();
             // A library load still running completes on this window, not on the next test's.
             var bgwData = (System.ComponentModel.BackgroundWorker)Get(f, "bgwData");
             Until(() => !bgwData.IsBusy);

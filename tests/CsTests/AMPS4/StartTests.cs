@@ -165,7 +165,7 @@ namespace CsTests.AMPS4Tests
         [Fact]
         public void AfterFileExitTheNextStartReadsTheLibraryFromTheCache()
         {
-            string phase = Environment.GetEnvironmentVariable("AMPS4_CACHE_TEST");
+            string phase = Environment.GetEnvironmentVariable("AMPS4_TEST_PHASE");
             if (phase == "exit")
             {
                 Tracks.Reset();
@@ -211,17 +211,7 @@ namespace CsTests.AMPS4Tests
                             }
                             continue;
                         }
-                        var psi = new ProcessStartInfo("mono", string.Join(" ", new[] { Environment.GetCommandLineArgs()[0],
-                            typeof(StartTests).Assembly.Location, "-noshadow", "-appdomains", "denied", "-method", typeof(StartTests).FullName + "." + nameof(AfterFileExitTheNextStartReadsTheLibraryFromTheCache) }
-                            .Select(a => "\"" + a + "\""))) { UseShellExecute = false, RedirectStandardOutput = true };
-                        psi.EnvironmentVariables["WINDRIVES"] = drives;
-                        psi.EnvironmentVariables["AMPS4_CACHE_TEST"] = step;
-                        using (Process p = Process.Start(psi))
-                        {
-                            string output = p.StandardOutput.ReadToEnd();
-                            Assert.True(p.WaitForExit(120000), step + " did not end");
-                            Assert.True(p.ExitCode == 0, step + ": " + output);
-                        }
+                        Alone(typeof(StartTests).FullName + "." + nameof(AfterFileExitTheNextStartReadsTheLibraryFromTheCache), step, drives);
                         if (step == "exit")
                             Assert.True(File.Exists(Path.Combine(drives, "d/AmpsTests/xml/cache/CsTests.songs.clean")), "no clean cache");
                     }
@@ -230,6 +220,34 @@ namespace CsTests.AMPS4Tests
                 {
                     Directory.Delete(drives, true);
                 }
+            }
+        }
+
+        /// <summary>
+        /// Runs a test of this assembly in a runner process of its own, on these drives and with AMPS4_TEST_PHASE set to
+        /// the phase, in the runner's first application domain (so that the process ends as the program's does); fails
+        /// when the test fails or does not end (a window that waits for ever).
+        /// </summary>
+        internal static void Alone(string test, string phase, string drives)
+        {
+            var psi = new ProcessStartInfo("mono", string.Join(" ", new[] { Environment.GetCommandLineArgs()[0],
+                typeof(StartTests).Assembly.Location, "-noshadow", "-appdomains", "denied", "-method", test }
+                .Select(a => "\"" + a + "\""))) { UseShellExecute = false, RedirectStandardOutput = true };
+            psi.EnvironmentVariables["WINDRIVES"] = drives;
+            psi.EnvironmentVariables["AMPS4_TEST_PHASE"] = phase;
+            var output = new System.Text.StringBuilder();
+            using (Process p = Process.Start(psi))
+            {
+                p.OutputDataReceived += (s, e) => { lock (output) output.AppendLine(e.Data); };
+                p.BeginOutputReadLine();
+                bool ended = p.WaitForExit(120000);
+                if (!ended)
+                {
+                    p.Kill();
+                    p.WaitForExit(10000);
+                }
+                lock (output)
+                    Assert.True(ended && p.ExitCode == 0, phase + (ended ? ": " : " did not end: ") + output);
             }
         }
 

@@ -243,6 +243,20 @@ namespace CsTests.AMPS4Tests
         [Fact]
         public void OnAFirstProStartTheMiniFxPlayerOfTheWindowMenuShowsItsPadsWhenThePointerRestsOnItsTab()
         {
+            // The start runs in a process of its own, on drives of its own: a start that waits for ever fails the test.
+            if (Environment.GetEnvironmentVariable("AMPS4_TEST_PHASE") == null)
+            {
+                string drives = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName;
+                try
+                {
+                    StartTests.Alone(typeof(LiveTests).FullName + "." + nameof(OnAFirstProStartTheMiniFxPlayerOfTheWindowMenuShowsItsPadsWhenThePointerRestsOnItsTab), "first pro start", drives);
+                }
+                finally
+                {
+                    Directory.Delete(drives, true);
+                }
+                return;
+            }
             Tracks.Reset();
             Tracks.Add("Applause", 5);
             Directory.CreateDirectory(@"C:\AMPS\xml");
