@@ -626,6 +626,7 @@ namespace AMPS4
                         mnuToolsVMM.Visible = false;
                         mnuToolsLyrics.Visible = false;
                     }
+
                 }
             }
             catch (Exception ex)
