@@ -85,7 +85,7 @@ namespace TenTec.Windows.iGridLib
         public ImageList ImageList { get; set; }
         public bool ReadOnly { get; set; }
         public bool RowMode { get; set; }
-        public iGSelectionMode SelectionMode { get; set; }
+        public iGSelectionMode SelectionMode { get; set; } = iGSelectionMode.One;
         bool autoResize;
         public bool AutoResizeCols { get => autoResize; set { autoResize = value; Changed(true); } }
         public bool FocusRect { get; set; } = true;
@@ -647,7 +647,7 @@ namespace TenTec.Windows.iGridLib
             {
                 cur = null;
                 var next = Rows.list.Skip(index).FirstOrDefault(r => r.Visible) ?? Rows.list.LastOrDefault(r => r.Visible);
-                if (next != null && Rows.Count > 0) SetCurrent(next, curCol, true);
+                if (next != null && Rows.Count > 0) SetCurrent(next, curCol, false);
             }
             if (removed.Any(r => r.Selected)) OnSelectionChanged(EventArgs.Empty);
         }

@@ -11,7 +11,7 @@ namespace TenTec.Windows.iGridLib
     public enum iGSortType { None, ByValue, ByText, Alphabetic, Custom, Other }
     public enum iGSortOrder { Ascending, Descending }
     public enum iGBool { NotSet, True, False }
-    public enum iGSelectionMode { One, MultiSimple, MultiExtended }
+    public enum iGSelectionMode { One = 1, MultiSimple = 2, MultiExtended = 3 }
     public enum iGRowType { Normal, AutoGroupRow }
     public enum iGCellType { Text, Check, Bool, Note }
     public enum iGGridLinesMode { None, Horizontal, Grid }

@@ -47,6 +47,42 @@ namespace CsTests.AMPS4Tests
         }
 
         [Fact]
+        public void DeleteRemovesOnlyTheSongsPickedWithThePointer()
+        {
+            Tracks.Reset();
+            Song[] songs = { Tracks.Add("Zemer Atik", 30), Tracks.Add("Hava Nagila", 30), Tracks.Add("Mayim Mayim", 30), Tracks.Add("Hora Medura", 30), Tracks.Add("Erev Shel Shoshanim", 30) };
+            Tracks.OnList("Default", songs);
+            frmMain f = MainWindow.Start();
+            try
+            {
+                iGrid list = f.iGridPlayList1;
+                // The real pointer and keys (xdotool) on a row of the list.
+                Action<int, string> press = (row, keys) =>
+                {
+                    System.Drawing.Rectangle b = list.Rows[row].Bounds;
+                    var xdo = new System.Diagnostics.ProcessStartInfo("xdotool", "mousemove --window " + list.Handle + " " + (b.X + 20) + " " + (b.Y + b.Height / 2) + " " + keys) { UseShellExecute = false };
+                    using (var run = System.Diagnostics.Process.Start(xdo))
+                        MainWindow.Until(() => run.HasExited, 20000);
+                };
+                press(1, "click 1 key Delete");
+                MainWindow.Until(() => list.Rows.Count < 5, 5000);
+                Assert.Equal(new[] { "Zemer Atik", "Mayim Mayim", "Hora Medura", "Erev Shel Shoshanim" }, Tracks.Titles(list));
+                press(0, "click 1");
+                press(2, "keydown ctrl click 1 keyup ctrl");
+                MainWindow.Until(() => list.SelectedRows.Count == 2, 5000);
+                press(2, "key Delete");
+                MainWindow.Until(() => list.Rows.Count < 4, 5000);
+                Assert.Equal(new[] { "Mayim Mayim", "Erev Shel Shoshanim" }, Tracks.Titles(list));
+                // The deck's own list lost the same songs.
+                Assert.Equal(new[] { songs[2].ID, songs[4].ID }, PlayList.FindByName("Default").GetSongs().Cast<PlayListSong>().Select(p => p.SongObj.ID).ToArray());
+            }
+            finally
+            {
+                MainWindow.Stop(f);
+            }
+        }
+
+        [Fact]
         public void PlayHistoryIsSavedInTheOrderPlayed()
         {
             Tracks.Reset();
