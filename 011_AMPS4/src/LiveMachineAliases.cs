@@ -26,6 +26,8 @@ namespace AMPS4
 
         private static bool _loaded = false;
 
+        private static bool _loadFailed = false;
+
         // ─────────────────────────────────────────────────────────────────────
         // 1. Load
         // ─────────────────────────────────────────────────────────────────────
@@ -45,11 +47,12 @@ namespace AMPS4
                         string json = File.ReadAllText(FilePath, Encoding.UTF8);
                         ParseJson(json);
                     }
+                    _loadFailed = false;
                 }
-                catch { /* silently skipped */ }
-                // The map is marked loaded even when reading fails, so a corrupt file leaves the
-                // aliases empty until a forced reload.
-                _loaded = true;
+                catch { _loadFailed = true; /* silently skipped */ }
+                // When reading fails the map is not marked loaded and saving is held back, so the
+                // stored file is kept and the next Load tries again.
+                _loaded = !_loadFailed;
             }
         }
 
@@ -60,6 +63,7 @@ namespace AMPS4
         {
             lock (_lock)
             {
+                if (_loadFailed) return;
                 try
                 {
                     string dir = Path.GetDirectoryName(FilePath);
