@@ -66,7 +66,8 @@ namespace AMPS4
                 if (_loadFailed) return;
                 try
                 {
-                    string dir = Path.GetDirectoryName(FilePath);
+                    // The folder ends at the last "\": Mono's Path.GetDirectoryName does not split a "\" path.
+                    string dir = FilePath.Substring(0, FilePath.LastIndexOf('\\'));
                     if (!Directory.Exists(dir))
                         Directory.CreateDirectory(dir);
 
