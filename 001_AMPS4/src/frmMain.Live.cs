@@ -42,12 +42,14 @@ namespace AMPS4
 		}
 
 		/// <summary>
-		/// The live settings of the last run, read once the library is loaded: the session's saved
-		/// history comes back into the live grid and LiveAgent is started when Live was on.
+		/// The live settings of the last run, read once the library is loaded: the machines' names
+		/// come back, the session's saved history comes back into the live grid and LiveAgent is
+		/// started when Live was on.
 		/// </summary>
 		private void RestoreLiveSession()
 		{
 			frmLive.LoadSettings();
+			LiveMachineAliases.Load();
 			SwitchLiveSession(modCommon.liveSession);
 			if (_liveRestored)
 				return;
