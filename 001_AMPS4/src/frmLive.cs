@@ -41,6 +41,7 @@ namespace AMPS4
         readonly CheckBox _chkSubscriberLAN = new CheckBox { AutoSize = true };
         readonly CheckBox _chkBroadcast = new CheckBox { AutoSize = true };
         readonly Label _lblStatus = new Label { AutoSize = true, ForeColor = Color.DimGray };
+        static bool _sessionsUnread;
         readonly List<LiveSession> _sessions = LoadSessions();
         readonly System.Windows.Forms.Timer _tmrStatus = new System.Windows.Forms.Timer { Interval = 1000 };
         bool _showing;
@@ -138,6 +139,7 @@ namespace AMPS4
 
         public static List<LiveSession> LoadSessions()
         {
+            _sessionsUnread = false;
             try
             {
                 if (File.Exists(modCommon.sLiveSessionsFile))
@@ -145,6 +147,9 @@ namespace AMPS4
             }
             catch (Exception ex)
             {
+                // A file that could not be read (locked, no access) is not written over with the
+                // sessions of this window.
+                _sessionsUnread = ex is IOException || ex is UnauthorizedAccessException;
                 AppState.Log(ex, AppState.LogLevels.Warning);
             }
             return new List<LiveSession>();
@@ -152,6 +157,8 @@ namespace AMPS4
 
         private void SaveSessions()
         {
+            if (_sessionsUnread)
+                return;
             File.WriteAllText(modCommon.sLiveSessionsFile, new JavaScriptSerializer().Serialize(_sessions));
         }
 
