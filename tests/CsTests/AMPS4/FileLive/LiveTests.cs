@@ -5,6 +5,7 @@ using System;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
 using AMPS4;
@@ -186,6 +187,55 @@ namespace CsTests.AMPS4Tests
             }
             finally
             {
+                Live(0, false);
+                frmLive.SaveSettings();
+                MainWindow.Stop(f);
+            }
+        }
+
+        [Fact]
+        public void TheMachinesNamesAreBackAtTheStartAndANamesFileThatCouldNotBeReadIsNotWrittenOver()
+        {
+            const string names = @"C:\AMPS\live\session\machine_names.json";
+            Tracks.Reset();
+            if (Directory.Exists(History))
+                Directory.Delete(History, true);
+            var store = new LiveHistoryStore();
+            store.SetSession(Session);
+            store.AppendEvent(new LiveSongItem { Source = LiveSongSource.IptReceived, TimeAdded = DateTime.Now, TrackingId = "t1",
+                Payload = "{\"name\":\"Zemer Atik\",\"trackingId\":\"t1\",\"idMachine\":\"machineB-0001\"}" });
+            File.WriteAllText(names, "{\n  \"machineB-0001\": \"Front desk\"\n}\n");
+            Live(Session, true);
+            frmLive.SaveSettings();
+            // As in a new process, where the names have not been read yet.
+            typeof(LiveMachineAliases).GetField("_loaded", BindingFlags.NonPublic | BindingFlags.Static).SetValue(null, false);
+            frmMain f;
+            using (new FileStream(names, FileMode.Open, FileAccess.ReadWrite, FileShare.None))
+                f = Start();
+            try
+            {
+                LiveMachineAliases.SetAlias("machineC-0002", "Stage");
+                Assert.Contains("Front desk", File.ReadAllText(names));
+            }
+            finally
+            {
+                MainWindow.Stop(f);
+            }
+            f = Start();
+            try
+            {
+                using (var sync = new frmLiveSync())
+                {
+                    sync.SetStore(f.LiveStore);
+                    sync.Show(f);
+                    Assert.Equal("Front desk", ((iGrid)MainWindow.Get(sync, "iGridSync")).Rows[0].Cells["Machine"].Value);
+                }
+                LiveMachineAliases.SetAlias("machineB-0001", "Stage");
+                Assert.Contains("\"machineB-0001\": \"Stage\"", File.ReadAllText(names));
+            }
+            finally
+            {
+                File.Delete(names);
                 Live(0, false);
                 frmLive.SaveSettings();
                 MainWindow.Stop(f);
