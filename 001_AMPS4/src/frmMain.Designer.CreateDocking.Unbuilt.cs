@@ -441,7 +441,7 @@ public partial class frmMain : Form
         this.pnlAudioBoxLive.Controls.Add(this.Splitter1);
         this.pnlAudioBoxLive.Controls.Add(this.pnlLiveTop);
         this.pnlAudioBoxLive.Controls.Add(this.txtLivePayload);
-        this.pnlAudioBoxLive.Location = new System.Drawing.Point(0, LiveEventsPerTick);
+        this.pnlAudioBoxLive.Location = new System.Drawing.Point(0, 20);
         this.pnlAudioBoxLive.Name = "pnlAudioBoxLive";
         this.pnlAudioBoxLive.Padding = new System.Windows.Forms.Padding(3, 0, 3, 0);
         this.pnlAudioBoxLive.Size = new System.Drawing.Size(235, 630);
@@ -449,9 +449,9 @@ public partial class frmMain : Form
         // 
         // iGridLive
         this.iGridLive.BorderStyle = TenTec.Windows.iGridLib.iGBorderStyle.FixedSingle;
-        this.iGridLive.DefaultAutoGroupRow.Height = LiveEventsPerTick;
-        this.iGridLive.DefaultRow.Height = LiveEventsPerTick;
-        this.iGridLive.DefaultRow.NormalCellHeight = LiveEventsPerTick;
+        this.iGridLive.DefaultAutoGroupRow.Height = 20;
+        this.iGridLive.DefaultRow.Height = 20;
+        this.iGridLive.DefaultRow.NormalCellHeight = 20;
         this.iGridLive.Dock = System.Windows.Forms.DockStyle.Fill;
         this.iGridLive.Font = new System.Drawing.Font("Segoe UI", 8.25F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
         this.iGridLive.Header.Height = 18;

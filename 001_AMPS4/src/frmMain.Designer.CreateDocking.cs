@@ -486,7 +486,7 @@ namespace AMPS4
 			pnlAudioBoxLive.Controls.Add(Splitter1);
 			pnlAudioBoxLive.Controls.Add(pnlLiveTop);
 			pnlAudioBoxLive.Controls.Add(txtLivePayload);
-			pnlAudioBoxLive.Location = new System.Drawing.Point(0, LiveEventsPerTick);
+			pnlAudioBoxLive.Location = new System.Drawing.Point(0, 20);
 			pnlAudioBoxLive.Name = "pnlAudioBoxLive";
 			pnlAudioBoxLive.Padding = new Padding(3, 0, 3, 0);
 			pnlAudioBoxLive.Size = new System.Drawing.Size(235, 630);
@@ -494,9 +494,9 @@ namespace AMPS4
 
 			// iGridLive
 			iGridLive.BorderStyle = TenTec.Windows.iGridLib.iGBorderStyle.Standard;
-			iGridLive.DefaultAutoGroupRow.Height = LiveEventsPerTick;
-			iGridLive.DefaultRow.Height = LiveEventsPerTick;
-			iGridLive.DefaultRow.NormalCellHeight = LiveEventsPerTick;
+			iGridLive.DefaultAutoGroupRow.Height = 20;
+			iGridLive.DefaultRow.Height = 20;
+			iGridLive.DefaultRow.NormalCellHeight = 20;
 			iGridLive.Dock = DockStyle.Fill;
 			iGridLive.Font = new System.Drawing.Font("Segoe UI", 8.25F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte)(0)));
 			iGridLive.Header.Height = 18;

@@ -216,11 +216,11 @@ namespace AMPS4
             mnuWinProSkins.Size = new System.Drawing.Size(202, 22);
             mnuWinProSkins.Text = "Set Player Skin";
             mnuGroups.Name = "mnuGroups";
-            mnuGroups.Size = new System.Drawing.Size(57, LiveEventsPerTick);
+            mnuGroups.Size = new System.Drawing.Size(57, 20);
             mnuGroups.Text = "Groups";
             mnuLive.DropDownItems.AddRange(new System.Windows.Forms.ToolStripItem[] { mnuAudioBoxLive, ToolStripSeparator44, mnuLiveSync });
             mnuLive.Name = "mnuLive";
-            mnuLive.Size = new System.Drawing.Size(40, LiveEventsPerTick);
+            mnuLive.Size = new System.Drawing.Size(40, 20);
             mnuLive.Text = "Live";
             mnuAudioBoxLive.Enabled = false;
             mnuAudioBoxLive.Name = "mnuAudioBoxLive";
@@ -233,7 +233,7 @@ namespace AMPS4
             mnuLiveSync.Text = "Sync Tool";
             mnuHelp.DropDownItems.AddRange(new System.Windows.Forms.ToolStripItem[] { mnuHelpMedia, ToolStripSeparator16, mnuHelpTips, mnuHelpGetTips, ToolStripSeparator10, mnuHelpRegister, ToolStripSeparator2, mnuHelpSupport, mnuHelpAbout });
             mnuHelp.Name = "mnuHelp";
-            mnuHelp.Size = new System.Drawing.Size(44, LiveEventsPerTick);
+            mnuHelp.Size = new System.Drawing.Size(44, 20);
             mnuHelp.Text = "Help";
             mnuHelpMedia.Name = "mnuHelpMedia";
             mnuHelpMedia.Size = new System.Drawing.Size(221, 22);

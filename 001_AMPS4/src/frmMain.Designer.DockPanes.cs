@@ -330,7 +330,7 @@ public partial class frmMain : System.Windows.Forms.Form
             // mnuGroups
             // 
             this.mnuGroups.Name = "mnuGroups";
-            this.mnuGroups.Size = new System.Drawing.Size(57, LiveEventsPerTick);
+            this.mnuGroups.Size = new System.Drawing.Size(57, 20);
             this.mnuGroups.Text = "Groups";
             // 
             // mnuLive
@@ -340,7 +340,7 @@ public partial class frmMain : System.Windows.Forms.Form
             this.ToolStripSeparator44,
             this.mnuLiveSync});
             this.mnuLive.Name = "mnuLive";
-            this.mnuLive.Size = new System.Drawing.Size(40, LiveEventsPerTick);
+            this.mnuLive.Size = new System.Drawing.Size(40, 20);
             this.mnuLive.Text = "Live";
             // 
             // mnuAudioBoxLive
@@ -374,7 +374,7 @@ public partial class frmMain : System.Windows.Forms.Form
             this.mnuHelpSupport,
             this.mnuHelpAbout});
             this.mnuHelp.Name = "mnuHelp";
-            this.mnuHelp.Size = new System.Drawing.Size(44, LiveEventsPerTick);
+            this.mnuHelp.Size = new System.Drawing.Size(44, 20);
             this.mnuHelp.Text = "Help";
             // 
             // mnuHelpMedia

@@ -82,15 +82,15 @@ namespace AMPS4
             _lblSpeedMinus2.ForeColor = Color.AliceBlue;
             _lblSpeedMinus2.Location = new Point(102, 75);
             _lblSpeedMinus2.Name = "_lblSpeedMinus2";
-            _lblSpeedMinus2.Size = new Size(LiveEventsPerTick, 13);
-            _lblSpeedMinus2.TabIndex = LiveEventsPerTick;
+            _lblSpeedMinus2.Size = new Size(20, 13);
+            _lblSpeedMinus2.TabIndex = 20;
             _lblSpeedMinus2.TextAlign = ContentAlignment.MiddleCenter;
             _lblSpeedPlus2.BackColor = System.Drawing.Color.Transparent;
             _lblSpeedPlus2.Font = new Font("Segoe UI", 6.75f, FontStyle.Regular, GraphicsUnit.Point, 0);
             _lblSpeedPlus2.ForeColor = Color.AliceBlue;
             _lblSpeedPlus2.Location = new Point(102, 35);
             _lblSpeedPlus2.Name = "_lblSpeedPlus2";
-            _lblSpeedPlus2.Size = new Size(LiveEventsPerTick, 13);
+            _lblSpeedPlus2.Size = new Size(20, 13);
             _lblSpeedPlus2.TabIndex = 19;
             _lblSpeedPlus2.TextAlign = ContentAlignment.MiddleCenter;
             _lblSpeedZero2.BackColor = System.Drawing.Color.Transparent;
@@ -98,7 +98,7 @@ namespace AMPS4
             _lblSpeedZero2.ForeColor = Color.AliceBlue;
             _lblSpeedZero2.Location = new Point(103, 55);
             _lblSpeedZero2.Name = "_lblSpeedZero2";
-            _lblSpeedZero2.Size = new Size(LiveEventsPerTick, 13);
+            _lblSpeedZero2.Size = new Size(20, 13);
             _lblSpeedZero2.TabIndex = 18;
             _lblSpeedZero2.TextAlign = ContentAlignment.MiddleCenter;
             _lblPitchMinus2.BackColor = System.Drawing.Color.Transparent;
@@ -106,7 +106,7 @@ namespace AMPS4
             _lblPitchMinus2.ForeColor = Color.AliceBlue;
             _lblPitchMinus2.Location = new Point(170, 75);
             _lblPitchMinus2.Name = "_lblPitchMinus2";
-            _lblPitchMinus2.Size = new Size(LiveEventsPerTick, 13);
+            _lblPitchMinus2.Size = new Size(20, 13);
             _lblPitchMinus2.TabIndex = 17;
             _lblPitchMinus2.TextAlign = ContentAlignment.MiddleCenter;
             _lblPitchPlus2.BackColor = System.Drawing.Color.Transparent;
@@ -114,7 +114,7 @@ namespace AMPS4
             _lblPitchPlus2.ForeColor = Color.AliceBlue;
             _lblPitchPlus2.Location = new Point(170, 35);
             _lblPitchPlus2.Name = "_lblPitchPlus2";
-            _lblPitchPlus2.Size = new Size(LiveEventsPerTick, 13);
+            _lblPitchPlus2.Size = new Size(20, 13);
             _lblPitchPlus2.TabIndex = 16;
             _lblPitchPlus2.TextAlign = ContentAlignment.MiddleCenter;
             _lblPitchZero2.BackColor = System.Drawing.Color.Transparent;
@@ -122,7 +122,7 @@ namespace AMPS4
             _lblPitchZero2.ForeColor = Color.AliceBlue;
             _lblPitchZero2.Location = new Point(171, 55);
             _lblPitchZero2.Name = "_lblPitchZero2";
-            _lblPitchZero2.Size = new Size(LiveEventsPerTick, 13);
+            _lblPitchZero2.Size = new Size(20, 13);
             _lblPitchZero2.TabIndex = 15;
             _lblPitchZero2.TextAlign = ContentAlignment.MiddleCenter;
             _lblVolMinus2.BackColor = System.Drawing.Color.Transparent;
@@ -130,7 +130,7 @@ namespace AMPS4
             _lblVolMinus2.ForeColor = Color.AliceBlue;
             _lblVolMinus2.Location = new Point(36, 75);
             _lblVolMinus2.Name = "_lblVolMinus2";
-            _lblVolMinus2.Size = new Size(LiveEventsPerTick, 13);
+            _lblVolMinus2.Size = new Size(20, 13);
             _lblVolMinus2.TabIndex = 14;
             _lblVolMinus2.TextAlign = ContentAlignment.MiddleCenter;
             _lblVolPlus2.BackColor = System.Drawing.Color.Transparent;
@@ -138,7 +138,7 @@ namespace AMPS4
             _lblVolPlus2.ForeColor = Color.AliceBlue;
             _lblVolPlus2.Location = new Point(36, 35);
             _lblVolPlus2.Name = "_lblVolPlus2";
-            _lblVolPlus2.Size = new Size(LiveEventsPerTick, 13);
+            _lblVolPlus2.Size = new Size(20, 13);
             _lblVolPlus2.TabIndex = 13;
             _lblVolPlus2.TextAlign = ContentAlignment.MiddleCenter;
             _lblVolZero2.BackColor = System.Drawing.Color.Transparent;
@@ -146,7 +146,7 @@ namespace AMPS4
             _lblVolZero2.ForeColor = Color.AliceBlue;
             _lblVolZero2.Location = new Point(37, 55);
             _lblVolZero2.Name = "_lblVolZero2";
-            _lblVolZero2.Size = new Size(LiveEventsPerTick, 13);
+            _lblVolZero2.Size = new Size(20, 13);
             _lblVolZero2.TabIndex = 12;
             _lblVolZero2.TextAlign = ContentAlignment.MiddleCenter;
             _lblPitchStatus2.BackColor = System.Drawing.Color.Transparent;
@@ -175,7 +175,7 @@ namespace AMPS4
             _lblSpeedStatus2.Text = "0";
             _lblSpeedStatus2.TextAlign = ContentAlignment.MiddleCenter;
             _slSpeedSlider2.Location = new Point(73, 12);
-            _slSpeedSlider2.Maximum = LiveEventsPerTick;
+            _slSpeedSlider2.Maximum = 20;
             _slSpeedSlider2.Name = "_slSpeedSlider2";
             _slSpeedSlider2.Size = new Size(25, 100);
             _slSpeedSlider2.SliderBackground = (Bitmap)resources.GetObject("slSpeedSlider2.SliderBackground");
@@ -311,15 +311,15 @@ namespace AMPS4
             _lblSpeedMinus.ForeColor = Color.AliceBlue;
             _lblSpeedMinus.Location = new Point(102, 75);
             _lblSpeedMinus.Name = "_lblSpeedMinus";
-            _lblSpeedMinus.Size = new Size(LiveEventsPerTick, 13);
-            _lblSpeedMinus.TabIndex = LiveEventsPerTick;
+            _lblSpeedMinus.Size = new Size(20, 13);
+            _lblSpeedMinus.TabIndex = 20;
             _lblSpeedMinus.TextAlign = ContentAlignment.MiddleCenter;
             _lblSpeedPlus.BackColor = System.Drawing.Color.Transparent;
             _lblSpeedPlus.Font = new Font("Segoe UI", 6.75f, FontStyle.Regular, GraphicsUnit.Point, 0);
             _lblSpeedPlus.ForeColor = Color.AliceBlue;
             _lblSpeedPlus.Location = new Point(102, 35);
             _lblSpeedPlus.Name = "_lblSpeedPlus";
-            _lblSpeedPlus.Size = new Size(LiveEventsPerTick, 13);
+            _lblSpeedPlus.Size = new Size(20, 13);
             _lblSpeedPlus.TabIndex = 19;
             _lblSpeedPlus.TextAlign = ContentAlignment.MiddleCenter;
             _lblSpeedZero.BackColor = System.Drawing.Color.Transparent;
@@ -327,7 +327,7 @@ namespace AMPS4
             _lblSpeedZero.ForeColor = Color.AliceBlue;
             _lblSpeedZero.Location = new Point(103, 55);
             _lblSpeedZero.Name = "_lblSpeedZero";
-            _lblSpeedZero.Size = new Size(LiveEventsPerTick, 13);
+            _lblSpeedZero.Size = new Size(20, 13);
             _lblSpeedZero.TabIndex = 18;
             _lblSpeedZero.TextAlign = ContentAlignment.MiddleCenter;
             _lblPitchMinus.BackColor = System.Drawing.Color.Transparent;
@@ -335,7 +335,7 @@ namespace AMPS4
             _lblPitchMinus.ForeColor = Color.AliceBlue;
             _lblPitchMinus.Location = new Point(170, 75);
             _lblPitchMinus.Name = "_lblPitchMinus";
-            _lblPitchMinus.Size = new Size(LiveEventsPerTick, 13);
+            _lblPitchMinus.Size = new Size(20, 13);
             _lblPitchMinus.TabIndex = 17;
             _lblPitchMinus.TextAlign = ContentAlignment.MiddleCenter;
             _lblPitchPlus.BackColor = System.Drawing.Color.Transparent;
@@ -343,7 +343,7 @@ namespace AMPS4
             _lblPitchPlus.ForeColor = Color.AliceBlue;
             _lblPitchPlus.Location = new Point(170, 35);
             _lblPitchPlus.Name = "_lblPitchPlus";
-            _lblPitchPlus.Size = new Size(LiveEventsPerTick, 13);
+            _lblPitchPlus.Size = new Size(20, 13);
             _lblPitchPlus.TabIndex = 16;
             _lblPitchPlus.TextAlign = ContentAlignment.MiddleCenter;
             _lblPitchZero.BackColor = System.Drawing.Color.Transparent;
@@ -351,7 +351,7 @@ namespace AMPS4
             _lblPitchZero.ForeColor = Color.AliceBlue;
             _lblPitchZero.Location = new Point(171, 55);
             _lblPitchZero.Name = "_lblPitchZero";
-            _lblPitchZero.Size = new Size(LiveEventsPerTick, 13);
+            _lblPitchZero.Size = new Size(20, 13);
             _lblPitchZero.TabIndex = 15;
             _lblPitchZero.TextAlign = ContentAlignment.MiddleCenter;
             _lblVolMinus.BackColor = System.Drawing.Color.Transparent;
@@ -359,7 +359,7 @@ namespace AMPS4
             _lblVolMinus.ForeColor = Color.AliceBlue;
             _lblVolMinus.Location = new Point(36, 75);
             _lblVolMinus.Name = "_lblVolMinus";
-            _lblVolMinus.Size = new Size(LiveEventsPerTick, 13);
+            _lblVolMinus.Size = new Size(20, 13);
             _lblVolMinus.TabIndex = 14;
             _lblVolMinus.TextAlign = ContentAlignment.MiddleCenter;
             _lblVolPlus.BackColor = System.Drawing.Color.Transparent;
@@ -367,7 +367,7 @@ namespace AMPS4
             _lblVolPlus.ForeColor = Color.AliceBlue;
             _lblVolPlus.Location = new Point(36, 35);
             _lblVolPlus.Name = "_lblVolPlus";
-            _lblVolPlus.Size = new Size(LiveEventsPerTick, 13);
+            _lblVolPlus.Size = new Size(20, 13);
             _lblVolPlus.TabIndex = 13;
             _lblVolPlus.TextAlign = ContentAlignment.MiddleCenter;
             _lblVolZero.BackColor = System.Drawing.Color.Transparent;
@@ -375,7 +375,7 @@ namespace AMPS4
             _lblVolZero.ForeColor = Color.AliceBlue;
             _lblVolZero.Location = new Point(37, 55);
             _lblVolZero.Name = "_lblVolZero";
-            _lblVolZero.Size = new Size(LiveEventsPerTick, 13);
+            _lblVolZero.Size = new Size(20, 13);
             _lblVolZero.TabIndex = 12;
             _lblVolZero.TextAlign = ContentAlignment.MiddleCenter;
             _lblPitchStatus.BackColor = System.Drawing.Color.Transparent;
@@ -404,7 +404,7 @@ namespace AMPS4
             _lblSpeedStatus.Text = "0";
             _lblSpeedStatus.TextAlign = ContentAlignment.MiddleCenter;
             _slSpeedSlider.Location = new Point(73, 12);
-            _slSpeedSlider.Maximum = LiveEventsPerTick;
+            _slSpeedSlider.Maximum = 20;
             _slSpeedSlider.Name = "_slSpeedSlider";
             _slSpeedSlider.Size = new Size(25, 100);
             _slSpeedSlider.SliderBackground = (Bitmap)resources.GetObject("slSpeedSlider.SliderBackground");
@@ -455,7 +455,7 @@ namespace AMPS4
             MenuStrip1.Text = "MenuStrip1";
             mnuFile.DropDownItems.AddRange(new ToolStripItem[] { mnuPlayer, mnuFilePlayList, mnuUtility, ToolStripSeparator7, mnuFileLoadList, mnuFileClearList, ToolStripSeparator19, mnuFileSaveList, mnuFileSaveHistory, ToolStripSeparator23, mnuFileRedClear, ToolStripSeparator4, mnuFilePrint, ToolStripSeparator20, mnuFileExit });
             mnuFile.Name = "mnuFile";
-            mnuFile.Size = new Size(37, LiveEventsPerTick);
+            mnuFile.Size = new Size(37, 20);
             mnuFile.Text = "File";
             mnuPlayer.Name = "mnuPlayer";
             mnuPlayer.Size = new Size(195, 22);
@@ -501,7 +501,7 @@ namespace AMPS4
             mnuFileExit.Text = "Exit";
             mnuCommands.DropDownItems.AddRange(new ToolStripItem[] { mnuCmdFastKeys, ToolStripSeparator21, mnuCmdAuto, mnuCmdPlay, mnuCmdBack, mnuCmdStop, mnuCmdPause, mnuCmdNext, mnuCmdPlayPause, ToolStripSeparator22, mnuCmdVolDown, mnucmdVolUp, mnuCmdSpeedDown, mnuCmdSpeedUp, mnuCmdPitchDown, mnuCmdPitchUp });
             mnuCommands.Name = "mnuCommands";
-            mnuCommands.Size = new Size(81, LiveEventsPerTick);
+            mnuCommands.Size = new Size(81, 20);
             mnuCommands.Text = "Commands";
             mnuCmdFastKeys.Name = "mnuCmdFastKeys";
             mnuCmdFastKeys.Size = new Size(184, 22);
@@ -564,7 +564,7 @@ namespace AMPS4
             mnuCmdPitchUp.Text = "Pitch Up";
             mnuEdit.DropDownItems.AddRange(new ToolStripItem[] { mnuEditAdd, mnuEditDelete, mnuEditDelete2, ToolStripSeparator3, mnuEditSelectAll, ToolStripSeparator26, mnuEditScanWizard, ToolStripSeparator39, mnuEditPrefs });
             mnuEdit.Name = "mnuEdit";
-            mnuEdit.Size = new Size(39, LiveEventsPerTick);
+            mnuEdit.Size = new Size(39, 20);
             mnuEdit.Text = "Edit";
             mnuEditAdd.Enabled = false;
             mnuEditAdd.Name = "mnuEditAdd";
@@ -598,7 +598,7 @@ namespace AMPS4
             mnuEditPrefs.Text = "Preferences";
             mnuView.DropDownItems.AddRange(new ToolStripItem[] { mnuViewColumns, ToolStripSeparator11, mnuViewTools, mnuViewLowProfile, ToolStripSeparator6, mnuViewComplete, mnuViewValid, mnuViewOffline });
             mnuView.Name = "mnuView";
-            mnuView.Size = new Size(44, LiveEventsPerTick);
+            mnuView.Size = new Size(44, 20);
             mnuView.Text = "View";
             mnuViewColumns.Name = "mnuViewColumns";
             mnuViewColumns.Size = new Size(195, 22);
@@ -641,7 +641,7 @@ namespace AMPS4
             mnuViewOffline.Text = "Broken Tracks";
             mnuLang.DropDownItems.AddRange(new ToolStripItem[] { mnuLangEng, mnuLangHeb, ToolStripSeparator1, mnuLangHybrid });
             mnuLang.Name = "mnuLang";
-            mnuLang.Size = new Size(71, LiveEventsPerTick);
+            mnuLang.Size = new Size(71, 20);
             mnuLang.Text = "Language";
             mnuLangEng.Name = "mnuLangEng";
             mnuLangEng.Size = new Size(115, 22);
@@ -656,7 +656,7 @@ namespace AMPS4
             mnuLangHybrid.Text = "Hybrid";
             mnuTools.DropDownItems.AddRange(new ToolStripItem[] { mnuToolsValidate, ToolStripSeparator12, mnuToolsDanceKeyBulk, mnuToolsDanceKeys, mnuToolsDuplicates, ToolStripSeparatorNew, mnuToolsVolScan, mnuToolsMp3Trim, mnuToolsTagScan, mnuToolsFileWizard, ToolStripSeparator27, mnuToolsPlayHistory, mnuToolsAnalytics, ToolStripSeparator5, mnuToolsDTW, mnuToolsDictionary, VMMline, mnuToolsVMM, mnuToolsLyrics, ToolStripSeparator37, mnuToolsTTC, mnuToolsPHC, mnuToolsParams, mnuToolsBulk, mnuToolsTranscode, ToolStripSeparator17, mnuToolsData, ToolStripSeparator38, mnuToolsOptions });
             mnuTools.Name = "mnuTools";
-            mnuTools.Size = new Size(47, LiveEventsPerTick);
+            mnuTools.Size = new Size(47, 20);
             mnuTools.Text = "Tools";
             mnuToolsValidate.Name = "mnuToolsValidate";
             mnuToolsValidate.Size = new Size(223, 22);
@@ -766,14 +766,14 @@ namespace AMPS4
             mnuToolsOptions.Text = "AMPS Data Options";
             mnuToolsPlayer.DropDownItems.AddRange(new ToolStripItem[] { mnuToolsRandom });
             mnuToolsPlayer.Name = "mnuToolsPlayer";
-            mnuToolsPlayer.Size = new Size(47, LiveEventsPerTick);
+            mnuToolsPlayer.Size = new Size(47, 20);
             mnuToolsPlayer.Text = "Tools";
             mnuToolsRandom.Name = "mnuToolsRandom";
             mnuToolsRandom.Size = new Size(159, 22);
             mnuToolsRandom.Text = "Random Playlist";
             mnuWin.DropDownItems.AddRange(new ToolStripItem[] { mnuWinHistory1, mnuWinStdSep1, mnuWinStdResize, mnuWinStdSep2, mnuWinStdReset, ToolStripSeparator28, mnuWinSkins });
             mnuWin.Name = "mnuWin";
-            mnuWin.Size = new Size(63, LiveEventsPerTick);
+            mnuWin.Size = new Size(63, 20);
             mnuWin.Text = "Window";
             mnuWinStdSep1.Name = "mnuWinStdSep1";
             mnuWinStdSep1.Size = new Size(166, 6);
@@ -795,7 +795,7 @@ namespace AMPS4
             mnuWinSkins.Text = "Set Player Skin";
             mnuWinPro.DropDownItems.AddRange(new ToolStripItem[] { mnuWinProPanes, mnuWinProShow, ToolStripSeparator32, mnuWinProResize, mnuWinProDrag, ToolStripSeparator41, mnuWinProCustom, mnuWindowUnlock, ToolStripSeparator30, mnuWinProLoad, mnuWinProSave, ToolStripSeparator31, mnuWinProReset, ToolStripSeparator29, mnuWinProLogo, mnuWinProSkins });
             mnuWinPro.Name = "mnuWinPro";
-            mnuWinPro.Size = new Size(63, LiveEventsPerTick);
+            mnuWinPro.Size = new Size(63, 20);
             mnuWinPro.Text = "Window";
             mnuWinProPanes.DropDownItems.AddRange(new ToolStripItem[] { mnuWinProHistory1, mnuWinProHistory2 });
             mnuWinProPanes.Name = "mnuWinProPanes";

@@ -89,7 +89,7 @@ private void InitializeComponentPart4()
             // 
             // UltraTabSharedControlsPage3
             // 
-            this.UltraTabSharedControlsPage3.Location = new System.Drawing.Point(2, LiveEventsPerTick);
+            this.UltraTabSharedControlsPage3.Location = new System.Drawing.Point(2, 20);
             this.UltraTabSharedControlsPage3.Margin = new System.Windows.Forms.Padding(0);
             this.UltraTabSharedControlsPage3.Name = "UltraTabSharedControlsPage3";
             this.UltraTabSharedControlsPage3.Size = new System.Drawing.Size(193, 25);
@@ -170,7 +170,7 @@ private void InitializeComponentPart4()
             this.pnlCategories.BackColor = System.Drawing.Color.SteelBlue;
             this.pnlCategories.Controls.Add(this.panelCats);
             this.pnlCategories.Dock = System.Windows.Forms.DockStyle.Bottom;
-            this.pnlCategories.Location = new System.Drawing.Point(0, LiveEventsPerTick);
+            this.pnlCategories.Location = new System.Drawing.Point(0, 20);
             this.pnlCategories.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
             this.pnlCategories.Name = "pnlCategories";
             this.pnlCategories.RightToLeft = System.Windows.Forms.RightToLeft.No;
@@ -222,7 +222,7 @@ private void InitializeComponentPart4()
             this.chkCatClear.Location = new System.Drawing.Point(387, 49);
             this.chkCatClear.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
             this.chkCatClear.Name = "chkCatClear";
-            this.chkCatClear.Size = new System.Drawing.Size(46, LiveEventsPerTick);
+            this.chkCatClear.Size = new System.Drawing.Size(46, 20);
             this.chkCatClear.Style = Infragistics.Win.EditCheckStyle.Check;
             this.chkCatClear.TabIndex = 18;
             this.chkCatClear.TabStop = false;
@@ -246,7 +246,7 @@ private void InitializeComponentPart4()
             this.chkCatAnd.Location = new System.Drawing.Point(387, 2);
             this.chkCatAnd.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
             this.chkCatAnd.Name = "chkCatAnd";
-            this.chkCatAnd.Size = new System.Drawing.Size(46, LiveEventsPerTick);
+            this.chkCatAnd.Size = new System.Drawing.Size(46, 20);
             this.chkCatAnd.Style = Infragistics.Win.EditCheckStyle.Check;
             this.chkCatAnd.TabIndex = 17;
             this.chkCatAnd.TabStop = false;
@@ -268,7 +268,7 @@ private void InitializeComponentPart4()
             this.chkCatOr.Location = new System.Drawing.Point(387, 24);
             this.chkCatOr.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
             this.chkCatOr.Name = "chkCatOr";
-            this.chkCatOr.Size = new System.Drawing.Size(46, LiveEventsPerTick);
+            this.chkCatOr.Size = new System.Drawing.Size(46, 20);
             this.chkCatOr.Style = Infragistics.Win.EditCheckStyle.Check;
             this.chkCatOr.TabIndex = 16;
             this.chkCatOr.TabStop = false;
@@ -289,7 +289,7 @@ private void InitializeComponentPart4()
             this.chkCat15.Location = new System.Drawing.Point(309, 48);
             this.chkCat15.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
             this.chkCat15.Name = "chkCat15";
-            this.chkCat15.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+            this.chkCat15.Size = new System.Drawing.Size(70, 20);
             this.chkCat15.Style = Infragistics.Win.EditCheckStyle.Check;
             this.chkCat15.TabIndex = 15;
             this.chkCat15.TabStop = false;
@@ -310,7 +310,7 @@ private void InitializeComponentPart4()
             this.chkCat14.Location = new System.Drawing.Point(235, 48);
             this.chkCat14.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
             this.chkCat14.Name = "chkCat14";
-            this.chkCat14.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+            this.chkCat14.Size = new System.Drawing.Size(70, 20);
             this.chkCat14.Style = Infragistics.Win.EditCheckStyle.Check;
             this.chkCat14.TabIndex = 14;
             this.chkCat14.TabStop = false;
@@ -331,7 +331,7 @@ private void InitializeComponentPart4()
             this.chkCat13.Location = new System.Drawing.Point(160, 48);
             this.chkCat13.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
             this.chkCat13.Name = "chkCat13";
-            this.chkCat13.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+            this.chkCat13.Size = new System.Drawing.Size(70, 20);
             this.chkCat13.Style = Infragistics.Win.EditCheckStyle.Check;
             this.chkCat13.TabIndex = 13;
             this.chkCat13.TabStop = false;
@@ -352,7 +352,7 @@ private void InitializeComponentPart4()
             this.chkCat12.Location = new System.Drawing.Point(85, 48);
             this.chkCat12.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
             this.chkCat12.Name = "chkCat12";
-            this.chkCat12.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+            this.chkCat12.Size = new System.Drawing.Size(70, 20);
             this.chkCat12.Style = Infragistics.Win.EditCheckStyle.Check;
             this.chkCat12.TabIndex = 12;
             this.chkCat12.TabStop = false;
@@ -373,7 +373,7 @@ private void InitializeComponentPart4()
             this.chkCat11.Location = new System.Drawing.Point(2, 46);
             this.chkCat11.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
             this.chkCat11.Name = "chkCat11";
-            this.chkCat11.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+            this.chkCat11.Size = new System.Drawing.Size(70, 20);
             this.chkCat11.Style = Infragistics.Win.EditCheckStyle.Check;
             this.chkCat11.TabIndex = 11;
             this.chkCat11.TabStop = false;
@@ -394,7 +394,7 @@ private void InitializeComponentPart4()
             this.chkCat10.Location = new System.Drawing.Point(309, 25);
             this.chkCat10.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
             this.chkCat10.Name = "chkCat10";
-            this.chkCat10.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+            this.chkCat10.Size = new System.Drawing.Size(70, 20);
             this.chkCat10.Style = Infragistics.Win.EditCheckStyle.Check;
             this.chkCat10.TabIndex = 10;
             this.chkCat10.TabStop = false;
@@ -415,7 +415,7 @@ private void InitializeComponentPart4()
             this.chkCat09.Location = new System.Drawing.Point(235, 25);
             this.chkCat09.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
             this.chkCat09.Name = "chkCat09";
-            this.chkCat09.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+            this.chkCat09.Size = new System.Drawing.Size(70, 20);
             this.chkCat09.Style = Infragistics.Win.EditCheckStyle.Check;
             this.chkCat09.TabIndex = 9;
             this.chkCat09.TabStop = false;
@@ -436,7 +436,7 @@ private void InitializeComponentPart4()
             this.chkCat08.Location = new System.Drawing.Point(160, 25);
             this.chkCat08.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
             this.chkCat08.Name = "chkCat08";
-            this.chkCat08.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+            this.chkCat08.Size = new System.Drawing.Size(70, 20);
             this.chkCat08.Style = Infragistics.Win.EditCheckStyle.Check;
             this.chkCat08.TabIndex = 8;
             this.chkCat08.TabStop = false;
@@ -457,7 +457,7 @@ private void InitializeComponentPart4()
             this.chkCat07.Location = new System.Drawing.Point(85, 25);
             this.chkCat07.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
             this.chkCat07.Name = "chkCat07";
-            this.chkCat07.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+            this.chkCat07.Size = new System.Drawing.Size(70, 20);
             this.chkCat07.Style = Infragistics.Win.EditCheckStyle.Check;
             this.chkCat07.TabIndex = 7;
             this.chkCat07.TabStop = false;
@@ -478,7 +478,7 @@ private void InitializeComponentPart4()
             this.chkCat06.Location = new System.Drawing.Point(2, 24);
             this.chkCat06.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
             this.chkCat06.Name = "chkCat06";
-            this.chkCat06.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+            this.chkCat06.Size = new System.Drawing.Size(70, 20);
             this.chkCat06.Style = Infragistics.Win.EditCheckStyle.Check;
             this.chkCat06.TabIndex = 6;
             this.chkCat06.TabStop = false;
@@ -499,7 +499,7 @@ private void InitializeComponentPart4()
             this.chkCat05.Location = new System.Drawing.Point(309, 0);
             this.chkCat05.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
             this.chkCat05.Name = "chkCat05";
-            this.chkCat05.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+            this.chkCat05.Size = new System.Drawing.Size(70, 20);
             this.chkCat05.Style = Infragistics.Win.EditCheckStyle.Check;
             this.chkCat05.TabIndex = 5;
             this.chkCat05.TabStop = false;
@@ -520,7 +520,7 @@ private void InitializeComponentPart4()
             this.chkCat04.Location = new System.Drawing.Point(235, 0);
             this.chkCat04.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
             this.chkCat04.Name = "chkCat04";
-            this.chkCat04.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+            this.chkCat04.Size = new System.Drawing.Size(70, 20);
             this.chkCat04.Style = Infragistics.Win.EditCheckStyle.Check;
             this.chkCat04.TabIndex = 4;
             this.chkCat04.TabStop = false;
@@ -541,7 +541,7 @@ private void InitializeComponentPart4()
             this.chkCat03.Location = new System.Drawing.Point(160, 0);
             this.chkCat03.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
             this.chkCat03.Name = "chkCat03";
-            this.chkCat03.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+            this.chkCat03.Size = new System.Drawing.Size(70, 20);
             this.chkCat03.Style = Infragistics.Win.EditCheckStyle.Check;
             this.chkCat03.TabIndex = 3;
             this.chkCat03.TabStop = false;
@@ -562,7 +562,7 @@ private void InitializeComponentPart4()
             this.chkCat02.Location = new System.Drawing.Point(85, 0);
             this.chkCat02.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
             this.chkCat02.Name = "chkCat02";
-            this.chkCat02.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+            this.chkCat02.Size = new System.Drawing.Size(70, 20);
             this.chkCat02.Style = Infragistics.Win.EditCheckStyle.Check;
             this.chkCat02.TabIndex = 2;
             this.chkCat02.TabStop = false;
@@ -583,7 +583,7 @@ private void InitializeComponentPart4()
             this.chkCat01.Location = new System.Drawing.Point(2, 2);
             this.chkCat01.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
             this.chkCat01.Name = "chkCat01";
-            this.chkCat01.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+            this.chkCat01.Size = new System.Drawing.Size(70, 20);
             this.chkCat01.Style = Infragistics.Win.EditCheckStyle.Check;
             this.chkCat01.TabIndex = 1;
             this.chkCat01.TabStop = false;

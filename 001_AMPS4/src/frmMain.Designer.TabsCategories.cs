@@ -95,7 +95,7 @@ namespace AMPS4
 			uTabsTop.UseMnemonics = Infragistics.Win.DefaultableBoolean.False;
 			uTabsTop.UseOsThemes = Infragistics.Win.DefaultableBoolean.False;
 			uTabsTop.ViewStyle = Infragistics.Win.UltraWinTabControl.ViewStyle.Office2003;
-			UltraTabSharedControlsPage3.Location = new System.Drawing.Point(2, LiveEventsPerTick);
+			UltraTabSharedControlsPage3.Location = new System.Drawing.Point(2, 20);
 			UltraTabSharedControlsPage3.Margin = new System.Windows.Forms.Padding(0);
 			UltraTabSharedControlsPage3.Name = "UltraTabSharedControlsPage3";
 			UltraTabSharedControlsPage3.Size = new System.Drawing.Size(193, 25);
@@ -173,7 +173,7 @@ namespace AMPS4
 			pnlCategories.BackColor = Color.SteelBlue;
 			pnlCategories.Controls.Add(panelCats);
 			pnlCategories.Dock = System.Windows.Forms.DockStyle.Bottom;
-			pnlCategories.Location = new System.Drawing.Point(0, LiveEventsPerTick);
+			pnlCategories.Location = new System.Drawing.Point(0, 20);
 			pnlCategories.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
 			pnlCategories.Name = "pnlCategories";
 			pnlCategories.RightToLeft = System.Windows.Forms.RightToLeft.No;
@@ -225,7 +225,7 @@ namespace AMPS4
 			chkCatClear.Location = new System.Drawing.Point(387, 49);
 			chkCatClear.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
 			chkCatClear.Name = "chkCatClear";
-			chkCatClear.Size = new System.Drawing.Size(46, LiveEventsPerTick);
+			chkCatClear.Size = new System.Drawing.Size(46, 20);
 			chkCatClear.Style = Infragistics.Win.EditCheckStyle.Check;
 			chkCatClear.TabIndex = 18;
 			chkCatClear.TabStop = false;
@@ -249,7 +249,7 @@ namespace AMPS4
 			chkCatAnd.Location = new System.Drawing.Point(387, 2);
 			chkCatAnd.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
 			chkCatAnd.Name = "chkCatAnd";
-			chkCatAnd.Size = new System.Drawing.Size(46, LiveEventsPerTick);
+			chkCatAnd.Size = new System.Drawing.Size(46, 20);
 			chkCatAnd.Style = Infragistics.Win.EditCheckStyle.Check;
 			chkCatAnd.TabIndex = 17;
 			chkCatAnd.TabStop = false;
@@ -271,7 +271,7 @@ namespace AMPS4
 			chkCatOr.Location = new System.Drawing.Point(387, 24);
 			chkCatOr.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
 			chkCatOr.Name = "chkCatOr";
-			chkCatOr.Size = new System.Drawing.Size(46, LiveEventsPerTick);
+			chkCatOr.Size = new System.Drawing.Size(46, 20);
 			chkCatOr.Style = Infragistics.Win.EditCheckStyle.Check;
 			chkCatOr.TabIndex = 16;
 			chkCatOr.TabStop = false;
@@ -292,7 +292,7 @@ namespace AMPS4
 			chkCat15.Location = new System.Drawing.Point(309, 48);
 			chkCat15.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
 			chkCat15.Name = "chkCat15";
-			chkCat15.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+			chkCat15.Size = new System.Drawing.Size(70, 20);
 			chkCat15.Style = Infragistics.Win.EditCheckStyle.Check;
 			chkCat15.TabIndex = 15;
 			chkCat15.TabStop = false;
@@ -313,7 +313,7 @@ namespace AMPS4
 			chkCat14.Location = new System.Drawing.Point(235, 48);
 			chkCat14.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
 			chkCat14.Name = "chkCat14";
-			chkCat14.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+			chkCat14.Size = new System.Drawing.Size(70, 20);
 			chkCat14.Style = Infragistics.Win.EditCheckStyle.Check;
 			chkCat14.TabIndex = 14;
 			chkCat14.TabStop = false;
@@ -334,7 +334,7 @@ namespace AMPS4
 			chkCat13.Location = new System.Drawing.Point(160, 48);
 			chkCat13.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
 			chkCat13.Name = "chkCat13";
-			chkCat13.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+			chkCat13.Size = new System.Drawing.Size(70, 20);
 			chkCat13.Style = Infragistics.Win.EditCheckStyle.Check;
 			chkCat13.TabIndex = 13;
 			chkCat13.TabStop = false;
@@ -355,7 +355,7 @@ namespace AMPS4
 			chkCat12.Location = new System.Drawing.Point(85, 48);
 			chkCat12.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
 			chkCat12.Name = "chkCat12";
-			chkCat12.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+			chkCat12.Size = new System.Drawing.Size(70, 20);
 			chkCat12.Style = Infragistics.Win.EditCheckStyle.Check;
 			chkCat12.TabIndex = 12;
 			chkCat12.TabStop = false;
@@ -376,7 +376,7 @@ namespace AMPS4
 			chkCat11.Location = new System.Drawing.Point(2, 46);
 			chkCat11.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
 			chkCat11.Name = "chkCat11";
-			chkCat11.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+			chkCat11.Size = new System.Drawing.Size(70, 20);
 			chkCat11.Style = Infragistics.Win.EditCheckStyle.Check;
 			chkCat11.TabIndex = 11;
 			chkCat11.TabStop = false;
@@ -397,7 +397,7 @@ namespace AMPS4
 			chkCat10.Location = new System.Drawing.Point(309, 25);
 			chkCat10.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
 			chkCat10.Name = "chkCat10";
-			chkCat10.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+			chkCat10.Size = new System.Drawing.Size(70, 20);
 			chkCat10.Style = Infragistics.Win.EditCheckStyle.Check;
 			chkCat10.TabIndex = 10;
 			chkCat10.TabStop = false;
@@ -418,7 +418,7 @@ namespace AMPS4
 			chkCat09.Location = new System.Drawing.Point(235, 25);
 			chkCat09.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
 			chkCat09.Name = "chkCat09";
-			chkCat09.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+			chkCat09.Size = new System.Drawing.Size(70, 20);
 			chkCat09.Style = Infragistics.Win.EditCheckStyle.Check;
 			chkCat09.TabIndex = 9;
 			chkCat09.TabStop = false;
@@ -439,7 +439,7 @@ namespace AMPS4
 			chkCat08.Location = new System.Drawing.Point(160, 25);
 			chkCat08.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
 			chkCat08.Name = "chkCat08";
-			chkCat08.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+			chkCat08.Size = new System.Drawing.Size(70, 20);
 			chkCat08.Style = Infragistics.Win.EditCheckStyle.Check;
 			chkCat08.TabIndex = 8;
 			chkCat08.TabStop = false;
@@ -460,7 +460,7 @@ namespace AMPS4
 			chkCat07.Location = new System.Drawing.Point(85, 25);
 			chkCat07.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
 			chkCat07.Name = "chkCat07";
-			chkCat07.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+			chkCat07.Size = new System.Drawing.Size(70, 20);
 			chkCat07.Style = Infragistics.Win.EditCheckStyle.Check;
 			chkCat07.TabIndex = 7;
 			chkCat07.TabStop = false;
@@ -481,7 +481,7 @@ namespace AMPS4
 			chkCat06.Location = new System.Drawing.Point(2, 24);
 			chkCat06.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
 			chkCat06.Name = "chkCat06";
-			chkCat06.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+			chkCat06.Size = new System.Drawing.Size(70, 20);
 			chkCat06.Style = Infragistics.Win.EditCheckStyle.Check;
 			chkCat06.TabIndex = 6;
 			chkCat06.TabStop = false;
@@ -502,7 +502,7 @@ namespace AMPS4
 			chkCat05.Location = new System.Drawing.Point(309, 0);
 			chkCat05.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
 			chkCat05.Name = "chkCat05";
-			chkCat05.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+			chkCat05.Size = new System.Drawing.Size(70, 20);
 			chkCat05.Style = Infragistics.Win.EditCheckStyle.Check;
 			chkCat05.TabIndex = 5;
 			chkCat05.TabStop = false;
@@ -523,7 +523,7 @@ namespace AMPS4
 			chkCat04.Location = new System.Drawing.Point(235, 0);
 			chkCat04.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
 			chkCat04.Name = "chkCat04";
-			chkCat04.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+			chkCat04.Size = new System.Drawing.Size(70, 20);
 			chkCat04.Style = Infragistics.Win.EditCheckStyle.Check;
 			chkCat04.TabIndex = 4;
 			chkCat04.TabStop = false;
@@ -544,7 +544,7 @@ namespace AMPS4
 			chkCat03.Location = new System.Drawing.Point(160, 0);
 			chkCat03.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
 			chkCat03.Name = "chkCat03";
-			chkCat03.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+			chkCat03.Size = new System.Drawing.Size(70, 20);
 			chkCat03.Style = Infragistics.Win.EditCheckStyle.Check;
 			chkCat03.TabIndex = 3;
 			chkCat03.TabStop = false;
@@ -565,7 +565,7 @@ namespace AMPS4
 			chkCat02.Location = new System.Drawing.Point(85, 0);
 			chkCat02.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
 			chkCat02.Name = "chkCat02";
-			chkCat02.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+			chkCat02.Size = new System.Drawing.Size(70, 20);
 			chkCat02.Style = Infragistics.Win.EditCheckStyle.Check;
 			chkCat02.TabIndex = 2;
 			chkCat02.TabStop = false;
@@ -586,7 +586,7 @@ namespace AMPS4
 			chkCat01.Location = new System.Drawing.Point(2, 2);
 			chkCat01.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
 			chkCat01.Name = "chkCat01";
-			chkCat01.Size = new System.Drawing.Size(70, LiveEventsPerTick);
+			chkCat01.Size = new System.Drawing.Size(70, 20);
 			chkCat01.Style = Infragistics.Win.EditCheckStyle.Check;
 			chkCat01.TabIndex = 1;
 			chkCat01.TabStop = false;

@@ -439,7 +439,7 @@ namespace AMPS4
 			while (!bDone)
 			{
 				// Expand the scale until there's no more scroll bar or no more height
-				ugBox1.Height += LiveEventsPerTick; this.pnlBoxes.Height += LiveEventsPerTick;
+				ugBox1.Height += 20; this.pnlBoxes.Height += 20;
 				if (ugBox1.Height > MaxH)
 					// Go no further
 					bDone = true;

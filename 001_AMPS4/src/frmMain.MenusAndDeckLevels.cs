@@ -123,7 +123,7 @@ public partial class frmMain : Form
 					// Panels are not resized while the form is minimized.
 					if (WindowState != FormWindowState.Minimized)
 					{
-						int num = checked(pnlData.Width - LiveEventsPerTick);
+						int num = checked(pnlData.Width - 20);
 						if (pnlBoxes.Width != num)
 						{
 							pnlBoxes.Width = num;
@@ -789,9 +789,9 @@ public partial class frmMain : Form
 			lblSpeedMinus2.Text = "";
 			lblSpeedPlus2.Text = "";
 			int minVal3 = checked(Publics.SongPlaying[1].Speed - 90);
-			modCommon.SetSliderRange(slSpeedSlider, LiveEventsPerTick, minVal3);
+			modCommon.SetSliderRange(slSpeedSlider, 20, minVal3);
 			int minVal4 = checked(Publics.SongPlaying[2].Speed - 90);
-			modCommon.SetSliderRange(slSpeedSlider2, LiveEventsPerTick, minVal4);
+			modCommon.SetSliderRange(slSpeedSlider2, 20, minVal4);
 		}
 		// Pitch slider value = (PitchAdjust + 250) / 2 when iUseSsDSP is 2, otherwise (PitchAdjust
 		// + 150) / 2. Example: PitchAdjust 0 gives 125 or 75, and UpdatePitch turns those back

@@ -135,13 +135,13 @@ namespace AMPS4
 
         private void pnlGroupInfo_Resize(object sender, EventArgs e)
         {
-            // The label keeps a 4 pixel margin on each side; sizes at or below LiveEventsPerTick
+            // The label keeps a 4 pixel margin on each side; sizes at or below 20
             // are skipped.
-            if (pnlGroupInfo.Width > LiveEventsPerTick) {
+            if (pnlGroupInfo.Width > 20) {
                 lblGroupName.Width = pnlGroupInfo.Width - 8;
             }
 
-            if (pnlGroupInfo.Height > LiveEventsPerTick) {
+            if (pnlGroupInfo.Height > 20) {
                 lblGroupName.Height = pnlGroupInfo.Height - 8;
             }
         }
@@ -403,9 +403,9 @@ namespace AMPS4
                 topOffset = pnlFXtop.Height;
             }
 
-            // Height is only set when the panel is taller than LiveEventsPerTick, so the
+            // Height is only set when the panel is taller than 20, so the
             // subtraction cannot make the canvas height negative for tiny panels.
-            if (pnlMiniFx.Height > LiveEventsPerTick)
+            if (pnlMiniFx.Height > 20)
             {
                 pnlMiniFxCanvas.Top = topOffset;
                 pnlMiniFxCanvas.Height = checked(pnlMiniFx.Height - topOffset - 4);

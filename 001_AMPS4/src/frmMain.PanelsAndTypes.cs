@@ -266,11 +266,11 @@ public partial class frmMain : Form
         _songTypeCache.Clear();
         this.TypeDrop = new iGDropDownList();
 
-		TypeDrop.MaxVisibleRowCount = LiveEventsPerTick;
+		TypeDrop.MaxVisibleRowCount = 20;
 
 		this.TypeDropHebrew = new iGDropDownList();
 
-		TypeDropHebrew.MaxVisibleRowCount = LiveEventsPerTick;
+		TypeDropHebrew.MaxVisibleRowCount = 20;
 
 		Color tabColor;
 		// Dispose tab appearance images before clearing (only SongType tabs have bitmaps)

@@ -729,7 +729,7 @@ namespace AMPS4
 					if ((!IsProcessRunning("LiveAgent", true)))
 					{
 						LiveAgentDownSeconds++;
-						if (LiveAgentDownSeconds >= LiveEventsPerTick)
+						if (LiveAgentDownSeconds >= 20)
 						{
 							LiveAgentDownSeconds = 0;
 							StartLiveAgentProcess(false);

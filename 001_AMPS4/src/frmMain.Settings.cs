@@ -445,13 +445,13 @@ namespace AMPS4
             }
             else
             {
-                // Speed slider value is Speed - 90, clamped to 0..LiveEventsPerTick; e.g. Speed
-                // 100 gives 10 if LiveEventsPerTick is at least 10.
+                // Speed slider value is Speed - 90, clamped to 0..20; e.g. Speed
+                // 100 gives 10.
                 int speedValue = Publics.SongPlaying[index].Speed - 90;
                 if (speedValue < 0)
                     speedValue = 0;
-                if (speedValue > LiveEventsPerTick)
-                    speedValue = LiveEventsPerTick;
+                if (speedValue > 20)
+                    speedValue = 20;
                 Publics.SongPlaying[index].speedSlider.Value = speedValue;
             }
             if (AppState.iUseSsDSP == 2)

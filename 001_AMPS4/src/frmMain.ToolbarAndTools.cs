@@ -605,7 +605,7 @@ namespace AMPS4
             progressForm.Controls.Add(lblStatus);
             ProgressBar pbar = new ProgressBar();
             pbar.Location = new Point(10, 30);
-            pbar.Size = new Size(360, LiveEventsPerTick);
+            pbar.Size = new Size(360, 20);
             pbar.Minimum = 0;
             pbar.Maximum = iGridLibrary.Rows.Count;
             progressForm.Controls.Add(pbar);

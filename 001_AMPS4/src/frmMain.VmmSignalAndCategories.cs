@@ -936,7 +936,7 @@ namespace AMPS4
                 chk.Location = new Point(0, 0);
                 chk.Margin = new Padding(4, 2, 4, 2);
                 chk.Name = "chkCat" + x.ToString("00");
-                chk.Size = new Size(70, LiveEventsPerTick);
+                chk.Size = new Size(70, 20);
                 chk.Style = EditCheckStyle.Button;
                 chk.TabStop = false;
                 chk.Text = "";

@@ -75,8 +75,8 @@ namespace AMPS4
             var coInfo = cols.Add();
             coInfo.Key = "info";
             coInfo.Text = "";
-            // The info column's width is taken from LiveEventsPerTick.
-            coInfo.Width = LiveEventsPerTick;
+            // The info column is 20 pixels wide and cannot be resized.
+            coInfo.Width = 20;
             coInfo.AllowSizing = false;
 
             cols["maker"].Visible = false;
