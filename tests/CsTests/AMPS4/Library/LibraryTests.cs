@@ -1,4 +1,4 @@
-// AMPS4's library jobs (issue 18, library side) in the main window, behind the licence check as
+// AMPS4's library jobs in the main window, behind the licence check as
 // MainWindow starts it: search, field edits, scan, add and remove, categories, versions, language.
 using System;
 using System.IO;
