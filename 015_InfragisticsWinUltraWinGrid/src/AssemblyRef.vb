@@ -22,20 +22,20 @@ Friend Class AssemblyRef
     ' 	directory. Make sure you search all sub-directories. 
 
     Public Const BaseResourceName As String = "Infragistics.Win.UltraWinGrid.strings"
-    Private Const AssemblyPrefix As String = "Pelvalio"
+    Private Const AssemblyPrefix As String = "Infragistics"
     ''' <summary>
     ''' Full assembly names bind only to an assembly whose name, version, culture and key token
     ''' all match, so every part must be updated together when that library is rebuilt.
     ''' </summary>
-    Public Const Design As String = "Pelvalio.Win.v8.3.Design, Version=8.3.20083.2021, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb"
-    Public Const FormulaBuilderDesign As String = "Pelvalio.Win.UltraWinCalcManager.v8.3.FormulaBuilder, Version=8.3.20083.2021, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb"
+    Public Const Design As String = "Infragistics.Win.v8.3.Design, Version=8.3.20083.2021, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb"
+    Public Const FormulaBuilderDesign As String = "Infragistics.Win.UltraWinCalcManager.v8.3.FormulaBuilder, Version=8.3.20083.2021, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb"
     ''' <summary>
     ''' Holds the same text as AssemblyName but is a separate constant; changing one leaves the
     ''' other unchanged.
     ''' </summary>
-    Friend Const BinderAssemblyName As String = "Pelvalio.Win.UltraWinGrid.v8.3"
-    Friend Const AssemblyName As String = "Pelvalio.Win.UltraWinGrid.v8.3"
-    Friend Const AssemblyProduct As String = "Pelvalio.Win.UltraWinGrid"
+    Friend Const BinderAssemblyName As String = "Infragistics.Win.UltraWinGrid.v8.3"
+    Friend Const AssemblyName As String = "Infragistics.Win.UltraWinGrid.v8.3"
+    Friend Const AssemblyProduct As String = "Infragistics.Win.UltraWinGrid"
     Friend Const AssemblyDescriptionBase As String = "Infragistics UltraGrid control class library"
     Friend Const Configuration As String = "Release"
     Friend Const ProductTitleSuffix As String = ""
@@ -44,6 +44,6 @@ Friend Class AssemblyRef
     ''' ReadOnly fixes only the array reference; code in this assembly can still reassign its
     ''' elements.
     ''' </summary>
-    Friend Shared ReadOnly AllowedAssemblyPrefixes As String() = New String() {"Infragistics", "Pelvalio"}
+    Friend Shared ReadOnly AllowedAssemblyPrefixes As String() = New String() {"Infragistics"}
 
 End Class
