@@ -470,7 +470,7 @@ Public Class Song
         Return i
     End Function
 
-    Public Sub SetField(ByVal name As String, ByVal Value As String, Optional ByVal Langauge As String = "ENG")
+    Public Sub SetField(ByVal name As String, ByVal Value As String, Optional ByVal Language As String = "ENG")
         Dim fd As Field
         If name.StartsWith("@") Then
             ' "@" names may still fall through to a search by plain name and then to creating a
@@ -491,7 +491,7 @@ Public Class Song
                 End If
             Next
             If fd Is Nothing Then
-                fd = Field.MakeNew(name, Langauge)
+                fd = Field.MakeNew(name, Language)
             End If
         End If
         SetField(fd, Value)

@@ -606,7 +606,7 @@ namespace AMPS4
             return i;
         }
 
-        public void SetField(string name, string Value, string Langauge = "ENG")
+        public void SetField(string name, string Value, string Language = "ENG")
         {
             Field fld;
             // "@name" looks up a user field, "#n" may only target a keyed field that already
@@ -631,7 +631,7 @@ namespace AMPS4
             if (fld == null)
             {
                 // Before creating a field, an existing field with the same name is reused so the
-                // same name never gets a second definition. Langauge is only used when a new field
+                // same name never gets a second definition. Language is only used when a new field
                 // is created.
                 string fieldName = name.StartsWith("@") ? name.Substring(1) : name;
                 foreach (Field pField in Field.GetAll(false))
@@ -644,7 +644,7 @@ namespace AMPS4
                 }
                 if (fld == null)
                 {
-                    fld = Field.MakeNew(fieldName, Langauge);
+                    fld = Field.MakeNew(fieldName, Language);
                 }
             }
             SetField(fld, Value);
