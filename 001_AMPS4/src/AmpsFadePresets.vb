@@ -194,13 +194,13 @@ Public Class AmpsFadePresets
         Dim presetButtons As Control() = {_picFade1, _picFade2, _picFade3, _picFade4, _picFade5, _picFade6}
         ' All six bounds are compared before anything changes, so an unchanged layout returns
         ' without setting bounds.
-        Dim needsLayu As Boolean = _bgPanel.Size <> frameSize OrElse _bgPanel.Location <> frameLocation OrElse Not _bgPanel.ImageScale = sf
+        Dim needsLayout As Boolean = _bgPanel.Size <> frameSize OrElse _bgPanel.Location <> frameLocation OrElse Not _bgPanel.ImageScale = sf
         For i As Integer = 0 To presetButtons.Length - 1
             If presetButtons(i).Bounds <> buttonBounds(i) Then
-                needsLayu = True
+                needsLayout = True
             End If
         Next
-        If Not needsLayu Then Return
+        If Not needsLayout Then Return
         ' Frame and buttons are updated together and resumed with False to avoid another layout
         ' pass. The frame is then repainted explicitly.
         SuspendLayout()

@@ -556,16 +556,16 @@ namespace AMPS4
 
             bool highlight = Conversions.ToBoolean(modReg.ReadSetting("Options", "Highlight", "1"));
             var selAccent = global::System.Drawing.SystemColors.Highlight;
-            var hghAcc = global::System.Drawing.Color.Empty;
+            var noFocusAccent = global::System.Drawing.Color.Empty;
             if (highlight)
             {
                 selAccent = global::System.Drawing.Color.FromArgb(100, selAccent.R, selAccent.G, selAccent.B);
-                hghAcc = global::System.Drawing.Color.FromArgb(40, selAccent.R, selAccent.G, selAccent.B);
+                noFocusAccent = global::System.Drawing.Color.FromArgb(40, selAccent.R, selAccent.G, selAccent.B);
             }
 
             iGridDict.SelRowsBackColor = selAccent;
             iGridDict.SelCellsForeColor = global::System.Drawing.Color.Empty;
-            iGridDict.SelRowsBackColorNoFocus = hghAcc;
+            iGridDict.SelRowsBackColorNoFocus = noFocusAccent;
             iGridDict.SelCellsForeColorNoFocus = global::System.Drawing.Color.Empty;
         }
 

@@ -945,7 +945,7 @@ namespace AMPS4
             int oldGroupId = AppState.GroupID;
             AppState.GroupID = 0;
             System.Windows.Forms.ToolStripMenuItem firstItem = null;
-            int fistGroupId = 0;
+            int firstGroupId = 0;
 
             var CurrentGroupName = Setting.Get("CurrentGroup", null);
             var GroupCollection = Group.GetAll();
@@ -964,19 +964,19 @@ namespace AMPS4
                         w.Checked = true;
                         sCurrentGroupName = ((object)group.GetColumn("Name")).ToString();
                     }
-                    if (fistGroupId == 0)
+                    if (firstGroupId == 0)
                     {
                         firstItem = w;
-                        fistGroupId = Conversions.ToInteger(group.GetColumn("ID"));
+                        firstGroupId = Conversions.ToInteger(group.GetColumn("ID"));
                     }
                 }
             }
 
             // Non-short-circuit &. If no group matched, the first active group is selected; with
             // no active groups, GroupID stays 0.
-            if (fistGroupId != 0 & AppState.GroupID == 0)
+            if (firstGroupId != 0 & AppState.GroupID == 0)
             {
-                AppState.GroupID = fistGroupId;
+                AppState.GroupID = firstGroupId;
                 firstItem.Checked = true;
                 sCurrentGroupName = firstItem.Text;
             }

@@ -1785,8 +1785,8 @@ namespace AMPS4
 						else
 						{
 							// just open the file itself.
-							string lypth = ((s.GetField(f) ?? "").ToString());
-							if (lypth.Length != 0)
+							string lyricsPath = ((s.GetField(f) ?? "").ToString());
+							if (lyricsPath.Length != 0)
 							{
 								var frmLyric = new frmLyrics();
 								if (f.Key == FieldKeyValue.LyricsHebFile)
@@ -1795,7 +1795,7 @@ namespace AMPS4
 									frmLyric.Icon = AMPS4.Properties.Resources.Books_RTL;
 								}
 
-								frmLyric.sTargetPath = lypth;
+								frmLyric.sTargetPath = lyricsPath;
 								frmLyric.sTargetTitle = Conversions.ToString(s.GetField(FieldKeyValue.Name));
 								frmLyric.Show();
 							}

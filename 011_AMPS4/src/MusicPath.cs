@@ -211,9 +211,9 @@ namespace AMPS4
                     // the path.
                     if ((d.Attributes & FileAttributes.ReparsePoint) == FileAttributes.ReparsePoint)
                         continue;
-                    string restult = SearchPath(d, FileName, SearchSubDirectories, AudioOnly, OrigExt);
-                    if (restult is object)
-                        return restult;
+                    string result = SearchPath(d, FileName, SearchSubDirectories, AudioOnly, OrigExt);
+                    if (result is object)
+                        return result;
                 }
             }
             return null;
