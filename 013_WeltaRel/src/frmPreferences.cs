@@ -338,13 +338,13 @@ public partial class frmPreferences : System.Windows.Forms.Form
 
         int headerHeight = string.IsNullOrEmpty(subtitle) ? S(44f) : S(66f);
         int gap = S(18f);
-        int thisx = S(20f);
+        int contentX = S(20f);
 
         // Create a holding panel for all controls, placed below the card header
         var content = new Panel
         {
             BackColor = Color.White,
-            Location = new Point(thisx, headerHeight),
+            Location = new Point(contentX, headerHeight),
             Size = new Size(cardR - cardX, cardB - cardY)
         };
 
