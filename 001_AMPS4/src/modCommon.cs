@@ -359,19 +359,19 @@ namespace AMPS4
 
 		public static void StartOCXError()
 		{
-			string text = "";
-			string text2 = "";
+			string message = "";
+			string title = "";
 			if (Operators.CompareString(AppState.sDisplayLanguage, "HEB", TextCompare: false) == 0)
 			{
-				text2 = "Audio Error";
-				text = "Unable to initialize audio";
+				title = "Audio Error";
+				message = "Unable to initialize audio";
 			}
 			else
 			{
-				text2 = "Audio Error";
-				text = "Unable to initialize audio";
+				title = "Audio Error";
+				message = "Unable to initialize audio";
 			}
-			frmFancyMsgBox.ShowMsg(text, MsgBoxStyle.Critical, text2);
+			frmFancyMsgBox.ShowMsg(message, MsgBoxStyle.Critical, title);
 		}
 
 		/// <summary>
