@@ -13,38 +13,38 @@ internal static class modCheckSet
     /// </summary>
     public static void DoCheckSetPaths()
     {
-        string text = "";
+        string folder = "";
         // The registry root path is expected to end with a backslash, since the subfolders are
         // appended directly.
         string root = modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\AMPS4\\General", "RootPath", "C:\\AMPS\\");
-        text = root;
-        if (!Directory.Exists(text))
+        folder = root;
+        if (!Directory.Exists(folder))
         {
-            FileSystem.MkDir(text);
+            FileSystem.MkDir(folder);
         }
 
-        text = root + "MediaManager\\";
-        if (!Directory.Exists(text))
+        folder = root + "MediaManager\\";
+        if (!Directory.Exists(folder))
         {
-            FileSystem.MkDir(text);
+            FileSystem.MkDir(folder);
         }
 
-        text = root + "MediaManager\\data2010\\";
-        if (!Directory.Exists(text))
+        folder = root + "MediaManager\\data2010\\";
+        if (!Directory.Exists(folder))
         {
-            FileSystem.MkDir(text);
+            FileSystem.MkDir(folder);
         }
 
-        text = root + "MediaManager\\filters\\";
-        if (!Directory.Exists(text))
+        folder = root + "MediaManager\\filters\\";
+        if (!Directory.Exists(folder))
         {
-            FileSystem.MkDir(text);
+            FileSystem.MkDir(folder);
         }
 
-        text = root + "MediaManager\\xml\\";
-        if (!Directory.Exists(text))
+        folder = root + "MediaManager\\xml\\";
+        if (!Directory.Exists(folder))
         {
-            FileSystem.MkDir(text);
+            FileSystem.MkDir(folder);
         }
     }
 
@@ -54,57 +54,57 @@ internal static class modCheckSet
     /// </summary>
     public static void DoCreateAccess()
     {
-        string text = "";
-        bool flag = false;
-        bool flag2 = false;
-        text = modCommon.LibraryDataFolder() + "\\" + modCommon.sMyDatabase + ".mdb";
-        if (File.Exists(text))
+        string databasePath = "";
+        bool existed = false;
+        bool existsNow = false;
+        databasePath = modCommon.LibraryDataFolder() + "\\" + modCommon.sMyDatabase + ".mdb";
+        if (File.Exists(databasePath))
         {
-            flag = true;
+            existed = true;
         }
         else
         {
             // ADOX creates only an empty file, so tables are made right after, and only for a new
             // file.
-            dynamic obj = Interaction.CreateObject("ADOX.Catalog");
-            obj.Create("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + text);
-            obj = null;
-            flag = false;
+            dynamic catalog = Interaction.CreateObject("ADOX.Catalog");
+            catalog.Create("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + databasePath);
+            catalog = null;
+            existed = false;
         }
 
-        if (!flag)
+        if (!existed)
         {
-            modDataAccess.DoMakeAccessTables(text);
+            modDataAccess.DoMakeAccessTables(databasePath);
         }
 
         // Checks again after creation; if the file is still absent the program exits.
-        if (File.Exists(text))
+        if (File.Exists(databasePath))
         {
-            flag2 = true;
+            existsNow = true;
         }
         else
         {
-            flag2 = false;
+            existsNow = false;
         }
 
-        if (!flag2)
+        if (!existsNow)
         {
             Interaction.MsgBox("Error opening database.", MsgBoxStyle.OkOnly, "Data Error");
             Environment.Exit(0);
         }
 
-        if (flag)
+        if (existed)
         {
             Interaction.MsgBox("Connected to existing database.", MsgBoxStyle.OkOnly, "Access Database");
         }
         else
         {
-            Interaction.MsgBox(text + "\r\n\r\nBlank database prepared.", MsgBoxStyle.OkOnly, "New Media Database");
+            Interaction.MsgBox(databasePath + "\r\n\r\nBlank database prepared.", MsgBoxStyle.OkOnly, "New Media Database");
         }
 
         // Registry values are written only after the file is confirmed to exist.
         modCommon.sDataEngine = "MSACCESS";
         modReg.fnSaveRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\WeltaRel\\General", "DataEngine", "MSACCESS");
-        modReg.fnSaveRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\WeltaRel\\General", "AccessPath", text);
+        modReg.fnSaveRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\WeltaRel\\General", "AccessPath", databasePath);
     }
 }
