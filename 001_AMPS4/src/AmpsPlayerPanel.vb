@@ -167,7 +167,7 @@ Public Class AmpsPlayerPanel
     ''' Starts equal to MODE_ICON_BASE, so a first layout at scale 1.0 does not raise
     ''' ModeIconSizeChanged.
     ''' </summary>
-    Private _modeIconSize As Integer = 16
+    Private _modeIconSize As Integer = MODE_ICON_BASE
     Public Event ModeIconSizeChanged As EventHandler
 
     ' Cached scaled fonts, replaced only when the target size changes
@@ -746,9 +746,9 @@ Public Class AmpsPlayerPanel
     ' One row at y 33 (base), below the mode buttons: toggle, three lamps, settings.
     Private Sub LayoutVoiceControls(sfX As Double, sfY As Double)
         Dim y As Integer = SY(33, sfY), h As Integer = SY(16, sfY)
-        _chkVoiceAuto.Bounds = New Rectangle(SX(223, sfX), y, SX(21, sfX), h)
+        _chkVoiceAuto.Bounds = New Rectangle(SX(BTN_AUTO_X, sfX), y, SX(BTN_MODE_W, sfX), h)
         For i As Integer = 0 To 2
-            _lblVoice(i).Bounds = New Rectangle(SX(245 + 14 * i, sfX), y, SX(14, sfX), h)
+            _lblVoice(i).Bounds = New Rectangle(SX(BTN_PLAY_X + 14 * i, sfX), y, SX(14, sfX), h)
         Next
         _btnVoiceSettings.Bounds = New Rectangle(SX(288, sfX), y, SX(20, sfX), h)
         Dim f As Font = ScaledFont(_voiceFont, CSng(Math.Max(1.0, FONT_STATUS * 1.333333F * Math.Min(sfX, sfY))))
