@@ -766,7 +766,7 @@ namespace TenTec.Windows.iGridLib
             if (type == iGCellType.Check || type == iGCellType.Bool)
             {
                 var v = cell.value;
-                object nv = v is bool b ? !b : v == null || v is string ? (object)!IsChecked(v) : Convert.ChangeType(IsChecked(v) ? 0 : 1, v.GetType());
+                object nv = v is bool b ? !b : v == null || v is string ? !IsChecked(v) : Convert.ChangeType(IsChecked(v) ? 0 : 1, v.GetType());
                 Commit(cell, Convert.ToString(nv), nv, true);
                 return;
             }
