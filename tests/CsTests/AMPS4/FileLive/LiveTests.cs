@@ -83,7 +83,7 @@ namespace CsTests.AMPS4Tests
                 Directory.Delete(Relay, true);
             Live(0, false);
             frmLive.SaveSettings();
-            File.WriteAllText(modCommon.sLiveSessionsFile, "[{\"Session\":654321,\"Magic\":7}]");
+            File.WriteAllText(modCommon.sLiveSessionsFile, "[{\"Session\":" + Session + ",\"Magic\":7}]");
             frmMain f = Start();
             Process agent = null;
             try
