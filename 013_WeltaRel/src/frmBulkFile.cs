@@ -298,14 +298,14 @@ namespace WeltaRel
             if (sNewName.Contains("%id3artist%"))
             {
                 sNewPart = "";
-                string tmp1 = row.Cells["id3artist"].Text ?? "";
+                string sArtist = row.Cells["id3artist"].Text ?? "";
                 // A missing or "?" artist becomes "unknown artist", so the path never gets an
                 // empty folder or name segment.
-                if (tmp1 == "?")
+                if (sArtist == "?")
                 {
                     sNewPart = "unknown artist";
                 }
-                else if (tmp1 == "")
+                else if (sArtist == "")
                 {
                     sNewPart = "unknown artist";
                 }
@@ -319,12 +319,12 @@ namespace WeltaRel
 
             if (sNewName.Contains("%id3album%"))
             {
-                string tmp2 = row.Cells["id3album"].Text ?? "";
-                if (tmp2 == "?")
+                string sAlbum = row.Cells["id3album"].Text ?? "";
+                if (sAlbum == "?")
                 {
                     sNewPart = "unknown album";
                 }
-                else if (tmp2 == "")
+                else if (sAlbum == "")
                 {
                     sNewPart = "unknown album";
                 }
@@ -894,52 +894,52 @@ namespace WeltaRel
                 return;
             }
 
-            string tmp1 = sFolder ?? "";
+            string sFolderChoice = sFolder ?? "";
             // The plain "\" entry adds nothing, so files land directly in the base path.
-            if (tmp1 == "\\Album")
+            if (sFolderChoice == "\\Album")
             {
                 sTargetPath += "%id3album%\\";
             }
-            else if (tmp1 == "\\Artist")
+            else if (sFolderChoice == "\\Artist")
             {
                 sTargetPath += "%id3artist%\\";
             }
-            else if (tmp1 == "\\Artist\\Album")
+            else if (sFolderChoice == "\\Artist\\Album")
             {
                 sTargetPath += "%id3artist%\\%id3album%\\";
             }
-            else if (tmp1 == "\\Year")
+            else if (sFolderChoice == "\\Year")
             {
                 sTargetPath += "%id3year%\\";
             }
 
             // File
-            string tmp2 = sFile ?? "";
-            if (tmp2 == "Title")
+            string sFileChoice = sFile ?? "";
+            if (sFileChoice == "Title")
             {
                 sTargetPath += "%id3title%";
             }
-            else if (tmp2 == "Artist - Title")
+            else if (sFileChoice == "Artist - Title")
             {
                 sTargetPath += "%id3artist% - %id3title%";
             }
-            else if (tmp2 == "Title - Artist")
+            else if (sFileChoice == "Title - Artist")
             {
                 sTargetPath += "%id3title% - %id3artist%";
             }
-            else if (tmp2 == "Track Artist - Title")
+            else if (sFileChoice == "Track Artist - Title")
             {
                 sTargetPath += "%id3track:00% %id3artist% - %id3title%";
             }
-            else if (tmp2 == "Track Title - Artist")
+            else if (sFileChoice == "Track Title - Artist")
             {
                 sTargetPath += "%id3track:00% %id3title% - %id3artist%";
             }
-            else if (tmp2 == "Year-Track Artist - Title")
+            else if (sFileChoice == "Year-Track Artist - Title")
             {
                 sTargetPath += "%id3year%-%id3track:000% %id3artist% - %id3title%";
             }
-            else if (tmp2 == "Year-Track Title - Artist")
+            else if (sFileChoice == "Year-Track Title - Artist")
             {
                 sTargetPath += "%id3year%-%id3track:000% %id3title% - %id3artist%";
             }
