@@ -675,7 +675,7 @@ public partial class frmMain : Form
 		ProcessFont4();
 		ProcessFont5();
 		ProcessFont6();
-		ApplyFxFonst();
+		ApplyFxFonts();
 		if (AMPS4.Properties.Settings.Default.bCustomRowColor)
 		{
 			b2ColorRows = true;

@@ -11,7 +11,7 @@ namespace AMPS4
         /// <summary>
         /// The Mini FX Fonts page of the fonts tabs, laid out as the Details Fonts page: the bank and
         /// track fonts of the Mini FX panel (Fonts/FontFx*), which TabsPrepare fills and CommitChanges
-        /// saves; the main window applies them through ApplyFxFonst.
+        /// saves; the main window applies them through ApplyFxFonts.
         /// </summary>
         private void InitializeFxFontsTab()
         {

@@ -106,10 +106,10 @@ namespace AMPS4
             ApplyThemeToControls(this.Controls, baseFont);
 
             // Apply FX fonts last so nothing above overrides them.
-            ApplyFxFonst();
+            ApplyFxFonts();
         }
 
-        public void ApplyFxFonst()
+        public void ApplyFxFonts()
         {
             // The FX bank and track fonts come from the Fonts settings and
             // default to Segoe UI. When name and size are unchanged the existing
@@ -175,7 +175,7 @@ namespace AMPS4
                 if (ctrl.GetType().Namespace != null && ctrl.GetType().Namespace.StartsWith("Infragistics"))
                     continue;
 
-                // Skip the FX media objects and the FX bank label; ApplyFxFonst
+                // Skip the FX media objects and the FX bank label; ApplyFxFonts
                 // owns their fonts.
                 if (ctrl is MiniFxMediaObject.MiniFxMediaObject || ctrl.Name == "lblFxBank")
                     continue;
