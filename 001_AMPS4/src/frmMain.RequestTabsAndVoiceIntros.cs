@@ -682,12 +682,12 @@ namespace AMPS4
 			}
 			var dtNow = global::System.DateTime.Now;
 			lblTime.Text = dtNow.ToString("T");
-			DolblPlayList1EndValues();
+			UpdatePlayList1EndsLabel();
 			UpdateVoiceIntroButtons();
 			RefreshRequestTabs();
 			if (modCommon.bProPanels)
 			{
-				DolblPlayList2EndValues();
+				UpdatePlayList2EndsLabel();
 			}
 			// Calendar rollover
 			if ((dtNow.Day != modCommon.dtToday.Day))
@@ -776,7 +776,7 @@ namespace AMPS4
 			}
 		}
 
-		private void DolblPlayList1EndValues()
+		private void UpdatePlayList1EndsLabel()
 		{
 			int iMillisecRemaining = (((System.Windows.Forms.Control)iGridPlayList1).Tag as IK_GridInfo).TotalTime - Publics.SongPlaying[1].TimeElapsed;
 			switch (modCommon.iTimeMode1)
@@ -792,7 +792,7 @@ namespace AMPS4
 			}
 		}
 
-		private void DolblPlayList2EndValues()
+		private void UpdatePlayList2EndsLabel()
 		{
 			int iMillisecRemaining = (((System.Windows.Forms.Control)iGridPlayList2).Tag as IK_GridInfo).TotalTime - Publics.SongPlaying[2].TimeElapsed;
 			switch (modCommon.iTimeMode2)

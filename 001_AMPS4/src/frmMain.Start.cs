@@ -410,13 +410,13 @@ namespace AMPS4
 		private void RefreshFooter1Display()
 		{
 			lblPlayList1Footer.Text = FooterCaption(modCommon.iTimeMode1);
-			DolblPlayList1EndValues();
+			UpdatePlayList1EndsLabel();
 		}
 
 		private void RefreshFooter2Display()
 		{
 			lblPlayList2Footer.Text = FooterCaption(modCommon.iTimeMode2);
-			DolblPlayList2EndValues();
+			UpdatePlayList2EndsLabel();
 		}
 
 		private static string FooterCaption(int timeMode)
