@@ -220,7 +220,7 @@ namespace AMPS4
 		}
 
 		/// <summary>Colours the rows on screen again: the red marks follow the clock.</summary>
-		public void FillVisiible()
+		public void FillVisible()
 		{
 			iGrid grid = Grid;
 			if (Loading || grid.Rows.Count == 0)

@@ -407,7 +407,7 @@ public partial class frmMain : Form
 
 	private void iGridLibrary_VScrollBarValueChanged(object sender, EventArgs e)
 	{
-		library.FillVisiible();
+		library.FillVisible();
 	}
 
 	private void iGridLibrary_BeforeContentsSorted(object sender, EventArgs e)

@@ -226,7 +226,7 @@ namespace AMPS4
                 DoShowVisible();
                 RefreshStatus();
                 ForceFirstRow();
-                library.FillVisiible();
+                library.FillVisible();
             }
 
             bWorkerBusy = false;
