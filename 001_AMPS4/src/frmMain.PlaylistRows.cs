@@ -528,7 +528,7 @@ public partial class frmMain : Form
 		}
 	}
 
-	private void PrepareLibraryColLangauge()
+	private void PrepareLibraryColLanguage()
 	{
 		// A null display language counts as not Hebrew.
 		if ((AppState.sDisplayLanguage ?? "") == "HEB")

@@ -116,7 +116,7 @@ namespace AMPS4
 
             PrepareLibraryHideCols();
             PreparePropertyHideRows();
-            PrepareLibraryColLangauge();
+            PrepareLibraryColLanguage();
             PreparePlayListHideCols();
             InitializeTypes();
 
