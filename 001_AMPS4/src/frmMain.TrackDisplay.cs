@@ -791,10 +791,10 @@ namespace AMPS4
                         {
                             Song song = null;
                             {
-                                var cellnoterything = row.Cells["SongObj"];
-                                if (cellnoterything != null)
+                                var songObjCell = row.Cells["SongObj"];
+                                if (songObjCell != null)
                                 {
-                                    var cellobject = cellnoterything.Value;
+                                    var cellobject = songObjCell.Value;
                                     if (cellobject != null)
                                     {
                                         if (cellobject is PlayListSong)
@@ -839,10 +839,10 @@ namespace AMPS4
                     Song song = null;
                     try
                     {
-                        var cellnoterything = row.Cells["SongObj"];
-                        if (cellnoterything != null)
+                        var songObjCell = row.Cells["SongObj"];
+                        if (songObjCell != null)
                         {
-                            var cellobject = cellnoterything.Value;
+                            var cellobject = songObjCell.Value;
                             if (cellobject != null)
                             {
                                 if (cellobject is PlayListSong)
