@@ -197,9 +197,9 @@ namespace AMPS4
 
         private bool bDrawBlue;
 
-        private bool bCloak1;
+        private bool bList1Hidden;
 
-        private bool bCloak2;
+        private bool bList2Hidden;
 
         private bool bGroupsLocked;
 

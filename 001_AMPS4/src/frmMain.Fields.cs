@@ -182,8 +182,8 @@ namespace AMPS4
 		private bool bDrawRed;
 		private bool bDrawBlue;
 
-		private bool bCloak1;
-		private bool bCloak2;
+		private bool bList1Hidden;
+		private bool bList2Hidden;
 
 		private bool bGroupsLocked;
 		public int iGroupsCount;

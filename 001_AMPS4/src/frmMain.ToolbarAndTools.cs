@@ -424,22 +424,22 @@ namespace AMPS4
 
         private void mnuList1Hide_Click(object sender, EventArgs e)
         {
-            if (bCloak1)
-                bCloak1 = false;
+            if (bList1Hidden)
+                bList1Hidden = false;
             else
-                bCloak1 = true;
-            iGridPlayList1.Visible = !bCloak1;
-            mnuList1Hide.Checked = bCloak1;
+                bList1Hidden = true;
+            iGridPlayList1.Visible = !bList1Hidden;
+            mnuList1Hide.Checked = bList1Hidden;
         }
 
         private void mnuList2Hide_Click(object sender, EventArgs e)
         {
-            if (bCloak2)
-                bCloak2 = false;
+            if (bList2Hidden)
+                bList2Hidden = false;
             else
-                bCloak2 = true;
-            iGridPlayList2.Visible = !bCloak2;
-            mnuList2Hide.Checked = bCloak2;
+                bList2Hidden = true;
+            iGridPlayList2.Visible = !bList2Hidden;
+            mnuList2Hide.Checked = bList2Hidden;
         }
 
         private void mnuToolsVMMNames_Click(object sender, EventArgs e)
