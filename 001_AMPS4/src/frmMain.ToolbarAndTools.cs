@@ -10,18 +10,18 @@ namespace AMPS4
     {
         private void DoFixGenieTrick()
         {
-            string goody = AppInfo.DirectoryPath;
+            string path = AppInfo.DirectoryPath;
 
-            if (!goody.EndsWith(@"\"))
-                goody += @"\";
+            if (!path.EndsWith(@"\"))
+                path += @"\";
 
-            goody += "genie.mp3";
+            path += "genie.mp3";
 
-            System.IO.FileInfo fInit = new System.IO.FileInfo(goody);
+            System.IO.FileInfo fInit = new System.IO.FileInfo(path);
 
             if (fInit.Exists)
             {
-                ID3Tag zzz = new ID3Tag(goody);
+                new ID3Tag(path);
             }
         }
 
