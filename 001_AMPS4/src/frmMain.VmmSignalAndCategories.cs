@@ -739,10 +739,10 @@ namespace AMPS4
             {
                 if (e.Data.GetDataPresent(typeof(iGSelectedRowsCollection)))
                 {
-                    var iinfo = ((Control)GridDragDrop.m_SrcGrid).Tag as IK_GridInfo;
+                    var srcGridInfo = ((Control)GridDragDrop.m_SrcGrid).Tag as IK_GridInfo;
                     // Only playlists and request lists can be dropped on the trash. The source
                     // grid's Tag must hold an IK_GridInfo.
-                    if (iinfo.GridType == IK_GridType.PlayList | iinfo.GridType == IK_GridType.ReqList)
+                    if (srcGridInfo.GridType == IK_GridType.PlayList | srcGridInfo.GridType == IK_GridType.ReqList)
                     {
                         e.Effect = DragDropEffects.Copy;
                         GridDragDrop.m_DragDropEffect = DragDropEffects.Move;
