@@ -709,28 +709,28 @@ public partial class frmMain : Form
 		{
 			style = FontStyle.Bold;
 		}
-		Font fonte;
+		Font font;
 		try
 		{
-			fonte = new Font(setting, (float)fromStringDefault, style);
+			font = new Font(setting, (float)fromStringDefault, style);
 		}
 		catch (Exception ex)
 		{
 			ProjectData.SetProjectError(ex);
 			ProjectData.ClearProjectError();
-			fonte = new Font(modTasks.GetDefaultConfigFont(), 9f, FontStyle.Regular);
+			font = new Font(modTasks.GetDefaultConfigFont(), 9f, FontStyle.Regular);
 		}
-		iGridLibrary.Font = fonte;
+		iGridLibrary.Font = font;
 		modTasks.FixGridFont(iGridLibrary);
-		iGridPlayList1.Font = fonte;
+		iGridPlayList1.Font = font;
 		modTasks.FixGridFont(iGridPlayList1);
-		iGridHistoryList1.Font = fonte;
+		iGridHistoryList1.Font = font;
 		modTasks.FixGridFont(iGridHistoryList1);
-		iGridPlayList2.Font = fonte;
+		iGridPlayList2.Font = font;
 		modTasks.FixGridFont(iGridPlayList2);
-		iGridHistoryList2.Font = fonte;
+		iGridHistoryList2.Font = font;
 		modTasks.FixGridFont(iGridHistoryList2);
-		iGridHistoryAll.Font = fonte;
+		iGridHistoryAll.Font = font;
 		modTasks.FixGridFont(iGridHistoryAll);
 	}
 
@@ -739,19 +739,19 @@ public partial class frmMain : Form
 		string setting = modReg.ReadSetting("Fonts", "Font2Name", modTasks.GetDefaultConfigFont());
 		int fromStringDefault = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font2Size", "9"));
 		FontStyle style = FontStyle.Regular;
-		Font fonte;
+		Font font;
 		try
 		{
-			fonte = new Font(setting, (float)fromStringDefault, style);
+			font = new Font(setting, (float)fromStringDefault, style);
 		}
 		catch (Exception ex)
 		{
 			ProjectData.SetProjectError(ex);
 			ProjectData.ClearProjectError();
-			fonte = new Font(modTasks.GetDefaultConfigFont(), 9f, FontStyle.Regular);
+			font = new Font(modTasks.GetDefaultConfigFont(), 9f, FontStyle.Regular);
 		}
-		uTabsTop.Font = fonte;
-		uTabsBtm.Font = fonte;
+		uTabsTop.Font = font;
+		uTabsBtm.Font = font;
 		UpdateTabWidths(uTabsTop);
 		UpdateTabWidths(uTabsBtm);
 		panelTabsTop.Height = checked(uTabsTop.Height - uTabsTop.TabPageSize.Height - 3);
@@ -768,18 +768,18 @@ public partial class frmMain : Form
 		{
 			style = FontStyle.Bold;
 		}
-		Font fonte;
+		Font font;
 		try
 		{
-			fonte = new Font(setting, (float)fromStringDefault, style);
+			font = new Font(setting, (float)fromStringDefault, style);
 		}
 		catch (Exception ex)
 		{
 			ProjectData.SetProjectError(ex);
 			ProjectData.ClearProjectError();
-			fonte = new Font(modTasks.GetDefaultConfigFont(), 8f, FontStyle.Regular);
+			font = new Font(modTasks.GetDefaultConfigFont(), 8f, FontStyle.Regular);
 		}
-		SetCategoryFonts(fonte);
+		SetCategoryFonts(font);
 		SetCategoryStyles(modSkins.StyleButtons(checked((int)Math.Round(Conversion.Val(modReg.ReadSetting("Display", "CatStyle", "1"))))));
 		if (iGridLibrary != null && iGridLibrary.Width >= 20)
 		{
@@ -797,19 +797,19 @@ public partial class frmMain : Form
 		{
 			style = FontStyle.Bold;
 		}
-		Font fonte;
+		Font font;
 		try
 		{
-			fonte = new Font(setting, (float)fromStringDefault, style);
+			font = new Font(setting, (float)fromStringDefault, style);
 		}
 		catch (Exception ex)
 		{
 			ProjectData.SetProjectError(ex);
 			ProjectData.ClearProjectError();
-			fonte = new Font(modTasks.GetDefaultConfigFont(), 9f, FontStyle.Regular);
+			font = new Font(modTasks.GetDefaultConfigFont(), 9f, FontStyle.Regular);
 		}
-		IGridFields.Font = fonte;
-		iGridRequestList1.Font = fonte;
+		IGridFields.Font = font;
+		iGridRequestList1.Font = font;
 		modTasks.FixGridFont(iGridRequestList1);
 	}
 
@@ -818,20 +818,20 @@ public partial class frmMain : Form
 		string setting = modReg.ReadSetting("Fonts", "Font5Name", modTasks.GetDefaultConfigFont());
 		int fromStringDefault = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font5Size", "9"));
 		FontStyle style = FontStyle.Regular;
-		Font fonte;
+		Font font;
 		try
 		{
-			fonte = new Font(setting, (float)fromStringDefault, style);
+			font = new Font(setting, (float)fromStringDefault, style);
 		}
 		catch (Exception ex)
 		{
 			ProjectData.SetProjectError(ex);
 			ProjectData.ClearProjectError();
-			fonte = new Font(modTasks.GetDefaultConfigFont(), 9f, FontStyle.Regular);
+			font = new Font(modTasks.GetDefaultConfigFont(), 9f, FontStyle.Regular);
 		}
-		ugBox1.Font = fonte;
-		ugBox2.Font = fonte;
-		ugBox3.Font = fonte;
+		ugBox1.Font = font;
+		ugBox2.Font = font;
+		ugBox3.Font = font;
 	}
 
 	private void ProcessFont6()
@@ -844,18 +844,18 @@ public partial class frmMain : Form
 		{
 			style = FontStyle.Bold;
 		}
-		Font fonte;
+		Font font;
 		try
 		{
-			fonte = new Font(setting, (float)fromStringDefault, style);
+			font = new Font(setting, (float)fromStringDefault, style);
 		}
 		catch (Exception ex)
 		{
 			ProjectData.SetProjectError(ex);
 			ProjectData.ClearProjectError();
-			fonte = new Font(modTasks.GetDefaultConfigFont(), 18f, FontStyle.Bold);
+			font = new Font(modTasks.GetDefaultConfigFont(), 18f, FontStyle.Bold);
 		}
-		lblTime.Font = fonte;
+		lblTime.Font = font;
 	}
 
 	private void iGridLive_RequestEdit(object sender, iGRequestEditEventArgs e)
