@@ -160,10 +160,10 @@ namespace AMPS4
 
             // make up our optional drop downs
 
-            TenTec.Windows.iGridLib.iGDropDownList myipldd = new TenTec.Windows.iGridLib.iGDropDownList();
-            myipldd.Items.Add("Ignore");
-            myipldd.Items.Add("Genre");
-            myipldd.Items.Add("Comment");
+            TenTec.Windows.iGridLib.iGDropDownList dropDownList = new TenTec.Windows.iGridLib.iGDropDownList();
+            dropDownList.Items.Add("Ignore");
+            dropDownList.Items.Add("Genre");
+            dropDownList.Items.Add("Comment");
 
             // prepare our import grid
             var igGrid = iGridTagImport;
@@ -215,7 +215,7 @@ namespace AMPS4
             // last row of this grid.
             igr = igGrid.Rows.Add();
             igr.Cells["ID3Tag"].Value = AppState.sID3GetTypeValue;
-            igr.Cells["ID3Tag"].DropDownControl = myipldd;
+            igr.Cells["ID3Tag"].DropDownControl = dropDownList;
             igr.Cells["DBField"].Value = "Type";
         }
 
@@ -224,11 +224,11 @@ namespace AMPS4
         private void PrepareFileTagGrid()
         {
             // make up our drop downs
-            TenTec.Windows.iGridLib.iGDropDownList myipldd = new TenTec.Windows.iGridLib.iGDropDownList();
-            myipldd.Items.Add("Ignore");
+            TenTec.Windows.iGridLib.iGDropDownList dropDownList = new TenTec.Windows.iGridLib.iGDropDownList();
+            dropDownList.Items.Add("Ignore");
             foreach (Field f in Field.GetAll(false))
             {
-                myipldd.Items.Add(f.Name);
+                dropDownList.Items.Add(f.Name);
             }
 
             // prepare our grids
@@ -244,27 +244,27 @@ namespace AMPS4
 
             var igr = igGrid.Rows.Add();
             igr.Cells["ID3Tag"].Value = "Title";
-            igr.Cells["SongField"].DropDownControl = myipldd;
+            igr.Cells["SongField"].DropDownControl = dropDownList;
 
             igr = igGrid.Rows.Add();
             igr.Cells["ID3Tag"].Value = "Genre";
-            igr.Cells["SongField"].DropDownControl = myipldd;
+            igr.Cells["SongField"].DropDownControl = dropDownList;
 
             igr = igGrid.Rows.Add();
             igr.Cells["ID3Tag"].Value = "Year";
-            igr.Cells["SongField"].DropDownControl = myipldd;
+            igr.Cells["SongField"].DropDownControl = dropDownList;
 
             igr = igGrid.Rows.Add();
             igr.Cells["ID3Tag"].Value = "Artist";
-            igr.Cells["SongField"].DropDownControl = myipldd;
+            igr.Cells["SongField"].DropDownControl = dropDownList;
 
             igr = igGrid.Rows.Add();
             igr.Cells["ID3Tag"].Value = "Album";
-            igr.Cells["SongField"].DropDownControl = myipldd;
+            igr.Cells["SongField"].DropDownControl = dropDownList;
 
             igr = igGrid.Rows.Add();
             igr.Cells["ID3Tag"].Value = "Comments";
-            igr.Cells["SongField"].DropDownControl = myipldd;
+            igr.Cells["SongField"].DropDownControl = dropDownList;
         }
 
         private void FillFileTagGrid()
@@ -305,10 +305,10 @@ namespace AMPS4
                 // The last import row is the type-source row; its ID3Tag cell holds the drop-down
                 // choice, and any value other than Genre or Comment, including null, is stored as
                 // Ignore.
-                string ipl = (iGridTagImport.Rows[checked(iGridTagImport.Rows.Count - 1)].Cells["ID3Tag"].Value ?? "Ignore").ToString();
-                if (ipl != "Genre" && ipl != "Comment")
-                    ipl = "Ignore";
-                Setting.Set("ID3_TypeSource", ipl);
+                string typeSource = (iGridTagImport.Rows[checked(iGridTagImport.Rows.Count - 1)].Cells["ID3Tag"].Value ?? "Ignore").ToString();
+                if (typeSource != "Genre" && typeSource != "Comment")
+                    typeSource = "Ignore";
+                Setting.Set("ID3_TypeSource", typeSource);
             }
 
             // save all the optional ones now
