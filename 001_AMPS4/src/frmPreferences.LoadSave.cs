@@ -353,9 +353,9 @@ namespace AMPS4
             int OW_SZ = (int)Math.Round(48 * sf);
             // Math.Round rounds halves to even: 175 * 1.5 = 262.5 becomes 262, so OW_FLAG_X is 262
             // + 483 + 12 = 757.
-            int OW_TXTX = (int)Math.Round(175 * sf);
+            int OW_TXT_X = (int)Math.Round(175 * sf);
             int OW_X = (int)Math.Round(31 * sf);
-            int OW_FLAG_X = OW_TXTX + OW_WIDTH + (int)Math.Round(8 * sf);
+            int OW_FLAG_X = OW_TXT_X + OW_WIDTH + (int)Math.Round(8 * sf);
             // The row pitch is the row height plus a 10-unit gap. At sf 1.5 that is 72 + 15 = 87.
             int OW_STEP = OW_HEIGHT + (int)Math.Round(10 * sf);
             int OW_TOP0 = (int)Math.Round(50 * sf);
@@ -372,7 +372,7 @@ namespace AMPS4
                 int top = OW_TOP0 + iK * OW_STEP;
                 c[0].Left = OW_X;
                 c[0].Top = top;
-                c[1].Left = OW_TXTX;
+                c[1].Left = OW_TXT_X;
                 c[1].Top = top;
                 c[1].Size = new Size(OW_WIDTH, OW_HEIGHT);
                 c[2].Left = OW_FLAG_X;
