@@ -712,14 +712,14 @@ namespace AMPS4
         /// </summary>
         private void SampleCheck_Click(object sender, EventArgs e)
         {
-            var ubu = (UltraCheckEditor)sender;
-            if (ubu.Checked == true)
+            var sampleCheck = (UltraCheckEditor)sender;
+            if (sampleCheck.Checked == true)
             {
-                ubu.Checked = false;
+                sampleCheck.Checked = false;
             }
             else
             {
-                ubu.Checked = true;
+                sampleCheck.Checked = true;
             }
             btnClose.Focus();
         }
