@@ -282,7 +282,7 @@ namespace AMPS4
             int width = 700;
             // Each button's width is the panel width split across the columns after 3px per
             // column. With 700 and 5 columns that is (700 - 15) / 5 = 137.
-            int waa = (width - (cols * 3)) / cols;
+            int buttonWidth = (width - (cols * 3)) / cols;
             int[] tops = new int[] { 2, 24, 46 };
 
             panelCatSample.Controls.Clear();
@@ -315,9 +315,9 @@ namespace AMPS4
                         col = 5 + (i - 16) / 3;
                         row = (i - 16) % 3;
                     }
-                    uc.Width = waa;
+                    uc.Width = buttonWidth;
                     uc.Height = 20;
-                    uc.Left = col * (waa + 2) + 2;
+                    uc.Left = col * (buttonWidth + 2) + 2;
                     uc.Top = tops[row];
                     // Odd-numbered slots start checked so the preview shows both checked and
                     // unchecked appearances.
