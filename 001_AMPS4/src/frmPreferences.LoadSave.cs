@@ -273,7 +273,7 @@ namespace AMPS4
                 lblTime.Text = "";
                 tmrClock.Interval = 1000;
                 tmrClock.Enabled = true;
-                bFLDNC = false;
+                bLoading = false;
 
                 // Scroll Alpha
                 sliderAlpha.Value = modTasks.GetScrollAlpha();

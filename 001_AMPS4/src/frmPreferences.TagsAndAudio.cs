@@ -376,7 +376,7 @@ namespace AMPS4
         private void cmbAudioDevice_SelectedIndexChanged(object sender, EventArgs e)
         {
             // stop during loads
-            if (!bFLDNC)
+            if (!bLoading)
             {
                 // we did? did we pick a non active one?
                 if (cmbAudioDevice.SelectedIndex == myDevice)

@@ -31,7 +31,7 @@ public partial class frmPreferences : Form
     [DllImport("user32", EntryPoint = "GetDpiForSystem")]
     private static extern uint GetDpiForSystem();
 
-    private bool bFLDNC = true;
+    private bool bLoading = true;
     public bool bFontRestyle = false;
     public bool bDirty = false;
     public bool bDirtyFonts = false;

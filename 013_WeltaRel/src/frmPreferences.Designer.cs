@@ -15,7 +15,7 @@ namespace WeltaRel
     {
         public bool bFontRestyle;
 
-        private bool bFLDNC = true;
+        private bool bLoading = true;
         private bool bLockEdit;
         private int iTabCurrent;
         private int iStyleID = 1;
@@ -398,7 +398,7 @@ namespace WeltaRel
 
                 CheckSetLanguage();
 
-                bFLDNC = false;
+                bLoading = false;
                 sliderAlpha.Value = modTasks.GetScrollAlpha();
                 // --- FINAL VISUAL LOCK ---
                 FillModernPreview();   // healthy first render

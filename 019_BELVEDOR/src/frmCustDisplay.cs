@@ -170,7 +170,7 @@ namespace BELVEDOR
         /// True while the form loads and while TabsPrepare fills the font controls, false once they
         /// hold the saved values.
         /// </summary>
-        private bool bFLDNC = true;
+        private bool bLoading = true;
         private int iStyleID = 1;
 
         /// <summary>
@@ -182,7 +182,7 @@ namespace BELVEDOR
             CheckSetLanguage();
             LoadValues();
             TabsPrepare(0);
-            bFLDNC = false;
+            bLoading = false;
         }
 
         private void LoadValues()
@@ -267,7 +267,7 @@ namespace BELVEDOR
             string sFont;
             bool bBold;
             int iSize;
-            bFLDNC = true;
+            bLoading = true;
 
             if (index == 0)
             {
@@ -303,7 +303,7 @@ namespace BELVEDOR
                 chkBold5.Checked = bBold;
                 ProcessTitleFont();
             }
-            bFLDNC = false;
+            bLoading = false;
         }
         
         /// <summary>
