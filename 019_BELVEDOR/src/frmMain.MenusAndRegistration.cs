@@ -133,8 +133,8 @@ namespace BELVEDOR
             // foreach throw.
             foreach (Infragistics.Win.UltraWinEditors.UltraCheckEditor banker in panelBank.Controls)
                 banker.ButtonStyle = style;
-            foreach (Infragistics.Win.UltraWinEditors.UltraCheckEditor sectionr in panelSection.Controls)
-                sectionr.ButtonStyle = style;
+            foreach (Infragistics.Win.UltraWinEditors.UltraCheckEditor sectioner in panelSection.Controls)
+                sectioner.ButtonStyle = style;
             foreach (Infragistics.Win.Misc.UltraButton buttoner in panelButtons.Controls)
                 buttoner.ButtonStyle = style;
             foreach (Infragistics.Win.Misc.UltraButton stopper in panelStops.Controls)
