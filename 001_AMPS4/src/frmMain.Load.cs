@@ -235,13 +235,13 @@ namespace AMPS4
                 LibraryHooks.ChoreographerKey = (hebrew) => ChoreographerKey(hebrew);
                 LibraryHooks.SetLibraryCell = (id, key, value) =>
                 {
-                    iGRow grow = null;
+                    iGRow row = null;
                     // A failing row lookup is treated as not found, and the cell is written only
                     // when the column key exists.
-                    try { grow = library.FindGridRowByID(id); } catch { }
-                    if (grow != null && iGridLibrary.Cols.KeyExists(key))
+                    try { row = library.FindGridRowByID(id); } catch { }
+                    if (row != null && iGridLibrary.Cols.KeyExists(key))
                     {
-                        grow.Cells[key].Value = value;
+                        row.Cells[key].Value = value;
                     }
                 };
                 LibraryHooks.IsFileLoadedInPlayer = (path) =>

@@ -271,16 +271,16 @@ public partial class frmMain : Form
 	/// Colours only the English and Hebrew title cells, and only when the grid has both columns.
 	/// Statuses outside the listed cases keep their current colours.
 	/// </summary>
-	public void ColorizeRow(iGRow IGrow, Song s)
+	public void ColorizeRow(iGRow row, Song s)
 	{
-		if (((object)IGrow == null) | ((object)s == null))
+		if (((object)row == null) | ((object)s == null))
 		{
 			return;
 		}
-		if (IGrow.Grid.Cols.KeyExists(KEY_Title) & IGrow.Grid.Cols.KeyExists(KEY_TitleHEB))
+		if (row.Grid.Cols.KeyExists(KEY_Title) & row.Grid.Cols.KeyExists(KEY_TitleHEB))
 		{
-			iGCell titleCell = IGrow.Cells[KEY_Title];
-			iGCell titleHebrewCell = IGrow.Cells[KEY_TitleHEB];
+			iGCell titleCell = row.Cells[KEY_Title];
+			iGCell titleHebrewCell = row.Cells[KEY_TitleHEB];
 			switch (s.Color)
 			{
 				default:
