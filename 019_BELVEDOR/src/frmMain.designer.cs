@@ -785,7 +785,7 @@ namespace BELVEDOR
 			}
 		}
 
-		private void Clicksection(object sender, EventArgs e)
+		private void ClickSection(object sender, EventArgs e)
 		{
 			UltraCheckEditor checkEditor = (UltraCheckEditor)sender;
 			this.iCurrentSection = Conversions.ToInteger(checkEditor.Tag);
