@@ -262,8 +262,8 @@ namespace AMPS4
                 PrepareAdvanced();
                 LoadMark("PrepareAdvanced");
 
-                LoadfiletagCombos();
-                Preparefiletags();
+                LoadFileTagCombos();
+                PrepareFileTags();
                 PrepareFileTagGrid();
                 FillFileTagGrid();
                 modTasks.FixGridFont(iGridTags);

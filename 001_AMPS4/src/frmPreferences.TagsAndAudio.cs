@@ -146,7 +146,7 @@ namespace AMPS4
             GenerateTargetAE();
         }
 
-        private void Preparefiletags()
+        private void PrepareFileTags()
         {
             // need to manually load up our tag data
             modTasks.PrepareID3Tags();
@@ -285,7 +285,7 @@ namespace AMPS4
             }
         }
 
-        private void LoadfiletagCombos()
+        private void LoadFileTagCombos()
         {
         }
 
