@@ -617,6 +617,7 @@ namespace AMPS4
                     Publics.fMain.Cursor = Cursors.WaitCursor;
                     modTasks.FileDropBusy = true;
                     int retVal;
+                    int insertIndex = dstIndex;
 
                     // Loop through each dragged file
                     try
@@ -670,10 +671,10 @@ namespace AMPS4
                                     bool wasLocked = false;
                                     // An index past the last row, or -1, appends at the end
                                     // instead of inserting.
-                                    if (dstIndex >= 0 && dstGrid.Rows.Count > dstIndex)
+                                    if (insertIndex >= 0 && dstGrid.Rows.Count > insertIndex)
                                     {
-                                        newRow = dstGrid.Rows.Insert(dstIndex);
-                                        if (myDstGridInfo.GridType == IK_GridType.PlayList && dstIndex <= myDstGridInfo.ItemLocked)
+                                        newRow = dstGrid.Rows.Insert(insertIndex);
+                                        if (myDstGridInfo.GridType == IK_GridType.PlayList && insertIndex <= myDstGridInfo.ItemLocked)
                                         {
                                             myDstGridInfo.ItemLocked += 1;
                                             wasLocked = true;
@@ -686,6 +687,7 @@ namespace AMPS4
                                     try
                                     {
                                         myDstGridInfo.FillRow(newRow, tmpSong, myDstGridInfo, false);
+                                        insertIndex = newRow.Index + 1;
                                     }
                                     catch (Exception ex)
                                     {
