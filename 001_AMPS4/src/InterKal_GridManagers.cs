@@ -487,10 +487,20 @@ namespace AMPS4
             // Remove everything EXCEPT the currently playing song!
             int idxStart= 0;
             
-            // A locked list keeps its first row (the current song); everything after it is
-            // removed.
-            if (((IK_GridInfo)pPlaylistGrid.Tag).isLocked)
-                idxStart = 1;
+            // A locked list keeps its locked row (the current song), which becomes the first
+            // row; everything else is removed.
+            IK_GridInfo info = (IK_GridInfo)pPlaylistGrid.Tag;
+            if (info.isLocked)
+            {
+                int locked = info.ItemLocked < pPlaylistGrid.Rows.Count ? info.ItemLocked : 0;
+                pPlaylistGrid.Rows.RemoveRange(locked + 1, pPlaylistGrid.Rows.Count - locked - 1);
+                if (locked > 0)
+                {
+                    pPlaylistGrid.Rows.RemoveRange(0, locked);
+                    info.ItemLocked = 0;
+                }
+                return;
+            }
 
             pPlaylistGrid.Rows.RemoveRange(idxStart, pPlaylistGrid.Rows.Count - idxStart);
         }
@@ -794,8 +804,8 @@ namespace AMPS4
                         PlayListSong song = grid.Cells[0, "SongObj"].Value as PlayListSong;
 
                         // The restored song carried a stop, so a STOP row is put back right after
-                        // it. The cast assumes the restored top row holds a song.
-                        if ((bool)song.GetColumn("StopAfterPlaying"))
+                        // it. A restored STOP row has no song and is skipped here.
+                        if (song != null && (bool)song.GetColumn("StopAfterPlaying"))
                         {
                             grid.PerformAction(iGActions.KeyCtrlX);
                             grid.Rows[0].Selected = true;
