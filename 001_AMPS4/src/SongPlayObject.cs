@@ -552,8 +552,10 @@ namespace AMPS4
                 try
                 {
                     // Percent played, from seconds remaining against the length in ms. For
-                    // example, 60 s left of 240000 ms gives 100 - 25 = 75. An overflowing
-                    // conversion yields 0.
+                    // example, 60 s left of 240000 ms gives 100 - 25 = 75. A song without a
+                    // length yields 0.
+                    if (mLength <= 0)
+                        return 0;
                     return (int)Math.Round(Conversion.Int(100 - TickTime * 1000.0 / mLength * 100));
                 }
                 catch (System.OverflowException)
