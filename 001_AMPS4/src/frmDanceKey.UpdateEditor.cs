@@ -205,7 +205,7 @@ namespace AMPS4
                     // not compared textually.
                     bool isDiff = !_isEn2HeLoaded || chkUpdateSource.Checked;
                     AddRow(label, aVal, bVal, aVal, isDiff);
-                    return null;
+                    return pnl.Controls[pnl.Controls.Count - 1].Controls.OfType<CheckBox>().FirstOrDefault();
                 }
                 // Other fields are compared without regard to case, so "abc" and "ABC" are not a
                 // difference.
@@ -229,8 +229,8 @@ namespace AMPS4
 
             if (matchRec != null)
             {
-                // Only controls that are direct children of the editor panel are examined here.
-                foreach (var ctrl in _insertionEditor.Controls)
+                // The checkboxes sit inside the per-row panels of the editor panel.
+                foreach (var ctrl in _insertionEditor.Controls.OfType<Panel>().SelectMany(p => p.Controls.Cast<Control>()))
                 {
                     if (ctrl is CheckBox chk && chk.Checked)
                     {
