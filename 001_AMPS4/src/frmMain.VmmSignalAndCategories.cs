@@ -483,7 +483,18 @@ namespace AMPS4
                 }
                 string payload = "JSON:" + json;
                 // Only the display copy gets line breaks. The queued payload stays one line.
-                txtLivePayload.Text = payload.Replace("{", "{\r\n").Replace(",", ",\r\n");
+                string sShownPayload = payload.Replace("{", "{\r\n").Replace(",", ",\r\n");
+                if (!InvokeRequired)
+                {
+                    txtLivePayload.Text = sShownPayload;
+                }
+                else
+                {
+                    Invoke(new Action(() =>
+                    {
+                        txtLivePayload.Text = sShownPayload;
+                    }));
+                }
                 if (modCommon.bLivePublisher || modCommon.bLivePublisherLAN)
                 {
                     // Queue the payload; it is flushed right away when awake.
