@@ -407,8 +407,8 @@ namespace AMPS4 {
             }
 
             // For a known song the type field may hold an id or a name; it is normalized to the
-            // type's ID column. For a payload, the type name also serves as the tab key, so tabs
-            // for payload-only plays are keyed by name.
+            // type's ID column. A payload's type name is normalized the same way when the type is
+            // known, and otherwise serves as the tab key itself.
             string typeId = "";
             string typeName = "";
             if (s != null) {
@@ -422,6 +422,12 @@ namespace AMPS4 {
             } else {
                 typeName = LiveJsonValue(payload, "type", "typeName", "typeId");
                 typeId = typeName;
+                SongType payloadType = LiveSongTypeFor(typeName);
+                if (payloadType != null) {
+                    typeName = payloadType.Name;
+                    object payloadIdValue = payloadType.GetColumn("ID");
+                    typeId = payloadIdValue.ToString();
+                }
             }
             // A tab is added only when both key and caption are known, so untyped plays show up
             // only under the all-songs tab.
@@ -529,7 +535,7 @@ namespace AMPS4 {
                         maker = modMain.ExtractJsonString(item.Payload, "maker");
                         makerHebrew = modMain.ExtractJsonString(item.Payload, "makerHebrew");
                         // This first lookup only sets the colour value. typeId is then replaced by
-                        // the type name so it matches the tab keys created in AddLiveSongHistory.
+                        // the type name, which stays the tab key only for a type that is not known.
                         typeId = LiveJsonValue(item.Payload, "typeId", "type", "typeHebrew");
                         colorValue = typeId;
 
