@@ -300,7 +300,10 @@ namespace AMPS4
         {
             List<LiveSongItem> loaded = LiveStore.LoadHistory();
             if (loaded.Count == 0)
+            {
+                UpdateLiveGrid();
                 return;
+            }
             // The in-memory history is replaced, not merged, with what the store returned.
             LiveSongHistory.Clear();
             LiveSongHistory.AddRange(loaded);
