@@ -295,7 +295,12 @@ public partial class frmMain : Form
 
 	public void FillPlayHistRow(iGRow dRow, object sRow, IK_GridInfo dGridInfo, bool copy)
 	{
-		if (sRow.GetType().Name.Equals("Song"))
+		// A null source means a stop marker, which goes to the history as a stop row.
+		if (sRow == null)
+		{
+			IK_GridManagersHelper.pMakeRowAStop(dRow);
+		}
+		else if (sRow.GetType().Name.Equals("Song"))
 		{
 			Song song = (Song)sRow;
 			if (dGridInfo.GridObj == null)
@@ -316,7 +321,7 @@ public partial class frmMain : Form
 		}
 		else
 		{
-			if (!sRow.GetType().Name.Equals("iGRow"))
+			if (!sRow.GetType().Name.Equals("iGRow") || ((iGRow)sRow).Cells["SongObj"].Value == null)
 			{
 				return;
 			}
