@@ -483,7 +483,7 @@ namespace AMPS4
                     var storedLastModDate = row.Cells["LastModDate"].Value.ToString() ?? "";
                     // Cache only when the stored write time matches and a real status is set; "0"
                     // marks a row that has never been analysed.
-                    if (storedLastModDate == (currentLastModDate ?? "") && row.Cells["TagStatus"].Value != null && row.Cells["TagStatus"].Value.ToString() != "0")
+                    if (storedLastModDate == (currentLastModDate ?? "") && row.Cells["TagStatus"].Value != null && row.Cells["TagStatus"].Value.ToString() != "0" && row.Cells["TagStatus"].Value.ToString() != "1")
                     {
                         useCache = true;
                     }
