@@ -119,8 +119,9 @@ namespace AMPS4
             // column of Change buttons on the right side of the text boxes.
             Panel5.Controls.Add(pnlAudioEngine);
             // Bounds are set after the panel is added to Panel5. At 144 DPI the panel sits at x
-            // 765 and is 435 wide.
-            pnlAudioEngine.SetBounds(s(510), 0, s(290), pnlAudioEngine.Height);
+            // 765 and is as wide as its widest control.
+            int engineWidth = Math.Max(cmbAudioEngine.Right, Math.Max(lblMode_.Left + lblMode_.PreferredWidth, lblNote.Left + lblNote.PreferredWidth)) + s(10);
+            pnlAudioEngine.SetBounds(s(510), 0, engineWidth, pnlAudioEngine.Height);
         }
 
         // Stores the chosen engine and output mode when they differ from the ones in use.
