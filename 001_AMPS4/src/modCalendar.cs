@@ -40,7 +40,7 @@ internal static class modCalendar
     /// </summary>
     public static CalSquare PlotDate(int DayCount)
     {
-        // A new CalSquare starts at (0, 0). Both out-of-range returns overwrite the two fields
+        // A new CalSquare starts at (0, 0). Each out-of-range return overwrites the two fields
         // with -1.
         CalSquare argCalendarSquare = new CalSquare();
 
@@ -76,6 +76,12 @@ internal static class modCalendar
         }
 
         argCalendarSquare.Col -= 1;
+        // Row 0 holds the day initials, so a day that lands there is not on the grid.
+        if (argCalendarSquare.Row < 1)
+        {
+            argCalendarSquare.Col = -1;
+            argCalendarSquare.Row = -1;
+        }
         return argCalendarSquare;
     }
 
