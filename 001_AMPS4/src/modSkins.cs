@@ -133,35 +133,40 @@ namespace AMPS4
             {
                 f.PlayProgressBar1.BackColor = cTemp;
                 f.PlayProgressBar2.BackColor = cTemp;
-                modCommon.fAudio.PlayProgressBar1.BackColor = cTemp;
+                if (modCommon.fAudio != null)
+                    modCommon.fAudio.PlayProgressBar1.BackColor = cTemp;
             }
             sPath = strPath + @"\" + strSkin + @"\progress1.png";
             if (GetColorFromFile(sPath))
             {
                 f.PlayProgressBar1.ProgressBarColor = cTemp;
                 f.PlayProgressBar2.ProgressBarColor = cTemp;
-                modCommon.fAudio.PlayProgressBar1.ProgressBarColor = cTemp;
+                if (modCommon.fAudio != null)
+                    modCommon.fAudio.PlayProgressBar1.ProgressBarColor = cTemp;
             }
             sPath = strPath + @"\" + strSkin + @"\progress2.png";
             if (GetColorFromFile(sPath))
             {
                 f.PlayProgressBar1.ProgressBarColor2 = cTemp;
                 f.PlayProgressBar2.ProgressBarColor2 = cTemp;
-                modCommon.fAudio.PlayProgressBar1.ProgressBarColor2 = cTemp;
+                if (modCommon.fAudio != null)
+                    modCommon.fAudio.PlayProgressBar1.ProgressBarColor2 = cTemp;
             }
             sPath = strPath + @"\" + strSkin + @"\progress3.png";
             if (GetColorFromFile(sPath))
             {
                 f.PlayProgressBar1.ProgressBarText = cTemp;
                 f.PlayProgressBar2.ProgressBarText = cTemp;
-                modCommon.fAudio.PlayProgressBar1.ProgressBarText = cTemp;
+                if (modCommon.fAudio != null)
+                    modCommon.fAudio.PlayProgressBar1.ProgressBarText = cTemp;
             }
             sPath = strPath + @"\" + strSkin + @"\progress4.png";
             if (GetColorFromFile(sPath))
             {
                 f.PlayProgressBar1.ProgressBarText2 = cTemp;
                 f.PlayProgressBar2.ProgressBarText2 = cTemp;
-                modCommon.fAudio.PlayProgressBar1.ProgressBarText2 = cTemp;
+                if (modCommon.fAudio != null)
+                    modCommon.fAudio.PlayProgressBar1.ProgressBarText2 = cTemp;
             }
 
             // Clock text.
@@ -201,9 +206,12 @@ namespace AMPS4
             f.lblPitchStatus2.ForeColor = cFore;
             f.lblPitchBStatus2.ForeColor = cFore;
             f.lblPitchTStatus2.ForeColor = cFore;
-            modCommon.fAudio.lblVolumeStatus.ForeColor = cFore;
-            modCommon.fAudio.lblPitchStatus.ForeColor = cFore;
-            modCommon.fAudio.lblSpeedStatus.ForeColor = cFore;
+            if (modCommon.fAudio != null)
+            {
+                modCommon.fAudio.lblVolumeStatus.ForeColor = cFore;
+                modCommon.fAudio.lblPitchStatus.ForeColor = cFore;
+                modCommon.fAudio.lblSpeedStatus.ForeColor = cFore;
+            }
             f.lblPlayList1Ends.ForeColor = cFore;
             f.lblPlayList2Ends.ForeColor = cFore;
             f.lblLED.ForeColor = cFore;
@@ -299,7 +307,8 @@ namespace AMPS4
             f.pnlLiveNotes.BackColor = cBack;
             f.PlayListContainer1.Panel1.BackColor = cBack;
             f.PlayListContainer2.Panel1.BackColor = cBack;
-            modCommon.fAudio.panelPlayControls.BackColor = cBack;
+            if (modCommon.fAudio != null)
+                modCommon.fAudio.panelPlayControls.BackColor = cBack;
 
             // Panel images.
             sPath = strPath + @"\" + strSkin + @"\panel_player1.png";
@@ -310,7 +319,8 @@ namespace AMPS4
             modCommon.SetBmpFromFile(sPath, Publics.fMain.panelButtons);
             modCommon.SetBmpFromFile(sPath, Publics.fMain.panelButtons2);
             sPath = strPath + @"\" + strSkin + @"\panel_preview.png";
-            modCommon.SetBmpFromFile(sPath, modCommon.fAudio.PanelPlayer);
+            if (modCommon.fAudio != null)
+                modCommon.SetBmpFromFile(sPath, modCommon.fAudio.PanelPlayer);
             sPath = strPath + @"\" + strSkin + @"\panel_fader.png";
             modCommon.SetBmpFromFile(sPath, Publics.fMain.pnlFader);
             sPath = strPath + @"\" + strSkin + @"\panel_fadepre.png";
@@ -379,7 +389,8 @@ namespace AMPS4
             {
                 Publics.fMain.slVolSlider.SliderBackground = bmpTemp;
                 Publics.fMain.slVolSlider2.SliderBackground = bmpTemp;
-                modCommon.fAudio.slVolSlider.SliderBackground = bmpTemp;
+                if (modCommon.fAudio != null)
+                    modCommon.fAudio.slVolSlider.SliderBackground = bmpTemp;
             }
             sPath = strPath + @"\" + strSkin + @"\slider_volume\";
             GetVSliderSkin(sPath, Publics.fMain.slVolSlider, Publics.fMain.slImageVolume);
@@ -389,7 +400,8 @@ namespace AMPS4
             {
                 Publics.fMain.slSpeedSlider.SliderBackground = bmpTemp;
                 Publics.fMain.slSpeedSlider2.SliderBackground = bmpTemp;
-                modCommon.fAudio.slSpeedSlider.SliderBackground = bmpTemp;
+                if (modCommon.fAudio != null)
+                    modCommon.fAudio.slSpeedSlider.SliderBackground = bmpTemp;
             }
             sPath = strPath + @"\" + strSkin + @"\slider_speed\";
             GetVSliderSkin(sPath, Publics.fMain.slSpeedSlider, Publics.fMain.slImageSpeed);
@@ -399,7 +411,8 @@ namespace AMPS4
             {
                 Publics.fMain.slPitchSlider.SliderBackground = bmpTemp;
                 Publics.fMain.slPitchSlider2.SliderBackground = bmpTemp;
-                modCommon.fAudio.slPitchSlider.SliderBackground = bmpTemp;
+                if (modCommon.fAudio != null)
+                    modCommon.fAudio.slPitchSlider.SliderBackground = bmpTemp;
             }
             sPath = strPath + @"\" + strSkin + @"\slider_pitch\";
             GetVSliderSkin(sPath, Publics.fMain.slPitchSlider, Publics.fMain.slImagePitch);
