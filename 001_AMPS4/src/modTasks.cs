@@ -343,7 +343,7 @@ namespace AMPS4
 				// files already claimed anywhere in the library - a same-named file
 				// of another version must not be linked to this song.
 				var claimedPaths = new System.Collections.Generic.HashSet<string>(System.StringComparer.OrdinalIgnoreCase);
-				if (bPathScan)
+				if (bPathScan || bExScan)
 				{
 					foreach (TenTec.Windows.iGridLib.iGRow claimRow in LibraryRowsSnapshot())
 					{
