@@ -45,12 +45,12 @@ namespace AMPS4
             public string lpParameters;
             public string lpDirectory;
             public int nShow;
-            public int hInstApp;
+            public IntPtr hInstApp;
             public IntPtr lpIDList;
             public string lpClass;
             public IntPtr hkeyClass;
             public int dwHotKey;
-            public int hIcon;
+            public IntPtr hIcon;
             public IntPtr hProcess;
         }
     }
