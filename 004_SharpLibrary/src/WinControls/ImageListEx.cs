@@ -438,7 +438,8 @@ namespace SharpLibrary.WinControls
 				// single icon rather than the whole strip.
 				Bitmap tempBmp = new Bitmap(imageSize.Width, imageSize.Height);
 
-				DrawImage(Graphics.FromImage(tempBmp), 0, 0, imageIndex);
+				using(Graphics tempGraphics = Graphics.FromImage(tempBmp))
+					DrawImage(tempGraphics, 0, 0, imageIndex);
 				
 				DrawUtil.DrawImageDisabled(g, tempBmp, pt.X, pt.Y, imageSize.Width, imageSize.Height);
 				tempBmp.Dispose();
