@@ -91,6 +91,7 @@ namespace AMPS4
 
             iGrid grid = (iGrid)sender;
             _baseFont = grid.Font;
+            _zoomFonts.Clear();
             LayoutChildren();
         }
 
