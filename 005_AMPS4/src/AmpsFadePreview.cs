@@ -114,6 +114,7 @@ namespace AMPS4
 
         private FaderBackgroundPanel _bgPanel;
         private UltraPictureBox _picFade;
+        private float _faderLayoutScale;
 
         [Browsable(false)]
         public UltraPictureBox PicFade
@@ -251,8 +252,9 @@ namespace AMPS4
 
             // Record the shared fader scale and re-apply the fader layout
             // to the box when it changes
-            if (FaderScale.FaderBoxScale != sf)
+            if (FaderScale.FaderBoxScale != sf || _faderLayoutScale != sf)
             {
+                _faderLayoutScale = sf;
                 // The shared box scale is written before the fader layout is re-applied to the
                 // box.
                 FaderScale.FaderBoxScale = sf;
