@@ -49,6 +49,7 @@ namespace PlayProgressBar4 {
 
         protected override void OnResize(EventArgs e)
         {
+            base.OnResize(e);
             Invalidate();
         }
 
@@ -123,6 +124,7 @@ namespace PlayProgressBar4 {
         public void Log(string message) {
             if (LogFile == null) {
                 var LogDirectory = new System.IO.DirectoryInfo(@"c:\AMPS\LOG\");
+                LogDirectory.Create();
                 // The file name is fixed by the first call, so later messages go to that day's
                 // file even after midnight.
                 LogFile = new System.IO.FileInfo(@"c:\AMPS\LOG\PlayProgress-" + DateTime.Now.ToString("yyyyMMdd") + ".log");
