@@ -130,7 +130,7 @@ namespace AMPS4
         {
             // If this row is not in the database, a fresh entry is made for the song instead of
             // copying the row.
-            if (PooledConnection.ExecuteInteger("select count(ID) from PlayListSongs where ID=" + Convert.ToString(GetColumn("ID"))) == 0)
+            if (GetColumn("ID") is null || PooledConnection.ExecuteInteger("select count(ID) from PlayListSongs where ID=" + Convert.ToString(GetColumn("ID"))) == 0)
             {
                 return PlayListSong.MakeNew(newPL, SongObj);
             }
