@@ -9,8 +9,8 @@ using Microsoft.VisualBasic.CompilerServices;
 namespace AMPS4
 {
     /// <summary>
-    /// Every instance wraps a command on the one shared static connection, so callers share a
-    /// single Jet session; instances are recycled through Pool rather than disposed.
+    /// Every instance wraps a command on its own connection, opened with the shared static
+    /// connection's string; instances are recycled through Pool rather than disposed.
     /// </summary>
     public class PooledConnection
     {
@@ -71,7 +71,17 @@ namespace AMPS4
         private PooledConnection()
         {
             OpenDatabase();
-            command = DBConn1.CreateCommand();
+            OleDbConnection own = new OleDbConnection(DBConn1.ConnectionString);
+            try
+            {
+                own.Open();
+            }
+            catch
+            {
+                own.Dispose();
+                throw;
+            }
+            command = own.CreateCommand();
             ID = nextID;
             // The increment is checked, so the wrap after int.MaxValue instances throws
             // OverflowException instead of reusing an ID key in Outstanding.
@@ -339,8 +349,8 @@ namespace AMPS4
                 {
                     cn = PooledConnection.MakeNew();
                     OleDbCommand cmd = cn.GetCommand();
-                    // The transaction begins on the shared DBConn1, so other callers' work on that
-                    // connection between BeginTransaction and Commit is not isolated from it.
+                    // The transaction begins on this instance's own connection, so other callers'
+                    // work does not run inside it.
                     tx = cmd.Connection.BeginTransaction();
                     cmd.Transaction = tx;
 
