@@ -36,8 +36,7 @@ namespace AMPS4
         {
             Collection settings = GetAll();
             // The lookup is by the Name column through the VB Collection, which matches keys
-            // case-insensitively. A stored NULL comes back as an empty string from
-            // Conversions.ToString.
+            // case-insensitively. A stored NULL comes back as an empty string.
             return settings.Contains(name) ? ((Setting)settings[name]).GetColumn("Value") : defaultValue;
         }
 
@@ -108,7 +107,7 @@ namespace AMPS4
         public string GetColumn(string name)
         {
             if (cols.Contains(name))
-                return Conversions.ToString(cols[name]);
+                return cols[name] is DBNull ? string.Empty : Conversions.ToString(cols[name]);
             return null;
         }
     }
