@@ -37,9 +37,8 @@ namespace WeltaRel
         public string ToXML()
         {
             string xml;
-            // Name and rule attribute values are concatenated without escaping; only rule text is
-            // HTML-encoded.
-            xml = " <FilterList Name=\"" + Name + "\">";
+            // Name, rule attribute values and rule text are HTML-encoded.
+            xml = " <FilterList Name=\"" + System.Web.HttpUtility.HtmlEncode(Name) + "\">";
             foreach (FilterRule r in _FilterList)
                 xml += r.ToXML();
             xml += "</FilterList>";
@@ -124,7 +123,7 @@ namespace WeltaRel
         public string ToXML()
         {
             // DataValue is HTML-encoded to survive as element text; InnerText decodes it on load.
-            return "<FilterRule DataName=\"" + DataName + "\" DataColumn=\"" + DataCol + "\" RuleType =\"" + Enum.GetName(_Rule.GetType(), Rule) + "\">" + System.Web.HttpUtility.HtmlEncode(DataValue) + "</FilterRule>";
+            return "<FilterRule DataName=\"" + System.Web.HttpUtility.HtmlEncode(DataName) + "\" DataColumn=\"" + System.Web.HttpUtility.HtmlEncode(DataCol) + "\" RuleType =\"" + Enum.GetName(_Rule.GetType(), Rule) + "\">" + System.Web.HttpUtility.HtmlEncode(DataValue) + "</FilterRule>";
         }
 
 
