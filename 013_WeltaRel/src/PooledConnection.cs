@@ -358,6 +358,9 @@ namespace WeltaRel
         /// <remarks></remarks>
         public void Release()
         {
+            mutex.WaitOne();
+            try
+            {
             //remove the object from the outstanding collection
             Outstanding.Remove(ID.ToString());
 
@@ -376,6 +379,11 @@ namespace WeltaRel
             // Added at the end while MakeNew takes from the front, so pooled objects are reused
             // oldest first.
             Pool.Add(this);             //object to release
+            }
+            finally
+            {
+                mutex.ReleaseMutex();
+            }
         }
    } // end PooledConnection class
 
