@@ -97,6 +97,8 @@ namespace WeltaRel
                 if (on)
                 {
                     mirrored.Add(container);
+                    container.Disposed -= MirroredContainer_Disposed;
+                    container.Disposed += MirroredContainer_Disposed;
                 }
                 else
                 {
@@ -113,6 +115,11 @@ namespace WeltaRel
                     Walk(c, on);
                 }
             }
+        }
+
+        private static void MirroredContainer_Disposed(object sender, EventArgs e)
+        {
+            mirrored.Remove((Control)sender);
         }
 
         private static bool IsMirrorable(Control c)
