@@ -743,6 +743,11 @@ namespace WeltaRel
             // bar, for a 200000 ms track, seeks to 100000.
             int position = (int)Math.Round((decimal)(e.X / (double)PlayProgressBar1.Width) * iTrackLength);
 
+            if (ABX == null || mySoundNumber < 10)
+            {
+                return;
+            }
+
             ABX.SetPlayPosition((short)mySoundNumber, position, 1);
         }
 
