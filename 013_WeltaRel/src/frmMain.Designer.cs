@@ -81,12 +81,28 @@ namespace WeltaRel
             DoSelectFirst();
         }
 
+        private Icon dragIcon;
+        private Cursor dragCursor;
+        private IntPtr dragCursorIcon = IntPtr.Zero;
+        private int dragCursorCount = -1;
+
+        [System.Runtime.InteropServices.DllImport("user32.dll")]
+        private static extern bool DestroyIcon(IntPtr hIcon);
+
         private void pnlDrag_GiveFeedback(object sender, GiveFeedbackEventArgs e)
         {
             e.UseDefaultCursors = false;
             if (iDragCount < 2)
             {
-                Cursor.Current = new Cursor(Properties.Resources.music_red.Handle);
+                // One icon serves every single-track drag.
+                if (dragIcon == null)
+                    dragIcon = Properties.Resources.music_red;
+                Cursor.Current = new Cursor(dragIcon.Handle);
+            }
+            else if (dragCursor != null && dragCursorCount == iDragCount)
+            {
+                // GiveFeedback fires all through the drag: the count cursor is made once per count.
+                Cursor.Current = dragCursor;
             }
             else
             {
@@ -102,7 +118,8 @@ namespace WeltaRel
                             siz = g.MeasureString(sCount, f);
                         }
                     }
-                    using (Bitmap b = Bitmap.FromHicon(Properties.Resources.music_red.Handle))
+                    using (Icon ico = Properties.Resources.music_red)
+                    using (Bitmap b = Bitmap.FromHicon(ico.Handle))
                     {
                         using (Graphics g = Graphics.FromImage(b))
                         {
@@ -110,7 +127,16 @@ namespace WeltaRel
                             g.DrawRectangle(Pens.DarkGoldenrod, 0f, 0f, siz.Width + 1f, siz.Height);
                             g.DrawString(sCount, f, Brushes.Black, 1f, 1f);
                         }
-                        Cursor.Current = new Cursor(b.GetHicon());
+                        // A Cursor made from a handle does not destroy it: the icon handle of the
+                        // cursor replaced is destroyed here, once the new one is current (Windows
+                        // only; Mono has no user32).
+                        IntPtr oldIcon = dragCursorIcon;
+                        dragCursorIcon = b.GetHicon();
+                        dragCursor = new Cursor(dragCursorIcon);
+                        dragCursorCount = iDragCount;
+                        Cursor.Current = dragCursor;
+                        if (oldIcon != IntPtr.Zero && Environment.OSVersion.Platform == PlatformID.Win32NT)
+                            DestroyIcon(oldIcon);
                     }
                 }
                 finally
