@@ -786,10 +786,14 @@ namespace WeltaRel
 									}
 								}
 								// A group with no visible data rows beneath it is hidden. Headers
-								// with a nonzero count are not made visible here.
+								// with a nonzero count are made visible again.
 								if (groupCounts[iGRow.Level] < 1)
 								{
 									iGRow.Visible = false;
+								}
+								else
+								{
+									iGRow.Visible = true;
 								}
 								iGRow.RowTextCell.Value = Conversions.ToString(iGRow.Tag) + "  (" + groupCounts[iGRow.Level].ToString() + ") ";
 								groupCounts[iGRow.Level] = 0;
@@ -928,13 +932,13 @@ namespace WeltaRel
 			// starts the replacement search.
 			if (!e.Cancelled)
 			{
-				if (e.Error != null)
-				{
-					AppMain.LogException("library search", e.Error);
-				}
-				else if (iGridLayoutVersion != iSearchStartVersion || iGridLibrary.Rows.Count != iSearchStartRows)
+				if (iGridLayoutVersion != iSearchStartVersion || iGridLibrary.Rows.Count != iSearchStartRows)
 				{
 					bRequestPending = true;
+				}
+				else if (e.Error != null)
+				{
+					AppMain.LogException("library search", e.Error);
 				}
 				else
 				{
