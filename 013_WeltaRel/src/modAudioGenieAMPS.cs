@@ -61,10 +61,14 @@ internal static class modAudioGenieAMPS
         if (string.Equals(newValue ?? "", loadedValue ?? "", StringComparison.Ordinal))
             return;
 
-        // A v2.4 tag gets the recording time frame, anything else the year frame, matching where
-        // ReadID3v2Year looks first.
+        // A v2.4 tag gets the recording time frame, plus the year frame when it already holds a
+        // value since ReadID3v2Year looks there first; anything else gets the year frame.
         if (IsID3v24())
+        {
             AudioGenie4.ID3V2RecordingTime = newValue ?? "";
+            if (!string.IsNullOrEmpty(AudioGenie4.ID3V2Year))
+                AudioGenie4.ID3V2Year = newValue ?? "";
+        }
         else
             AudioGenie4.ID3V2Year = newValue ?? "";
     }
