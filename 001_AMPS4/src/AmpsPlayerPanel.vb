@@ -592,6 +592,19 @@ Public Class AmpsPlayerPanel
         ' ScaledFont builds fonts in GraphicsUnit.Pixel, so point constants are converted: 6.75 pt
         ' × 4/3 = 9 px at 1.0, and 13.5 px at 1.5.
         Dim sPt As Single = 1.333333F  ' pt → CSS px at 96 dpi (4/3)
+        ' Fonts that may be superseded in this pass; disposed once every label holds its new font.
+        Dim oldFonts As New List(Of Font) From {_statusFont, _adjFont, _minusFont}
+        If _statusFont Is Nothing Then
+            ' First pass: the labels still hold the fonts given to them at creation.
+            For Each lbl As Label In New Label() {
+                _lblVolumeStatus, _lblSpeedStatus, _lblPitchStatus, _lblPitchBStatus, _lblPitchTStatus,
+                _lblVolPlus, _lblVolMinus, _lblVolZero,
+                _lblSpeedPlus, _lblSpeedMinus, _lblSpeedZero,
+                _lblPitchPlus, _lblPitchMinus, _lblPitchZero,
+                _lblPitchBPlus, _lblPitchBMinus, _lblPitchBendZero}
+                oldFonts.Add(lbl.Font)
+            Next
+        End If
         ' The 1 px floor keeps the Font constructor from receiving zero or a negative size when
         ' the panel is shrunk to nothing.
         Dim sf As Font = ScaledFont(_statusFont, CSng(Math.Max(1.0, FONT_STATUS * sPt * zoom)))
@@ -668,6 +681,13 @@ Public Class AmpsPlayerPanel
         _lblPitchBendZero.Location = New Point(SX(LBL_PITCHBENDZERO_X, sfX), SY(LBL_PITCHBENDZERO_Y, sfY))
         _lblPitchBendZero.Size = New Size(SX(LBL_PITCHBENDZERO_W, sfX), SY(LBL_PITCHBENDZERO_H, sfY))
         _lblPitchBendZero.Font = sfAdj
+
+        For Each oldFont As Font In oldFonts
+            If oldFont IsNot Nothing AndAlso oldFont IsNot _statusFont AndAlso
+               oldFont IsNot _adjFont AndAlso oldFont IsNot _minusFont Then
+                oldFont.Dispose()
+            End If
+        Next
 
         LayoutVoiceControls(sfX, sfY)
 
