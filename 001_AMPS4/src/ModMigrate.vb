@@ -6,7 +6,7 @@ Module ModMigrate
 			Log("Migrate: the database has no LastStartVersion; no migration run",LogLevels.Information)
 			Return
 		End If
-		' Each block runs only for its own version prefix.
+		' Each block runs for its own version prefix and for every older prefix.
 		If oldVersion.StartsWith("4.0.") Then
 			AddField(36, "id3_Album")
 			AddField(32, "id3_Artist")
@@ -22,7 +22,7 @@ Module ModMigrate
 				f.setColumn("ImageID",21) 'Re-Classified while in dev
 			End If
 		End If
-		If oldVersion.StartsWith("4.2.") Or oldVersion.StartsWith("4.1.")  Then
+		If oldVersion.StartsWith("4.2.") Or oldVersion.StartsWith("4.1.") Or oldVersion.StartsWith("4.0.") Then
 			AddField(38, "vmm_Display")
 			AddFieldH(39, "vmm_DisplayH")
 			AddField(40, "id3_Track")
