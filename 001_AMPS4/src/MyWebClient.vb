@@ -69,14 +69,15 @@ Public Class MyWebClient
                 mRequest.Method = "POST"
                 ' Only a body from SetPostXML starts with "<". It gets a single root element, so
                 ' "<a>1</a>" becomes "<Request><a>1</a></Request>".
-                If mPost.StartsWith("<") Then mPost = "<Request>" & mPost & "</Request>"
+                Dim body As String = mPost
+                If body.StartsWith("<") Then body = "<Request>" & body & "</Request>" Else mRequest.ContentType = "application/x-www-form-urlencoded"
                 ' The body is encoded as code page 1252. ContentLength must equal the byte count
                 ' and be set before the request stream is opened.
-                Dim mData() As Byte = Encoding.GetEncoding(1252).GetBytes(mPost)
+                Dim mData() As Byte = Encoding.GetEncoding(1252).GetBytes(body)
                 mRequest.ContentLength = mData.Length
-                Dim requestStream As Stream = mRequest.GetRequestStream
-                requestStream.Write(mData, 0, mData.Length)
-                requestStream.Close()
+                Using requestStream As Stream = mRequest.GetRequestStream
+                    requestStream.Write(mData, 0, mData.Length)
+                End Using
             End If
         Catch ex As Exception
             mRequest = Nothing
@@ -126,6 +127,7 @@ Public Class MyWebClient
     End Sub
     Public ReadOnly Property LastModified() As Date
         Get
+            If Response Is Nothing Then Log("Bad Request for " & mURL)
             LastModified = Response.LastModified
 
         End Get
@@ -177,6 +179,8 @@ Public Class MyWebClient
             ' Gives the local file the server's Last-Modified time, not the time of the download.
             fil.LastWriteTime = Response.LastModified
         End If
+        mResponse = Nothing
+        mRequest = Nothing
         Return DownloadOK
     End Function
     Dim mData As String = Nothing
@@ -187,6 +191,8 @@ Public Class MyWebClient
             Return Nothing
         End If
         DoThread(AddressOf DoDownloadToString)
+        mResponse = Nothing
+        mRequest = Nothing
         ' Nothing signals failure. An empty body comes back as "" and is not logged.
         If mData Is Nothing Then
             Log(If(LastError, "Error downloading " & mURL))
