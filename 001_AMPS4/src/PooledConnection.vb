@@ -27,9 +27,10 @@ Public Class PooledConnection
         ' "C:\AMPS\database\4\MyLibrary.mdb". RootPath must therefore end with a backslash.
         myDatabase = DBFolder & "database\4\" & DBName & ".mdb"
         If DBConn1 Is Nothing Then
-            DBConn1 = New OleDbConnection()
-            DBConn1.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & myDatabase & ";persist security info=False"
-            DBConn1.Open()
+            Dim conn As New OleDbConnection()
+            conn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & myDatabase & ";persist security info=False"
+            conn.Open()
+            DBConn1 = conn
             ' BackgroundWriter receives the same connection string but opens a connection of its
             ' own.
             BackgroundWriter.Initialize(DBConn1.ConnectionString)
@@ -43,7 +44,8 @@ Public Class PooledConnection
     End Sub
     Public Shared Function MakeNew() As PooledConnection
         mutex.WaitOne()
-        Dim PC As PooledConnection
+        Dim PC As PooledConnection = Nothing
+        Try
         If Pool.Count > 0 Then
             ' Collection is 1-based, so index 1 is the oldest pooled object.
             PC = CType(Pool(1), PooledConnection)
@@ -54,7 +56,9 @@ Public Class PooledConnection
         PC.st = New Diagnostics.StackTrace()
         ' Keyed by ID, which is unique per object.
         Outstanding.Add(PC, PC.ID.ToString())
-        mutex.ReleaseMutex()
+        Finally
+            mutex.ReleaseMutex()
+        End Try
         Return PC
     End Function
     Public Function GetCommand() As OleDbCommand
