@@ -130,6 +130,7 @@ Namespace AMPS4
             Dim header As JsonlHeader = Nothing
             Dim currentPage = 1
             Dim totalPages = 1
+            Dim syncStart = DateTime.UtcNow
             Do
                 ' startRow is 1-based: page 3 starts at row 2001.
                 Dim startRow = (currentPage - 1) * PageSize + 1
@@ -165,10 +166,10 @@ Namespace AMPS4
             Loop
             If header IsNot Nothing Then
                 ' The count and timestamp are replaced with the rows actually received and this
-                ' machine's UTC time; that timestamp becomes the next incremental sync's
-                ' startDate.
+                ' machine's UTC time from before the first page; that timestamp becomes the next
+                ' incremental sync's startDate.
                 header.RowCount = records.Count
-                header.LastModified = DateTime.UtcNow.ToString("yyyy-MM-ddTHH:mm:ss.fffZ", System.Globalization.CultureInfo.InvariantCulture)
+                header.LastModified = syncStart.ToString("yyyy-MM-ddTHH:mm:ss.fffZ", System.Globalization.CultureInfo.InvariantCulture)
             End If
             ' The cache is written even when no header arrived; WriteToFile then supplies a
             ' default one.
