@@ -15,6 +15,7 @@ Public Class SettingsCardPanel
         ' UserPaint with AllPaintingInWmPaint paints the background and OnPaint in one buffered
         ' pass, which prevents flicker.
         Me.SetStyle(ControlStyles.UserPaint Or
+                   ControlStyles.ResizeRedraw Or
                    ControlStyles.AllPaintingInWmPaint Or
                    ControlStyles.OptimizedDoubleBuffer, True)
     End Sub
@@ -39,10 +40,14 @@ Public Class SettingsCardPanel
             Dim cornerSize As Integer = CornerRadius * 2
 
 
-            path.AddArc(bounds.X, bounds.Y, cornerSize, cornerSize, 180, 90)               ' Top left
-            path.AddArc(bounds.X + bounds.Width - cornerSize, bounds.Y, cornerSize, cornerSize, 270, 90) ' Top right
-            path.AddArc(bounds.X + bounds.Width - cornerSize, bounds.Y + bounds.Height - cornerSize, cornerSize, cornerSize, 0, 90) ' Bottom right
-            path.AddArc(bounds.X, bounds.Y + bounds.Height - cornerSize, cornerSize, cornerSize, 90, 90)    ' Bottom left
+            If cornerSize <= 0 Then
+                path.AddRectangle(bounds)
+            Else
+                path.AddArc(bounds.X, bounds.Y, cornerSize, cornerSize, 180, 90)               ' Top left
+                path.AddArc(bounds.X + bounds.Width - cornerSize, bounds.Y, cornerSize, cornerSize, 270, 90) ' Top right
+                path.AddArc(bounds.X + bounds.Width - cornerSize, bounds.Y + bounds.Height - cornerSize, cornerSize, cornerSize, 0, 90) ' Bottom right
+                path.AddArc(bounds.X, bounds.Y + bounds.Height - cornerSize, cornerSize, cornerSize, 90, 90)    ' Bottom left
+            End If
             ' The arcs run clockwise from top left, and CloseFigure joins them with straight
             ' edges.
             path.CloseFigure()
