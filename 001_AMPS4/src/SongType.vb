@@ -101,7 +101,7 @@ Public Class SongType
             Name = Name.ToLower.Replace("'", "").Trim
             For Each curSongType As SongType In cache
                 Dim curName As String = curSongType.GetColumn("Name").ToString.Trim
-                Dim curAltLangName As String = curSongType.GetColumn("AltLangName").ToString.Trim
+                Dim curAltLangName As String = curSongType.GetColumn("AltLangName").ToString.Replace("'", "").Trim
                 ' An English name match returns at once. An alternate-name match is kept only if
                 ' no English name matches, and a later one replaces an earlier one.
                 If (curName.ToLower.Equals(Name)) Then
@@ -157,7 +157,7 @@ Public Class SongType
             ' Only Integer and Boolean change the parameter type; anything else is sent as
             ' VarChar.
             Select Case Value.GetType().Name
-                Case "Integer" : SQLType = OleDbType.Integer
+                Case "Int32" : SQLType = OleDbType.Integer
                 Case "Boolean" : SQLType = OleDbType.Boolean
             End Select
         End If
