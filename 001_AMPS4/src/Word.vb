@@ -11,11 +11,8 @@ Public Class Word
 	Private Shared cache As Collection = Nothing
 	Private Shared Function GetAll() As Collection
 		' The cache is built once, and every write sets it to Nothing so the next call reloads.
-		If Cache Is Nothing Then
-			cache = New Collection
-		Else
-			Return Cache
-		End If
+		If Cache IsNot Nothing Then Return Cache
+		Dim loaded As New Collection
 		Dim pc As PooledConnection = pooledConnection.MakeNew()
 		Try
 			Dim myReader=pc.GetReader("select * from Dictionary")
@@ -24,9 +21,10 @@ Public Class Word
 					Dim t As New Word(myReader)
 					' Collection keys must be unique and are case-insensitive, so a repeated Word
 					' value makes Add throw.
-					Cache.Add(t, t.GetColumn("Word"))
+					loaded.Add(t, t.GetColumn("Word"))
 				end while
 			End If
+			cache = loaded
 			Return cache
 		Finally
 			If pc IsNot Nothing Then pc.release()
@@ -38,7 +36,18 @@ Public Class Word
 		Return Nothing
 	End Function
 	Public Sub SetColumn(name As String, Value As String)
-		PooledConnection.ExecuteUpdate("update Dictionary set " & name & "=?",Value, OleDbType.VarChar)
+		Dim pc As PooledConnection = pooledConnection.MakeNew()
+		Try
+			Dim cmd As OleDbCommand = pc.GetCommand()
+			cmd.CommandText = "update Dictionary set " & name & "=? where [Key]=? and [Language]=? and Plural=?"
+			cmd.Parameters.Add("@p1", OleDbType.VarChar).Value = Value
+			cmd.Parameters.Add("@p2", OleDbType.Integer).Value = cols("Key")
+			cmd.Parameters.Add("@p3", OleDbType.VarChar).Value = cols("Language")
+			cmd.Parameters.Add("@p4", OleDbType.Boolean).Value = cols("Plural")
+			cmd.ExecuteNonQuery()
+		Finally
+			If pc IsNot Nothing Then pc.release()
+		End Try
 		cache = Nothing
 	End Sub
 	Public Sub New(Key As Integer, Language As String , Plural As Boolean, word as string)
@@ -58,9 +67,15 @@ Public Class Word
 		d.Load(file)
 		' Clearing happens only after Load succeeds, so an unreadable file leaves the table as it
 		' was.
+		For Each n As xmlnode In d.SelectNodes("/IDPDP/WORD")
+			Dim k As Integer = CInt(n("KEY").InnerText)
+			For Each c As String In New String() {"ENG", "ENGP", "ENGT", "ENGTP", "HEB", "HEBP"}
+				Dim s As String = n(c).InnerText
+			Next
+		Next
 		if clear then ClearDictionary()
-		' Each WORD node inserts six rows, and a missing child element throws after the earlier
-		' rows are written.
+		' Each WORD node inserts six rows; missing child elements and bad keys are caught
+		' above, before any row is cleared or written.
 		For Each n As xmlnode In d.SelectNodes("/IDPDP/WORD")
 			dim x As New Word(CInt( n("KEY").InnerText), "ENG", False, n("ENG").InnerText)
 			x=New Word(CInt( n("KEY").InnerText), "ENG", True, n("ENGP").InnerText)
