@@ -1045,7 +1045,7 @@ Public Class frmRegisterWizard
         KoreaNorth.Value = "PRK"
         ccountry.Add(KoreaNorth)
         Dim KoreaSouth As New ListItem
-        KoreaSouth.Text = "Kazakhstan"
+        KoreaSouth.Text = "Korea, South"
         KoreaSouth.Value = "KOR"
         ccountry.Add(KoreaSouth)
         Dim Kuwait As New ListItem
