@@ -67,14 +67,18 @@ Public Class frmEditPaths
             Try
                 Using dbConn As New OleDbConnection(sConnStr)
                     dbConn.Open()
+                    Using dbMax As New OleDbCommand("SELECT MAX(zOrder) FROM MusicPaths", dbConn)
+                        Dim oMax As Object = dbMax.ExecuteScalar()
+                        If oMax IsNot Nothing AndAlso Not IsDBNull(oMax) Then lOrder = CInt(oMax) + 1
+                    End Using
                     ' OLE DB binds parameters by position, not name, so the Add calls must follow
                     ' the placeholder order.
                     Using dbCmd As New OleDbCommand("INSERT INTO MusicPaths (Name, AltLangName, Path, zOrder) VALUES (@name, @alt, @path, @order)", dbConn)
                         dbCmd.Parameters.AddWithValue("@name", frmAddPath.PathName)
                         dbCmd.Parameters.AddWithValue("@alt", frmAddPath.PathName2)
                         dbCmd.Parameters.AddWithValue("@path", frmAddPath.PathValue)
-                        ' Order is the number of listed rows; with three paths shown the new one
-                        ' gets zOrder 3.
+                        ' Order is one past the highest stored zOrder, so the new row sorts
+                        ' last.
                         dbCmd.Parameters.AddWithValue("@order", lOrder)
                         dbCmd.ExecuteNonQuery()
                     End Using
