@@ -44,6 +44,7 @@ Public Class frmPickTemplate
         Dim targetFileName As String
         Dim sTarget As String
 
+        txtTargetName_Validated(txtTargetName, EventArgs.Empty)
         sTarget = Trim(txtTargetName.Text)
         ' A blank name does nothing and leaves the dialog open.
         If sTarget = "" Then Exit Sub
@@ -63,6 +64,7 @@ Public Class frmPickTemplate
             fnSaveRegKey(enRegRoot.HKEY_LOCAL_MACHINE, _
                 "SOFTWARE\SYMEDOR\AMPS4\General", "Database", sTarget)
         Catch ex As Exception
+            If Not bSaveFile Then MsgBox(ex.Message, MsgBoxStyle.OkOnly, "Save error")
         End Try
 
         If bSaveFile Then
