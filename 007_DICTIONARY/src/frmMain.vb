@@ -60,8 +60,8 @@ Public Class frmMain
     End Function
     Private Sub DoShutDown()
         Dim bOK As Boolean = False
-        If CheckSave() Then
-            DoSave(sDocLoadPath & sFileName)
+        If Not DirtySave() Then
+            Exit Sub
         End If
         End
     End Sub
@@ -411,8 +411,9 @@ Public Class frmMain
             iGridWords.PerformAction(iGActions.CancelEdit)
 
             iGridWords.Rows.RemoveAt(rowIndex)
+            iWordTotal = iGridWords.Rows.Count
         Catch ex As Exception
-
+            Exit Sub
         End Try
         bDirty = True
         lblStatusText.Text = "Entry Deleted."
@@ -621,6 +622,7 @@ Public Class frmMain
         frmSelect.sbText.Text = CStr(iWordTotal) & " entries in dictionary."
         frmSelect.ShowDialog()
         If Not (frmSelect.DialogResult = Windows.Forms.DialogResult.OK) Then
+            frmSelect.Dispose()
             Exit Sub
         End If
         bReverse = False
