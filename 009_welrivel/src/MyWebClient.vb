@@ -102,9 +102,11 @@ Partial Public Class MyWebClient
 
     End Sub
     Private Sub DoDownload() ' handle downloading from an internet file.
+        Dim rStream As IO.Stream = Nothing
+        Dim oStream As IO.FileStream = Nothing
         Try
-            Dim rStream As IO.Stream = mResponse.GetResponseStream()
-            Dim oStream As New IO.FileStream(mFile, IO.FileMode.Create, IO.FileAccess.Write)
+            rStream = mResponse.GetResponseStream()
+            oStream = New IO.FileStream(mFile, IO.FileMode.Create, IO.FileAccess.Write)
 
             ' The array holds 1025 bytes, but each read takes at most 1024.
             Dim buffer(1024) As Byte
@@ -122,8 +124,10 @@ Partial Public Class MyWebClient
 
         Catch ex As Exception
             DownloadOK = False
-            Log("Error downloading " & mURL, ex)
+            LastError = "Error downloading " & mURL & vbCrLf & ex.Message
         Finally
+            If oStream IsNot Nothing Then oStream.Dispose()
+            If rStream IsNot Nothing Then rStream.Close()
             ThreadDone = True
         End Try
     End Sub
@@ -131,21 +135,23 @@ Partial Public Class MyWebClient
         Try
             mData = ""
             Dim rStream As IO.Stream = mResponse.GetResponseStream()
+            Dim ms As New IO.MemoryStream()
 
             Dim buffer(1024) As Byte
             Dim length As Integer
             length = rStream.Read(buffer, 0, 1024)
             While length > 0
-                mData &= System.Text.Encoding.UTF8.GetString(buffer, 0, length)
+                ms.Write(buffer, 0, length)
                 length = rStream.Read(buffer, 0, 1024)
             End While
+            mData = System.Text.Encoding.UTF8.GetString(ms.ToArray())
 
             rStream.Close()
 
         Catch ex As Exception
             ' Nothing marks a failure. An empty response leaves "".
             mData = Nothing
-            Log("Error downloading " & mURL, ex)
+            LastError = "Error downloading " & mURL & vbCrLf & ex.Message
         Finally
             ThreadDone = True
         End Try
