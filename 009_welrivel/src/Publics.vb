@@ -68,8 +68,9 @@ Module Publics
             Try
                 If IO.File.Exists("C:\AMPS\Log\LogLevel.txt") Then
                     Dim file As New System.IO.FileInfo("C:\AMPS\Log\LogLevel.txt")
-                    Dim filereader As StreamReader = file.OpenText()
-                    LogLevel = CType(Integer.Parse(filereader.ReadLine()), LogLevels)
+                    Using filereader As StreamReader = file.OpenText()
+                        LogLevel = CType(Integer.Parse(filereader.ReadLine()), LogLevels)
+                    End Using
                     bLogLevelRead = True
                 End If
             Catch ex As Exception
