@@ -169,8 +169,8 @@ Public Class SongPlayObject
         If o.PlayMode = PlayModeEnum.PlayLoop Then
             o.Play()
         Else
-            SoundNum = 0
-            mState = SongPlayState.Ready
+            o.SoundNum = 0
+            o.mState = SongPlayState.Ready
             o.mDone.Invoke()
         End If
     End Sub
@@ -363,7 +363,7 @@ Public Class SongPlayObject
             Else ' Minus
                 s = mPitchBend / 10
             End If
-            If mPitchBend Mod 5 = 0 Then
+            If mPitchBend Mod 10 = 0 Then
                 s &= ".0"
             End If
             Return s
@@ -380,7 +380,7 @@ Public Class SongPlayObject
             Else ' Minus
                 s = mPitchDelta / 10
             End If
-            If mPitchDelta Mod 5 = 0 Then
+            If mPitchDelta Mod 10 = 0 Then
                 s &= ".0"
             End If
             Return s
