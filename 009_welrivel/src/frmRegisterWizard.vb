@@ -710,7 +710,7 @@ Public Class frmRegisterWizard
 
         Dim v As String = System.Windows.Forms.Application.ProductVersion.ToString
 
-        v = v.Remove(v.Length - 2)
+        If v.EndsWith(".0") Then v = v.Remove(v.Length - 2)
 
         Return v
 
@@ -1512,7 +1512,7 @@ Public Class frmRegisterWizard
         PRK.Value = "PRK"         ' Assigning value  
         items.Add(PRK)            ' Adding items to the Collection 
 
-        KOR.Text = "Kazakhstan"  ' Assigning text 
+        KOR.Text = "Korea, South"  ' Assigning text 
         KOR.Value = "KOR"         ' Assigning value  
         items.Add(KOR)            ' Adding items to the Collection 
 
