@@ -218,14 +218,15 @@ Module modReg
         fnValueExist = bRet
     End Function
     ''' <summary>
-    ''' Only the first path segment is opened read-only. Deeper segments go through fnGetAddSubKey,
-    ''' which opens them writable or creates them.
+    ''' Every path segment is opened read-only. Nothing is returned when a segment is missing.
     ''' </summary>
     Private Function fnGetSubKey(ByVal regKey As Microsoft.Win32.RegistryKey, ByVal strKey As String) As Microsoft.Win32.RegistryKey
         Dim regChild As Microsoft.Win32.RegistryKey
         If InStr(strKey, "\") > 0 Then
-            regChild = regKey.OpenSubKey(Left(strKey, InStr(strKey, "\") - 1))
-            regChild = fnGetAddSubKey(regChild, Mid(strKey, InStr(strKey, "\") + 1))
+            Dim regParent As Microsoft.Win32.RegistryKey = regKey.OpenSubKey(Left(strKey, InStr(strKey, "\") - 1))
+            If regParent Is Nothing Then Return Nothing
+            regChild = fnGetSubKey(regParent, Mid(strKey, InStr(strKey, "\") + 1))
+            regParent.Close()
         Else
             regChild = regKey.OpenSubKey(strKey)
         End If
@@ -238,15 +239,18 @@ Module modReg
     Private Function fnGetAddSubKey(ByVal regKey As Microsoft.Win32.RegistryKey, ByVal strKey As String) As Microsoft.Win32.RegistryKey
         Dim regChild As Microsoft.Win32.RegistryKey
         If InStr(strKey, "\") > 0 Then
+            Dim regParent As Microsoft.Win32.RegistryKey
             If fnSubKeyExist(regKey, Left(strKey, InStr(strKey, "\") - 1)) Then
-                regChild = regKey.OpenSubKey(Left(strKey, InStr(strKey, "\") - 1), True)
-                regChild = fnGetAddSubKey(regChild, Mid(strKey, InStr(strKey, "\") + 1))
+                regParent = regKey.OpenSubKey(Left(strKey, InStr(strKey, "\") - 1), True)
+                regChild = fnGetAddSubKey(regParent, Mid(strKey, InStr(strKey, "\") + 1))
             Else
-                regChild = regKey.CreateSubKey(Left(strKey, InStr(strKey, "\") - 1))
-                regChild = fnGetAddSubKey(regChild, Mid(strKey, InStr(strKey, "\") + 1))
+                regParent = regKey.CreateSubKey(Left(strKey, InStr(strKey, "\") - 1))
+                regChild = fnGetAddSubKey(regParent, Mid(strKey, InStr(strKey, "\") + 1))
             End If
+            regParent.Close()
         Else
             regChild = regKey.OpenSubKey(strKey)
+            If regChild IsNot Nothing Then regChild.Close()
             If fnSubKeyExist(regKey, strKey) Then
                 regChild = regKey.OpenSubKey(strKey, True)
             Else
@@ -269,6 +273,7 @@ Module modReg
         End Select
         If regMain Is Nothing Then Return strDef
         fnGetRegKey = CStr(regMain.GetValue(strItem))
+        regMain.Close()
         If fnGetRegKey = "" Then fnGetRegKey = strDef
     End Function
     ''' <summary>
@@ -283,5 +288,6 @@ Module modReg
                 regMain = fnGetAddSubKey(Microsoft.Win32.Registry.LocalMachine, strKey)
         End Select
         regMain.SetValue(strItem, strVal)
+        regMain.Close()
     End Sub
 End Module
