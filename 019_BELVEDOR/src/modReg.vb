@@ -39,15 +39,19 @@ Module modReg
     End Function
 
     ''' <summary>
-    ''' Opens the first path segment read-only, then passes the rest to fnGetAddSubKey, so reading
-    ''' "A\B\C" can create B and C if they are missing.
+    ''' Opens the first path segment read-only, then the rest of the path under it, also read-only.
+    ''' Returns Nothing when any segment of "A\B\C" is missing.
     ''' </summary>
     Private Function fnGetSubKey(ByVal regKey As RegistryKey, ByVal strKey As String) As RegistryKey
         Dim myRegKey As RegistryKey
 
         If InStr(strKey, "\") > 0 Then
             myRegKey = regKey.OpenSubKey(Microsoft.VisualBasic.Left(strKey, InStr(strKey, "\") - 1))
-            myRegKey = fnGetAddSubKey(myRegKey, Microsoft.VisualBasic.Mid(strKey, InStr(strKey, "\") + 1))
+            If myRegKey IsNot Nothing Then
+                Dim myParent As RegistryKey = myRegKey
+                myRegKey = myParent.OpenSubKey(Microsoft.VisualBasic.Mid(strKey, InStr(strKey, "\") + 1))
+                myParent.Close()
+            End If
         Else : myRegKey = regKey.OpenSubKey(strKey)
         End If
         Return (myRegKey)
@@ -59,17 +63,21 @@ Module modReg
     ''' </summary>
     Private Function fnGetAddSubKey(ByVal regKey As RegistryKey, ByVal strKey As String) As RegistryKey
         Dim myRegKey As RegistryKey
+        Dim myParent As RegistryKey
 
         If InStr(strKey, "\") > 0 Then
             If fnSubKeyExist(regKey, Microsoft.VisualBasic.Left(strKey, InStr(strKey, "\") - 1)) Then
-                myRegKey = regKey.OpenSubKey(Microsoft.VisualBasic.Left(strKey, InStr(strKey, "\") - 1), True)
-                myRegKey = fnGetAddSubKey(myRegKey, Microsoft.VisualBasic.Mid(strKey, InStr(strKey, "\") + 1))
+                myParent = regKey.OpenSubKey(Microsoft.VisualBasic.Left(strKey, InStr(strKey, "\") - 1), True)
+                myRegKey = fnGetAddSubKey(myParent, Microsoft.VisualBasic.Mid(strKey, InStr(strKey, "\") + 1))
+                myParent.Close()
             Else
-                myRegKey = regKey.CreateSubKey(Microsoft.VisualBasic.Left(strKey, InStr(strKey, "\") - 1))
-                myRegKey = fnGetAddSubKey(myRegKey, Microsoft.VisualBasic.Mid(strKey, InStr(strKey, "\") + 1))
+                myParent = regKey.CreateSubKey(Microsoft.VisualBasic.Left(strKey, InStr(strKey, "\") - 1))
+                myRegKey = fnGetAddSubKey(myParent, Microsoft.VisualBasic.Mid(strKey, InStr(strKey, "\") + 1))
+                myParent.Close()
             End If
         Else
             myRegKey = regKey.OpenSubKey(strKey)
+            If myRegKey IsNot Nothing Then myRegKey.Close()
             If fnSubKeyExist(regKey, strKey) Then
                 myRegKey = regKey.OpenSubKey(strKey, True)
             Else : myRegKey = regKey.CreateSubKey(strKey)
@@ -101,7 +109,10 @@ Module modReg
         End Select
 
         ' CStr(Nothing) is "", so a missing value and an empty string both return strDef.
-        fnGetRegKey = CStr(myRegKey.GetValue(strItem))
+        If myRegKey IsNot Nothing Then
+            fnGetRegKey = CStr(myRegKey.GetValue(strItem))
+            myRegKey.Close()
+        End If
         If fnGetRegKey = "" Then fnGetRegKey = strDef
     End Function
 
@@ -120,6 +131,7 @@ Module modReg
         End Select
 
         myRegKey.SetValue(strItem, strVal)
+        myRegKey.Close()
     End Sub
 End Module
 End Namespace
