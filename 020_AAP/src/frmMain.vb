@@ -468,6 +468,8 @@ SkipFFProbe:
         ' If format is unknown, show error and disable buttons
         If lblSourceFormatValue.Text = "Unknown" Then
             ' Browse stays enabled so another file can be chosen.
+            m_sourceBuildTimer.Stop()
+            m_sourceProgressBar.Visible = False
             btnPlay.Enabled = False
             btnStop.Enabled = False
             btnBrowse.Enabled = True
@@ -477,6 +479,7 @@ SkipFFProbe:
         End If
 
         btnPlay.Enabled = True
+        btnStop.Enabled = True
 
         ' Enable Apply/Save buttons
         btnApply.Enabled = True
@@ -1418,7 +1421,7 @@ SkipFFProbe:
     End Sub
 
     Private Function FormatTime(ms As Double) As String
-        Dim totalSecs As Double = ms / 1000
+        Dim totalSecs As Double = Math.Round(ms / 1000, 1, MidpointRounding.AwayFromZero)
         ' 75500 ms is 1 minute and 15.5 seconds, shown as "1:15.5".
         Dim minutes As Integer = CInt(Math.Floor(totalSecs / 60))
         Dim secs As Double = totalSecs - (minutes * 60)
