@@ -195,7 +195,8 @@ Public Class ModernSlider
         If adjustedX > availableWidth Then adjustedX = availableWidth
 
         ' Calculer la nouvelle valeur
-        Dim percent As Double = CDbl(adjustedX) / availableWidth
+        Dim percent As Double = 0
+        If availableWidth <> 0 Then percent = CDbl(adjustedX) / availableWidth
         ' CInt rounds to the nearest step, with ties to even. Offset 92 of 184 in 0..100 gives 50.
         Me.Value = _minimum + CInt(percent * (_maximum - _minimum))
     End Sub
