@@ -2,6 +2,7 @@
 using System;
 using System.IO;
 using System.Linq;
+using System.Windows.Forms;
 using AMPS4;
 using TenTec.Windows.iGridLib;
 using Xunit;
@@ -42,6 +43,35 @@ namespace CsTests.AMPS4Tests
             }
             finally
             {
+                MainWindow.Stop(f);
+            }
+        }
+
+        [Fact]
+        public void FilesDroppedOnAPlaylistKeepTheirOrder()
+        {
+            Tracks.Reset();
+            Song a = Tracks.Add("Zemer Atik", 30), b = Tracks.Add("Hava Nagila", 30);
+            Tracks.Add("Mayim Mayim", 30);
+            Tracks.Add("Hora Medura", 30);
+            Tracks.OnList("Default", a, b);
+            // The metadata level was chosen before (else the drop asks for it first).
+            AppState.iniAMPS4.SaveSetting("Options", "MetadataLevel", "1");
+            frmMain f = MainWindow.Start();
+            try
+            {
+                iGrid list = f.iGridPlayList1;
+                // Two files dragged from the file manager onto the upper half of the second row.
+                var files = new DataObject(DataFormats.FileDrop, new[] { @"C:\Music\Mayim Mayim.wav", @"C:\Music\Hora Medura.wav" });
+                System.Drawing.Point at = list.PointToScreen(new System.Drawing.Point(20, list.Rows[1].Bounds.Y + 2));
+                var drag = new DragEventArgs(files, 0, at.X, at.Y, DragDropEffects.Copy, DragDropEffects.Copy);
+                foreach (string raise in new[] { "OnDragOver", "OnDragDrop" })
+                    typeof(Control).GetMethod(raise, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(list, new object[] { drag });
+                Assert.Equal(new[] { "Zemer Atik", "Mayim Mayim", "Hora Medura", "Hava Nagila" }, Tracks.Titles(list));
+            }
+            finally
+            {
+                AppState.iniAMPS4.SaveSetting("Options", "MetadataLevel", "");
                 MainWindow.Stop(f);
             }
         }
