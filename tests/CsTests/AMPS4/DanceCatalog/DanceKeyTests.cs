@@ -141,6 +141,34 @@ namespace CsTests.AMPS4Tests
         }
 
         [Fact]
+        public void AFieldTickedInTheUpdatesOfTheChosenSpellingIsSaved()
+        {
+            // The Hebrew title is both spellings of one dance: its card comes with the updates to tick.
+            Song[] songs = Library("הורה מדורה");
+            frmMain f = MainWindow.Start();
+            try
+            {
+                WithDanceKeyTool(f, f.mnuToolsDanceKeyBulk, dlg =>
+                {
+                    dlg.chkUpdateSource.Checked = true;
+                    dlg.cmdMatchNames.PerformClick();
+                    dlg.iGridTracks.SetCurRow(Track(dlg, "הורה מדורה").Index);
+                    Click(Find(dlg.pnlReviewControls, c => c is FluentButton && c.Text == "Refresh"));
+                    ((CheckBox)Find(dlg.pnlReviewControls, c => c is CheckBox && (string)c.Tag == "EnName")).Checked = true;
+                    Click(Find(dlg.pnlReviewControls, c => c is FluentButton && c.Text == "Save && Next"));
+                });
+                Song saved = Song.MakeNew(songs[0].ID);
+                Assert.Equal(102, saved.ID_DK);
+                Assert.Equal("Hora Medura", saved.GetField(FieldKeyValue.Title));
+            }
+            finally
+            {
+                MainWindow.Stop(f);
+                DropDanceFields();
+            }
+        }
+
+        [Fact]
         public void TheBatchSavesTheSureMatchesAndTheReviewedOneAndKeepsTheSourceTitle()
         {
             Song[] songs = Library("Hora Madura", "Shalom", "Shalom|Dana Levy", "Unknown Song");
