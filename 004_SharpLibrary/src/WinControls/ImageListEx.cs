@@ -62,6 +62,7 @@ namespace SharpLibrary.WinControls
           
 			for(int i=0; i<count; i++)
 				imageList.Draw(g, (i*imageWidth), 0, imageWidth, imageHeight, i);
+			g.Dispose();
 			
 			this.InternalConstructor(newImage, new Size(imageWidth, imageHeight));
 		}
@@ -470,7 +471,8 @@ namespace SharpLibrary.WinControls
 					// The copy is one cell wide and as tall as the strip.
 					Bitmap imageStrip = new Bitmap(imageSize.Width, image.Height, image.PixelFormat);					
 				
-					this.DrawImage(Graphics.FromImage(imageStrip), 0, 0, index);
+					using(Graphics g = Graphics.FromImage(imageStrip))
+						this.DrawImage(g, 0, 0, index);
 					return imageStrip;
 				}
 				else
@@ -480,7 +482,8 @@ namespace SharpLibrary.WinControls
 
 					Bitmap imageStrip = new Bitmap(image.Width, imageSize.Height, image.PixelFormat);					
 				
-					this.DrawImage(Graphics.FromImage(imageStrip), 0, 0, index);
+					using(Graphics g = Graphics.FromImage(imageStrip))
+						this.DrawImage(g, 0, 0, index);
 					return imageStrip;
 				}
 			}
