@@ -92,7 +92,7 @@ namespace WeltaRel
         private System.Diagnostics.StackTrace st;
 
         /// <summary>
-        /// MakeNew holds this while it reads and changes Pool and Outstanding.
+        /// MakeNew, Release and ReleaseAll hold this while they read and change Pool and Outstanding.
         /// </summary>
         private static System.Threading.Mutex mutex = new System.Threading.Mutex();
 
@@ -144,6 +144,7 @@ namespace WeltaRel
         public static void ReleaseAll()
         {
             // Exceptions are swallowed, so cleanup stops at the first error.
+            mutex.WaitOne();
             try
             {
                 // Remove all of the connections from the connection pool.
@@ -164,6 +165,10 @@ namespace WeltaRel
             }
             catch (Exception ex)
             {
+            }
+            finally
+            {
+                mutex.ReleaseMutex();
             }
 
         } // end ReleaseAll()
