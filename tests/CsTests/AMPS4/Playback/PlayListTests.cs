@@ -135,6 +135,26 @@ namespace CsTests.AMPS4Tests
         }
 
         [Fact]
+        public void PlayedTrackDraggedFromTheHistoryJoinsThePlaylist()
+        {
+            Tracks.Reset();
+            Song a = Tracks.Add("Mayim Mayim", 30);
+            frmMain f = MainWindow.Start();
+            try
+            {
+                // A track played from the library is in the history with no playlist row; the drop copies it.
+                IK_GridManagersHelper.AddSong(f.iGridHistoryAll, new PlayListSong(a), false);
+                IK_GridManagersHelper.MoveGridItem(f.iGridHistoryAll, f.iGridHistoryAll.Rows[0], f.iGridPlayList1, true, 0);
+                Assert.Equal(new[] { "Mayim Mayim" }, Tracks.Titles(f.iGridPlayList1));
+                Assert.Equal(new[] { a.ID }, PlayList.FindByName("Default").GetSongs().Cast<PlayListSong>().Select(p => p.SongObj.ID).ToArray());
+            }
+            finally
+            {
+                MainWindow.Stop(f);
+            }
+        }
+
+        [Fact]
         public void RandomAddTakesOnlyUnmarkedTracksOfTheLibrary()
         {
             Tracks.Reset();
