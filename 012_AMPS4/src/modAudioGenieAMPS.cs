@@ -103,6 +103,11 @@ namespace AMPS4
             if (is24)
             {
                 AudioGenie4.ID3V2RecordingTime = newValue ?? "";
+                // ReadID3v2Year reads the year frame first, so one that holds a value takes the edit too.
+                if (!string.IsNullOrEmpty(AudioGenie4.ID3V2Year))
+                {
+                    AudioGenie4.ID3V2Year = newValue ?? "";
+                }
             }
             else
             {
