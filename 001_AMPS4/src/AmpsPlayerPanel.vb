@@ -771,12 +771,14 @@ Public Class AmpsPlayerPanel
             _lblVoice(i).Bounds = New Rectangle(SX(BTN_PLAY_X + 14 * i, sfX), y, SX(14, sfX), h)
         Next
         _btnVoiceSettings.Bounds = New Rectangle(SX(288, sfX), y, SX(20, sfX), h)
+        Dim oldFont As Font = _voiceFont
         Dim f As Font = ScaledFont(_voiceFont, CSng(Math.Max(1.0, FONT_STATUS * 1.333333F * Math.Min(sfX, sfY))))
         _chkVoiceAuto.Font = f
         _btnVoiceSettings.Font = f
         For Each lbl As Label In _lblVoice
             lbl.Font = f
         Next
+        If oldFont IsNot Nothing AndAlso oldFont IsNot f Then oldFont.Dispose()
     End Sub
     Private _voiceFont As Font
 
