@@ -182,6 +182,7 @@ Namespace AMPS4
             Try
                 Dim url = $"{BaseApiUrl}?lang={_lang}&startDate={Uri.EscapeDataString(existingHeader.LastModified)}"
                 If onProgress IsNot Nothing Then onProgress("Checking for updates...")
+                Dim syncStart = DateTime.UtcNow
                 Dim text = DownloadString(url)
                 Dim lines = text.Split(New Char() {vbLf(0)}, StringSplitOptions.RemoveEmptyEntries)
                 Dim updatedRecords As New List(Of frmDanceKey.CatalogRecord)
@@ -224,12 +225,12 @@ Namespace AMPS4
                     End If
                 Next
                 existingHeader.RowCount = existingRecords.Count
-                ' The server's LastModified is preferred; otherwise this machine's UTC time is
-                ' used.
+                ' The server's LastModified is preferred; otherwise this machine's UTC time from
+                ' before the request is used.
                 If newHeader IsNot Nothing AndAlso Not String.IsNullOrEmpty(newHeader.LastModified) Then
                     existingHeader.LastModified = newHeader.LastModified
                 Else
-                    existingHeader.LastModified = DateTime.UtcNow.ToString("yyyy-MM-ddTHH:mm:ss.fffZ", System.Globalization.CultureInfo.InvariantCulture)
+                    existingHeader.LastModified = syncStart.ToString("yyyy-MM-ddTHH:mm:ss.fffZ", System.Globalization.CultureInfo.InvariantCulture)
                 End If
                 If onProgress IsNot Nothing Then onProgress($"Synced {updatedCount} updated, {newCount} new records.")
                 Return True
