@@ -267,6 +267,7 @@ namespace AMPS4
             JsonlHeader header = null;
             int page = 1;
             int totalPages = 1;
+            DateTime syncStart = DateTime.UtcNow;
 
             while (true)
             {
@@ -325,11 +326,10 @@ namespace AMPS4
             // Update header with actual count after full download
             if (header != null)
             {
-                // The count is what actually arrived, and LastModified becomes the download time,
-                // for the next incremental sync.
+                // The count is what actually arrived, and LastModified becomes the time before the
+                // first page, for the next incremental sync.
                 header.RowCount = allRecords.Count;
-                // Set last modified to current time since we just got fresh data
-                header.LastModified = DateTime.UtcNow.ToString("yyyy-MM-ddTHH:mm:ss.fffZ", CultureInfo.InvariantCulture);
+                header.LastModified = syncStart.ToString("yyyy-MM-ddTHH:mm:ss.fffZ", CultureInfo.InvariantCulture);
             }
 
             // Save to cache
@@ -359,6 +359,7 @@ namespace AMPS4
                 if (onProgress != null)
                     onProgress("Checking for updates...");
 
+                DateTime syncStart = DateTime.UtcNow;
                 string content = DownloadString(url);
                 string[] lines = content.Split(new[] { "\n" }, StringSplitOptions.RemoveEmptyEntries);
 
@@ -436,8 +437,8 @@ namespace AMPS4
                 }
                 else
                 {
-                    // Set to current time if no header provided
-                    existingHeader.LastModified = DateTime.UtcNow.ToString("yyyy-MM-ddTHH:mm:ss.fffZ", CultureInfo.InvariantCulture);
+                    // Set to the time before the request if no header provided
+                    existingHeader.LastModified = syncStart.ToString("yyyy-MM-ddTHH:mm:ss.fffZ", CultureInfo.InvariantCulture);
                 }
 
                 if (onProgress != null)
