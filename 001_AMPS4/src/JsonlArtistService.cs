@@ -122,6 +122,7 @@ namespace AMPS4
         private ArtistFileResult FullDownload(Action<string> onProgress)
         {
             string url = $"{BaseApiUrl}?lang={_lang}";
+            string syncStart = DateTime.UtcNow.ToString("yyyy-MM-ddTHH:mm:ss.fffZ", CultureInfo.InvariantCulture);
             var content = DownloadString(url);
             // Splitting on "\n" alone still handles CRLF, because Trim below removes the trailing
             // "\r".
@@ -151,9 +152,10 @@ namespace AMPS4
             if (parsedHeader != null)
             {
                 // Whatever the server sent, RowCount and LastModified are replaced with the local
-                // count and the current UTC time. That LastModified becomes the next startDate.
+                // count and the UTC time from before the request. That LastModified becomes the
+                // next startDate.
                 parsedHeader.RowCount = records.Count;
-                parsedHeader.LastModified = DateTime.UtcNow.ToString("yyyy-MM-ddTHH:mm:ss.fffZ", CultureInfo.InvariantCulture);
+                parsedHeader.LastModified = syncStart;
             }
             else
             {
@@ -161,7 +163,7 @@ namespace AMPS4
                 {
                     _type = "header",
                     RowCount = records.Count,
-                    LastModified = DateTime.UtcNow.ToString("yyyy-MM-ddTHH:mm:ss.fffZ", CultureInfo.InvariantCulture),
+                    LastModified = syncStart,
                     Version = "2.0"
                 };
             }
@@ -179,6 +181,7 @@ namespace AMPS4
                 // The timestamp contains ':' and '.', so it is escaped before going into the query
                 // string.
                 string url = $"{BaseApiUrl}?lang={_lang}&startDate={Uri.EscapeDataString(existingHeader.LastModified)}";
+                DateTime syncStart = DateTime.UtcNow;
                 var content = DownloadString(url);
                 var lines = content.Split(new[] { "\n" }, StringSplitOptions.RemoveEmptyEntries);
                 var updatedOrNewRecords = new List<ArtistRecord>();
@@ -240,7 +243,7 @@ namespace AMPS4
                 if (serverHeader != null && !string.IsNullOrEmpty(serverHeader.LastModified))
                     existingHeader.LastModified = serverHeader.LastModified;
                 else
-                    existingHeader.LastModified = DateTime.UtcNow.ToString("yyyy-MM-ddTHH:mm:ss.fffZ", CultureInfo.InvariantCulture);
+                    existingHeader.LastModified = syncStart.ToString("yyyy-MM-ddTHH:mm:ss.fffZ", CultureInfo.InvariantCulture);
 
                 onProgress?.Invoke($"Synced {updatedCount} updated, {newCount} new artists.");
                 return true;
