@@ -11,7 +11,8 @@ namespace AMPS4
 
     /// <summary>
     /// Runs each blocking network step on a background thread while pumping the Windows Forms
-    /// message loop. The request and response are created lazily and reused.
+    /// message loop. The request and response are created lazily and reused until a download reads
+    /// the response.
     /// </summary>
     public class MyWebClient
     {
@@ -110,19 +111,23 @@ namespace AMPS4
                     // element and sent as UTF-8. Anything else is form data sent in code page
                     // 1252.
                     bool xml = mPost.StartsWith("<");
+                    string body = mPost;
                     if (xml)
                     {
-                        mPost = "<Request>" + mPost + "</Request>";
+                        body = "<Request>" + body + "</Request>";
+                    }
+                    else
+                    {
+                        mRequest.ContentType = "application/x-www-form-urlencoded";
                     }
 
                     Encoding enc = xml ? Encoding.UTF8 : Encoding.GetEncoding(1252);
-                    var arr_data = enc.GetBytes(mPost);
+                    var arr_data = enc.GetBytes(body);
                     // ContentLength must be set before the request stream is opened.
                     mRequest.ContentLength = arr_data.Length;
 
-                    Stream dataStream = mRequest.GetRequestStream();
-                    dataStream.Write(arr_data, 0, arr_data.Length);
-                    dataStream.Close();
+                    using (Stream dataStream = mRequest.GetRequestStream())
+                        dataStream.Write(arr_data, 0, arr_data.Length);
                 }
             }
             catch (Exception ex)
@@ -188,6 +193,8 @@ namespace AMPS4
         {
             get
             {
+                if (Response is null)
+                    Log("Bad Request for " + mURL);
                 return Response.LastModified;
             }
         }
@@ -322,6 +329,9 @@ namespace AMPS4
             {
                 // ignore
             }
+            // The next download asks again rather than reading the consumed response.
+            mResponse = null;
+            mRequest = null;
         }
 
         /// <summary>
