@@ -83,6 +83,15 @@ Public Class WelrivelTests
     End Sub
 
     <Fact>
+    Public Sub WizardShowsTheWholeVersion()
+        ' The version here does not end in a ".0" revision, so none of it is cut.
+        Assert.False(Application.ProductVersion.EndsWith(".0"))
+        Dim f As welrivel.frmRegisterWizard = Wizard(True)
+        Assert.Equal(Application.ProductVersion, Find(f, "lblVersion").Text)
+        f.Hide()
+    End Sub
+
+    <Fact>
     Public Sub RegistrationIsSentWithTheMachineIdAndRefused()
         Dim f As welrivel.frmRegisterWizard = AtUserInfo()
         Find(f, "txtGetName").Text = "Dana Levi"
