@@ -451,6 +451,7 @@ SkipFFProbe:
         pbPreview.Val2 = 0
 
         ' Stop preview generation animation
+        m_previewBuildTimer.Stop()
         pbPreviewBuild.Visible = False
 
         ' The path is set before GenerateAsync so that the path check in OnWaveformComplete drops
