@@ -103,6 +103,23 @@ Public Class AapTests
     End Sub
 
     <Fact>
+    Public Sub AnUnreadableFileOpenedWhileTheWaveformBuildsStopsItsBarAndTheNextFileCanBeStopped()
+        Dim wav = MakeFile("song.wav", 2)
+        Dim junk = Path.Combine(m_dir, "junk.mp3")
+        File.WriteAllText(junk, "not audio")
+        Using f As New AAP.frmMain()
+            f.Show()
+            CallPrivate(f, "LoadSourceFile", wav)
+            CallPrivate(f, "LoadSourceFile", junk)
+            Pump(1500)
+            Dim bar = DirectCast(f.GetType().GetField("m_sourceProgressBar", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), Panel)
+            Assert.False(bar.Visible)
+            CallPrivate(f, "LoadSourceFile", wav)
+            Assert.True(Find(f, "btnStop").Enabled)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ApplyChangesRateAndKey()
         Dim wav = MakeFile("song.wav", 6)
         Dim worker As New BackgroundWorker With {.WorkerReportsProgress = True}

@@ -164,6 +164,32 @@ Public Class DictionaryTests
     End Sub
 
     <Fact>
+    Public Sub ExitCancelledAtTheSaveQuestionKeepsTheEditorAndItsChanges()
+        WriteDictionary("local", "colors.xml", "red", "adom", "blue", "kachol")
+        Dim asked As Boolean
+        Using f = Start("colors.xml")
+            f.iGridWords.SetCurRow(0)
+            f.btDelete.PerformClick()
+            WhenShown(Of Form)(Sub(m)
+                                   asked = True
+                                   m.DialogResult = DialogResult.Cancel
+                               End Sub, "Save Changes")
+            ' Cancel ends nothing: the editor stays open with the change unsaved (an end here fails the run).
+            Dim ended As EventHandler = Sub(s, e) Environment.FailFast("File > Exit ended the editor after Cancel")
+            AddHandler AppDomain.CurrentDomain.ProcessExit, ended
+            Try
+                f.mnuFileExit.PerformClick()
+            Finally
+                RemoveHandler AppDomain.CurrentDomain.ProcessExit, ended
+            End Try
+            Assert.True(asked)
+            Assert.False(f.IsDisposed)
+            Assert.Equal({"blue=kachol"}, Pairs(f.iGridWords))
+            Assert.True(f.bDirty)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FindShowsRowsMatchingValue1OrValue2IgnoringCaseAndEscapeClearsIt()
         WriteDictionary("local", "colors.xml", "red", "adom", "blue", "kachol", "green", "yarok", "Adobe", "x")
         Using f = Start("colors.xml")

@@ -162,4 +162,29 @@ Public Class HeadStartDatabaseTests
             End Using
         End Using
     End Sub
+
+    <Fact>
+    Public Sub APathAddedAfterRemovalsIsListedLast()
+        MakeLibrary("MyLibrary", 0)
+        Using f As New HeadStart.frmEditPaths With {.DatabaseName = "MyLibrary"}
+            f.Show()
+            Application.DoEvents()
+            Dim list As ListView = Find(Of ListView)(f, "lvPaths")
+            ' "-" removes the first listed path: Jazz is left with zOrder 2, one row listed.
+            For Each name As String In {"Rock", "Folk", "Jazz", "-", "-", "Blues"}
+                If name = "-" Then
+                    list.Items(0).Selected = True
+                    Answering(Sub() Find(Of Button)(f, "cmdRemove").PerformClick(), Sub(box) Reply(box, DialogResult.Yes))
+                Else
+                    Answering(Sub() Find(Of Button)(f, "cmdAdd").PerformClick(),
+                              Sub(dialog)
+                                  Find(Of TextBox)(dialog, "txtPath").Text = "C:\Music\" & name
+                                  Find(Of TextBox)(dialog, "txtName").Text = name
+                                  Find(Of Button)(dialog, "cmdSave").PerformClick()
+                              End Sub)
+                End If
+            Next
+            Assert.Equal({"Jazz", "Blues"}, list.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+        End Using
+    End Sub
 End Class
