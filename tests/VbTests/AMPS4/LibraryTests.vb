@@ -50,8 +50,9 @@ Public Class LibraryTests
         PooledConnection.ExecuteUpdate("insert into SongGroup (SongID, GroupID) values (1, 1)")
         Dim fields As Integer = PooledConnection.ExecuteInteger("select count(*) from Fields")
 
+        ' A 4.0 library gets the fields of 4.0 and of every later version.
         ModMigrate.Migrate("4.0.2", "4.3.0")
-        Assert.Equal(fields + 7, PooledConnection.ExecuteInteger("select count(*) from Fields"))
+        Assert.Equal(fields + 11, PooledConnection.ExecuteInteger("select count(*) from Fields"))
         Assert.Equal(21, PooledConnection.ExecuteInteger("select ImageID from Fields where Key=37"))
         Assert.Equal(0, PooledConnection.ExecuteInteger("select count(Categories) from Songs"))
         ModMigrate.Migrate("4.2.5", "4.3.0")
