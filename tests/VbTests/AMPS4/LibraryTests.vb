@@ -37,6 +37,9 @@ Public Class LibraryTests
         Assert.Equal(id, CInt(SongType.GetSongTypeByName(" WALTZ ").GetColumn("ID")))
         Assert.Equal(id, CInt(SongType.GetSongTypeByName("ואלס").GetColumn("ID")))
         Assert.Null(SongType.GetSongTypeByName("Tango"))
+        ' A Hebrew name with an apostrophe (geresh) is found as typed.
+        Dim chacha As SongType = SongType.MakeNew("Cha Cha", "", "צ'ה צ'ה")
+        Assert.Equal(CInt(chacha.GetColumn("ID")), CInt(SongType.GetSongTypeByName("צ'ה צ'ה").GetColumn("ID")))
         ' An unknown ID gives the default type 1.
         Assert.Equal(1, CInt(SongType.GetSongTypeByID(9999).GetColumn("ID")))
     End Sub
