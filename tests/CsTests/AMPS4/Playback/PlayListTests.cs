@@ -155,6 +155,30 @@ namespace CsTests.AMPS4Tests
         }
 
         [Fact]
+        public void NextWithAStopAtTheTopMovesTheStopToTheHistory()
+        {
+            Tracks.Reset();
+            Tracks.OnList("Default", Tracks.Add("Hora Medura", 30), Tracks.Add("Mayim Mayim", 30));
+            frmMain f = MainWindow.Start();
+            try
+            {
+                iGrid list = f.iGridPlayList1;
+                list.Rows[0].Selected = true;
+                MainWindow.Call(f, "cmdAddStop1_Click", null, EventArgs.Empty);
+                // The stop dragged to the top of the list.
+                IK_GridManagersHelper.MoveGridItem(list, list.Rows[1], list, false, 0);
+                Assert.Equal(new[] { "STOP", "Hora Medura", "Mayim Mayim" }, Tracks.Titles(list));
+                MainWindow.Call(f, "mnuCmdNext_Click", null, EventArgs.Empty);
+                Assert.Equal(new[] { "Hora Medura", "Mayim Mayim" }, Tracks.Titles(list));
+                Assert.Equal(new[] { "STOP" }, Tracks.Titles(f.iGridHistoryList1));
+            }
+            finally
+            {
+                MainWindow.Stop(f);
+            }
+        }
+
+        [Fact]
         public void RandomAddTakesOnlyUnmarkedTracksOfTheLibrary()
         {
             Tracks.Reset();
