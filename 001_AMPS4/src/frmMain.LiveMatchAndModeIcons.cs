@@ -380,6 +380,13 @@ namespace AMPS4
                         if (string.IsNullOrEmpty(tname))
                             tname = modMain.ExtractJsonString(itm.Payload, "typeId");
                         tid = tname;
+                        // A known type is keyed by its ID, as the live grid keys the payload's rows.
+                        SongType pst = LiveSongTypeFor(tname);
+                        if (pst is object)
+                        {
+                            tname = pst.Name;
+                            tid = pst.GetColumn("ID").ToString();
+                        }
                     }
 
                     // A tab is created or updated only when both a key and a name were found.
