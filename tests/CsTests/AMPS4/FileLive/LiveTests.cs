@@ -75,6 +75,35 @@ namespace CsTests.AMPS4Tests
         }
 
         [Fact]
+        public void ARemotePlayOfAKnownTypeShowsUnderItsTypesTabAlsoWhenTheSessionIsReadAgain()
+        {
+            Tracks.Reset();
+            if (Directory.Exists(History))
+                Directory.Delete(History, true);
+            frmMain f = Start();
+            var tabs = (Infragistics.Win.UltraWinTabControl.UltraTabStripControl)MainWindow.Get(f, "uTabsLive");
+            Func<string[]> underGeneral = () =>
+            {
+                tabs.Tabs.Cast<Infragistics.Win.UltraWinTabControl.UltraTab>().Single(t => t.Text == "General").Selected = true;
+                return LiveNames(f);
+            };
+            try
+            {
+                Live(Session, true);
+                f.SwitchLiveSession(Session);
+                MainWindow.Call(f, "LiveHistoryMatch", "{\"name\":\"Mayim Mayim\",\"type\":\"General\",\"trackingId\":\"remote-ev2\",\"idMachine\":\"machineB\"}", "remote-ev2");
+                Assert.Equal(new[] { "Mayim Mayim" }, underGeneral());
+                f.SwitchLiveSession(Session);
+                Assert.Equal(new[] { "Mayim Mayim" }, underGeneral());
+            }
+            finally
+            {
+                Live(0, false);
+                MainWindow.Stop(f);
+            }
+        }
+
+        [Fact]
         public void SwitchingLiveOnConnectsLiveAgentAtOnceAndPublishesTheFirstPlay()
         {
             Tracks.Reset();
