@@ -213,6 +213,9 @@ namespace CsTests.AMPS4Tests
                 Assert.Empty(LiveNames(f));
                 f.SwitchLiveSession(Session);
                 Assert.Equal(new[] { "Zemer Atik" }, LiveNames(f));
+                // A session with no saved history shows none.
+                f.SwitchLiveSession(Session + 1);
+                Assert.Empty(LiveNames(f));
             }
             finally
             {
