@@ -98,5 +98,26 @@ namespace CsTests.AMPS4Tests
                 MainWindow.Stop(f);
             }
         }
+
+        /// <summary>41 days back lies before the calendar's first day unless today is a Saturday.</summary>
+        [Fact]
+        public void APlayBeforeTheCalendarsFirstDayLeavesTheDayInitialsUnmarked()
+        {
+            Tracks.Reset();
+            Song old = Tracks.Add("Zemer Atik", 30);
+            old.SetLastPlayed(DateTime.Now.AddDays(-41), false, true);
+            BackgroundWriter.Flush();
+            frmMain f = MainWindow.Start();
+            try
+            {
+                f.iGridLibrary.SetCurRow(f.library.FindGridRowByID(old.ID).Index);
+                iGrid calendar = (iGrid)MainWindow.Get(f, "igridCalendar");
+                Assert.DoesNotContain(Publics.cMarkRed, Enumerable.Range(0, 7).Select(c => calendar.Cells[0, c].Style.BackColor));
+            }
+            finally
+            {
+                MainWindow.Stop(f);
+            }
+        }
     }
 }
