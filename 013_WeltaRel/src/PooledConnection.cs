@@ -92,7 +92,7 @@ namespace WeltaRel
         private System.Diagnostics.StackTrace st;
 
         /// <summary>
-        /// MakeNew holds this while it reads and changes Pool and Outstanding.
+        /// MakeNew, Release and ReleaseAll hold this while they read and change Pool and Outstanding.
         /// </summary>
         private static System.Threading.Mutex mutex = new System.Threading.Mutex();
 
@@ -144,6 +144,7 @@ namespace WeltaRel
         public static void ReleaseAll()
         {
             // Exceptions are swallowed, so cleanup stops at the first error.
+            mutex.WaitOne();
             try
             {
                 // Remove all of the connections from the connection pool.
@@ -164,6 +165,10 @@ namespace WeltaRel
             }
             catch (Exception ex)
             {
+            }
+            finally
+            {
+                mutex.ReleaseMutex();
             }
 
         } // end ReleaseAll()
@@ -358,6 +363,9 @@ namespace WeltaRel
         /// <remarks></remarks>
         public void Release()
         {
+            mutex.WaitOne();
+            try
+            {
             //remove the object from the outstanding collection
             Outstanding.Remove(ID.ToString());
 
@@ -376,6 +384,11 @@ namespace WeltaRel
             // Added at the end while MakeNew takes from the front, so pooled objects are reused
             // oldest first.
             Pool.Add(this);             //object to release
+            }
+            finally
+            {
+                mutex.ReleaseMutex();
+            }
         }
    } // end PooledConnection class
 

@@ -37,6 +37,9 @@ Public Class LibraryTests
         Assert.Equal(id, CInt(SongType.GetSongTypeByName(" WALTZ ").GetColumn("ID")))
         Assert.Equal(id, CInt(SongType.GetSongTypeByName("ואלס").GetColumn("ID")))
         Assert.Null(SongType.GetSongTypeByName("Tango"))
+        ' A Hebrew name with an apostrophe (geresh) is found as typed.
+        Dim chacha As SongType = SongType.MakeNew("Cha Cha", "", "צ'ה צ'ה")
+        Assert.Equal(CInt(chacha.GetColumn("ID")), CInt(SongType.GetSongTypeByName("צ'ה צ'ה").GetColumn("ID")))
         ' An unknown ID gives the default type 1.
         Assert.Equal(1, CInt(SongType.GetSongTypeByID(9999).GetColumn("ID")))
     End Sub
@@ -50,8 +53,9 @@ Public Class LibraryTests
         PooledConnection.ExecuteUpdate("insert into SongGroup (SongID, GroupID) values (1, 1)")
         Dim fields As Integer = PooledConnection.ExecuteInteger("select count(*) from Fields")
 
+        ' A 4.0 library gets the fields of 4.0 and of every later version.
         ModMigrate.Migrate("4.0.2", "4.3.0")
-        Assert.Equal(fields + 7, PooledConnection.ExecuteInteger("select count(*) from Fields"))
+        Assert.Equal(fields + 11, PooledConnection.ExecuteInteger("select count(*) from Fields"))
         Assert.Equal(21, PooledConnection.ExecuteInteger("select ImageID from Fields where Key=37"))
         Assert.Equal(0, PooledConnection.ExecuteInteger("select count(Categories) from Songs"))
         ModMigrate.Migrate("4.2.5", "4.3.0")

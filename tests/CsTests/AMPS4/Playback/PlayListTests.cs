@@ -2,6 +2,7 @@
 using System;
 using System.IO;
 using System.Linq;
+using System.Windows.Forms;
 using AMPS4;
 using TenTec.Windows.iGridLib;
 using Xunit;
@@ -42,6 +43,35 @@ namespace CsTests.AMPS4Tests
             }
             finally
             {
+                MainWindow.Stop(f);
+            }
+        }
+
+        [Fact]
+        public void FilesDroppedOnAPlaylistKeepTheirOrder()
+        {
+            Tracks.Reset();
+            Song a = Tracks.Add("Zemer Atik", 30), b = Tracks.Add("Hava Nagila", 30);
+            Tracks.Add("Mayim Mayim", 30);
+            Tracks.Add("Hora Medura", 30);
+            Tracks.OnList("Default", a, b);
+            // The metadata level was chosen before (else the drop asks for it first).
+            AppState.iniAMPS4.SaveSetting("Options", "MetadataLevel", "1");
+            frmMain f = MainWindow.Start();
+            try
+            {
+                iGrid list = f.iGridPlayList1;
+                // Two files dragged from the file manager onto the upper half of the second row.
+                var files = new DataObject(DataFormats.FileDrop, new[] { @"C:\Music\Mayim Mayim.wav", @"C:\Music\Hora Medura.wav" });
+                System.Drawing.Point at = list.PointToScreen(new System.Drawing.Point(20, list.Rows[1].Bounds.Y + 2));
+                var drag = new DragEventArgs(files, 0, at.X, at.Y, DragDropEffects.Copy, DragDropEffects.Copy);
+                foreach (string raise in new[] { "OnDragOver", "OnDragDrop" })
+                    typeof(Control).GetMethod(raise, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(list, new object[] { drag });
+                Assert.Equal(new[] { "Zemer Atik", "Mayim Mayim", "Hora Medura", "Hava Nagila" }, Tracks.Titles(list));
+            }
+            finally
+            {
+                AppState.iniAMPS4.SaveSetting("Options", "MetadataLevel", "");
                 MainWindow.Stop(f);
             }
         }
@@ -97,6 +127,50 @@ namespace CsTests.AMPS4Tests
                 f.SavePlayList(f.ListGrid(0), "Tonight");
                 Assert.Equal(new[] { a.ID, b.ID }, PlayList.FindByName("Tonight").GetSongs().Cast<PlayListSong>().Select(p => p.SongObj.ID).ToArray());
                 Assert.True(frmPlayLists.IsOwnList("Default2") && frmPlayLists.IsOwnList("group-3-requests") && !frmPlayLists.IsOwnList("Tonight"));
+            }
+            finally
+            {
+                MainWindow.Stop(f);
+            }
+        }
+
+        [Fact]
+        public void PlayedTrackDraggedFromTheHistoryJoinsThePlaylist()
+        {
+            Tracks.Reset();
+            Song a = Tracks.Add("Mayim Mayim", 30);
+            frmMain f = MainWindow.Start();
+            try
+            {
+                // A track played from the library is in the history with no playlist row; the drop copies it.
+                IK_GridManagersHelper.AddSong(f.iGridHistoryAll, new PlayListSong(a), false);
+                IK_GridManagersHelper.MoveGridItem(f.iGridHistoryAll, f.iGridHistoryAll.Rows[0], f.iGridPlayList1, true, 0);
+                Assert.Equal(new[] { "Mayim Mayim" }, Tracks.Titles(f.iGridPlayList1));
+                Assert.Equal(new[] { a.ID }, PlayList.FindByName("Default").GetSongs().Cast<PlayListSong>().Select(p => p.SongObj.ID).ToArray());
+            }
+            finally
+            {
+                MainWindow.Stop(f);
+            }
+        }
+
+        [Fact]
+        public void NextWithAStopAtTheTopMovesTheStopToTheHistory()
+        {
+            Tracks.Reset();
+            Tracks.OnList("Default", Tracks.Add("Hora Medura", 30), Tracks.Add("Mayim Mayim", 30));
+            frmMain f = MainWindow.Start();
+            try
+            {
+                iGrid list = f.iGridPlayList1;
+                list.Rows[0].Selected = true;
+                MainWindow.Call(f, "cmdAddStop1_Click", null, EventArgs.Empty);
+                // The stop dragged to the top of the list.
+                IK_GridManagersHelper.MoveGridItem(list, list.Rows[1], list, false, 0);
+                Assert.Equal(new[] { "STOP", "Hora Medura", "Mayim Mayim" }, Tracks.Titles(list));
+                MainWindow.Call(f, "mnuCmdNext_Click", null, EventArgs.Empty);
+                Assert.Equal(new[] { "Hora Medura", "Mayim Mayim" }, Tracks.Titles(list));
+                Assert.Equal(new[] { "STOP" }, Tracks.Titles(f.iGridHistoryList1));
             }
             finally
             {
