@@ -61,14 +61,14 @@ namespace WeltaRel
 				return "";
 			}
 			// Non-numeric input makes this conversion throw, since nothing here catches it.
-			long num = Conversions.ToLong(arg);
+			long bytes = Conversions.ToLong(arg);
 			// Strictly above one million switches to MB, e.g. 2,500,000 gives "2.50 MB" and 45,600
 			// gives "45.6 KB".
-			if (num > 1000000)
+			if (bytes > 1000000)
 			{
-				return ((double)num / 1000000.0).ToString("0.00") + " MB";
+				return (bytes / 1000000.0).ToString("0.00") + " MB";
 			}
-			return ((double)num / 1000.0).ToString("G3") + " KB";
+			return (bytes / 1000.0).ToString("G3") + " KB";
 		}
 	}
 
@@ -95,22 +95,22 @@ namespace WeltaRel
 			}
 			// Val reads only the leading number, so text with no number gives zero and is shown
 			// unchanged.
-			double num = Conversion.Val(arg);
-			if (num == 0.0)
+			double leadingNumber = Conversion.Val(arg);
+			if (leadingNumber == 0.0)
 			{
 				return Conversions.ToString(arg);
 			}
 			try
 			{
 				// Input such as "12abc" passes Val but fails here, and is shown as empty.
-				decimal num2 = Conversions.ToDecimal(arg);
-				if (num2 == default(decimal))
+				decimal bpm = Conversions.ToDecimal(arg);
+				if (bpm == default(decimal))
 				{
 					return "";
 				}
 				// "#.00" keeps two decimals and no leading zero, e.g. 120.5 gives "120.50" and 0.5
 				// gives ".50".
-				return num2.ToString("#.00");
+				return bpm.ToString("#.00");
 			}
 			catch (Exception ex)
 			{
@@ -130,7 +130,7 @@ namespace WeltaRel
 			return null;
 		}
 
-			public string Format(string fmt, object arg, IFormatProvider provider)
+		public string Format(string fmt, object arg, IFormatProvider provider)
 		{
 			if (arg is DBNull)
 			{
@@ -161,14 +161,14 @@ namespace WeltaRel
 			}
 			// The checked cast throws on values outside the int range, and nothing here catches
 			// it.
-			int num = checked((int)Math.Round(seconds));
+			int wholeSeconds = checked((int)Math.Round(seconds));
 			// From 3600 seconds on, hours are added, e.g. 3725 gives "1:02:05" and 75 gives
 			// "1:15".
-			if (num > 3599)
+			if (wholeSeconds > 3599)
 			{
-				return string.Format("{0:0}", Conversion.Int((double)num / 3600.0)) + ":" + string.Format("{0:00}", Conversion.Int((double)(num % 3600) / 60.0)) + ":" + string.Format("{0:00}", num % 60);
+				return string.Format("{0:0}", Conversion.Int(wholeSeconds / 3600.0)) + ":" + string.Format("{0:00}", Conversion.Int(wholeSeconds % 3600 / 60.0)) + ":" + string.Format("{0:00}", wholeSeconds % 60);
 			}
-			return string.Format("{0:0}", Conversion.Int((double)num / 60.0)) + ":" + string.Format("{0:00}", num % 60);
+			return string.Format("{0:0}", Conversion.Int(wholeSeconds / 60.0)) + ":" + string.Format("{0:00}", wholeSeconds % 60);
 		}
 	}
 }
