@@ -52,10 +52,10 @@ internal static class modTasks
     public static int TaskReadTag(iGRow row, bool ForceScan, bool AnalyzeLength, bool LiveRowUpdate)
     {
         int result = 0;
-        bool flag = false;
+        bool rereadTags = false;
         clsFile clsFile = new clsFile();
         modCommon.MediaFileTag mediaFileTag = default(modCommon.MediaFileTag);
-        DateTime dateTime = DateTime.Now;
+        DateTime scanTime = DateTime.Now;
         clsFile.Path = row.Cells["FilePath"].Text;
         clsFile.Name = row.Cells["FileName"].Text;
         FileInfo fileInfo = new FileInfo(clsFile.FullPath);
@@ -76,7 +76,7 @@ internal static class modTasks
             DateTime dtModified = clsFile.dtModified;
             if (ForceScan)
             {
-                flag = true;
+                rereadTags = true;
             }
             else
             {
@@ -85,20 +85,20 @@ internal static class modTasks
                 DateTime stamp = string.IsNullOrEmpty(row.Cells["tag_stamp"].Text) ? DateTime.Now : Conversions.ToDate(row.Cells["tag_stamp"].Value);
                 if ((stamp.ToString() ?? "") == (dtModified.ToString() ?? ""))
                 {
-                    flag = false;
+                    rereadTags = false;
                 }
                 else
                 {
-                    flag = true;
+                    rereadTags = true;
                 }
             }
 
-            if (flag)
+            if (rereadTags)
             {
                 // Every field is reset so a file with no tags overwrites old values in the
                 // database.
                 mediaFileTag.Tag = "None";
-                mediaFileTag.Stamp = dateTime;
+                mediaFileTag.Stamp = scanTime;
                 mediaFileTag.Title = "";
                 mediaFileTag.Artist = "";
                 mediaFileTag.Album = "";
@@ -116,45 +116,42 @@ internal static class modTasks
                 mediaFileTag.FileFormat = m_tag.GetFormat();
                 if (m_tag.m_id3v2)
                 {
-                    ID3Tag tag = m_tag;
-                    mediaFileTag.Tag = "id3v" + tag.m_id3v2ver;
-                    mediaFileTag.Title = tag.Items["id3v2Title"];
-                    mediaFileTag.Artist = tag.Items["id3v2Artist"];
-                    mediaFileTag.Album = tag.Items["id3v2Album"];
-                    mediaFileTag.Comment = tag.Items["id3v2Comments"];
-                    mediaFileTag.Genre = tag.Items["id3v2Genre"];
-                    mediaFileTag.Track = tag.Items["id3v2Track"];
-                    mediaFileTag.Year = tag.Items["id3v2Year"];
-                    mediaFileTag.BPM = tag.Items["id3v2Tempo"];
-                    mediaFileTag.Encoder = tag.Items["id3v2TSSE"];
+                    mediaFileTag.Tag = "id3v" + m_tag.m_id3v2ver;
+                    mediaFileTag.Title = m_tag.Items["id3v2Title"];
+                    mediaFileTag.Artist = m_tag.Items["id3v2Artist"];
+                    mediaFileTag.Album = m_tag.Items["id3v2Album"];
+                    mediaFileTag.Comment = m_tag.Items["id3v2Comments"];
+                    mediaFileTag.Genre = m_tag.Items["id3v2Genre"];
+                    mediaFileTag.Track = m_tag.Items["id3v2Track"];
+                    mediaFileTag.Year = m_tag.Items["id3v2Year"];
+                    mediaFileTag.BPM = m_tag.Items["id3v2Tempo"];
+                    mediaFileTag.Encoder = m_tag.Items["id3v2TSSE"];
                 }
 
                 // v2 takes priority; v1 is read only when there is no v2 tag, and other tag types
                 // only when neither exists.
                 if (!m_tag.m_id3v2 && m_tag.m_id3v1)
                 {
-                    ID3Tag tag2 = m_tag;
-                    mediaFileTag.Tag = "id3v" + tag2.m_id3v1ver;
-                    mediaFileTag.Title = tag2.Items["id3v1Title"];
-                    mediaFileTag.Artist = tag2.Items["id3v1Artist"];
-                    mediaFileTag.Album = tag2.Items["id3v1Album"];
-                    mediaFileTag.Comment = tag2.Items["id3v1Comments"];
-                    mediaFileTag.Genre = tag2.Items["id3v1Genre"];
-                    mediaFileTag.Track = tag2.Items["id3v1Track"];
-                    mediaFileTag.Year = tag2.Items["id3v1Year"];
+                    mediaFileTag.Tag = "id3v" + m_tag.m_id3v1ver;
+                    mediaFileTag.Title = m_tag.Items["id3v1Title"];
+                    mediaFileTag.Artist = m_tag.Items["id3v1Artist"];
+                    mediaFileTag.Album = m_tag.Items["id3v1Album"];
+                    mediaFileTag.Comment = m_tag.Items["id3v1Comments"];
+                    mediaFileTag.Genre = m_tag.Items["id3v1Genre"];
+                    mediaFileTag.Track = m_tag.Items["id3v1Track"];
+                    mediaFileTag.Year = m_tag.Items["id3v1Year"];
                 }
 
                 if (!m_tag.m_id3v2 && !m_tag.m_id3v1 && m_tag.Found)
                 {
-                    ID3Tag tag3 = m_tag;
-                    mediaFileTag.Tag = tag3.Items["Version"];
-                    mediaFileTag.Title = tag3.Items["Title"];
-                    mediaFileTag.Artist = tag3.Items["Artist"];
-                    mediaFileTag.Album = tag3.Items["Album"];
-                    mediaFileTag.Comment = tag3.Items["Comments"];
-                    mediaFileTag.Genre = tag3.Items["Genre"];
-                    mediaFileTag.Track = tag3.Items["Track"];
-                    mediaFileTag.Year = tag3.Items["Year"];
+                    mediaFileTag.Tag = m_tag.Items["Version"];
+                    mediaFileTag.Title = m_tag.Items["Title"];
+                    mediaFileTag.Artist = m_tag.Items["Artist"];
+                    mediaFileTag.Album = m_tag.Items["Album"];
+                    mediaFileTag.Comment = m_tag.Items["Comments"];
+                    mediaFileTag.Genre = m_tag.Items["Genre"];
+                    mediaFileTag.Track = m_tag.Items["Track"];
+                    mediaFileTag.Year = m_tag.Items["Year"];
                 }
 
                 mediaFileTag.FileFormat = m_tag.GetFormat();
@@ -172,7 +169,7 @@ internal static class modTasks
                 mediaFileTag.Stamp = dtModified;
                 if (AnalyzeLength)
                 {
-                    mediaFileTag.FileLength = (long)Math.Round((double)m_tag.GetDuration());
+                    mediaFileTag.FileLength = (long)Math.Round(m_tag.GetDuration());
                 }
 
                 DBStuff.dbSaveFileTag(Conversions.ToInteger(row.Cells["ID"].Value), mediaFileTag);
@@ -245,19 +242,19 @@ internal static class modTasks
 
     public static int GetScrollAlpha()
     {
-        int num = (int)Math.Round(Conversion.Val(modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\AMPS4\\Options", "ScrollAlpha", "0")));
+        int alpha = (int)Math.Round(Conversion.Val(modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\AMPS4\\Options", "ScrollAlpha", "0")));
         // Values above 100 fall back to 0, not to 100.
-        if (num > 100)
+        if (alpha > 100)
         {
-            num = 0;
+            alpha = 0;
         }
 
-        if (num < 0)
+        if (alpha < 0)
         {
-            num = 0;
+            alpha = 0;
         }
 
-        return num;
+        return alpha;
     }
 
     public static string BuildFullPath(string sPath, string sFile)
@@ -296,43 +293,43 @@ internal static class modTasks
 
     public static string TrimFSOName(string fullpath)
     {
-        string text = fullpath;
+        string name = fullpath;
         // Assumes a three-letter extension with its dot; "C:\a\song.mp3" gives "song".
-        text = text.Remove(text.Length - 4);
-        text = text.Remove(0, text.LastIndexOf("\\") + 1);
-        return text;
+        name = name.Remove(name.Length - 4);
+        name = name.Remove(0, name.LastIndexOf("\\") + 1);
+        return name;
     }
 
     public static string SafeFileName(string nom)
     {
-        string text = nom.Trim();
+        string name = nom.Trim();
         // Repeated dashes collapse only when the first "--" sits past index 1.
-        if (text.IndexOf("--") > 1)
+        if (name.IndexOf("--") > 1)
         {
-            while (text.IndexOf("--") > -1)
+            while (name.IndexOf("--") > -1)
             {
-                text = text.Replace("--", "-");
+                name = name.Replace("--", "-");
             }
         }
 
-        text = text.Replace("*", "");
-        text = text.Replace("|", "");
-        text = text.Replace("/", "");
-        text = text.Replace(":", "");
-        text = text.Replace("\"", "");
-        text = text.Replace("<", "");
-        text = text.Replace(">", "");
-        text = text.Replace("?", "");
+        name = name.Replace("*", "");
+        name = name.Replace("|", "");
+        name = name.Replace("/", "");
+        name = name.Replace(":", "");
+        name = name.Replace("\"", "");
+        name = name.Replace("<", "");
+        name = name.Replace(">", "");
+        name = name.Replace("?", "");
         // Cut to 99 characters before edge dashes and dots are trimmed, so the result can be
         // shorter.
-        if (text.Length > 99)
+        if (name.Length > 99)
         {
-            text = text.Substring(0, 99);
+            name = name.Substring(0, 99);
         }
 
         char[] trimChars = new char[2] { '-', '.' };
-        text = text.TrimStart(trimChars);
-        text = text.TrimEnd(trimChars);
-        return text;
+        name = name.TrimStart(trimChars);
+        name = name.TrimEnd(trimChars);
+        return name;
     }
 }
