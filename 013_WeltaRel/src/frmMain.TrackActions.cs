@@ -26,41 +26,34 @@ namespace WeltaRel
 			{
 				// Counts only the visible selected rows; the dialog text below uses this count,
 				// while SelectedRows.Count picks between the singular and plural wording.
-				object obj = CountVisibleSelectedRows(this.iGridLibrary);
-				bool flag = this.iGridLibrary.SelectedRows.Count > 0;
-				if (flag)
+				object visibleCount = CountVisibleSelectedRows(this.iGridLibrary);
+				if (this.iGridLibrary.SelectedRows.Count > 0)
 				{
 					int index = this.iGridLibrary.SelectedRows[0].Index;
 					DialogResult dialogResult;
-					bool flag2 = true;
-					bool flag3 = PurgeFile;
-					bool flag4;
-					if (flag3)
+					bool prompt = true;
+					if (PurgeFile)
 					{
 						// Deleting files and removing rows each have their own "ask first"
 						// setting, and the prompt is on when the value is missing.
-						flag2 = Conversions.ToBoolean(modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\AMPS4\\Options", "DeletePrompt", "1"));
+						prompt = Conversions.ToBoolean(modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\AMPS4\\Options", "DeletePrompt", "1"));
 					}
 					else
 					{
-						flag4 = !flag3;
-						if (flag4)
+						if (!PurgeFile)
 						{
-							flag2 = Conversions.ToBoolean(modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\AMPS4\\Options", "RemovePrompt", "1"));
+							prompt = Conversions.ToBoolean(modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\AMPS4\\Options", "RemovePrompt", "1"));
 						}
 					}
-					bool flag5 = flag2;
-					if (flag5)
+					if (prompt)
 					{
 						frmConfirm1 frmConfirm = new frmConfirm1();
-						bool flag6 = PurgeFile;
-						if (flag6)
+						if (PurgeFile)
 						{
-							bool flag7 = this.iGridLibrary.SelectedRows.Count > 1;
-							if (flag7)
+							if (this.iGridLibrary.SelectedRows.Count > 1)
 							{
 								frmConfirm.Text = "Remove and Delete Tracks";
-								frmConfirm.lblInfo.Text = Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject("Delete ", obj), " tracks from the hard drive?"));
+								frmConfirm.lblInfo.Text = Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject("Delete ", visibleCount), " tracks from the hard drive?"));
 							}
 							else
 							{
@@ -70,14 +63,12 @@ namespace WeltaRel
 						}
 						else
 						{
-							flag4 = !flag6;
-							if (flag4)
+							if (!PurgeFile)
 							{
-								bool flag8 = this.iGridLibrary.SelectedRows.Count > 1;
-								if (flag8)
+								if (this.iGridLibrary.SelectedRows.Count > 1)
 								{
 									frmConfirm.Text = "Remove Tracks";
-									frmConfirm.lblInfo.Text = Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject("Remove ", obj), " tracks from the library?"));
+									frmConfirm.lblInfo.Text = Conversions.ToString(Operators.ConcatenateObject(Operators.ConcatenateObject("Remove ", visibleCount), " tracks from the library?"));
 								}
 								else
 								{
@@ -89,26 +80,22 @@ namespace WeltaRel
 						frmConfirm.ShowDialog();
 						// Ticking "don't show again" turns off only the prompt for the action just
 						// confirmed, whatever button closed the dialog.
-						bool @checked = frmConfirm.chkHideDialog.Checked;
-						if (@checked)
+						if (frmConfirm.chkHideDialog.Checked)
 						{
-							bool flag9 = PurgeFile;
-							if (flag9)
+							if (PurgeFile)
 							{
 								modReg.fnSaveRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\AMPS4\\Options", "DeletePrompt", "0");
 							}
 							else
 							{
-								flag4 = !flag9;
-								if (flag4)
+								if (!PurgeFile)
 								{
 									modReg.fnSaveRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\AMPS4\\Options", "RemovePrompt", "0");
 								}
 							}
 						}
 						dialogResult = frmConfirm.DialogResult;
-						bool checked2 = frmConfirm.chkHideDialog.Checked;
-						if (checked2)
+						if (frmConfirm.chkHideDialog.Checked)
 						{
 							// The same tick also writes the id3v1Prompt setting.
 							modReg.fnSaveRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\AMPS4\\Options", "id3v1Prompt", "0");
@@ -121,37 +108,32 @@ namespace WeltaRel
 						// pressed.
 						dialogResult = DialogResult.OK;
 					}
-					bool flag10 = dialogResult != DialogResult.OK;
-					if (flag10)
+					if (dialogResult != DialogResult.OK)
 					{
 						return;
 					}
 					// Walks the selection from the last entry down so that removing a row never
 					// shifts the indexes of selected rows not yet handled.
-					int num = this.iGridLibrary.SelectedRows.Count - 1;
-					for (int i = num; i >= 0; i--)
+					for (int i = this.iGridLibrary.SelectedRows.Count - 1; i >= 0; i--)
 					{
 						global::TenTec.Windows.iGridLib.iGRow iGRow = this.iGridLibrary.SelectedRows[i];
 						// Hidden rows and group or other non-normal rows can be part of the
 						// selection; only visible normal rows are removed, which matches the count
 						// shown in the prompt.
-						bool flag11 = iGRow.Visible && iGRow.Type == iGRowType.Normal;
-						if (flag11)
+						if (iGRow.Visible && iGRow.Type == iGRowType.Normal)
 						{
-							string text = modTasks.BuildFullPath(iGRow.Cells["FilePath"].Text, iGRow.Cells["FileName"].Text);
-							bool flag12 = PurgeFile;
-							if (flag12)
+							string filePath = modTasks.BuildFullPath(iGRow.Cells["FilePath"].Text, iGRow.Cells["FileName"].Text);
+							if (PurgeFile)
 							{
-								bool flag13 = File.Exists(text);
-								if (flag13)
+								if (File.Exists(filePath))
 								{
 									try
 									{
-										global::Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(text, UIOption.OnlyErrorDialogs, RecycleOption.SendToRecycleBin);
+										global::Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(filePath, UIOption.OnlyErrorDialogs, RecycleOption.SendToRecycleBin);
 									}
 									catch (global::System.Exception ex)
 									{
-										Interaction.MsgBox(text + "\r\n" + ex.Message + "\r\n\r\nThe track stays in the library.", MsgBoxStyle.OkOnly, "Could not delete file");
+										Interaction.MsgBox(filePath + "\r\n" + ex.Message + "\r\n\r\nThe track stays in the library.", MsgBoxStyle.OkOnly, "Could not delete file");
 										// A file that could not be deleted keeps its library row,
 										// so the database and the grid stay in step with the disk.
 										continue;
@@ -161,7 +143,7 @@ namespace WeltaRel
 								{
 									// A file that is already missing still has its row removed
 									// below; only a failed delete keeps the row.
-									Interaction.MsgBox(text + "\r\nFile not found", MsgBoxStyle.OkOnly, "Could not delete file");
+									Interaction.MsgBox(filePath + "\r\nFile not found", MsgBoxStyle.OkOnly, "Could not delete file");
 								}
 							}
 							// The database record is removed before the grid row, and the row's
@@ -174,8 +156,7 @@ namespace WeltaRel
 					// The index was taken from the first selected row before anything was removed,
 					// so focus lands on whatever row now sits at or near that spot.
 					this.FocusOnNearestRow(index);
-					bool flag14 = this.iGridLibrary.CurRow != null;
-					if (flag14)
+					if (this.iGridLibrary.CurRow != null)
 					{
 						this.iGridLibrary.CurRow.Selected = true;
 						this.iGridLibrary.CurRow.EnsureVisible();
@@ -195,12 +176,11 @@ namespace WeltaRel
 		/// </summary>
 		private void FocusOnNearestRow(int row)
 		{
-			int num = checked(this.iGridLibrary.Rows.Count - 1);
+			int lastRow = checked(this.iGridLibrary.Rows.Count - 1);
 			int i = row;
-			while (i <= num)
+			while (i <= lastRow)
 			{
-				bool visible = this.iGridLibrary.Rows[i].Visible;
-				if (visible)
+				if (this.iGridLibrary.Rows[i].Visible)
 				{
 					this.iGridLibrary.CurRow = this.iGridLibrary.Rows[i];
 					return;
@@ -209,12 +189,10 @@ namespace WeltaRel
 			}
 			// Clamps the start so an index past the end after removals does not go out of range;
 			// with an empty grid it becomes -1 and the loop is skipped.
-			int num2 = Math.Min(row, this.iGridLibrary.Rows.Count - 1);
-			int j = num2;
+			int j = Math.Min(row, this.iGridLibrary.Rows.Count - 1);
 			while (j >= 0)
 			{
-				bool visible2 = this.iGridLibrary.Rows[j].Visible;
-				if (visible2)
+				if (this.iGridLibrary.Rows[j].Visible)
 				{
 					this.iGridLibrary.CurRow = this.iGridLibrary.Rows[j];
 					return;
@@ -246,59 +224,52 @@ namespace WeltaRel
 		private void DoGetDetails()
 		{
 			this.FocusGrid();
-			string input = this.txtFileInfo.Text;
-			bool flag = string.IsNullOrEmpty(input);
-			if (!flag)
+			string filePath = this.txtFileInfo.Text;
+			if (!string.IsNullOrEmpty(filePath))
 			{
-				string text = input;
 				// Text shorter than 6 characters is treated as no file and ignored without a
 				// message.
-				bool flag2 = text.Length < 6;
-				if (!flag2)
+				if (filePath.Length >= 6)
 				{
-					bool flag3 = !File.Exists(text);
-					if (flag3)
+					if (!File.Exists(filePath))
 					{
-						Interaction.MsgBox(text + "\r\nFile not found", MsgBoxStyle.OkOnly, "File error");
+						Interaction.MsgBox(filePath + "\r\nFile not found", MsgBoxStyle.OkOnly, "File error");
 					}
 					else
 					{
 						// The row id and the file's write time are captured now, so the close
 						// handler can tell whether the window rewrote the file.
-						int detailsRowId = this.DetailsRowId(text);
-						DateTime detailsWritten = File.GetLastWriteTimeUtc(text);
+						int detailsRowId = this.DetailsRowId(filePath);
+						DateTime detailsWritten = File.GetLastWriteTimeUtc(filePath);
 						EventHandler onClosed = delegate(object s, EventArgs e)
 						{
-							this.SaveDetailsToLibrary(detailsRowId, text, detailsWritten);
+							this.SaveDetailsToLibrary(detailsRowId, filePath, detailsWritten);
 						};
 						// Files ending in .mp3, matched without regard to case, get the
 						// MP3-specific window; any other extension gets the general one.
-						bool flag4 = text.ToLower().EndsWith(".mp3");
-						if (flag4)
+						if (filePath.ToLower().EndsWith(".mp3"))
 						{
-							frmFI_mp3 frmFI_mp = new frmFI_mp3();
+							frmFI_mp3 mp3Details = new frmFI_mp3();
 							// Hooks Disposed rather than a close event, so the save also runs when
 							// the window is disposed without being closed by the user.
-							frmFI_mp.Disposed += onClosed;
-							bool rTL = modCommon.bRTL;
-							if (rTL)
+							mp3Details.Disposed += onClosed;
+							if (modCommon.bRTL)
 							{
-								frmFI_mp.RightToLeft = RightToLeft.Yes;
+								mp3Details.RightToLeft = RightToLeft.Yes;
 							}
-							frmFI_mp.myPath = text;
-							frmFI_mp.ReadFile();
-							frmFI_mp.Show();
+							mp3Details.myPath = filePath;
+							mp3Details.ReadFile();
+							mp3Details.Show();
 						}
 						else
 						{
 							frmFI_any frmFI_any = new frmFI_any();
 							frmFI_any.Disposed += onClosed;
-							bool rTL2 = modCommon.bRTL;
-							if (rTL2)
+							if (modCommon.bRTL)
 							{
 								frmFI_any.RightToLeft = RightToLeft.Yes;
 							}
-							frmFI_any.myPath = text;
+							frmFI_any.myPath = filePath;
 							frmFI_any.ReadFile();
 							frmFI_any.Show();
 						}
@@ -311,9 +282,8 @@ namespace WeltaRel
 		private int DetailsRowId(string fullPath)
 		{
 			global::TenTec.Windows.iGridLib.iGRow iGRow = this.FindLibraryRowByPath(fullPath);
-			bool flag = iGRow != null;
 			int result;
-			if (flag)
+			if (iGRow != null)
 			{
 				result = Conversions.ToInteger(iGRow.Cells["ID"].Value);
 			}
@@ -328,13 +298,11 @@ namespace WeltaRel
 		{
 			checked
 			{
-				foreach (object obj in this.iGridLibrary.Rows)
+				foreach (global::TenTec.Windows.iGridLib.iGRow row in this.iGridLibrary.Rows)
 				{
-					global::TenTec.Windows.iGridLib.iGRow row = (global::TenTec.Windows.iGridLib.iGRow)obj;
 					// Rows with no ID value are skipped. Paths are compared without regard to
 					// case, as Windows paths are, and the first match is returned.
-					bool flag = row.Cells["ID"].Value != null && string.Equals(modTasks.BuildFullPath(row.Cells["FilePath"].Text, row.Cells["FileName"].Text), fullPath, StringComparison.OrdinalIgnoreCase);
-					if (flag)
+					if (row.Cells["ID"].Value != null && string.Equals(modTasks.BuildFullPath(row.Cells["FilePath"].Text, row.Cells["FileName"].Text), fullPath, StringComparison.OrdinalIgnoreCase))
 					{
 						return row;
 					}
@@ -375,18 +343,16 @@ namespace WeltaRel
 			checked
 			{
 				DetailsLog(string.Format("closed: {0} rowIdAtOpen={1}", fullPath, rowIdAtOpen));
-				bool disposed = this.IsDisposed;
 				// The main window can already be closing when a details window is disposed, and
 				// the grid must not be touched then.
-				if (disposed || this.Disposing || !File.Exists(fullPath))
+				if (this.IsDisposed || this.Disposing || !File.Exists(fullPath))
 				{
 					DetailsLog("  stop: main window closed or file missing");
 				}
 				else
 				{
 					DateTime lastWriteTimeUtc = File.GetLastWriteTimeUtc(fullPath);
-					bool flag = lastWriteTimeUtc == writtenBefore;
-					if (flag)
+					if (lastWriteTimeUtc == writtenBefore)
 					{
 						DetailsLog(string.Format("  stop: file not rewritten (last write {0:O})", lastWriteTimeUtc));
 					}
@@ -397,19 +363,18 @@ namespace WeltaRel
 							// Looks the row up again by path instead of using rowIdAtOpen, because
 							// rows may have been removed or reloaded while the window was open.
 							global::TenTec.Windows.iGridLib.iGRow iGRow = this.FindLibraryRowByPath(fullPath);
-							bool flag2 = iGRow == null;
-							if (flag2)
+							if (iGRow == null)
 							{
 								DetailsLog("  stop: no library row has this path");
 							}
 							else
 							{
-								int num = Conversions.ToInteger(iGRow.Cells["ID"].Value);
-								int num2 = modTasks.TaskReadTag(iGRow, true, true, true);
+								int rowId = Conversions.ToInteger(iGRow.Cells["ID"].Value);
+								int readResult = modTasks.TaskReadTag(iGRow, true, true, true);
 								DetailsLog(string.Format("  re-read tags into row ID {0}: result {1}, title '{2}', artist '{3}'", new object[]
 								{
-									num,
-									num2,
+									rowId,
+									readResult,
 									iGRow.Cells["tag_title"].Text,
 									iGRow.Cells["tag_artist"].Text
 								}));
@@ -417,8 +382,7 @@ namespace WeltaRel
 								// The detail panel is refreshed only when the current row is the
 								// one that was re-read, so the user's view does not jump to
 								// another row.
-								bool flag3 = curRow != null && curRow.Cells["ID"].Value != null && Conversions.ToInteger(curRow.Cells["ID"].Value) == num;
-								if (flag3)
+								if (curRow != null && curRow.Cells["ID"].Value != null && Conversions.ToInteger(curRow.Cells["ID"].Value) == rowId)
 								{
 									this.FillDetail(curRow, true);
 								}
@@ -427,8 +391,7 @@ namespace WeltaRel
 						catch (global::System.Exception ex)
 						{
 							ProjectData.SetProjectError(ex);
-							global::System.Exception ex2 = ex;
-							DetailsLog("  error: " + ((ex2 != null) ? ex2.ToString() : null));
+							DetailsLog("  error: " + ((ex != null) ? ex.ToString() : null));
 							// The file itself was already saved by the details window, so only the
 							// library update is reported as failed.
 							Interaction.MsgBox("The file's tags were saved, but the library could not be updated:\r\n" + ex.Message, MsgBoxStyle.OkOnly, "Library update");
@@ -448,8 +411,7 @@ namespace WeltaRel
 		{
 			frmPickDatabase frmDBSelect = new frmPickDatabase();
 			frmDBSelect.ShowDialog();
-			bool flag = frmDBSelect.DialogResult != DialogResult.OK;
-			if (flag)
+			if (frmDBSelect.DialogResult != DialogResult.OK)
 			{
 				frmDBSelect.Dispose();
 				return;
@@ -472,8 +434,7 @@ namespace WeltaRel
 
 		private void DoPreview()
 		{
-			bool flag = Operators.CompareString(this.txtFileInfo.Text, "", false) != 0;
-			if (flag)
+			if (Operators.CompareString(this.txtFileInfo.Text, "", false) != 0)
 			{
 				modCommon.MediaPlay(this.txtFileInfo.Text);
 			}
@@ -489,18 +450,15 @@ namespace WeltaRel
 			string text = "";
 			string programCommand = "";
 			text = this.txtFileInfo.Text;
-			bool flag = text == null || string.IsNullOrEmpty(text);
-			if (flag)
+			if (text == null || string.IsNullOrEmpty(text))
 			{
 				Interaction.MsgBox("No file to open", MsgBoxStyle.OkOnly, "Unable to Open File");
 			}
 			else if (Operators.CompareString(text, "", false) != 0)
 			{
-				bool flag2 = text.Length < 6;
-				if (!flag2)
+				if (text.Length >= 6)
 				{
-					bool flag3 = !File.Exists(text);
-					if (flag3)
+					if (!File.Exists(text))
 					{
 						Interaction.MsgBox("File not found", MsgBoxStyle.OkOnly, "Unable to Open File");
 					}
@@ -508,8 +466,7 @@ namespace WeltaRel
 					{
 						// The stored setting is treated as a flag; only when it converts to true
 						// is the Target command read.
-						bool flag4 = !Conversions.ToBoolean(modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\AMPS4\\Programs", "SoundEditor", "0"));
-						if (flag4)
+						if (!Conversions.ToBoolean(modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\AMPS4\\Programs", "SoundEditor", "0")))
 						{
 							Interaction.MsgBox("No Sound Editor Configured.", MsgBoxStyle.OkOnly, "Unable to Open File");
 						}
@@ -542,65 +499,56 @@ namespace WeltaRel
 
 		private void DoPlayTrack(bool bPreview, bool forceFFmpeg = false)
 		{
-			string text = this.txtFileInfo.Text;
+			string filePath = this.txtFileInfo.Text;
 			// Text shorter than 6 characters is ignored, the same guard used for file details and
 			// the editor.
-			bool flag = text.Length < 6;
-			if (!flag)
+			if (filePath.Length >= 6)
 			{
 				string programCommand = "";
-				bool flag2 = false;
-				bool flag3 = string.IsNullOrEmpty(text);
-				if (!flag3)
+				bool played = false;
+				if (!string.IsNullOrEmpty(filePath))
 				{
-					bool flag4 = this.bAudioReady;
-					if (flag4)
+					if (this.bAudioReady)
 					{
 						// The built-in engine is tried first when it initialised; the external
 						// players are used only when it declines the file.
-						flag2 = modCommon.fAudio.PlayPreview(text, forceFFmpeg);
+						played = modCommon.fAudio.PlayPreview(filePath, forceFFmpeg);
 					}
-					bool flag5 = flag2;
-					if (flag5)
+					if (played)
 					{
 						modCommon.fAudio.Show();
 					}
 					else
 					{
-						bool flag6 = File.Exists(text);
-						if (flag6)
+						if (File.Exists(filePath))
 						{
-							double num = Conversion.Val(modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\WeltaRel\\Programs", "Player", "0"));
-							double num2 = num;
+							double player = Conversion.Val(modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\WeltaRel\\Programs", "Player", "0"));
 							// Player setting: 1 does nothing here, 2 runs the configured external
 							// program (not for previews), and any other value tries the video
 							// window and then the system player.
-							if (num2 != 1.0)
+							if (player != 1.0)
 							{
-								if (num2 == 2.0)
+								if (player == 2.0)
 								{
-									bool flag7 = !bPreview;
-									if (flag7)
+									if (!bPreview)
 									{
 										string programPath = modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\WeltaRel\\Programs", "PlayerPath", "");
 										programCommand = modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\WeltaRel\\Programs", "PlayParams", "0");
-										programCommand = programCommand.Replace("%file%", text);
+										programCommand = programCommand.Replace("%file%", filePath);
 										modCommon.MediaPlay2(programPath, programCommand);
 									}
 								}
 								else
 								{
-									bool flag8 = frmVideo.Instance.PlayFile(text);
-									if (flag8)
+									if (frmVideo.Instance.PlayFile(filePath))
 									{
 										frmVideo.Instance.Show();
 									}
 									else
 									{
-										bool flag9 = !bPreview;
-										if (flag9)
+										if (!bPreview)
 										{
-											modCommon.MediaPlay(text);
+											modCommon.MediaPlay(filePath);
 										}
 									}
 								}
@@ -628,8 +576,7 @@ namespace WeltaRel
 
 		private void mnuViewSideBar_Click(object sender, EventArgs e)
 		{
-			bool @checked = this.mnuViewSideBar.Checked;
-			if (@checked)
+			if (this.mnuViewSideBar.Checked)
 			{
 				WeltaRel.Properties.Settings.Default.bSideBar = false;
 			}
@@ -649,10 +596,9 @@ namespace WeltaRel
 			string fieldLabel = tagName.StartsWith("id3v2", StringComparison.OrdinalIgnoreCase) ? tagName.Substring(5) : tagName;
 			// The file count shown is the size of the selection, or 1 when only a current row
 			// exists, or 0 otherwise.
-			int num = (this.iGridLibrary.SelectedRows.Count > 0) ? this.iGridLibrary.SelectedRows.Count : ((this.iGridLibrary.CurRow != null) ? 1 : 0);
-			string description = fieldLabel + ": " + (string.IsNullOrEmpty(newValue) ? "(empty - the tag field is cleared)" : newValue) + "\r\n\r\n" + ((num == 1) ? "This changes the tag in 1 file." : ("This changes the tag in " + num.ToString() + " selected files."));
-			bool flag = FluentConfirmDialog.Confirm(this, "Confirm update", "Save tag change?", description, "Save", "Cancel", modCommon.bRTL, false);
-			if (flag)
+			int fileCount = (this.iGridLibrary.SelectedRows.Count > 0) ? this.iGridLibrary.SelectedRows.Count : ((this.iGridLibrary.CurRow != null) ? 1 : 0);
+			string description = fieldLabel + ": " + (string.IsNullOrEmpty(newValue) ? "(empty - the tag field is cleared)" : newValue) + "\r\n\r\n" + ((fileCount == 1) ? "This changes the tag in 1 file." : ("This changes the tag in " + fileCount.ToString() + " selected files."));
+			if (FluentConfirmDialog.Confirm(this, "Confirm update", "Save tag change?", description, "Save", "Cancel", modCommon.bRTL, false))
 			{
 				this.UpdateID3TagsFromSelection(tagName, newValue);
 			}
@@ -667,13 +613,11 @@ namespace WeltaRel
 		private void txtTagTitle_Validated(object sender, EventArgs e)
 		{
 			// Edits are ignored while the grid is locked.
-			bool flag = this.bGridLocked;
 			checked
 			{
-				if (!flag)
+				if (!this.bGridLocked)
 				{
-					bool flag2 = Conversions.ToBoolean(Operators.ConditionalCompareObjectNotEqual(this.txtTagTitle.Text, this.sOriginalValue, false));
-					if (flag2)
+					if (Conversions.ToBoolean(Operators.ConditionalCompareObjectNotEqual(this.txtTagTitle.Text, this.sOriginalValue, false)))
 					{
 						// Saving goes through a confirmation, and it applies to every selected
 						// row, not just the one shown.
@@ -692,13 +636,11 @@ namespace WeltaRel
 
 		private void txtTagArtist_Validated(object sender, EventArgs e)
 		{
-			bool flag = this.bGridLocked;
 			checked
 			{
-				if (!flag)
+				if (!this.bGridLocked)
 				{
-					bool flag2 = Conversions.ToBoolean(Operators.ConditionalCompareObjectNotEqual(this.txtTagArtist.Text, this.sOriginalValue, false));
-					if (flag2)
+					if (Conversions.ToBoolean(Operators.ConditionalCompareObjectNotEqual(this.txtTagArtist.Text, this.sOriginalValue, false)))
 					{
 						this.ConfirmUpdate("id3v2Artist", this.txtTagArtist.Text);
 						this.FocusGrid();
@@ -715,13 +657,11 @@ namespace WeltaRel
 
 		private void txtTagAlbum_Validated(object sender, EventArgs e)
 		{
-			bool flag = this.bGridLocked;
 			checked
 			{
-				if (!flag)
+				if (!this.bGridLocked)
 				{
-					bool flag2 = Conversions.ToBoolean(Operators.ConditionalCompareObjectNotEqual(this.txtTagAlbum.Text, this.sOriginalValue, false));
-					if (flag2)
+					if (Conversions.ToBoolean(Operators.ConditionalCompareObjectNotEqual(this.txtTagAlbum.Text, this.sOriginalValue, false)))
 					{
 						this.ConfirmUpdate("id3v2Album", this.txtTagAlbum.Text);
 						this.FocusGrid();
@@ -738,13 +678,11 @@ namespace WeltaRel
 
 		private void txtTagYear_Validated(object sender, EventArgs e)
 		{
-			bool flag = this.bGridLocked;
 			checked
 			{
-				if (!flag)
+				if (!this.bGridLocked)
 				{
-					bool flag2 = Conversions.ToBoolean(Operators.ConditionalCompareObjectNotEqual(this.txtTagYear.Text, this.sOriginalValue, false));
-					if (flag2)
+					if (Conversions.ToBoolean(Operators.ConditionalCompareObjectNotEqual(this.txtTagYear.Text, this.sOriginalValue, false)))
 					{
 						this.ConfirmUpdate("id3v2Year", this.txtTagYear.Text);
 						this.FocusGrid();
@@ -761,13 +699,11 @@ namespace WeltaRel
 
 		private void txtTagComment_Validated(object sender, EventArgs e)
 		{
-			bool flag = this.bGridLocked;
 			checked
 			{
-				if (!flag)
+				if (!this.bGridLocked)
 				{
-					bool flag2 = Conversions.ToBoolean(Operators.ConditionalCompareObjectNotEqual(this.txtTagComment.Text, this.sOriginalValue, false));
-					if (flag2)
+					if (Conversions.ToBoolean(Operators.ConditionalCompareObjectNotEqual(this.txtTagComment.Text, this.sOriginalValue, false)))
 					{
 						this.ConfirmUpdate("id3v2Comment", this.txtTagComment.Text);
 						this.FocusGrid();
@@ -779,8 +715,7 @@ namespace WeltaRel
 
 		private void mnuEditEdit_Click(object sender, EventArgs e)
 		{
-			bool @checked = this.mnuEditEdit.Checked;
-			if (@checked)
+			if (this.mnuEditEdit.Checked)
 			{
 				this.bGridLocked = true;
 			}
@@ -797,18 +732,16 @@ namespace WeltaRel
 			{
 				// Column 3 is painted red when the row's Valid cell reads "1". RowIndex -1 is the
 				// header, which is skipped.
-				bool flag = e.ColIndex == 3 && e.RowIndex > -1;
-				bool flag2;
-				if (flag)
+				bool invalid;
+				if (e.ColIndex == 3 && e.RowIndex > -1)
 				{
-					flag2 = (this.iGridLibrary.Cells[e.RowIndex, "Valid"].Text == "1");
+					invalid = (this.iGridLibrary.Cells[e.RowIndex, "Valid"].Text == "1");
 				}
 				else
 				{
-					flag2 = false;
+					invalid = false;
 				}
-				bool flag3 = flag2;
-				if (flag3)
+				if (invalid)
 				{
 					e.BackColor = Color.Red;
 				}
@@ -824,59 +757,59 @@ namespace WeltaRel
 		{
 			checked
 			{
-				int val = ((Control)this.ugFilePanel).Width;
+				int panelWidth = this.ugFilePanel.Width;
 				// Keeps the width at least 40 so that the 16-pixel margin below never gives a
 				// negative or tiny width.
-				if (val < 40)
+				if (panelWidth < 40)
 				{
-					val = 40;
+					panelWidth = 40;
 				}
-				RtlMirror.SetNearWidth(this.txtFileInfo, val - 16);
+				RtlMirror.SetNearWidth(this.txtFileInfo, panelWidth - 16);
 			}
 		}
 
 		public void StartOCX()
 		{
-			bool flag = false;
+			bool soundReady = false;
 			frmNotify frmNotify = new frmNotify();
 			frmNotify.lblInfo.Text = "Initializing Audio Engine...";
 			frmNotify.Show(this);
 			frmNotify.Refresh();
 			// The device number is converted to short for SoundInit, so a stored value outside the
 			// Int16 range throws under checked arithmetic.
-			int num = checked((int)Math.Round(Conversion.Val(modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\WeltaRel\\Options", "AudioDevice", "0"))));
-			string text = modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\WeltaRel\\Options", "AudioMode", "Mono");
-			if (Operators.CompareString(text, "Stereo", false) == 0)
+			int audioDevice = checked((int)Math.Round(Conversion.Val(modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\WeltaRel\\Options", "AudioDevice", "0"))));
+			string audioMode = modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\WeltaRel\\Options", "AudioMode", "Mono");
+			if (Operators.CompareString(audioMode, "Stereo", false) == 0)
 			{
 				// Stereo uses a buffer twice the size of the mono modes; the mono and split modes
 				// share the same settings.
-				flag = modCommon.fAudio.ABX.SoundInit(checked((short)num), 2048, 3);
+				soundReady = modCommon.fAudio.ABX.SoundInit(checked((short)audioDevice), 2048, 3);
 				modCommon.myAudioMode = modCommon.AudioMode.Stereo;
 			}
 			else
 			{
-				if (Operators.CompareString(text, "MonoL", false) == 0)
+				if (Operators.CompareString(audioMode, "MonoL", false) == 0)
 				{
-					flag = modCommon.fAudio.ABX.SoundInit(checked((short)num), 1024, 3);
+					soundReady = modCommon.fAudio.ABX.SoundInit(checked((short)audioDevice), 1024, 3);
 					modCommon.myAudioMode = modCommon.AudioMode.MonoSplitLeft;
 				}
 				else
 				{
-					if (Operators.CompareString(text, "MonoR", false) == 0)
+					if (Operators.CompareString(audioMode, "MonoR", false) == 0)
 					{
-						flag = modCommon.fAudio.ABX.SoundInit(checked((short)num), 1024, 3);
+						soundReady = modCommon.fAudio.ABX.SoundInit(checked((short)audioDevice), 1024, 3);
 						modCommon.myAudioMode = modCommon.AudioMode.MonoSplitRight;
 					}
 					else
 					{
-						flag = modCommon.fAudio.ABX.SoundInit(checked((short)num), 1024, 3);
+						soundReady = modCommon.fAudio.ABX.SoundInit(checked((short)audioDevice), 1024, 3);
 						modCommon.myAudioMode = modCommon.AudioMode.Mono;
 					}
 				}
 			}
 			// When init fails, playback skips the built-in engine and falls back to the external
 			// players.
-			this.bAudioReady = flag;
+			this.bAudioReady = soundReady;
 			frmNotify.Dispose();
 		}
 
@@ -902,8 +835,7 @@ namespace WeltaRel
 
 		private void chkLocked_Click(object sender, EventArgs e)
 		{
-			bool flag = !this.bGridLocked;
-			if (flag)
+			if (!this.bGridLocked)
 			{
 				this.bGridLocked = true;
 			}
@@ -926,10 +858,9 @@ namespace WeltaRel
 		private DictionarySnapshot TakeDictionarySnapshot()
 		{
 			DictionarySnapshot result = new DictionarySnapshot();
-			bool flag = modCommon.bAutoAlbum || modCommon.bAutoArtist;
 			checked
 			{
-				if (flag)
+				if (modCommon.bAutoAlbum || modCommon.bAutoArtist)
 				{
 					IEnumerator enumerator = this.iGridLibrary.Rows.GetEnumerator();
 					try
@@ -937,16 +868,13 @@ namespace WeltaRel
 						while (enumerator.MoveNext())
 						{
 							global::TenTec.Windows.iGridLib.iGRow iGRow = (global::TenTec.Windows.iGridLib.iGRow)enumerator.Current;
-							bool flag2 = iGRow.Type != iGRowType.Normal;
-							if (!flag2)
+							if (iGRow.Type == iGRowType.Normal)
 							{
-								bool flag3 = modCommon.bAutoAlbum;
-								if (flag3)
+								if (modCommon.bAutoAlbum)
 								{
 									result.Albums.Add(iGRow.Cells["tag_Album"].Text);
 								}
-								bool flag4 = modCommon.bAutoArtist;
-								if (flag4)
+								if (modCommon.bAutoArtist)
 								{
 									result.Artists.Add(iGRow.Cells["tag_Artist"].Text);
 								}
@@ -976,14 +904,12 @@ namespace WeltaRel
 				int i = 0;
 				while (i < values.Count)
 				{
-					bool flag = (i & 1023) == 0 && worker.CancellationPending;
-					if (flag)
+					if ((i & 1023) == 0 && worker.CancellationPending)
 					{
 						return null;
 					}
 					string item = values[i];
-					bool flag2 = !string.IsNullOrEmpty(item) && seen.Add(item);
-					if (flag2)
+					if (!string.IsNullOrEmpty(item) && seen.Add(item))
 					{
 						result.Add(item);
 					}
@@ -1001,8 +927,7 @@ namespace WeltaRel
 			// Artists are skipped once the album pass was cancelled; a null in either list marks
 			// the whole run as cancelled.
 			result.Artists = ((result.Albums == null) ? null : frmMain.Distinct(snapshot.Artists, this.backgroundDictionary));
-			bool flag = result.Albums == null || result.Artists == null;
-			if (flag)
+			if (result.Albums == null || result.Artists == null)
 			{
 				e.Cancel = true;
 				return;
@@ -1014,16 +939,14 @@ namespace WeltaRel
 		{
 			// A snapshot queued while this run was busy replaces its result: the worker is
 			// restarted on it, and this result is dropped even if it finished.
-			bool flag = this.pendingDictionarySnapshot != null;
-			if (flag)
+			if (this.pendingDictionarySnapshot != null)
 			{
 				DictionarySnapshot dictionarySnapshot = this.pendingDictionarySnapshot;
 				this.pendingDictionarySnapshot = null;
 				this.backgroundDictionary.RunWorkerAsync(dictionarySnapshot);
 				return;
 			}
-			bool flag2 = !e.Cancelled && e.Error == null;
-			if (flag2)
+			if (!e.Cancelled && e.Error == null)
 			{
 				DictionaryResult dictionaryResult = (DictionaryResult)e.Result;
 				// Only swap the shared dictionaries on the UI thread, and only once the build is done.
@@ -1055,7 +978,7 @@ namespace WeltaRel
 			this.uSplit1.SplitterDragCompleted += this.uSplit1_SplitterDragCompleted;
 			this.uSplit1.SplitterDragCancelled += this.uSplit1_SplitterDragCancelled;
 			this.iGridLibrary.AfterContentsSorted += this.iGridLibrary_AfterContentsSorted;
-			((UltraControlBase)this.uSplit1).DrawFilter = new SplitterArrowDrawFilter(this.uSplit1)
+			this.uSplit1.DrawFilter = new SplitterArrowDrawFilter(this.uSplit1)
 			{
 				Mirrored = (() => this.SidebarMirrored)
 			};
@@ -1063,8 +986,8 @@ namespace WeltaRel
 			{
 				Active = (() => this.SidebarMirrored)
 			};
-			((UltraControlBase)this.ugFileTag).CreationFilter = headerFilter;
-			((UltraControlBase)this.ugMedia).CreationFilter = headerFilter;
+			this.ugFileTag.CreationFilter = headerFilter;
+			this.ugMedia.CreationFilter = headerFilter;
 			this.backgroundDictionary = new BackgroundWorker();
 			this.backgroundDictionary.WorkerReportsProgress = false;
 			this.backgroundDictionary.WorkerSupportsCancellation = true;
@@ -1080,13 +1003,12 @@ namespace WeltaRel
 		private void DoClearFilters()
 		{
 			modFilters.bFilterNone = true;
-			bool flag = modFilters.FilterRules.Count > 0;
 			checked
 			{
-				if (flag)
+				if (modFilters.FilterRules.Count > 0)
 				{
 					// Removes rules from the last index down so the remaining indexes stay valid.
-					for (int i = modFilters.FilterRules.Count - 1; i >= 0; i += -1)
+					for (int i = modFilters.FilterRules.Count - 1; i >= 0; i--)
 					{
 						modFilters.FilterRules.Remove(i);
 					}
@@ -1112,8 +1034,7 @@ namespace WeltaRel
 			frmRXFilters.ShowDialog();
 			checked
 			{
-				bool flag = modFilters.FilterRules.Count > 0;
-				if (flag)
+				if (modFilters.FilterRules.Count > 0)
 				{
 					// Filtering is marked active only when the dialog left rules behind; with none
 					// left, bFilterNone is not changed here.
@@ -1133,8 +1054,7 @@ namespace WeltaRel
 				filterRule.DataCol = "tag_artist";
 				// An empty Tag means the artist cell was blank, so the rule matches blank artists
 				// instead of "contains".
-				bool flag = Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(this.mnuFilterAddArtistContains.Tag, "", false));
-				if (flag)
+				if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(this.mnuFilterAddArtistContains.Tag, "", false)))
 				{
 					filterRule.Rule = FilterRuleType.Blank;
 				}
@@ -1147,17 +1067,15 @@ namespace WeltaRel
 				modFilters.FilterRules.Add(filterRule);
 				modFilters.iFilterCount = modFilters.FilterRules.Count;
 				modFilters.sFilterText = "";
-				bool flag2 = modFilters.FilterRules.Count > 0;
-				if (flag2)
+				if (modFilters.FilterRules.Count > 0)
 				{
 					// Rebuilds the summary text from all rules, one "Name description" per line.
-					int num = modFilters.FilterRules.Count - 1;
-					for (int i = 0; i <= num; i++)
+					int lastIndex = modFilters.FilterRules.Count - 1;
+					for (int i = 0; i <= lastIndex; i++)
 					{
-						string str = "";
-						str = modFilters.FilterRules.GetItem(i).DataDesc;
-						str = modFilters.FilterRules.GetItem(i).DataName + " " + str;
-						modFilters.sFilterText = modFilters.sFilterText + str + "\r\n";
+						string ruleText = modFilters.FilterRules.GetItem(i).DataDesc;
+						ruleText = modFilters.FilterRules.GetItem(i).DataName + " " + ruleText;
+						modFilters.sFilterText = modFilters.sFilterText + ruleText + "\r\n";
 					}
 				}
 				else
