@@ -42,23 +42,20 @@ public partial class frmMain : Form
 		// example: "Artist is X".
 		if (modFilters.FilterRules.Count > 0)
 		{
-			int num = checked(modFilters.FilterRules.Count - 1);
-			int num2 = 0;
+			int lastIndex = checked(modFilters.FilterRules.Count - 1);
+			int i = 0;
 			while (true)
 			{
-				int num3 = num2;
-				int num4 = num;
-				if (num3 > num4)
+				if (i > lastIndex)
 				{
 					break;
 				}
-				string text = "";
-				text = modFilters.FilterRules.GetItem(num2).DataDesc;
-				text = modFilters.FilterRules.GetItem(num2).DataName + " " + text;
-				modFilters.sFilterText = modFilters.sFilterText + text + "\r\n";
+				string ruleText = modFilters.FilterRules.GetItem(i).DataDesc;
+				ruleText = modFilters.FilterRules.GetItem(i).DataName + " " + ruleText;
+				modFilters.sFilterText = modFilters.sFilterText + ruleText + "\r\n";
 				checked
 				{
-					num2++;
+					i++;
 				}
 			}
 		}
@@ -94,23 +91,20 @@ public partial class frmMain : Form
 		// The tooltip text is rebuilt from all rules, one line per rule.
 		if (modFilters.FilterRules.Count > 0)
 		{
-			int num = checked(modFilters.FilterRules.Count - 1);
-			int num2 = 0;
+			int lastIndex = checked(modFilters.FilterRules.Count - 1);
+			int i = 0;
 			while (true)
 			{
-				int num3 = num2;
-				int num4 = num;
-				if (num3 > num4)
+				if (i > lastIndex)
 				{
 					break;
 				}
-				string text = "";
-				text = modFilters.FilterRules.GetItem(num2).DataDesc;
-				text = modFilters.FilterRules.GetItem(num2).DataName + " " + text;
-				modFilters.sFilterText = modFilters.sFilterText + text + "\r\n";
+				string ruleText = modFilters.FilterRules.GetItem(i).DataDesc;
+				ruleText = modFilters.FilterRules.GetItem(i).DataName + " " + ruleText;
+				modFilters.sFilterText = modFilters.sFilterText + ruleText + "\r\n";
 				checked
 				{
-					num2++;
+					i++;
 				}
 			}
 		}
@@ -138,37 +132,34 @@ public partial class frmMain : Form
 
 	private void DoRefreshArtistFilter()
 	{
-		ToolStripMenuItem item = mnuFilterAddArtistContains;
 		// The "contains" and album items are hidden for an empty value. The artist "is" item is
 		// always shown, offering a blank match instead.
-		if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(item.Tag, "", TextCompare: false)))
+		if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(mnuFilterAddArtistContains.Tag, "", TextCompare: false)))
 		{
-			item.Visible = false;
+			mnuFilterAddArtistContains.Visible = false;
 		}
 		else
 		{
-			item.Text = Conversions.ToString(Operators.ConcatenateObject("Set Filter: Artist contains ", item.Tag));
-			item.Visible = true;
+			mnuFilterAddArtistContains.Text = Conversions.ToString(Operators.ConcatenateObject("Set Filter: Artist contains ", mnuFilterAddArtistContains.Tag));
+			mnuFilterAddArtistContains.Visible = true;
 		}
-		ToolStripMenuItem item2 = mnuFilterAddArtistIs;
-		if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(item2.Tag, "", TextCompare: false)))
+		if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(mnuFilterAddArtistIs.Tag, "", TextCompare: false)))
 		{
-			item2.Visible = true;
-			item2.Text = "Set Filter: Artist is blank.";
+			mnuFilterAddArtistIs.Visible = true;
+			mnuFilterAddArtistIs.Text = "Set Filter: Artist is blank.";
 		}
 		else
 		{
-			item2.Visible = true;
-			item2.Text = Conversions.ToString(Operators.ConcatenateObject("Set Filter: Artist is ", item2.Tag));
+			mnuFilterAddArtistIs.Visible = true;
+			mnuFilterAddArtistIs.Text = Conversions.ToString(Operators.ConcatenateObject("Set Filter: Artist is ", mnuFilterAddArtistIs.Tag));
 		}
-		ToolStripMenuItem item3 = mnuFilterAddAlbumIs;
-		if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(item3.Tag, "", TextCompare: false)))
+		if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(mnuFilterAddAlbumIs.Tag, "", TextCompare: false)))
 		{
-			item3.Visible = false;
+			mnuFilterAddAlbumIs.Visible = false;
 			return;
 		}
-		item3.Text = Conversions.ToString(Operators.ConcatenateObject("Set Filter: Album is ", item3.Tag));
-		item3.Visible = true;
+		mnuFilterAddAlbumIs.Text = Conversions.ToString(Operators.ConcatenateObject("Set Filter: Album is ", mnuFilterAddAlbumIs.Tag));
+		mnuFilterAddAlbumIs.Visible = true;
 	}
 
 	private int CountVisibleSelectedRows(iGrid mygrid)
@@ -245,10 +236,10 @@ public partial class frmMain : Form
 	{
 		if (SidebarMirrored)
 		{
-			GetWindowRect(pnlRight.Handle, out RECT rect);
+			GetWindowRect(pnlRight.Handle, out RECT panelRect);
 			// This records how far the cursor was from the panel's right edge at grab time, so the
 			// dragged bar does not jump.
-			_splitGrabOffset = checked(Cursor.Position.X - rect.Right);
+			_splitGrabOffset = checked(Cursor.Position.X - panelRect.Right);
 		}
 	}
 
@@ -258,15 +249,15 @@ public partial class frmMain : Form
 		{
 			return;
 		}
-		GetWindowRect(pnlRight.Handle, out RECT rect);
+		GetWindowRect(pnlRight.Handle, out RECT panelRect);
 		// When mirrored, the extent is measured from the panel's left edge. Subtracting the grab
 		// offset keeps the splitter under the same point of the cursor where the drag began. The
 		// result is clamped to the allowed range.
-		int cursorOffset = checked(Cursor.Position.X - _splitGrabOffset - rect.Left);
+		int cursorOffset = checked(Cursor.Position.X - _splitGrabOffset - panelRect.Left);
 		e.NewTargetExtent = Math.Max(e.MinTargetExtent, Math.Min(e.MaxTargetExtent, cursorOffset));
-		GetWindowRect(uSplit1.Handle, out RECT rect2);
+		GetWindowRect(uSplit1.Handle, out RECT splitterRect);
 		// The preview bar is drawn at the new extent, using the splitter's own height and width.
-		ShowSplitterPreview(checked(new Rectangle(rect.Left + e.NewTargetExtent, rect2.Top, rect2.Right - rect2.Left, rect2.Bottom - rect2.Top)));
+		ShowSplitterPreview(checked(new Rectangle(panelRect.Left + e.NewTargetExtent, splitterRect.Top, splitterRect.Right - splitterRect.Left, splitterRect.Bottom - splitterRect.Top)));
 	}
 
 	private void uSplit1_SplitterDragCompleted(object sender, SplitterDragCompletedEventArgs e)
@@ -307,12 +298,12 @@ public partial class frmMain : Form
 		// Layout runs before mirroring so the mirror works on final positions.
 		pnlRight.PerformLayout();
 		RtlMirror.Apply(pnlRight, mirrored);
-		UltraExpandableGroupBox[] array = new UltraExpandableGroupBox[2] { ugFileTag, ugMedia };
-		foreach (UltraExpandableGroupBox ultraExpandableGroupBox in array)
+		UltraExpandableGroupBox[] groupBoxes = new UltraExpandableGroupBox[2] { ugFileTag, ugMedia };
+		foreach (UltraExpandableGroupBox groupBox in groupBoxes)
 		{
-			ultraExpandableGroupBox.ExpansionIndicator = (mirrored ? GroupBoxExpansionIndicator.Far : GroupBoxExpansionIndicator.Near);
-			ultraExpandableGroupBox.UIElement.DirtyChildElements();
-			ultraExpandableGroupBox.Invalidate();
+			groupBox.ExpansionIndicator = (mirrored ? GroupBoxExpansionIndicator.Far : GroupBoxExpansionIndicator.Near);
+			groupBox.UIElement.DirtyChildElements();
+			groupBox.Invalidate();
 		}
 		uSplit1.Invalidate();
 	}
@@ -320,7 +311,7 @@ public partial class frmMain : Form
 	private void ShowSplitterPreview(Rectangle rect)
 	{
 		// An unchanged rectangle is skipped to avoid redrawing on every mouse move.
-		if (!(rect == _splitPreviewRect))
+		if (rect != _splitPreviewRect)
 		{
 			_splitPreviewRect = rect;
 			// The preview window is recreated if it was never made or has been disposed.
@@ -478,15 +469,15 @@ public partial class frmMain : Form
 		// The path is the registry root path (default C:\AMPS\), then MediaManager\data2010\, then
 		// the database name, then .mdb.
 		string myDatabaseFile = modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\AMPS4\\General", "RootPath", "C:\\AMPS\\") + "MediaManager\\data2010\\" + modCommon.sMyDatabase + ".mdb";
-		string text = myDatabaseFile + ".compacting";
+		string compactingFile = myDatabaseFile + ".compacting";
 		string backupFile = myDatabaseFile + ".bak";
 		if (!File.Exists(myDatabaseFile))
 		{
 			Interaction.MsgBox("Database file not found:\r\n" + myDatabaseFile, MsgBoxStyle.OkOnly, "Compact Database File");
 			return;
 		}
-		long length = new FileInfo(myDatabaseFile).Length;
-		if (Interaction.MsgBox("Compact " + myDatabaseFile + "?\r\n\r\nCurrent size: " + FormatFileSize(length) + "\r\n\r\nThe current file will be kept as " + Path.GetFileName(backupFile) + ".", MsgBoxStyle.Question | MsgBoxStyle.YesNo, "Compact Database File") != MsgBoxResult.Yes)
+		long sizeBefore = new FileInfo(myDatabaseFile).Length;
+		if (Interaction.MsgBox("Compact " + myDatabaseFile + "?\r\n\r\nCurrent size: " + FormatFileSize(sizeBefore) + "\r\n\r\nThe current file will be kept as " + Path.GetFileName(backupFile) + ".", MsgBoxStyle.Question | MsgBoxStyle.YesNo, "Compact Database File") != MsgBoxResult.Yes)
 		{
 			return;
 		}
@@ -502,9 +493,9 @@ public partial class frmMain : Form
 			GC.WaitForPendingFinalizers();
 			// A leftover .compacting file from an earlier failed run is removed. JRO
 			// CompactDatabase refuses to write to a destination that already exists.
-			if (File.Exists(text))
+			if (File.Exists(compactingFile))
 			{
-				File.Delete(text);
+				File.Delete(compactingFile);
 			}
 			object comObject = Interaction.CreateObject("JRO.JetEngine");
 			try
@@ -512,7 +503,7 @@ public partial class frmMain : Form
 				NewLateBinding.LateCall(comObject, null, "CompactDatabase", new object[2]
 				{
 					"Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + myDatabaseFile,
-					"Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + text
+					"Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + compactingFile
 				}, null, null, null, IgnoreReturn: true);
 			}
 			finally
@@ -526,27 +517,27 @@ public partial class frmMain : Form
 			// File.Replace is the last step, so the original .mdb is untouched until the compacted
 			// copy exists. It swaps the compacted file in and keeps the previous file as the .bak
 			// backup.
-			File.Replace(text, myDatabaseFile, backupFile);
-			long length2 = new FileInfo(myDatabaseFile).Length;
+			File.Replace(compactingFile, myDatabaseFile, backupFile);
+			long sizeAfter = new FileInfo(myDatabaseFile).Length;
 			Cursor = Cursors.Default;
-			Interaction.MsgBox("Database compacted.\r\n\r\nBefore: " + FormatFileSize(length) + "\r\nAfter: " + FormatFileSize(length2) + "\r\nSaved: " + FormatFileSize(Math.Max(0L, checked(length - length2))), MsgBoxStyle.Information, "Compact Database File");
+			Interaction.MsgBox("Database compacted.\r\n\r\nBefore: " + FormatFileSize(sizeBefore) + "\r\nAfter: " + FormatFileSize(sizeAfter) + "\r\nSaved: " + FormatFileSize(Math.Max(0L, checked(sizeBefore - sizeAfter))), MsgBoxStyle.Information, "Compact Database File");
 		}
-		catch (Exception ex2)
+		catch (Exception ex)
 		{
 			// Cleanup may itself fail. That is swallowed so the user still gets the original error
 			// message.
 			try
 			{
-				if (File.Exists(text))
+				if (File.Exists(compactingFile))
 				{
-					File.Delete(text);
+					File.Delete(compactingFile);
 				}
 			}
 			catch
 			{
 			}
 			Cursor = Cursors.Default;
-			Interaction.MsgBox("Unable to compact the database:\r\n" + ex2.Message + "\r\n\r\nThe original file was not changed.", MsgBoxStyle.Exclamation, "Compact Database File");
+			Interaction.MsgBox("Unable to compact the database:\r\n" + ex.Message + "\r\n\r\nThe original file was not changed.", MsgBoxStyle.Exclamation, "Compact Database File");
 		}
 		finally
 		{
@@ -560,11 +551,11 @@ public partial class frmMain : Form
 		// For example, 1572864 bytes shows as "1.5 MB" and 2048 bytes shows as "2 KB".
 		if (bytes >= 1048576)
 		{
-			result = string.Format("{0:n1} MB", (double)bytes / 1048576.0);
+			result = string.Format("{0:n1} MB", bytes / 1048576.0);
 		}
 		else
 		{
-			result = string.Format("{0:n0} KB", (double)bytes / 1024.0);
+			result = string.Format("{0:n0} KB", bytes / 1024.0);
 		}
 		return result;
 	}
@@ -576,24 +567,24 @@ public partial class frmMain : Form
 
 	private void DoFixTrackAuxValues()
 	{
-		int num2;
+		int trackNumber;
 		foreach (iGRow row in iGridLibrary.Rows)
 		{
-			string text = row.Cells["tag_track"].Text;
-			if (string.IsNullOrEmpty(text))
+			string trackText = row.Cells["tag_track"].Text;
+			if (string.IsNullOrEmpty(trackText))
 			{
-				num2 = 0;
+				trackNumber = 0;
 			}
 			else
 			{
-				double val = Conversion.Val(text);
+				double val = Conversion.Val(trackText);
 				// Clamping first means the checked cast below cannot overflow. For example, "3/12"
 				// gives Val 3, so the track sorts as 3. Empty text gives 0.
 				val = Math.Max(-2147483648.0, Math.Min(2147483647.0, val));
-				num2 = checked((int)Math.Round(val));
+				trackNumber = checked((int)Math.Round(val));
 			}
 			// AuxValue holds the numeric form so these columns sort by number rather than as text.
-			row.Cells["tag_track"].AuxValue = num2;
+			row.Cells["tag_track"].AuxValue = trackNumber;
 			row.Cells["tag_BPM"].AuxValue = Conversion.Val(row.Cells["tag_BPM"].Text);
 			if (!(row.Cells["FileLength"].Value is DBNull))
 			{
@@ -608,11 +599,11 @@ public partial class frmMain : Form
 
 	private void mnuRplayvideo_Click(object sender, EventArgs e)
 	{
-		string text = txtFileInfo.Text;
+		string filePath = txtFileInfo.Text;
 		// Nothing happens unless the path in the info box points to an existing file.
-		if (text.Length > 0 && File.Exists(text))
+		if (filePath.Length > 0 && File.Exists(filePath))
 		{
-			if (frmVideo.Instance.PlayFile(text))
+			if (frmVideo.Instance.PlayFile(filePath))
 			{
 				frmVideo.Instance.Show();
 				frmVideo.Instance.BringToFront();
