@@ -169,7 +169,7 @@ public partial class frmMain : Form
 		modCommon.fError.Visible = false;
 		lblCollection.Visible = false;
 		cmbCollection.Visible = false;
-		((Control)(object)ugFileTag).Height -= 25;
+		ugFileTag.Height -= 25;
 		rmnuCollection.Visible = false;
 		ToolStripSeparator15.Visible = false;
 		// Registration and the licence check run before the splash screen and the data load, so an
@@ -180,7 +180,7 @@ public partial class frmMain : Form
 		{
 			modCommon.fSplash.Show();
 		}
-		((Control)this).Cursor = Cursors.WaitCursor;
+		Cursor = Cursors.WaitCursor;
 		// This lets the splash screen and the wait cursor paint before the synchronous setup
 		// below.
 		Application.DoEvents();
@@ -209,7 +209,7 @@ public partial class frmMain : Form
 		ToolTipsMM();
 		Application.DoEvents();
 		Thread.Sleep(100);
-		((Control)this).Cursor = Cursors.Default;
+		Cursor = Cursors.Default;
 		// The splash screen is disposed whether or not it was shown.
 		modCommon.fSplash.Dispose();
 		// Data is loaded only after the grid columns and the saved layout exist, because rows are
@@ -217,11 +217,11 @@ public partial class frmMain : Form
 		DataStart();
 		if (Conversions.ToBoolean(modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\AMPS4\\Options", "MaxWindow", "1")))
 		{
-			((Form)this).WindowState = FormWindowState.Maximized;
+			WindowState = FormWindowState.Maximized;
 		}
 		else
 		{
-			((Form)this).WindowState = FormWindowState.Normal;
+			WindowState = FormWindowState.Normal;
 		}
 		if (Properties.Settings.Default.bShowHelp)
 		{
@@ -244,12 +244,11 @@ public partial class frmMain : Form
 
 	private void DoSelectFirst()
 	{
-		TenTec.Windows.iGridLib.iGrid iGrid = iGridLibrary;
-		iGrid.PerformAction((iGActions)6);
-		iGrid.PerformAction((iGActions)15);
-		if ((object)iGrid.CurRow != null)
+		iGridLibrary.PerformAction((iGActions)6);
+		iGridLibrary.PerformAction((iGActions)15);
+		if (iGridLibrary.CurRow != null)
 		{
-			iGrid.CurRow.Selected = true;
+			iGridLibrary.CurRow.Selected = true;
 		}
 	}
 
@@ -262,15 +261,14 @@ public partial class frmMain : Form
 	{
 		modCommon.sDataEngine = "MSACCESS";
 		modCommon.sMyDatabase = modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\WeltaRel\\General", "Database", "MyMedia");
-		string text = "";
-		text = modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\AMPS4\\General", "RootPath", "C:\\AMPS\\");
+		string rootPath = modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\AMPS4\\General", "RootPath", "C:\\AMPS\\");
 		// The engine is fixed to MSACCESS just above, so the else branch is not reached from this
 		// method.
 		if (modCommon.sDataEngine == "MSACCESS")
 		{
 			// A missing database file is created empty, rather than treated as an error, so the
 			// first run starts with an empty library.
-			if (!File.Exists(text + "MediaManager\\data2010\\" + modCommon.sMyDatabase + ".mdb"))
+			if (!File.Exists(rootPath + "MediaManager\\data2010\\" + modCommon.sMyDatabase + ".mdb"))
 			{
 				modCheckSet.DoCreateAccess();
 			}
@@ -317,47 +315,46 @@ public partial class frmMain : Form
 		txtTagArtist.AutoCompleteSource = AutoCompleteSource.None;
 		txtTagAlbum.AutoCompleteSource = AutoCompleteSource.None;
 		txtTagYear.AutoCompleteSource = AutoCompleteSource.None;
-		DictionarySnapshot value = TakeDictionarySnapshot();
+		DictionarySnapshot snapshot = TakeDictionarySnapshot();
 		// Only one dictionary build runs at a time. The newest snapshot is parked while the
 		// running build is cancelled, and the completion handler can then start it.
 		if (backgroundDictionary.IsBusy)
 		{
-			pendingDictionarySnapshot = value;
+			pendingDictionarySnapshot = snapshot;
 			backgroundDictionary.CancelAsync();
 		}
 		else
 		{
-			backgroundDictionary.RunWorkerAsync(value);
+			backgroundDictionary.RunWorkerAsync(snapshot);
 		}
 	}
 
 	private void PrepareRMenu()
 	{
-		TenTec.Windows.iGridLib.iGrid iGrid = iGridLibrary;
 		// Every key read here must match a key created in PrepareLibraryGrid. An unknown key makes
 		// Cols[...] fail, not return false.
-		rmnuCollection.Checked = iGrid.Cols["catalog"].Visible;
-		rmnuFilePath.Checked = iGrid.Cols["FilePath"].Visible;
-		rmnuFileName.Checked = iGrid.Cols["FileName"].Visible;
-		rmnuFileExt.Checked = iGrid.Cols["FileExt"].Visible;
-		rmnuFileCreated.Checked = iGrid.Cols["Created"].Visible;
-		rmnuFIleModified.Checked = iGrid.Cols["Modified"].Visible;
-		rmnuFileSize.Checked = iGrid.Cols["FileSize"].Visible;
-		rmnuFilePlayLength.Checked = iGrid.Cols["FileLength"].Visible;
-		rmnuFileFormat.Checked = iGrid.Cols["FileFormat"].Visible;
-		rmnuBitRate.Checked = iGrid.Cols["Bitrate"].Visible;
-		rmnuChannels.Checked = iGrid.Cols["Channels"].Visible;
-		rmnuid3TimeStamp.Checked = iGrid.Cols["tag_Stamp"].Visible;
-		rmnuid3Tag.Checked = iGrid.Cols["tag_type"].Visible;
-		rmnuid3Title.Checked = iGrid.Cols["tag_title"].Visible;
-		rmnuid3Artist.Checked = iGrid.Cols["tag_artist"].Visible;
-		rmnuid3Album.Checked = iGrid.Cols["tag_album"].Visible;
-		rmnuid3Track.Checked = iGrid.Cols["tag_track"].Visible;
-		rmnuid3Year.Checked = iGrid.Cols["tag_year"].Visible;
-		rmnuid3Genre.Checked = iGrid.Cols["tag_genre"].Visible;
-		rmnuid3BPM.Checked = iGrid.Cols["tag_bpm"].Visible;
-		rmnuid3Comment.Checked = iGrid.Cols["tag_comment"].Visible;
-		rmnuid3Encoder.Checked = iGrid.Cols["tag_encoder"].Visible;
+		rmnuCollection.Checked = iGridLibrary.Cols["catalog"].Visible;
+		rmnuFilePath.Checked = iGridLibrary.Cols["FilePath"].Visible;
+		rmnuFileName.Checked = iGridLibrary.Cols["FileName"].Visible;
+		rmnuFileExt.Checked = iGridLibrary.Cols["FileExt"].Visible;
+		rmnuFileCreated.Checked = iGridLibrary.Cols["Created"].Visible;
+		rmnuFIleModified.Checked = iGridLibrary.Cols["Modified"].Visible;
+		rmnuFileSize.Checked = iGridLibrary.Cols["FileSize"].Visible;
+		rmnuFilePlayLength.Checked = iGridLibrary.Cols["FileLength"].Visible;
+		rmnuFileFormat.Checked = iGridLibrary.Cols["FileFormat"].Visible;
+		rmnuBitRate.Checked = iGridLibrary.Cols["Bitrate"].Visible;
+		rmnuChannels.Checked = iGridLibrary.Cols["Channels"].Visible;
+		rmnuid3TimeStamp.Checked = iGridLibrary.Cols["tag_Stamp"].Visible;
+		rmnuid3Tag.Checked = iGridLibrary.Cols["tag_type"].Visible;
+		rmnuid3Title.Checked = iGridLibrary.Cols["tag_title"].Visible;
+		rmnuid3Artist.Checked = iGridLibrary.Cols["tag_artist"].Visible;
+		rmnuid3Album.Checked = iGridLibrary.Cols["tag_album"].Visible;
+		rmnuid3Track.Checked = iGridLibrary.Cols["tag_track"].Visible;
+		rmnuid3Year.Checked = iGridLibrary.Cols["tag_year"].Visible;
+		rmnuid3Genre.Checked = iGridLibrary.Cols["tag_genre"].Visible;
+		rmnuid3BPM.Checked = iGridLibrary.Cols["tag_bpm"].Visible;
+		rmnuid3Comment.Checked = iGridLibrary.Cols["tag_comment"].Visible;
+		rmnuid3Encoder.Checked = iGridLibrary.Cols["tag_encoder"].Visible;
 	}
 
 	private void PrepareSearchCollection()
@@ -397,14 +394,14 @@ public partial class frmMain : Form
 	{
 		if (bGridLocked)
 		{
-			((Infragistics.Win.UltraWinEditors.UltraToggleEditorBase)chkLocked).Appearance.Image = (object)ImageList1.Images[0];
-			((Infragistics.Win.UltraWinEditors.UltraToggleEditorBase)chkLocked).Checked = true;
+			chkLocked.Appearance.Image = ImageList1.Images[0];
+			chkLocked.Checked = true;
 			mnuEditEdit.Checked = false;
 		}
 		else
 		{
-			((Infragistics.Win.UltraWinEditors.UltraToggleEditorBase)chkLocked).Appearance.Image = (object)ImageList1.Images[1];
-			((Infragistics.Win.UltraWinEditors.UltraToggleEditorBase)chkLocked).Checked = false;
+			chkLocked.Appearance.Image = ImageList1.Images[1];
+			chkLocked.Checked = false;
 			mnuEditEdit.Checked = true;
 		}
 		txtTagTitle.ReadOnly = bGridLocked;
@@ -420,7 +417,7 @@ public partial class frmMain : Form
 		modCommon.bRTL = Conversions.ToBoolean(modReg.fnGetRegKey(modReg.enRegRoot.HKEY_LOCAL_MACHINE, "SOFTWARE\\SYMEDOR\\WeltaRel\\Options", "RTL", "0"));
 		if (modCommon.bRTL)
 		{
-			((Control)this).RightToLeft = RightToLeft.Yes;
+			RightToLeft = RightToLeft.Yes;
 			pnlDrag.Dock = DockStyle.Right;
 		}
 		mnuWinRTL.Checked = modCommon.bRTL;
@@ -434,16 +431,16 @@ public partial class frmMain : Form
 	{
 		try
 		{
-			int sysColor = modCommon.GetSysColor(27);
+			int sysColor = modCommon.GetSysColor(modCommon.COLOR_GRADIENTACTIVECAPTION);
 			// GetSysColor returns a COLORREF laid out as 0x00BBGGRR, so red is the low byte. For
 			// example, 0x00D1B499 gives R=0x99, G=0xB4, B=0xD1.
 			Color color = Color.FromArgb(255, sysColor & 0xFF, (sysColor >> 8) & 0xFF, (sysColor >> 16) & 0xFF);
-			((Infragistics.Win.Misc.UltraGroupBox)(object)ugFileTag).HeaderAppearance.BackColor2 = color;
-			((Infragistics.Win.Misc.UltraGroupBox)(object)ugMedia).HeaderAppearance.BackColor2 = color;
-			((Infragistics.Win.Misc.UltraGroupBox)(object)ugFileTag).HeaderAppearance.BackColor = SystemColors.ActiveCaption;
-			((Infragistics.Win.Misc.UltraGroupBox)(object)ugMedia).HeaderAppearance.BackColor = SystemColors.ActiveCaption;
-			((Infragistics.Win.Misc.UltraGroupBox)(object)ugFileTag).HeaderAppearance.ForeColor = SystemColors.ActiveCaptionText;
-			((Infragistics.Win.Misc.UltraGroupBox)(object)ugMedia).HeaderAppearance.ForeColor = SystemColors.ActiveCaptionText;
+			ugFileTag.HeaderAppearance.BackColor2 = color;
+			ugMedia.HeaderAppearance.BackColor2 = color;
+			ugFileTag.HeaderAppearance.BackColor = SystemColors.ActiveCaption;
+			ugMedia.HeaderAppearance.BackColor = SystemColors.ActiveCaption;
+			ugFileTag.HeaderAppearance.ForeColor = SystemColors.ActiveCaptionText;
+			ugMedia.HeaderAppearance.ForeColor = SystemColors.ActiveCaptionText;
 		}
 		catch (Exception ex)
 		{
@@ -454,23 +451,23 @@ public partial class frmMain : Form
 
 	private void RefreshStatus()
 	{
-		int num = 0;
-		object obj = false;
+		int selectedCount = 0;
+		object detailFilled = false;
 		if (iGridLibrary.SelectedRows.Count > 0)
 		{
 			foreach (TenTec.Windows.iGridLib.iGRow selectedRow in iGridLibrary.SelectedRows)
 			{
 				// Group rows and hidden rows are left out of both the detail fill and the
 				// selection count.
-				if (selectedRow.Visible && (int)selectedRow.Type == 0)
+				if (selectedRow.Visible && selectedRow.Type == iGRowType.Normal)
 				{
 					// Only the first visible normal row found fills the detail pane. Every
 					// matching row still counts toward the selected total.
-					if (Conversions.ToBoolean(Operators.NotObject(obj)))
+					if (Conversions.ToBoolean(Operators.NotObject(detailFilled)))
 					{
-						obj = FillDetail(selectedRow, modTraverse.First);
+						detailFilled = FillDetail(selectedRow, modTraverse.First);
 					}
-					num = checked(num + 1);
+					selectedCount = checked(selectedCount + 1);
 				}
 			}
 		}
@@ -484,204 +481,199 @@ public partial class frmMain : Form
 		{
 			sbText.Text = Strings.Format(iTrackCount, "#,##0") + " tracks total - " + Strings.Format(iVisibleRows, "#,##0") + " visible";
 		}
-		if (num > 0)
+		if (selectedCount > 0)
 		{
-			ToolStripStatusLabel toolStripStatusLabel = sbText;
-			((ToolStripItem)toolStripStatusLabel).Text = ((ToolStripItem)toolStripStatusLabel).Text + " - " + Strings.Format(num, "#,##0") + " selected";
+			sbText.Text = sbText.Text + " - " + Strings.Format(selectedCount, "#,##0") + " selected";
 		}
 		if (modFilters.bFilterNone)
 		{
-			Label obj2 = lblFilter;
-			((Control)obj2).Text = "No filter";
-			((Control)obj2).BackColor = ((Control)panelTopMain).BackColor;
-			((Control)obj2).ForeColor = ((Control)panelTopMain).ForeColor;
+			lblFilter.Text = "No filter";
+			lblFilter.BackColor = panelTopMain.BackColor;
+			lblFilter.ForeColor = panelTopMain.ForeColor;
 		}
 		else
 		{
-			Label obj3 = lblFilter;
-			((Control)obj3).Text = "FILTERED";
-			((Control)obj3).BackColor = Color.Yellow;
-			((Control)obj3).ForeColor = Color.Red;
+			lblFilter.Text = "FILTERED";
+			lblFilter.BackColor = Color.Yellow;
+			lblFilter.ForeColor = Color.Red;
 		}
 	}
 
 	private void PrepareLibraryGrid()
 	{
-		TenTec.Windows.iGridLib.iGrid iGrid = iGridLibrary;
-		iGrid.BeginUpdate();
-		iGrid.ReadOnly = false;
-		iGrid.SelectionMode = (iGSelectionMode)3;
-		iGrid.RowMode = true;
-		iGrid.GroupBox.Visible = true;
+		iGridLibrary.BeginUpdate();
+		iGridLibrary.ReadOnly = false;
+		iGridLibrary.SelectionMode = iGSelectionMode.MultiExtended;
+		iGridLibrary.RowMode = true;
+		iGridLibrary.GroupBox.Visible = true;
 		// Columns and rows are added only temporarily, so that the preferred row height can be
 		// measured on a populated grid. Both are cleared again below, before the real columns are
 		// built.
-		iGrid.Cols.AddRange(2);
-		iGrid.Rows.AddRange(2);
-		iGrid.DefaultRow.Height = iGrid.GetPreferredRowHeight(true, true);
-		iGrid.DefaultAutoGroupRow.Height = iGrid.DefaultRow.Height;
-		iGrid.Rows.Clear();
-		iGrid.Cols.Clear();
-		TenTec.Windows.iGridLib.iGCol iGCol = iGridLibrary.Cols.Add();
-		iGCol.Key = "ID";
-		iGCol.Text = "ID";
-		iGCol.Visible = false;
-		TenTec.Windows.iGridLib.iGCol iGCol2 = iGridLibrary.Cols.Add();
-		iGCol2.Key = "Valid";
-		iGCol2.Text = "Valid";
-		iGCol2.Visible = false;
-		TenTec.Windows.iGridLib.iGCol iGCol3 = iGridLibrary.Cols.Add();
-		iGCol3.Key = "catalog";
-		iGCol3.Text = "Collection";
-		iGCol3.Visible = false;
-		iGCol3.MaxWidth = 250;
-		iGCol3.MinWidth = 10;
-		TenTec.Windows.iGridLib.iGCol iGCol4 = iGridLibrary.Cols.Add();
-		iGCol4.Key = "FilePath";
-		iGCol4.Text = "Path";
-		iGCol4.MaxWidth = 500;
-		iGCol4.MinWidth = 10;
-		TenTec.Windows.iGridLib.iGCol iGCol5 = iGridLibrary.Cols.Add();
-		iGCol5.Key = "FileName";
-		iGCol5.Text = "Filename";
-		iGCol5.AllowGrouping = false;
-		iGCol5.MaxWidth = 500;
-		iGCol5.MinWidth = 10;
-		iGCol5.AllowGrouping = false;
-		TenTec.Windows.iGridLib.iGCol iGCol6 = iGridLibrary.Cols.Add();
-		iGCol6.Key = "FileExt";
-		iGCol6.Text = "Ext";
-		iGCol6.MaxWidth = 150;
-		iGCol6.MinWidth = 10;
-		TenTec.Windows.iGridLib.iGCol iGCol7 = iGridLibrary.Cols.Add();
-		iGCol7.Key = "Created";
-		iGCol7.Text = "Created";
-		iGCol7.AllowGrouping = false;
-		iGCol7.MaxWidth = 250;
-		iGCol7.MinWidth = 10;
-		((iGStyleBase)iGCol7.CellStyle).FormatString = "{0}";
-		((iGStyleBase)iGCol7.CellStyle).FormatProvider = (IFormatProvider)new DateFormatProvider();
-		TenTec.Windows.iGridLib.iGCol iGCol8 = iGridLibrary.Cols.Add();
-		iGCol8.Key = "Modified";
-		iGCol8.Text = "Modified";
-		iGCol8.AllowGrouping = false;
-		iGCol8.MaxWidth = 250;
-		iGCol8.MinWidth = 10;
-		((iGStyleBase)iGCol8.CellStyle).FormatString = "{0}";
-		((iGStyleBase)iGCol8.CellStyle).FormatProvider = (IFormatProvider)new DateFormatProvider();
-		TenTec.Windows.iGridLib.iGCol iGCol9 = iGridLibrary.Cols.Add();
-		iGCol9.Key = "FileSize";
-		iGCol9.Text = "Size";
-		iGCol9.AllowGrouping = false;
-		iGCol9.MaxWidth = 150;
-		iGCol9.MinWidth = 10;
-		((iGStyleBase)iGCol9.CellStyle).FormatString = "{0}";
-		((iGStyleBase)iGCol9.CellStyle).FormatProvider = (IFormatProvider)new MsgSizeFormatProvider();
-		TenTec.Windows.iGridLib.iGCol iGCol10 = iGridLibrary.Cols.Add();
-		iGCol10.Key = "FileLength";
-		iGCol10.Text = "Length";
-		iGCol10.AllowGrouping = false;
-		iGCol10.MaxWidth = 150;
-		iGCol10.MinWidth = 10;
-		iGCol10.SortType = (iGSortType)2;
-		((iGStyleBase)iGCol10.CellStyle).FormatString = "{0}";
-		((iGStyleBase)iGCol10.CellStyle).FormatProvider = (IFormatProvider)new PlayLengthFormatProvider();
-		TenTec.Windows.iGridLib.iGCol iGCol11 = iGridLibrary.Cols.Add();
-		iGCol11.Key = "FileFormat";
-		iGCol11.Text = "Format";
-		iGCol11.MaxWidth = 250;
-		iGCol11.MinWidth = 10;
-		TenTec.Windows.iGridLib.iGCol iGCol12 = iGridLibrary.Cols.Add();
-		iGCol12.Key = "BitRate";
-		iGCol12.Text = "BitRate";
-		iGCol12.MaxWidth = 150;
-		iGCol12.MinWidth = 10;
-		iGCol12.SortType = (iGSortType)1;
-		TenTec.Windows.iGridLib.iGCol iGCol13 = iGridLibrary.Cols.Add();
-		iGCol13.Key = "Channels";
-		iGCol13.Text = "Channels";
-		iGCol13.MaxWidth = 150;
-		iGCol13.MinWidth = 10;
-		TenTec.Windows.iGridLib.iGCol iGCol14 = iGridLibrary.Cols.Add();
-		iGCol14.Key = "tag_Stamp";
-		iGCol14.Text = "TimeStamp";
-		iGCol14.MaxWidth = 250;
-		iGCol14.MinWidth = 10;
-		iGCol14.AllowGrouping = false;
-		((iGStyleBase)iGCol14.CellStyle).FormatString = "{0}";
-		((iGStyleBase)iGCol14.CellStyle).FormatProvider = (IFormatProvider)new DateFormatProvider();
-		TenTec.Windows.iGridLib.iGCol iGCol15 = iGridLibrary.Cols.Add();
-		iGCol15.Key = "tag_Type";
-		iGCol15.Text = "Tag";
-		iGCol15.MaxWidth = 250;
-		iGCol15.MinWidth = 10;
-		TenTec.Windows.iGridLib.iGCol iGCol16 = iGridLibrary.Cols.Add();
-		iGCol16.Key = "tag_Title";
-		iGCol16.Text = "Title";
-		iGCol16.MaxWidth = 500;
-		iGCol16.MinWidth = 10;
-		iGCol16.AllowGrouping = false;
-		TenTec.Windows.iGridLib.iGCol iGCol17 = iGridLibrary.Cols.Add();
-		iGCol17.Key = "tag_Artist";
-		iGCol17.Text = "Artist";
-		iGCol17.MaxWidth = 500;
-		iGCol17.MinWidth = 10;
-		TenTec.Windows.iGridLib.iGCol iGCol18 = iGridLibrary.Cols.Add();
-		iGCol18.Key = "tag_Album";
-		iGCol18.Text = "Album";
-		iGCol18.MaxWidth = 500;
-		iGCol18.MinWidth = 10;
-		TenTec.Windows.iGridLib.iGCol iGCol19 = iGridLibrary.Cols.Add();
-		iGCol19.Key = "tag_Track";
-		iGCol19.Text = "Track";
-		iGCol19.MaxWidth = 150;
-		iGCol19.MinWidth = 10;
-		iGCol19.AllowGrouping = false;
-		iGCol19.SortType = (iGSortType)2;
-		TenTec.Windows.iGridLib.iGCol iGCol20 = iGridLibrary.Cols.Add();
-		iGCol20.Key = "tag_Year";
-		iGCol20.Text = "Year";
-		iGCol20.MaxWidth = 150;
-		iGCol20.MinWidth = 10;
-		TenTec.Windows.iGridLib.iGCol iGCol21 = iGridLibrary.Cols.Add();
-		iGCol21.Key = "tag_Genre";
-		iGCol21.Text = "Genre";
-		iGCol21.MaxWidth = 150;
-		iGCol21.MinWidth = 10;
-		TenTec.Windows.iGridLib.iGCol iGCol22 = iGridLibrary.Cols.Add();
-		iGCol22.Key = "tag_BPM";
-		iGCol22.Text = "BPM";
-		iGCol22.MaxWidth = 150;
-		iGCol22.MinWidth = 10;
-		iGCol22.AllowGrouping = false;
-		((iGStyleBase)iGCol22.CellStyle).TextAlign = (iGContentAlignment)64;
-		((iGStyleBase)iGCol22.CellStyle).FormatString = "{0}";
-		((iGStyleBase)iGCol22.CellStyle).FormatProvider = (IFormatProvider)new BPMFormatProvider();
-		iGCol22.SortType = (iGSortType)2;
-		TenTec.Windows.iGridLib.iGCol iGCol23 = iGridLibrary.Cols.Add();
-		iGCol23.Key = "tag_Comment";
-		iGCol23.Text = "Comment";
-		iGCol23.MaxWidth = 500;
-		iGCol23.MinWidth = 10;
-		iGCol23.AllowGrouping = false;
-		TenTec.Windows.iGridLib.iGCol iGCol24 = iGridLibrary.Cols.Add();
-		iGCol24.Key = "tag_encoder";
-		iGCol24.Text = "Encoder";
-		iGCol24.MaxWidth = 250;
-		iGCol24.MinWidth = 10;
+		iGridLibrary.Cols.AddRange(2);
+		iGridLibrary.Rows.AddRange(2);
+		iGridLibrary.DefaultRow.Height = iGridLibrary.GetPreferredRowHeight(true, true);
+		iGridLibrary.DefaultAutoGroupRow.Height = iGridLibrary.DefaultRow.Height;
+		iGridLibrary.Rows.Clear();
+		iGridLibrary.Cols.Clear();
+		TenTec.Windows.iGridLib.iGCol idCol = iGridLibrary.Cols.Add();
+		idCol.Key = "ID";
+		idCol.Text = "ID";
+		idCol.Visible = false;
+		TenTec.Windows.iGridLib.iGCol validCol = iGridLibrary.Cols.Add();
+		validCol.Key = "Valid";
+		validCol.Text = "Valid";
+		validCol.Visible = false;
+		TenTec.Windows.iGridLib.iGCol catalogCol = iGridLibrary.Cols.Add();
+		catalogCol.Key = "catalog";
+		catalogCol.Text = "Collection";
+		catalogCol.Visible = false;
+		catalogCol.MaxWidth = 250;
+		catalogCol.MinWidth = 10;
+		TenTec.Windows.iGridLib.iGCol filePathCol = iGridLibrary.Cols.Add();
+		filePathCol.Key = "FilePath";
+		filePathCol.Text = "Path";
+		filePathCol.MaxWidth = 500;
+		filePathCol.MinWidth = 10;
+		TenTec.Windows.iGridLib.iGCol fileNameCol = iGridLibrary.Cols.Add();
+		fileNameCol.Key = "FileName";
+		fileNameCol.Text = "Filename";
+		fileNameCol.AllowGrouping = false;
+		fileNameCol.MaxWidth = 500;
+		fileNameCol.MinWidth = 10;
+		fileNameCol.AllowGrouping = false;
+		TenTec.Windows.iGridLib.iGCol fileExtCol = iGridLibrary.Cols.Add();
+		fileExtCol.Key = "FileExt";
+		fileExtCol.Text = "Ext";
+		fileExtCol.MaxWidth = 150;
+		fileExtCol.MinWidth = 10;
+		TenTec.Windows.iGridLib.iGCol createdCol = iGridLibrary.Cols.Add();
+		createdCol.Key = "Created";
+		createdCol.Text = "Created";
+		createdCol.AllowGrouping = false;
+		createdCol.MaxWidth = 250;
+		createdCol.MinWidth = 10;
+		createdCol.CellStyle.FormatString = "{0}";
+		createdCol.CellStyle.FormatProvider = new DateFormatProvider();
+		TenTec.Windows.iGridLib.iGCol modifiedCol = iGridLibrary.Cols.Add();
+		modifiedCol.Key = "Modified";
+		modifiedCol.Text = "Modified";
+		modifiedCol.AllowGrouping = false;
+		modifiedCol.MaxWidth = 250;
+		modifiedCol.MinWidth = 10;
+		modifiedCol.CellStyle.FormatString = "{0}";
+		modifiedCol.CellStyle.FormatProvider = new DateFormatProvider();
+		TenTec.Windows.iGridLib.iGCol fileSizeCol = iGridLibrary.Cols.Add();
+		fileSizeCol.Key = "FileSize";
+		fileSizeCol.Text = "Size";
+		fileSizeCol.AllowGrouping = false;
+		fileSizeCol.MaxWidth = 150;
+		fileSizeCol.MinWidth = 10;
+		fileSizeCol.CellStyle.FormatString = "{0}";
+		fileSizeCol.CellStyle.FormatProvider = new MsgSizeFormatProvider();
+		TenTec.Windows.iGridLib.iGCol fileLengthCol = iGridLibrary.Cols.Add();
+		fileLengthCol.Key = "FileLength";
+		fileLengthCol.Text = "Length";
+		fileLengthCol.AllowGrouping = false;
+		fileLengthCol.MaxWidth = 150;
+		fileLengthCol.MinWidth = 10;
+		fileLengthCol.SortType = (iGSortType)2;
+		fileLengthCol.CellStyle.FormatString = "{0}";
+		fileLengthCol.CellStyle.FormatProvider = new PlayLengthFormatProvider();
+		TenTec.Windows.iGridLib.iGCol fileFormatCol = iGridLibrary.Cols.Add();
+		fileFormatCol.Key = "FileFormat";
+		fileFormatCol.Text = "Format";
+		fileFormatCol.MaxWidth = 250;
+		fileFormatCol.MinWidth = 10;
+		TenTec.Windows.iGridLib.iGCol bitRateCol = iGridLibrary.Cols.Add();
+		bitRateCol.Key = "BitRate";
+		bitRateCol.Text = "BitRate";
+		bitRateCol.MaxWidth = 150;
+		bitRateCol.MinWidth = 10;
+		bitRateCol.SortType = (iGSortType)1;
+		TenTec.Windows.iGridLib.iGCol channelsCol = iGridLibrary.Cols.Add();
+		channelsCol.Key = "Channels";
+		channelsCol.Text = "Channels";
+		channelsCol.MaxWidth = 150;
+		channelsCol.MinWidth = 10;
+		TenTec.Windows.iGridLib.iGCol stampCol = iGridLibrary.Cols.Add();
+		stampCol.Key = "tag_Stamp";
+		stampCol.Text = "TimeStamp";
+		stampCol.MaxWidth = 250;
+		stampCol.MinWidth = 10;
+		stampCol.AllowGrouping = false;
+		stampCol.CellStyle.FormatString = "{0}";
+		stampCol.CellStyle.FormatProvider = new DateFormatProvider();
+		TenTec.Windows.iGridLib.iGCol tagTypeCol = iGridLibrary.Cols.Add();
+		tagTypeCol.Key = "tag_Type";
+		tagTypeCol.Text = "Tag";
+		tagTypeCol.MaxWidth = 250;
+		tagTypeCol.MinWidth = 10;
+		TenTec.Windows.iGridLib.iGCol titleCol = iGridLibrary.Cols.Add();
+		titleCol.Key = "tag_Title";
+		titleCol.Text = "Title";
+		titleCol.MaxWidth = 500;
+		titleCol.MinWidth = 10;
+		titleCol.AllowGrouping = false;
+		TenTec.Windows.iGridLib.iGCol artistCol = iGridLibrary.Cols.Add();
+		artistCol.Key = "tag_Artist";
+		artistCol.Text = "Artist";
+		artistCol.MaxWidth = 500;
+		artistCol.MinWidth = 10;
+		TenTec.Windows.iGridLib.iGCol albumCol = iGridLibrary.Cols.Add();
+		albumCol.Key = "tag_Album";
+		albumCol.Text = "Album";
+		albumCol.MaxWidth = 500;
+		albumCol.MinWidth = 10;
+		TenTec.Windows.iGridLib.iGCol trackCol = iGridLibrary.Cols.Add();
+		trackCol.Key = "tag_Track";
+		trackCol.Text = "Track";
+		trackCol.MaxWidth = 150;
+		trackCol.MinWidth = 10;
+		trackCol.AllowGrouping = false;
+		trackCol.SortType = (iGSortType)2;
+		TenTec.Windows.iGridLib.iGCol yearCol = iGridLibrary.Cols.Add();
+		yearCol.Key = "tag_Year";
+		yearCol.Text = "Year";
+		yearCol.MaxWidth = 150;
+		yearCol.MinWidth = 10;
+		TenTec.Windows.iGridLib.iGCol genreCol = iGridLibrary.Cols.Add();
+		genreCol.Key = "tag_Genre";
+		genreCol.Text = "Genre";
+		genreCol.MaxWidth = 150;
+		genreCol.MinWidth = 10;
+		TenTec.Windows.iGridLib.iGCol bpmCol = iGridLibrary.Cols.Add();
+		bpmCol.Key = "tag_BPM";
+		bpmCol.Text = "BPM";
+		bpmCol.MaxWidth = 150;
+		bpmCol.MinWidth = 10;
+		bpmCol.AllowGrouping = false;
+		bpmCol.CellStyle.TextAlign = (iGContentAlignment)64;
+		bpmCol.CellStyle.FormatString = "{0}";
+		bpmCol.CellStyle.FormatProvider = new BPMFormatProvider();
+		bpmCol.SortType = (iGSortType)2;
+		TenTec.Windows.iGridLib.iGCol commentCol = iGridLibrary.Cols.Add();
+		commentCol.Key = "tag_Comment";
+		commentCol.Text = "Comment";
+		commentCol.MaxWidth = 500;
+		commentCol.MinWidth = 10;
+		commentCol.AllowGrouping = false;
+		TenTec.Windows.iGridLib.iGCol encoderCol = iGridLibrary.Cols.Add();
+		encoderCol.Key = "tag_encoder";
+		encoderCol.Text = "Encoder";
+		encoderCol.MaxWidth = 250;
+		encoderCol.MinWidth = 10;
 		// The saved layout can be applied only after every column key exists. It must also come
 		// before EndUpdate, so the grid repaints once, with the restored layout.
 		DoGetLayout();
-		TenTec.Windows.iGridLib.iGrid obj = iGridLibrary;
-		obj.EndUpdate();
-		((Control)obj).ContextMenuStrip = cmRClick;
+		iGridLibrary.EndUpdate();
+		iGridLibrary.ContextMenuStrip = cmRClick;
 	}
 
 	private void DoGetLayout()
 	{
-		string text = Conversions.ToString(Properties.Settings.Default["myLayout"]);
+		string layout = Conversions.ToString(Properties.Settings.Default["myLayout"]);
 		// An empty saved layout leaves the column defaults untouched, and bResetLayout is not set.
-		if (string.IsNullOrEmpty(text))
+		if (string.IsNullOrEmpty(layout))
 		{
 			return;
 		}
@@ -697,7 +689,7 @@ public partial class frmMain : Form
 		try
 		{
 			// A layout string the grid rejects is ignored, leaving the default columns in place.
-			iGridLibrary.LayoutObject.Text = text;
+			iGridLibrary.LayoutObject.Text = layout;
 		}
 		catch (Exception ex)
 		{
@@ -708,32 +700,32 @@ public partial class frmMain : Form
 
 	private void DoGetDetailsOld()
 	{
-		string text = "";
+		string filePath = "";
 		try
 		{
-			text = Conversions.ToString(iGridLibrary.CurRow.Cells["FilePath"].Value);
+			filePath = Conversions.ToString(iGridLibrary.CurRow.Cells["FilePath"].Value);
 		}
 		catch (Exception ex)
 		{
 			ProjectData.SetProjectError(ex);
 			ProjectData.ClearProjectError();
 		}
-		if (string.IsNullOrEmpty(text))
+		if (string.IsNullOrEmpty(filePath))
 		{
 			return;
 		}
-		if (!text.EndsWith("\\"))
+		if (!filePath.EndsWith("\\"))
 		{
-			text += "\\";
+			filePath += "\\";
 		}
-		text = Conversions.ToString(Operators.ConcatenateObject(text, iGridLibrary.CurRow.Cells["FileName"].Value));
-		frmFI_any obj = new frmFI_any
+		filePath = Conversions.ToString(Operators.ConcatenateObject(filePath, iGridLibrary.CurRow.Cells["FileName"].Value));
+		frmFI_any detailsForm = new frmFI_any
 		{
-			myPath = text
+			myPath = filePath
 		};
-		obj.ReadFile();
-		((Form)obj).ShowDialog();
-		((Form)obj).Dispose();
+		detailsForm.ReadFile();
+		detailsForm.ShowDialog();
+		detailsForm.Dispose();
 	}
 
 	private void mnuWinRTL_Click(object sender, EventArgs e)
@@ -749,12 +741,12 @@ public partial class frmMain : Form
 		mnuWinRTL.Checked = modCommon.bRTL;
 		if (modCommon.bRTL)
 		{
-			((Control)this).RightToLeft = RightToLeft.Yes;
+			RightToLeft = RightToLeft.Yes;
 			pnlDrag.Dock = DockStyle.Right;
 		}
 		else
 		{
-			((Control)this).RightToLeft = RightToLeft.No;
+			RightToLeft = RightToLeft.No;
 			pnlDrag.Dock = DockStyle.Left;
 		}
 		ApplyRtlFixes();
@@ -787,21 +779,21 @@ public partial class frmMain : Form
 	{
 		// The window state is saved before minimizing, so the main window returns to maximized or
 		// normal afterwards.
-		FormWindowState windowState = ((Form)this).WindowState;
+		FormWindowState windowState = WindowState;
 		if (modCommon.bMinimizeTools)
 		{
-			((Form)this).WindowState = FormWindowState.Minimized;
+			WindowState = FormWindowState.Minimized;
 		}
 		DoFileScan();
 		if (modCommon.bMinimizeTools)
 		{
-			((Form)this).WindowState = windowState;
+			WindowState = windowState;
 		}
 		PrepareSearchCollection();
 		DoSearchRequest();
 		if (modCommon.bAutoFireWizard)
 		{
-			((Control)this).Enabled = false;
+			Enabled = false;
 			Application.DoEvents();
 			TimerA.Interval = 1000;
 			TimerA.Enabled = true;
@@ -814,37 +806,37 @@ public partial class frmMain : Form
 
 	private void DoFileScan()
 	{
-		frmFolderScan obj = new frmFolderScan();
-		PrepareToolWindow((Form)(object)obj);
+		frmFolderScan scanForm = new frmFolderScan();
+		PrepareToolWindow(scanForm);
 		if (modCommon.bRTL)
 		{
-			((Control)obj).RightToLeft = RightToLeft.Yes;
+			scanForm.RightToLeft = RightToLeft.Yes;
 		}
-		string text = modCommon.sSourcePath;
-		if (!string.IsNullOrEmpty(text))
+		string sourcePath = modCommon.sSourcePath;
+		if (!string.IsNullOrEmpty(sourcePath))
 		{
-			obj.txtSourcePath.Text = text;
+			scanForm.txtSourcePath.Text = sourcePath;
 		}
 		else
 		{
-			obj.txtSourcePath.Text = "c:\\";
+			scanForm.txtSourcePath.Text = "c:\\";
 		}
-		((Form)obj).ShowDialog();
+		scanForm.ShowDialog();
 		// The grid is rebuilt only when the scan dialog reports a change. Cancelling the dialog
 		// leaves the loaded data as it is.
-		if (obj.bDirty)
+		if (scanForm.bDirty)
 		{
 			iGridLibrary.Rows.Clear();
-			((Control)iGridLibrary).Visible = true;
+			iGridLibrary.Visible = true;
 			// The current row is cleared before the rows are reloaded, so no reference to a
 			// removed row survives the reload.
 			iGridLibrary.CurRow = null;
 			DoRowRefresh();
-			((Control)this).Cursor = Cursors.WaitCursor;
+			Cursor = Cursors.WaitCursor;
 			DoRestartWorld();
-			((Control)this).Cursor = Cursors.Default;
+			Cursor = Cursors.Default;
 		}
-		((Form)obj).Dispose();
+		scanForm.Dispose();
 	}
 
 	private void DoClearAllData()
@@ -859,7 +851,7 @@ public partial class frmMain : Form
 		{
 			return;
 		}
-		((Control)this).Cursor = Cursors.WaitCursor;
+		Cursor = Cursors.WaitCursor;
 		Application.DoEvents();
 		// The purge happens before the tag display is cleared and the grid is reloaded, so the
 		// reload reads the emptied database.
@@ -868,7 +860,7 @@ public partial class frmMain : Form
 		DoRestartWorld();
 		PrepareSearchCollection();
 		DoSearchRequest();
-		((Control)this).Cursor = Cursors.Default;
+		Cursor = Cursors.Default;
 	}
 
 	private void mnuToolsTagScan_Click(object sender, EventArgs e)
