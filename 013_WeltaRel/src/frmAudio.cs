@@ -562,22 +562,21 @@ namespace WeltaRel
 
         private void ShowPitch()
         {
-            // This local double hides the field. The label shows (slider - 75) / 5, so each slider
-            // step is 0.2. Slider 76 shows "+0.2", 80 shows "+1.0", 70 shows "-1.0" and 75 shows
-            // "+0.0".
-            double iPitch = (double)slPitchSlider.Value;
+            // The label shows (slider - 75) / 5, so each slider step is 0.2. Slider 76 shows
+            // "+0.2", 80 shows "+1.0", 70 shows "-1.0" and 75 shows "+0.0".
+            double pitchOffset = slPitchSlider.Value;
 
             // From a range of 0 to 150 with default of 75
             // To a range of - to + as steps of 0.2
 
-            iPitch -= 75d;
+            pitchOffset -= 75d;
             // The test is against -0.1 rather than 0 so that zero also gets a "+" sign.
-            if (iPitch > -0.1d)
-                lblPitchStatus.Text = "+" + (iPitch / 5.0d).ToString();
+            if (pitchOffset > -0.1d)
+                lblPitchStatus.Text = "+" + (pitchOffset / 5.0d).ToString();
             else
-                lblPitchStatus.Text = (iPitch / 5.0d).ToString();
+                lblPitchStatus.Text = (pitchOffset / 5.0d).ToString();
             // Whole numbers get ".0" appended, so every reading has one decimal place.
-            if ((iPitch % 5.0d) == 0.0d)
+            if ((pitchOffset % 5.0d) == 0.0d)
                 lblPitchStatus.Text += ".0";
         }
 
@@ -608,7 +607,7 @@ namespace WeltaRel
                 {
                     // Fallback if the engine fails (new WMA, FLAC etc)
                     var id3 = new ID3Tag(sTrackFullPath);
-                    iTrackLength = (int)Math.Round((double)(id3.GetDuration() * 1000f));
+                    iTrackLength = (int)Math.Round(id3.GetDuration() * 1000f);
                 }
                 catch (Exception)
                 {
@@ -867,12 +866,12 @@ namespace WeltaRel
 
         private void FontRuler()
         {
-            int lwid;
+            int textWidth;
             using (var g = CreateGraphics())
-                lwid = (int)Math.Round((double)g.MeasureString("100", lblSpeedStatus.Font).Width);
+                textWidth = (int)Math.Round(g.MeasureString("100", lblSpeedStatus.Font).Width);
             // Measures "100" in the status-label font. A width over 20 px sets bLargeFonts, and
             // Load then shrinks the three status labels to 5 pt.
-            if (lwid > 20)
+            if (textWidth > 20)
             {
                 bLargeFonts = true;
             }
@@ -960,7 +959,7 @@ namespace WeltaRel
         {
             // Clearing the handle makes Play start the track again, and makes Stop and Pause do
             // nothing.
-            if ((int)wParam == mySoundNumber)
+            if (wParam == mySoundNumber)
             {
                 mySoundNumber = 0;
                 PlayProgressBar1.Val1 = 0;
@@ -972,20 +971,19 @@ namespace WeltaRel
         private void ABX_PlayTimeRemaining(int message, short wParam, int lParam)
         {
             // Events from a sound that was already replaced carry another handle and are ignored.
-            if ((int)wParam == mySoundNumber)
+            if (wParam == mySoundNumber)
             {
                 // This check keeps the division by iTrackLength below from running when the length
                 // could not be read.
                 if (iTrackLength > 0)
                 {
-                    int i1, i2;
-                    // lParam is the remaining time in seconds, so i1 is the elapsed seconds and i2
-                    // the remaining seconds. For a 200000 ms track with lParam 50, i1 is 150, i2
-                    // is 50 and the bar is at 75 percent.
-                    i1 = (int)Math.Round(iTrackLength / 1000.0d - lParam);
-                    i2 = (int)Math.Round(iTrackLength / 1000.0d - i1);
-                    PlayProgressBar1.Val1 = i1;
-                    PlayProgressBar1.Val2 = i2;
+                    int elapsedSeconds, remainingSeconds;
+                    // lParam is the remaining time in seconds. For a 200000 ms track with lParam
+                    // 50, 150 seconds have elapsed, 50 remain and the bar is at 75 percent.
+                    elapsedSeconds = (int)Math.Round(iTrackLength / 1000.0d - lParam);
+                    remainingSeconds = (int)Math.Round(iTrackLength / 1000.0d - elapsedSeconds);
+                    PlayProgressBar1.Val1 = elapsedSeconds;
+                    PlayProgressBar1.Val2 = remainingSeconds;
                     PlayProgressBar1.Value = (int)Math.Round(Conversion.Int(100.0d - lParam * 1000.0d / iTrackLength * 100.0d));
                 }
                 else
