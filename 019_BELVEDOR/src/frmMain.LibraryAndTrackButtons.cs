@@ -24,81 +24,81 @@ namespace BELVEDOR
 			string path = filename + ".tmp";
 			// Set once the temp file is fully written; after that point the temp file is not
 			// deleted on failure, because it may be the only complete copy.
-			bool flag = false;
+			bool tempWritten = false;
 			try
 			{
 				XmlDocument xmlDocument = new XmlDocument();
-				XmlElement xmlElement = xmlDocument.CreateElement("AMPS_FX_Library");
-				xmlDocument.AppendChild(xmlElement);
+				XmlElement rootElement = xmlDocument.CreateElement("AMPS_FX_Library");
+				xmlDocument.AppendChild(rootElement);
 				// Grid rows are addressed as bank*100 + section*10 + track, so bank 3, section 4,
 				// track 7 is row 347; the three loops below depend on this layout of 1000 rows.
 				for (int i = 0; i <= 9; i++)
 				{
-					XmlElement xmlElement2 = xmlDocument.CreateElement("Bank");
-					bool flag2 = false;
-					xmlElement2.SetAttribute("Index", i.ToString());
+					XmlElement bankElement = xmlDocument.CreateElement("Bank");
+					bool writeBank = false;
+					bankElement.SetAttribute("Index", i.ToString());
 					// Bank names are stored only on the first row of each bank, row i*100.
-					xmlElement2.SetAttribute("Name", XmlSafe(iGridFX.Cells[checked(i * 100), "Bank"].Value));
+					bankElement.SetAttribute("Name", XmlSafe(iGridFX.Cells[checked(i * 100), "Bank"].Value));
 					// A bank whose name differs from its default index text is written even if it
 					// holds no tracks, so a renamed empty bank survives a save and load.
 					if (Conversions.ToBoolean(Operators.ConditionalCompareObjectNotEqual(iGridFX.Cells[checked(i * 100), "Bank"].Value, i.ToString(), false)))
 					{
-						flag2 = true;
+						writeBank = true;
 					}
 					for (int j = 0; j <= 9; j++)
 					{
-						XmlElement xmlElement3 = xmlDocument.CreateElement("Section");
-						bool flag3 = false;
-						xmlElement3.SetAttribute("Index", j.ToString());
+						XmlElement sectionElement = xmlDocument.CreateElement("Section");
+						bool writeSection = false;
+						sectionElement.SetAttribute("Index", j.ToString());
 						// Section names sit on the first row of each section, row i*100 + j*10,
 						// for example 350 for bank 3, section 5.
-						xmlElement3.SetAttribute("Name", XmlSafe(iGridFX.Cells[checked(i * 100 + j * 10), "Section"].Value));
+						sectionElement.SetAttribute("Name", XmlSafe(iGridFX.Cells[checked(i * 100 + j * 10), "Section"].Value));
 						if (Conversions.ToBoolean(Operators.ConditionalCompareObjectNotEqual(iGridFX.Cells[checked(i * 100 + j * 10), "Section"].Value, j.ToString(), false)))
 						{
-							flag3 = true;
+							writeSection = true;
 						}
 						for (int k = 0; k <= 9; k++)
 						{
-							iGRow iGRow = iGridFX.Rows[checked(i * 100 + j * 10 + k)];
+							iGRow row = iGridFX.Rows[checked(i * 100 + j * 10 + k)];
 							// Only rows whose Ready cell equals 1 are saved; empty slots produce
 							// no Track element.
-							if (!Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(iGRow.Cells["Ready"].Value, 1, false)))
+							if (!Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(row.Cells["Ready"].Value, 1, false)))
 							{
 								continue;
 							}
-							XmlElement xmlElement4 = xmlDocument.CreateElement("Track");
-							xmlElement4.SetAttribute("Number", k.ToString());
-							xmlElement4.SetAttribute("Name", XmlSafe(iGRow.Cells["Name"].Value));
-							xmlElement4.SetAttribute("Graphic", XmlSafe(iGRow.Cells["Graphic"].Value));
-							xmlElement4.SetAttribute("Fullpath", XmlSafe(iGRow.Cells["Fullpath"].Value));
-							xmlElement4.SetAttribute("Loop", XmlSafe(iGRow.Cells["Loop"].Value));
-							xmlElement4.SetAttribute("Length", XmlSafe(iGRow.Cells["Length"].Value));
-							xmlElement4.SetAttribute("Volume", XmlSafe(iGRow.Cells["Volume"].Value));
-							xmlElement4.SetAttribute("Speed", XmlSafe(iGRow.Cells["Speed"].Value));
-							xmlElement4.SetAttribute("Pitch", XmlSafe(iGRow.Cells["Pitch"].Value));
+							XmlElement trackElement = xmlDocument.CreateElement("Track");
+							trackElement.SetAttribute("Number", k.ToString());
+							trackElement.SetAttribute("Name", XmlSafe(row.Cells["Name"].Value));
+							trackElement.SetAttribute("Graphic", XmlSafe(row.Cells["Graphic"].Value));
+							trackElement.SetAttribute("Fullpath", XmlSafe(row.Cells["Fullpath"].Value));
+							trackElement.SetAttribute("Loop", XmlSafe(row.Cells["Loop"].Value));
+							trackElement.SetAttribute("Length", XmlSafe(row.Cells["Length"].Value));
+							trackElement.SetAttribute("Volume", XmlSafe(row.Cells["Volume"].Value));
+							trackElement.SetAttribute("Speed", XmlSafe(row.Cells["Speed"].Value));
+							trackElement.SetAttribute("Pitch", XmlSafe(row.Cells["Pitch"].Value));
 							// The comment is stored as element text rather than as an attribute,
 							// and DoLoadLibrary reads it back from InnerText.
-							XmlNode newChild = xmlDocument.CreateTextNode(XmlSafe(iGRow.Cells["Comment"].Value));
-							xmlElement4.AppendChild(newChild);
-							flag3 = true;
-							xmlElement3.AppendChild(xmlElement4);
+							XmlNode commentNode = xmlDocument.CreateTextNode(XmlSafe(row.Cells["Comment"].Value));
+							trackElement.AppendChild(commentNode);
+							writeSection = true;
+							sectionElement.AppendChild(trackElement);
 						}
 						// A section is written only if it has a track or a custom name, and it
 						// also forces its bank to be written; empty default banks and sections are
 						// left out of the file.
-						if (flag3)
+						if (writeSection)
 						{
-							flag2 = true;
-							xmlElement2.AppendChild(xmlElement3);
+							writeBank = true;
+							bankElement.AppendChild(sectionElement);
 						}
 					}
-					if (flag2)
+					if (writeBank)
 					{
-						xmlElement.AppendChild(xmlElement2);
+						rootElement.AppendChild(bankElement);
 					}
 				}
 				xmlDocument.Save(path);
-				flag = true;
+				tempWritten = true;
 				modCommon.CommitTempFile(path, filename);
 				// A recovery copy must not change the current file name or clear the dirty flag,
 				// or the real library would look saved when it is not.
@@ -111,12 +111,12 @@ namespace BELVEDOR
 				}
 				return true;
 			}
-			catch (Exception value)
+			catch (Exception ex)
 			{
 				// A temp file from a failed or partial XmlDocument.Save is removed here; errors
 				// from the delete are ignored so the original exception is the one that gets
 				// logged.
-				if (!flag)
+				if (!tempWritten)
 				{
 					try
 					{
@@ -126,12 +126,12 @@ namespace BELVEDOR
 					{
 					}
 				}
-				Logger.Log("Library save failed: " + filename + ": " + value.ToString(), Logger.LogLevels.Severe);
+				Logger.Log("Library save failed: " + filename + ": " + ex.ToString(), Logger.LogLevels.Severe);
 				// No message box during a recovery save, because that runs while the form is
 				// closing for shutdown.
 				if (!bRecoveryCopy)
 				{
-					Interaction.MsgBox("The library could not be saved.\r\n" + value.Message, MsgBoxStyle.OkOnly, "Error");
+					Interaction.MsgBox("The library could not be saved.\r\n" + ex.Message, MsgBoxStyle.OkOnly, "Error");
 				}
 				return false;
 			}
