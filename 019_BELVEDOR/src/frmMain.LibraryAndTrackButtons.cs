@@ -150,24 +150,24 @@ namespace BELVEDOR
 		{
 			string text = Conversions.ToString(Operators.ConcatenateObject(value, ""));
 			StringBuilder stringBuilder = new StringBuilder(text.Length);
-			int num = 0;
-			while (num < text.Length)
+			int pos = 0;
+			while (pos < text.Length)
 			{
 				// IsXmlSurrogatePair takes the low surrogate first, which is why the arguments are
-				// in the order num + 1, then num.
-				if (num + 1 < text.Length && XmlConvert.IsXmlSurrogatePair(text[num + 1], text[num]))
+				// in the order pos + 1, then pos.
+				if (pos + 1 < text.Length && XmlConvert.IsXmlSurrogatePair(text[pos + 1], text[pos]))
 				{
-					stringBuilder.Append(text[num]).Append(text[checked(num + 1)]);
-					num = checked(num + 2);
+					stringBuilder.Append(text[pos]).Append(text[checked(pos + 1)]);
+					pos = checked(pos + 2);
 					continue;
 				}
 				// Lone surrogates and control characters that XML does not allow are dropped
 				// without any replacement.
-				if (XmlConvert.IsXmlChar(text[num]))
+				if (XmlConvert.IsXmlChar(text[pos]))
 				{
-					stringBuilder.Append(text[num]);
+					stringBuilder.Append(text[pos]);
 				}
-				num = checked(num + 1);
+				pos = checked(pos + 1);
 			}
 			return stringBuilder.ToString();
 		}
