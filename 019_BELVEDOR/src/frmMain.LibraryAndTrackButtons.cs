@@ -300,75 +300,75 @@ namespace BELVEDOR
 			// Bank names, section names and tracks are first collected into these holders, and the
 			// grid is cleared only once the whole file has parsed. That way a bad file leaves the
 			// current library intact.
-			string[] array = new string[10];
-			string[] array2 = new string[100];
-			List<LibraryTrack> list = new List<LibraryTrack>();
+			string[] bankNames = new string[10];
+			string[] sectionNames = new string[100];
+			List<LibraryTrack> tracks = new List<LibraryTrack>();
 			// Counts entries skipped because of a bad index or track number; the count is reported
 			// after loading.
-			int num = 0;
+			int skipped = 0;
 			try
 			{
 				XmlDocument xmlDocument = new XmlDocument();
 				xmlDocument.Load(SourceFile);
-				int num2 = 0;
-				foreach (XmlElement item in xmlDocument.DocumentElement.SelectNodes("/*/Bank"))
+				int bankOrder = 0;
+				foreach (XmlElement bankElement in xmlDocument.DocumentElement.SelectNodes("/*/Bank"))
 				{
 					// The Index attribute wins when present; without it, the position in the
 					// document is used, so files that lack Index still load in order.
-					int num3 = ReadLibraryIndex(item, num2);
-					num2 = checked(num2 + 1);
-					if (num3 < 0)
+					int bank = ReadLibraryIndex(bankElement, bankOrder);
+					bankOrder = checked(bankOrder + 1);
+					if (bank < 0)
 					{
-						num = checked(num + 1);
+						skipped = checked(skipped + 1);
 						continue;
 					}
-					array[num3] = item.GetAttribute("Name");
-					int num4 = 0;
-					foreach (XmlElement item2 in item.SelectNodes("Section"))
+					bankNames[bank] = bankElement.GetAttribute("Name");
+					int sectionOrder = 0;
+					foreach (XmlElement sectionElement in bankElement.SelectNodes("Section"))
 					{
-						int num5 = ReadLibraryIndex(item2, num4);
-						num4 = checked(num4 + 1);
-						if (num5 < 0)
+						int section = ReadLibraryIndex(sectionElement, sectionOrder);
+						sectionOrder = checked(sectionOrder + 1);
+						if (section < 0)
 						{
-							num = checked(num + 1);
+							skipped = checked(skipped + 1);
 							continue;
 						}
 						// Section names are kept by bank*10 + section, giving 0 to 99.
-						array2[checked(num3 * 10 + num5)] = item2.GetAttribute("Name");
-						foreach (XmlElement item3 in item2.SelectNodes("Track"))
+						sectionNames[checked(bank * 10 + section)] = sectionElement.GetAttribute("Name");
+						foreach (XmlElement trackElement in sectionElement.SelectNodes("Track"))
 						{
 							// Track numbers outside 0 to 9 are skipped rather than being allowed
 							// to spill into another section's rows.
-							if (!int.TryParse(item3.GetAttribute("Number"), out var result) || result < 0 || result > 9)
+							if (!int.TryParse(trackElement.GetAttribute("Number"), out var trackNumber) || trackNumber < 0 || trackNumber > 9)
 							{
-								num = checked(num + 1);
+								skipped = checked(skipped + 1);
 								continue;
 							}
 							LibraryTrack libraryTrack = new LibraryTrack();
-							libraryTrack.Row = checked(num3 * 100 + num5 * 10 + result);
-							libraryTrack.Name = item3.GetAttribute("Name");
-							libraryTrack.Graphic = item3.GetAttribute("Graphic");
-							libraryTrack.FullPath = item3.GetAttribute("Fullpath");
-							string attribute = item3.GetAttribute("Loop");
+							libraryTrack.Row = checked(bank * 100 + section * 10 + trackNumber);
+							libraryTrack.Name = trackElement.GetAttribute("Name");
+							libraryTrack.Graphic = trackElement.GetAttribute("Graphic");
+							libraryTrack.FullPath = trackElement.GetAttribute("Fullpath");
+							string loopText = trackElement.GetAttribute("Loop");
 							// Loop accepts either "1" or "True", ignoring case.
-							libraryTrack.LoopTrack = attribute == "1" || string.Equals(attribute, "True", StringComparison.OrdinalIgnoreCase);
+							libraryTrack.LoopTrack = loopText == "1" || string.Equals(loopText, "True", StringComparison.OrdinalIgnoreCase);
 							// Out-of-range numbers are clamped to the range and unreadable ones
 							// get the default. For example, Volume 250 becomes 200, and a missing
 							// Pitch becomes 1000.
-							libraryTrack.Length = ReadLibraryNumber(item3, "Length", 0, 0, int.MaxValue);
-							libraryTrack.Volume = ReadLibraryNumber(item3, "Volume", 100, 0, 200);
-							libraryTrack.Speed = ReadLibraryNumber(item3, "Speed", 100, 90, 110);
-							libraryTrack.Pitch = ReadLibraryNumber(item3, "Pitch", 1000, 500, 1500);
-							libraryTrack.Comment = item3.InnerText;
-							list.Add(libraryTrack);
+							libraryTrack.Length = ReadLibraryNumber(trackElement, "Length", 0, 0, int.MaxValue);
+							libraryTrack.Volume = ReadLibraryNumber(trackElement, "Volume", 100, 0, 200);
+							libraryTrack.Speed = ReadLibraryNumber(trackElement, "Speed", 100, 90, 110);
+							libraryTrack.Pitch = ReadLibraryNumber(trackElement, "Pitch", 1000, 500, 1500);
+							libraryTrack.Comment = trackElement.InnerText;
+							tracks.Add(libraryTrack);
 						}
 					}
 				}
 			}
-			catch (Exception value)
+			catch (Exception ex)
 			{
-				Logger.Log("Library load failed: " + SourceFile + ": " + value.ToString(), Logger.LogLevels.Severe);
-				Interaction.MsgBox("The library could not be loaded.\r\n" + value.Message, MsgBoxStyle.SystemModal, "Error");
+				Logger.Log("Library load failed: " + SourceFile + ": " + ex.ToString(), Logger.LogLevels.Severe);
+				Interaction.MsgBox("The library could not be loaded.\r\n" + ex.Message, MsgBoxStyle.SystemModal, "Error");
 				return;
 			}
 			try
@@ -380,52 +380,52 @@ namespace BELVEDOR
 				PictureCache.ClearPictureMemory();
 				for (int i = 0; i <= 9; i++)
 				{
-					if (array[i] != null)
+					if (bankNames[i] != null)
 					{
-						iGridFX.Cells[checked(i * 100), "Bank"].Value = array[i];
+						iGridFX.Cells[checked(i * 100), "Bank"].Value = bankNames[i];
 					}
 				}
 				for (int j = 0; j <= 99; j++)
 				{
-					if (array2[j] != null)
+					if (sectionNames[j] != null)
 					{
 						// Maps the index back to a row: entry 35 becomes bank 3, section 5, row
 						// 350.
-						iGridFX.Cells[checked(j / 10 * 100 + j % 10 * 10), "Section"].Value = array2[j];
+						iGridFX.Cells[checked(j / 10 * 100 + j % 10 * 10), "Section"].Value = sectionNames[j];
 					}
 				}
-				int num6 = 0;
-				foreach (LibraryTrack item4 in list)
+				int missingFiles = 0;
+				foreach (LibraryTrack track in tracks)
 				{
-					iGRow iGRow = iGridFX.Rows[item4.Row];
+					iGRow row = iGridFX.Rows[track.Row];
 					// Each track row copies its bank and section names from the first row of its
 					// bank (row/100*100) and the first row of its section (row/10*10).
-					iGRow.Cells["Bank"].Value = iGridFX.Cells[checked(item4.Row / 100 * 100), "Bank"].Value;
-					iGRow.Cells["Section"].Value = iGridFX.Cells[checked(item4.Row / 10 * 10), "Section"].Value;
-					iGRow.Cells["Name"].Value = item4.Name;
-					iGRow.Cells["Graphic"].Value = item4.Graphic;
-					iGRow.Cells["Fullpath"].Value = item4.FullPath;
-					if (item4.LoopTrack)
+					row.Cells["Bank"].Value = iGridFX.Cells[checked(track.Row / 100 * 100), "Bank"].Value;
+					row.Cells["Section"].Value = iGridFX.Cells[checked(track.Row / 10 * 10), "Section"].Value;
+					row.Cells["Name"].Value = track.Name;
+					row.Cells["Graphic"].Value = track.Graphic;
+					row.Cells["Fullpath"].Value = track.FullPath;
+					if (track.LoopTrack)
 					{
-						iGRow.Cells["Loop"].Value = "1";
-						iGRow.Cells["VisualLength"].Value = "LOOP";
+						row.Cells["Loop"].Value = "1";
+						row.Cells["VisualLength"].Value = "LOOP";
 					}
 					else
 					{
-						iGRow.Cells["Loop"].Value = "0";
-						iGRow.Cells["VisualLength"].Value = modCommon.PlayTimeFormat(item4.Length);
+						row.Cells["Loop"].Value = "0";
+						row.Cells["VisualLength"].Value = modCommon.PlayTimeFormat(track.Length);
 					}
-					iGRow.Cells["Length"].Value = item4.Length;
-					iGRow.Cells["Volume"].Value = item4.Volume;
-					iGRow.Cells["Speed"].Value = item4.Speed;
-					iGRow.Cells["Pitch"].Value = item4.Pitch;
-					iGRow.Cells["Comment"].Value = item4.Comment;
-					iGRow.Cells["Ready"].Value = 1;
+					row.Cells["Length"].Value = track.Length;
+					row.Cells["Volume"].Value = track.Volume;
+					row.Cells["Speed"].Value = track.Speed;
+					row.Cells["Pitch"].Value = track.Pitch;
+					row.Cells["Comment"].Value = track.Comment;
+					row.Cells["Ready"].Value = 1;
 					// A track whose audio file is missing is still loaded; it is only counted for
 					// the report.
-					if (string.IsNullOrEmpty(item4.FullPath) || !File.Exists(item4.FullPath))
+					if (string.IsNullOrEmpty(track.FullPath) || !File.Exists(track.FullPath))
 					{
-						num6 = checked(num6 + 1);
+						missingFiles = checked(missingFiles + 1);
 					}
 				}
 				SetBank();
@@ -435,23 +435,23 @@ namespace BELVEDOR
 				sMyShortName = modCommon.ParseName(sMyFileName);
 				bDirtyLibrary = false;
 				HistoryEvent("Load " + sMyShortName);
-				if (num > 0)
+				if (skipped > 0)
 				{
-					HistoryEvent(Conversions.ToString(num) + " library entries skipped");
+					HistoryEvent(Conversions.ToString(skipped) + " library entries skipped");
 				}
-				if (num6 > 0)
+				if (missingFiles > 0)
 				{
-					HistoryEvent(Conversions.ToString(num6) + " track files not found");
+					HistoryEvent(Conversions.ToString(missingFiles) + " track files not found");
 				}
 				DoRefreshCaption();
 			}
-			catch (Exception value2)
+			catch (Exception ex)
 			{
 				sMyFileName = "";
 				sMyShortName = "";
 				DoRefreshCaption();
-				Logger.Log("Library load failed: " + SourceFile + ": " + value2.ToString(), Logger.LogLevels.Severe);
-				Interaction.MsgBox("The library could not be loaded.\r\n" + value2.Message, MsgBoxStyle.SystemModal, "Error");
+				Logger.Log("Library load failed: " + SourceFile + ": " + ex.ToString(), Logger.LogLevels.Severe);
+				Interaction.MsgBox("The library could not be loaded.\r\n" + ex.Message, MsgBoxStyle.SystemModal, "Error");
 			}
 		}
 
