@@ -495,17 +495,17 @@ namespace BELVEDOR
 			}
 			// The row is built by joining the digits, so bank 2, section 0, track 5 gives "205",
 			// that is row 205. This works only because each of the three parts is a single digit.
-			int num = checked((int)Math.Round(Conversion.Val(iCurrentBank.ToString() + iCurrentSection.ToString() + index.ToString())));
+			int row = checked((int)Math.Round(Conversion.Val(iCurrentBank.ToString() + iCurrentSection.ToString() + index.ToString())));
 			frmEditTrack frmEditTrack = new frmEditTrack();
 			frmEditTrack.TopMost = true;
 			frmEditTrack.ThisTrack.iBank = iCurrentBank;
 			frmEditTrack.ThisTrack.iSection = iCurrentSection;
 			frmEditTrack.ThisTrack.iTrack = index;
-			frmEditTrack.ThisTrack.Path = iGridFX.Cells[num, "FullPath"].Text ?? "";
-			frmEditTrack.ThisTrack.Name = iGridFX.Cells[num, "Name"].Text ?? "";
-			frmEditTrack.ThisTrack.Comment = iGridFX.Cells[num, "Comment"].Text ?? "";
-			frmEditTrack.ThisTrack.GraphicPath = iGridFX.Cells[num, "Graphic"].Text ?? "";
-			if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(iGridFX.Cells[num, "Loop"].Value, 1, false)))
+			frmEditTrack.ThisTrack.Path = iGridFX.Cells[row, "FullPath"].Text ?? "";
+			frmEditTrack.ThisTrack.Name = iGridFX.Cells[row, "Name"].Text ?? "";
+			frmEditTrack.ThisTrack.Comment = iGridFX.Cells[row, "Comment"].Text ?? "";
+			frmEditTrack.ThisTrack.GraphicPath = iGridFX.Cells[row, "Graphic"].Text ?? "";
+			if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(iGridFX.Cells[row, "Loop"].Value, 1, false)))
 			{
 				frmEditTrack.ThisTrack.LoopPlay = true;
 			}
@@ -513,7 +513,7 @@ namespace BELVEDOR
 			{
 				frmEditTrack.ThisTrack.LoopPlay = false;
 			}
-			frmEditTrack.ThisTrack.Length = Conversions.ToInteger(iGridFX.Cells[num, "Length"].Value);
+			frmEditTrack.ThisTrack.Length = Conversions.ToInteger(iGridFX.Cells[row, "Length"].Value);
 			// editPreview points to the dialog only while it is open; the finally block clears it
 			// even if ShowDialog throws.
 			editPreview = frmEditTrack;
@@ -540,8 +540,8 @@ namespace BELVEDOR
 		{
 			for (int i = 0; i <= 9; i++)
 			{
-				int num = Conversions.ToInteger(iCurrentBank.ToString() + iCurrentSection.ToString() + i.ToString());
-				if (Conversions.ToBoolean(Operators.ConditionalCompareObjectGreater(iGridFX.Cells[num, "SoundNumb"].Value, 0, false)))
+				int row = Conversions.ToInteger(iCurrentBank.ToString() + iCurrentSection.ToString() + i.ToString());
+				if (Conversions.ToBoolean(Operators.ConditionalCompareObjectGreater(iGridFX.Cells[row, "SoundNumb"].Value, 0, false)))
 				{
 					CheckSetButton(i, "warm");
 				}
