@@ -562,35 +562,35 @@ namespace BELVEDOR
 		{
 			// The appearances are built by StyleTrackButtons; before that runs, buttons keep
 			// whatever look they already have.
-			if ((object)appTrackCold == null)
+			if (appTrackCold == null)
 			{
 				return;
 			}
 			int index = int.Parse(Conversions.ToString(button.Tag));
-			bool flag = bTrackHover[index];
+			bool hovered = bTrackHover[index];
 			Infragistics.Win.Appearance appearance = appTrackCold;
-			string text = Conversions.ToString(button.Tag);
+			string caption = Conversions.ToString(button.Tag);
 			// Warm, which means a sound is loaded, takes priority over hover. Both warm and hover
 			// hide the number text so the play graphic shows instead.
 			if (bTrackWarm[index])
 			{
 				appearance = appTrackWarm;
-				text = "";
+				caption = "";
 			}
-			else if (flag)
+			else if (hovered)
 			{
 				appearance = appTrackHover;
-				text = "";
+				caption = "";
 			}
 			// The appearance and text are assigned only when they change, so mouse enter and leave
 			// events do not cause needless repaints.
-			if ((object)button.Appearance != appearance)
+			if (button.Appearance != appearance)
 			{
 				button.Appearance = appearance;
 			}
-			if ((Conversions.ToString(button.Text) ?? "") != (text ?? ""))
+			if ((Conversions.ToString(button.Text) ?? "") != (caption ?? ""))
 			{
-				button.Text = text;
+				button.Text = caption;
 			}
 		}
 
