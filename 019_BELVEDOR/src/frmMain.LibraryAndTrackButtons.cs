@@ -622,14 +622,14 @@ namespace BELVEDOR
 		{
 			// The previous bitmaps are kept aside and disposed only after every button has been
 			// switched over to the new ones.
-			Bitmap[] array = new Bitmap[4] { imgPlay, imgPlayHot, imgStop, imgStopHot };
+			Bitmap[] oldBitmaps = new Bitmap[4] { imgPlay, imgPlayHot, imgStop, imgStopHot };
 			// The icon is 80% of the font height but never smaller than 10 pixels; a font 20
 			// pixels high gives 16.
-			int num = Math.Max(10, checked((int)Math.Round((double)fnt.Height * 0.8)));
-			imgPlay = DrawPlayGraphic(num, Color.FromArgb(64, 64, 64));
-			imgPlayHot = DrawPlayGraphic(num, Color.FromArgb(0, 160, 0));
-			imgStop = DrawStopGraphic(num, Color.FromArgb(64, 64, 64));
-			imgStopHot = DrawStopGraphic(num, Color.FromArgb(220, 30, 30));
+			int iconSize = Math.Max(10, checked((int)Math.Round(fnt.Height * 0.8)));
+			imgPlay = DrawPlayGraphic(iconSize, Color.FromArgb(64, 64, 64));
+			imgPlayHot = DrawPlayGraphic(iconSize, Color.FromArgb(0, 160, 0));
+			imgStop = DrawStopGraphic(iconSize, Color.FromArgb(64, 64, 64));
+			imgStopHot = DrawStopGraphic(iconSize, Color.FromArgb(220, 30, 30));
 			Infragistics.Win.Appearance normalLook = (Infragistics.Win.Appearance)Bank0.Appearance;
 			Infragistics.Win.Appearance checkedAppearance = (Infragistics.Win.Appearance)Bank0.CheckedAppearance;
 			appTrackCold = BankStyledAppearance(normalLook, null);
@@ -637,52 +637,45 @@ namespace BELVEDOR
 			appTrackWarm = BankStyledAppearance(normalLook, imgPlayHot);
 			// The warm look borrows only those checked-bank colours that are actually set, and
 			// otherwise keeps the normal bank colours.
-			Color backColor = checkedAppearance.BackColor;
-			if (!backColor.IsEmpty)
+			if (!checkedAppearance.BackColor.IsEmpty)
 			{
 				appTrackWarm.BackColor = checkedAppearance.BackColor;
 			}
-			backColor = checkedAppearance.BackColor2;
-			if (!backColor.IsEmpty)
+			if (!checkedAppearance.BackColor2.IsEmpty)
 			{
 				appTrackWarm.BackColor2 = checkedAppearance.BackColor2;
 			}
-			backColor = checkedAppearance.BorderColor;
-			if (!backColor.IsEmpty)
+			if (!checkedAppearance.BorderColor.IsEmpty)
 			{
 				appTrackWarm.BorderColor = checkedAppearance.BorderColor;
 			}
-			backColor = checkedAppearance.ForeColor;
-			if (!backColor.IsEmpty)
+			if (!checkedAppearance.ForeColor.IsEmpty)
 			{
 				appTrackWarm.ForeColor = checkedAppearance.ForeColor;
 			}
-			Infragistics.Win.Appearance normalLook2 = BankStyledAppearance(normalLook, imgStop);
-			UltraButton[] array2 = TrackButtons();
-			foreach (UltraButton ultraButton in array2)
+			Infragistics.Win.Appearance stopLook = BankStyledAppearance(normalLook, imgStop);
+			foreach (UltraButton trackButton in TrackButtons())
 			{
-				ultraButton.UseAppStyling = false;
-				ultraButton.UseHotTracking = DefaultableBoolean.True;
-				ultraButton.ImageList = null;
-				ultraButton.ImageSize = imgPlay.Size;
-				ultraButton.Font = fnt;
-				ultraButton.HotTrackAppearance.Image = null;
-				ultraButton.PressedAppearance.Image = imgPlayHot;
-				SetTrackFace(ultraButton);
+				trackButton.UseAppStyling = false;
+				trackButton.UseHotTracking = DefaultableBoolean.True;
+				trackButton.ImageList = null;
+				trackButton.ImageSize = imgPlay.Size;
+				trackButton.Font = fnt;
+				trackButton.HotTrackAppearance.Image = null;
+				trackButton.PressedAppearance.Image = imgPlayHot;
+				SetTrackFace(trackButton);
 			}
-			UltraButton[] array3 = StopButtons();
-			foreach (UltraButton ultraButton2 in array3)
+			foreach (UltraButton stopButton in StopButtons())
 			{
-				ultraButton2.UseAppStyling = false;
-				ultraButton2.UseHotTracking = DefaultableBoolean.True;
-				ultraButton2.ImageList = null;
-				ultraButton2.ImageSize = imgStop.Size;
-				ultraButton2.Appearance = normalLook2;
-				ultraButton2.HotTrackAppearance.Image = imgStopHot;
-				ultraButton2.PressedAppearance.Image = imgStopHot;
+				stopButton.UseAppStyling = false;
+				stopButton.UseHotTracking = DefaultableBoolean.True;
+				stopButton.ImageList = null;
+				stopButton.ImageSize = imgStop.Size;
+				stopButton.Appearance = stopLook;
+				stopButton.HotTrackAppearance.Image = imgStopHot;
+				stopButton.PressedAppearance.Image = imgStopHot;
 			}
-			Bitmap[] array4 = array;
-			foreach (Bitmap image in array4)
+			foreach (Bitmap image in oldBitmaps)
 			{
 				if (image != null)
 				{
