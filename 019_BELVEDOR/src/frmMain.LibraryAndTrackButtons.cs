@@ -703,9 +703,9 @@ namespace BELVEDOR
 					graphics.SmoothingMode = SmoothingMode.AntiAlias;
 					graphics.FillPolygon(solidBrush, new PointF[3]
 					{
-						new PointF((float)size * 0.2f, (float)size * 0.1f),
-						new PointF((float)size * 0.92f, (float)size * 0.5f),
-						new PointF((float)size * 0.2f, (float)size * 0.9f)
+						new PointF(size * 0.2f, size * 0.1f),
+						new PointF(size * 0.92f, size * 0.5f),
+						new PointF(size * 0.2f, size * 0.9f)
 					});
 				}
 			}
@@ -717,9 +717,9 @@ namespace BELVEDOR
 			Bitmap bitmap = new Bitmap(size, size);
 			// The inset is 12% of the size and the corner arcs are 30% of it; with size 20 that
 			// gives an inset of 2.4, a square side of 15.2 and an arc box of 6.
-			float num = (float)size * 0.12f;
-			float num2 = (float)size - num * 2f;
-			float num3 = (float)size * 0.3f;
+			float inset = size * 0.12f;
+			float side = size - inset * 2f;
+			float arc = size * 0.3f;
 			using (Graphics graphics = Graphics.FromImage(bitmap))
 			{
 				using (SolidBrush solidBrush = new SolidBrush(fill))
@@ -727,10 +727,10 @@ namespace BELVEDOR
 					using (GraphicsPath graphicsPath = new GraphicsPath())
 					{
 						graphics.SmoothingMode = SmoothingMode.AntiAlias;
-						graphicsPath.AddArc(num, num, num3, num3, 180f, 90f);
-						graphicsPath.AddArc(num + num2 - num3, num, num3, num3, 270f, 90f);
-						graphicsPath.AddArc(num + num2 - num3, num + num2 - num3, num3, num3, 0f, 90f);
-						graphicsPath.AddArc(num, num + num2 - num3, num3, num3, 90f, 90f);
+						graphicsPath.AddArc(inset, inset, arc, arc, 180f, 90f);
+						graphicsPath.AddArc(inset + side - arc, inset, arc, arc, 270f, 90f);
+						graphicsPath.AddArc(inset + side - arc, inset + side - arc, arc, arc, 0f, 90f);
+						graphicsPath.AddArc(inset, inset + side - arc, arc, arc, 90f, 90f);
 						graphicsPath.CloseFigure();
 						graphics.FillPath(solidBrush, graphicsPath);
 					}
@@ -743,8 +743,8 @@ namespace BELVEDOR
 		{
 			for (int i = 0; i <= 9; i++)
 			{
-				int num = Conversions.ToInteger(iCurrentBank.ToString() + iCurrentSection.ToString() + i.ToString());
-				DoDrawTime(i, iGridFX.Cells[num, "Status"].Text ?? "");
+				int row = Conversions.ToInteger(iCurrentBank.ToString() + iCurrentSection.ToString() + i.ToString());
+				DoDrawTime(i, iGridFX.Cells[row, "Status"].Text ?? "");
 			}
 		}
 
