@@ -799,30 +799,30 @@ namespace BELVEDOR
 			}
 			// The last row of the target section; for index 347 that is 349. Drops never spill
 			// into the next section.
-			int num = checked(index / 10 * 10 + 9);
-			int num2 = 0;
-			foreach (string text in theFiles)
+			int lastRow = checked(index / 10 * 10 + 9);
+			int filesTried = 0;
+			foreach (string filePath in theFiles)
 			{
-				if (index > num)
+				if (index > lastRow)
 				{
-					HistoryEvent(checked(theFiles.Length - num2).ToString() + " files not added: end of section");
+					HistoryEvent(checked(theFiles.Length - filesTried).ToString() + " files not added: end of section");
 					break;
 				}
-				num2 = checked(num2 + 1);
-				HistoryEvent(text);
+				filesTried = checked(filesTried + 1);
+				HistoryEvent(filePath);
 				try
 				{
-					if (ProcessFileAdd(index, text))
+					if (ProcessFileAdd(index, filePath))
 					{
 						// A file that is rejected does not use up a slot, so the next file tries
 						// the same track.
 						index = checked(index + 1);
 					}
 				}
-				catch (Exception value)
+				catch (Exception ex)
 				{
-					HistoryEvent("Can't add " + modCommon.ParseName(text));
-					Logger.Log("File drop failed: " + text + ": " + value.ToString(), Logger.LogLevels.Severe);
+					HistoryEvent("Can't add " + modCommon.ParseName(filePath));
+					Logger.Log("File drop failed: " + filePath + ": " + ex.ToString(), Logger.LogLevels.Severe);
 				}
 			}
 			DoRefreshCaption();
