@@ -178,37 +178,37 @@ namespace BELVEDOR
 
 		public static string ParseGraphic(string strPath)
 		{
-			string left = modCommon.sBasePath + "graphics\\";
-			left = left.ToLower();
+			string graphicsFolder = modCommon.sBasePath + "graphics\\";
+			graphicsFolder = graphicsFolder.ToLower();
 			// The result is always lower case, even when the graphics prefix is not found.
-			string str = strPath.ToLower();
-			if (str.StartsWith(left))
+			string graphicPath = strPath.ToLower();
+			if (graphicPath.StartsWith(graphicsFolder))
 			{
-				str = str.Substring(left.Length);
+				graphicPath = graphicPath.Substring(graphicsFolder.Length);
 			}
-			return str;
+			return graphicPath;
 		}
 
 		public static string PlayTimeFormat(long iSeconds)
 		{
-			string str = null;
+			string timeText = null;
 			// Zero and negative values show as "0:00".
 			if (iSeconds < checked((long)1))
 			{
-				str = "0:00";
-				return str;
+				timeText = "0:00";
+				return timeText;
 			}
 			if (iSeconds > checked((long)3599))
 			{
 				// For example, 3725 seconds gives "1:02:05"; hours are not padded.
-				str = string.Format("{0:0}", Conversion.Int((double)iSeconds / 3600)) + ":" + string.Format("{0:00}", Conversion.Int((double)checked(iSeconds % (long)3600) / 60)) + ":" + string.Format("{0:00}", checked(iSeconds % (long)60));
+				timeText = string.Format("{0:0}", Conversion.Int((double)iSeconds / 3600)) + ":" + string.Format("{0:00}", Conversion.Int((double)checked(iSeconds % (long)3600) / 60)) + ":" + string.Format("{0:00}", checked(iSeconds % (long)60));
 			}
 			else
 			{
 				// For example, 125 seconds gives "2:05".
-				str = string.Format("{0:0}", Conversion.Int((double)iSeconds / 60)) + ":" + string.Format("{0:00}", checked(iSeconds % (long)60));
+				timeText = string.Format("{0:0}", Conversion.Int((double)iSeconds / 60)) + ":" + string.Format("{0:00}", checked(iSeconds % (long)60));
 			}
-			return str;
+			return timeText;
 		}
 
 		/// <summary>
@@ -284,30 +284,30 @@ namespace BELVEDOR
 			}
 			catch (Exception ex)
 			{
-				Interaction.MsgBox((object)("Unable to run " + modCommon.sShellTargetPath), MsgBoxStyle.OkOnly, "File Error");
+				Interaction.MsgBox("Unable to run " + modCommon.sShellTargetPath, MsgBoxStyle.OkOnly, "File Error");
 			}
 		}
 
 		public static string ParseName(string value)
 		{
 			string result;
-			int num = Math.Max(value.LastIndexOf("\\"), value.LastIndexOf("/"));
+			int lastSeparator = Math.Max(value.LastIndexOf("\\"), value.LastIndexOf("/"));
 			// No separator, or one only at the start, gives an empty name.
-			if (num <= 0)
+			if (lastSeparator <= 0)
 			{
 				result = "";
 			}
 			else
 			{
-				string text = value.Substring(checked(num + 1));
-				int count = text.LastIndexOf(".");
+				string fileName = value.Substring(checked(lastSeparator + 1));
+				int lastDot = fileName.LastIndexOf(".");
 				// The extension is cut only when the dot is not first and it has at most seven
 				// characters with the dot: "C:\fx\jingle.mp3" gives "jingle".
-				if (count > 0 && checked(text.Length - count) <= 7)
+				if (lastDot > 0 && checked(fileName.Length - lastDot) <= 7)
 				{
-					text = text.Substring(0, count);
+					fileName = fileName.Substring(0, lastDot);
 				}
-				result = text;
+				result = fileName;
 			}
 			return result;
 		}
