@@ -466,12 +466,12 @@ namespace BELVEDOR
 			this.tmrClock.Enabled = true;
 			this.StartOCX();
 			this.LiveSounds = new Collection();
-			bool flag = false;
-			string text = modCommon.CheckPaths(ref flag);
-			modCommon.sBasePath = text + "fx\\";
-			if (flag)
+			bool fellBack = false;
+			string rootPath = modCommon.CheckPaths(ref fellBack);
+			modCommon.sBasePath = rootPath + "fx\\";
+			if (fellBack)
 			{
-				this.HistoryEvent("Root folder unavailable, using " + text);
+				this.HistoryEvent("Root folder unavailable, using " + rootPath);
 			}
 			this.ResetGrid();
 			modCommon.bRTL = modCommon.iniAmpsFx.GetBoolean("Options/RTL", false);
