@@ -518,9 +518,8 @@ namespace BELVEDOR
 
 		private void LoadDJLogo()
 		{
-			bool flag = true;
+			bool hideLogo = true;
 			modCommon.bUseDJLogo = true;
-			flag = true;
 			string setting = modCommon.iniAmpsFx.GetSetting("Display/ScreenLogo", "");
 			if (string.IsNullOrEmpty(setting))
 			{
@@ -532,19 +531,19 @@ namespace BELVEDOR
 			{
 				try
 				{
-					flag = false;
+					hideLogo = false;
 					this.panelDJLogo.BackgroundImage = modCommon.LoadImageCopy(setting, 0);
 				}
 				catch (Exception)
 				{
-					flag = true;
+					hideLogo = true;
 				}
 			}
 			if (backgroundImage != null)
 			{
 				backgroundImage.Dispose();
 			}
-			if (flag)
+			if (hideLogo)
 			{
 				this.panelDJLogo.Visible = false;
 				this.SplitContainer1.Height = 421;
