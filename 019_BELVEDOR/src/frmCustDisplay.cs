@@ -344,17 +344,17 @@ namespace BELVEDOR
         /// </summary>
         private void ProcessCommentFont()
         {
-            Font fntBankButton;
+            Font fntComment;
             int iSize;
             FontStyle fs;
             iSize = (int)Math.Round(numFont4.Value);
             fs = FontStyle.Regular; if (chkBold4.Checked) { fs = FontStyle.Bold; }
             try
             {
-                fntBankButton = new Font(uFont4.Text, iSize, fs);
+                fntComment = new Font(uFont4.Text, iSize, fs);
             }
-            catch (System.Exception) { fntBankButton = new Font("Tahoma", 9, FontStyle.Regular); }
-            uFont4.Font = fntBankButton;
+            catch (System.Exception) { fntComment = new Font("Tahoma", 9, FontStyle.Regular); }
+            uFont4.Font = fntComment;
             numFont4.Height = uFont4.Height;
             numFont4.Font = uFont4.Font;
             lblComments0.Font = uFont4.Font;
