@@ -24,81 +24,81 @@ namespace BELVEDOR
 			string path = filename + ".tmp";
 			// Set once the temp file is fully written; after that point the temp file is not
 			// deleted on failure, because it may be the only complete copy.
-			bool flag = false;
+			bool tempWritten = false;
 			try
 			{
 				XmlDocument xmlDocument = new XmlDocument();
-				XmlElement xmlElement = xmlDocument.CreateElement("AMPS_FX_Library");
-				xmlDocument.AppendChild(xmlElement);
+				XmlElement rootElement = xmlDocument.CreateElement("AMPS_FX_Library");
+				xmlDocument.AppendChild(rootElement);
 				// Grid rows are addressed as bank*100 + section*10 + track, so bank 3, section 4,
 				// track 7 is row 347; the three loops below depend on this layout of 1000 rows.
 				for (int i = 0; i <= 9; i++)
 				{
-					XmlElement xmlElement2 = xmlDocument.CreateElement("Bank");
-					bool flag2 = false;
-					xmlElement2.SetAttribute("Index", i.ToString());
+					XmlElement bankElement = xmlDocument.CreateElement("Bank");
+					bool writeBank = false;
+					bankElement.SetAttribute("Index", i.ToString());
 					// Bank names are stored only on the first row of each bank, row i*100.
-					xmlElement2.SetAttribute("Name", XmlSafe(iGridFX.Cells[checked(i * 100), "Bank"].Value));
+					bankElement.SetAttribute("Name", XmlSafe(iGridFX.Cells[checked(i * 100), "Bank"].Value));
 					// A bank whose name differs from its default index text is written even if it
 					// holds no tracks, so a renamed empty bank survives a save and load.
 					if (Conversions.ToBoolean(Operators.ConditionalCompareObjectNotEqual(iGridFX.Cells[checked(i * 100), "Bank"].Value, i.ToString(), false)))
 					{
-						flag2 = true;
+						writeBank = true;
 					}
 					for (int j = 0; j <= 9; j++)
 					{
-						XmlElement xmlElement3 = xmlDocument.CreateElement("Section");
-						bool flag3 = false;
-						xmlElement3.SetAttribute("Index", j.ToString());
+						XmlElement sectionElement = xmlDocument.CreateElement("Section");
+						bool writeSection = false;
+						sectionElement.SetAttribute("Index", j.ToString());
 						// Section names sit on the first row of each section, row i*100 + j*10,
 						// for example 350 for bank 3, section 5.
-						xmlElement3.SetAttribute("Name", XmlSafe(iGridFX.Cells[checked(i * 100 + j * 10), "Section"].Value));
+						sectionElement.SetAttribute("Name", XmlSafe(iGridFX.Cells[checked(i * 100 + j * 10), "Section"].Value));
 						if (Conversions.ToBoolean(Operators.ConditionalCompareObjectNotEqual(iGridFX.Cells[checked(i * 100 + j * 10), "Section"].Value, j.ToString(), false)))
 						{
-							flag3 = true;
+							writeSection = true;
 						}
 						for (int k = 0; k <= 9; k++)
 						{
-							iGRow iGRow = iGridFX.Rows[checked(i * 100 + j * 10 + k)];
+							iGRow row = iGridFX.Rows[checked(i * 100 + j * 10 + k)];
 							// Only rows whose Ready cell equals 1 are saved; empty slots produce
 							// no Track element.
-							if (!Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(iGRow.Cells["Ready"].Value, 1, false)))
+							if (!Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(row.Cells["Ready"].Value, 1, false)))
 							{
 								continue;
 							}
-							XmlElement xmlElement4 = xmlDocument.CreateElement("Track");
-							xmlElement4.SetAttribute("Number", k.ToString());
-							xmlElement4.SetAttribute("Name", XmlSafe(iGRow.Cells["Name"].Value));
-							xmlElement4.SetAttribute("Graphic", XmlSafe(iGRow.Cells["Graphic"].Value));
-							xmlElement4.SetAttribute("Fullpath", XmlSafe(iGRow.Cells["Fullpath"].Value));
-							xmlElement4.SetAttribute("Loop", XmlSafe(iGRow.Cells["Loop"].Value));
-							xmlElement4.SetAttribute("Length", XmlSafe(iGRow.Cells["Length"].Value));
-							xmlElement4.SetAttribute("Volume", XmlSafe(iGRow.Cells["Volume"].Value));
-							xmlElement4.SetAttribute("Speed", XmlSafe(iGRow.Cells["Speed"].Value));
-							xmlElement4.SetAttribute("Pitch", XmlSafe(iGRow.Cells["Pitch"].Value));
+							XmlElement trackElement = xmlDocument.CreateElement("Track");
+							trackElement.SetAttribute("Number", k.ToString());
+							trackElement.SetAttribute("Name", XmlSafe(row.Cells["Name"].Value));
+							trackElement.SetAttribute("Graphic", XmlSafe(row.Cells["Graphic"].Value));
+							trackElement.SetAttribute("Fullpath", XmlSafe(row.Cells["Fullpath"].Value));
+							trackElement.SetAttribute("Loop", XmlSafe(row.Cells["Loop"].Value));
+							trackElement.SetAttribute("Length", XmlSafe(row.Cells["Length"].Value));
+							trackElement.SetAttribute("Volume", XmlSafe(row.Cells["Volume"].Value));
+							trackElement.SetAttribute("Speed", XmlSafe(row.Cells["Speed"].Value));
+							trackElement.SetAttribute("Pitch", XmlSafe(row.Cells["Pitch"].Value));
 							// The comment is stored as element text rather than as an attribute,
 							// and DoLoadLibrary reads it back from InnerText.
-							XmlNode newChild = xmlDocument.CreateTextNode(XmlSafe(iGRow.Cells["Comment"].Value));
-							xmlElement4.AppendChild(newChild);
-							flag3 = true;
-							xmlElement3.AppendChild(xmlElement4);
+							XmlNode commentNode = xmlDocument.CreateTextNode(XmlSafe(row.Cells["Comment"].Value));
+							trackElement.AppendChild(commentNode);
+							writeSection = true;
+							sectionElement.AppendChild(trackElement);
 						}
 						// A section is written only if it has a track or a custom name, and it
 						// also forces its bank to be written; empty default banks and sections are
 						// left out of the file.
-						if (flag3)
+						if (writeSection)
 						{
-							flag2 = true;
-							xmlElement2.AppendChild(xmlElement3);
+							writeBank = true;
+							bankElement.AppendChild(sectionElement);
 						}
 					}
-					if (flag2)
+					if (writeBank)
 					{
-						xmlElement.AppendChild(xmlElement2);
+						rootElement.AppendChild(bankElement);
 					}
 				}
 				xmlDocument.Save(path);
-				flag = true;
+				tempWritten = true;
 				modCommon.CommitTempFile(path, filename);
 				// A recovery copy must not change the current file name or clear the dirty flag,
 				// or the real library would look saved when it is not.
@@ -111,12 +111,12 @@ namespace BELVEDOR
 				}
 				return true;
 			}
-			catch (Exception value)
+			catch (Exception ex)
 			{
 				// A temp file from a failed or partial XmlDocument.Save is removed here; errors
 				// from the delete are ignored so the original exception is the one that gets
 				// logged.
-				if (!flag)
+				if (!tempWritten)
 				{
 					try
 					{
@@ -126,12 +126,12 @@ namespace BELVEDOR
 					{
 					}
 				}
-				Logger.Log("Library save failed: " + filename + ": " + value.ToString(), Logger.LogLevels.Severe);
+				Logger.Log("Library save failed: " + filename + ": " + ex.ToString(), Logger.LogLevels.Severe);
 				// No message box during a recovery save, because that runs while the form is
 				// closing for shutdown.
 				if (!bRecoveryCopy)
 				{
-					Interaction.MsgBox("The library could not be saved.\r\n" + value.Message, MsgBoxStyle.OkOnly, "Error");
+					Interaction.MsgBox("The library could not be saved.\r\n" + ex.Message, MsgBoxStyle.OkOnly, "Error");
 				}
 				return false;
 			}
@@ -150,24 +150,24 @@ namespace BELVEDOR
 		{
 			string text = Conversions.ToString(Operators.ConcatenateObject(value, ""));
 			StringBuilder stringBuilder = new StringBuilder(text.Length);
-			int num = 0;
-			while (num < text.Length)
+			int pos = 0;
+			while (pos < text.Length)
 			{
 				// IsXmlSurrogatePair takes the low surrogate first, which is why the arguments are
-				// in the order num + 1, then num.
-				if (num + 1 < text.Length && XmlConvert.IsXmlSurrogatePair(text[num + 1], text[num]))
+				// in the order pos + 1, then pos.
+				if (pos + 1 < text.Length && XmlConvert.IsXmlSurrogatePair(text[pos + 1], text[pos]))
 				{
-					stringBuilder.Append(text[num]).Append(text[checked(num + 1)]);
-					num = checked(num + 2);
+					stringBuilder.Append(text[pos]).Append(text[checked(pos + 1)]);
+					pos = checked(pos + 2);
 					continue;
 				}
 				// Lone surrogates and control characters that XML does not allow are dropped
 				// without any replacement.
-				if (XmlConvert.IsXmlChar(text[num]))
+				if (XmlConvert.IsXmlChar(text[pos]))
 				{
-					stringBuilder.Append(text[num]);
+					stringBuilder.Append(text[pos]);
 				}
-				num = checked(num + 1);
+				pos = checked(pos + 1);
 			}
 			return stringBuilder.ToString();
 		}
@@ -300,75 +300,75 @@ namespace BELVEDOR
 			// Bank names, section names and tracks are first collected into these holders, and the
 			// grid is cleared only once the whole file has parsed. That way a bad file leaves the
 			// current library intact.
-			string[] array = new string[10];
-			string[] array2 = new string[100];
-			List<LibraryTrack> list = new List<LibraryTrack>();
+			string[] bankNames = new string[10];
+			string[] sectionNames = new string[100];
+			List<LibraryTrack> tracks = new List<LibraryTrack>();
 			// Counts entries skipped because of a bad index or track number; the count is reported
 			// after loading.
-			int num = 0;
+			int skipped = 0;
 			try
 			{
 				XmlDocument xmlDocument = new XmlDocument();
 				xmlDocument.Load(SourceFile);
-				int num2 = 0;
-				foreach (XmlElement item in xmlDocument.DocumentElement.SelectNodes("/*/Bank"))
+				int bankOrder = 0;
+				foreach (XmlElement bankElement in xmlDocument.DocumentElement.SelectNodes("/*/Bank"))
 				{
 					// The Index attribute wins when present; without it, the position in the
 					// document is used, so files that lack Index still load in order.
-					int num3 = ReadLibraryIndex(item, num2);
-					num2 = checked(num2 + 1);
-					if (num3 < 0)
+					int bank = ReadLibraryIndex(bankElement, bankOrder);
+					bankOrder = checked(bankOrder + 1);
+					if (bank < 0)
 					{
-						num = checked(num + 1);
+						skipped = checked(skipped + 1);
 						continue;
 					}
-					array[num3] = item.GetAttribute("Name");
-					int num4 = 0;
-					foreach (XmlElement item2 in item.SelectNodes("Section"))
+					bankNames[bank] = bankElement.GetAttribute("Name");
+					int sectionOrder = 0;
+					foreach (XmlElement sectionElement in bankElement.SelectNodes("Section"))
 					{
-						int num5 = ReadLibraryIndex(item2, num4);
-						num4 = checked(num4 + 1);
-						if (num5 < 0)
+						int section = ReadLibraryIndex(sectionElement, sectionOrder);
+						sectionOrder = checked(sectionOrder + 1);
+						if (section < 0)
 						{
-							num = checked(num + 1);
+							skipped = checked(skipped + 1);
 							continue;
 						}
 						// Section names are kept by bank*10 + section, giving 0 to 99.
-						array2[checked(num3 * 10 + num5)] = item2.GetAttribute("Name");
-						foreach (XmlElement item3 in item2.SelectNodes("Track"))
+						sectionNames[checked(bank * 10 + section)] = sectionElement.GetAttribute("Name");
+						foreach (XmlElement trackElement in sectionElement.SelectNodes("Track"))
 						{
 							// Track numbers outside 0 to 9 are skipped rather than being allowed
 							// to spill into another section's rows.
-							if (!int.TryParse(item3.GetAttribute("Number"), out var result) || result < 0 || result > 9)
+							if (!int.TryParse(trackElement.GetAttribute("Number"), out var trackNumber) || trackNumber < 0 || trackNumber > 9)
 							{
-								num = checked(num + 1);
+								skipped = checked(skipped + 1);
 								continue;
 							}
 							LibraryTrack libraryTrack = new LibraryTrack();
-							libraryTrack.Row = checked(num3 * 100 + num5 * 10 + result);
-							libraryTrack.Name = item3.GetAttribute("Name");
-							libraryTrack.Graphic = item3.GetAttribute("Graphic");
-							libraryTrack.FullPath = item3.GetAttribute("Fullpath");
-							string attribute = item3.GetAttribute("Loop");
+							libraryTrack.Row = checked(bank * 100 + section * 10 + trackNumber);
+							libraryTrack.Name = trackElement.GetAttribute("Name");
+							libraryTrack.Graphic = trackElement.GetAttribute("Graphic");
+							libraryTrack.FullPath = trackElement.GetAttribute("Fullpath");
+							string loopText = trackElement.GetAttribute("Loop");
 							// Loop accepts either "1" or "True", ignoring case.
-							libraryTrack.LoopTrack = attribute == "1" || string.Equals(attribute, "True", StringComparison.OrdinalIgnoreCase);
+							libraryTrack.LoopTrack = loopText == "1" || string.Equals(loopText, "True", StringComparison.OrdinalIgnoreCase);
 							// Out-of-range numbers are clamped to the range and unreadable ones
 							// get the default. For example, Volume 250 becomes 200, and a missing
 							// Pitch becomes 1000.
-							libraryTrack.Length = ReadLibraryNumber(item3, "Length", 0, 0, int.MaxValue);
-							libraryTrack.Volume = ReadLibraryNumber(item3, "Volume", 100, 0, 200);
-							libraryTrack.Speed = ReadLibraryNumber(item3, "Speed", 100, 90, 110);
-							libraryTrack.Pitch = ReadLibraryNumber(item3, "Pitch", 1000, 500, 1500);
-							libraryTrack.Comment = item3.InnerText;
-							list.Add(libraryTrack);
+							libraryTrack.Length = ReadLibraryNumber(trackElement, "Length", 0, 0, int.MaxValue);
+							libraryTrack.Volume = ReadLibraryNumber(trackElement, "Volume", 100, 0, 200);
+							libraryTrack.Speed = ReadLibraryNumber(trackElement, "Speed", 100, 90, 110);
+							libraryTrack.Pitch = ReadLibraryNumber(trackElement, "Pitch", 1000, 500, 1500);
+							libraryTrack.Comment = trackElement.InnerText;
+							tracks.Add(libraryTrack);
 						}
 					}
 				}
 			}
-			catch (Exception value)
+			catch (Exception ex)
 			{
-				Logger.Log("Library load failed: " + SourceFile + ": " + value.ToString(), Logger.LogLevels.Severe);
-				Interaction.MsgBox("The library could not be loaded.\r\n" + value.Message, MsgBoxStyle.SystemModal, "Error");
+				Logger.Log("Library load failed: " + SourceFile + ": " + ex.ToString(), Logger.LogLevels.Severe);
+				Interaction.MsgBox("The library could not be loaded.\r\n" + ex.Message, MsgBoxStyle.SystemModal, "Error");
 				return;
 			}
 			try
@@ -380,52 +380,52 @@ namespace BELVEDOR
 				PictureCache.ClearPictureMemory();
 				for (int i = 0; i <= 9; i++)
 				{
-					if (array[i] != null)
+					if (bankNames[i] != null)
 					{
-						iGridFX.Cells[checked(i * 100), "Bank"].Value = array[i];
+						iGridFX.Cells[checked(i * 100), "Bank"].Value = bankNames[i];
 					}
 				}
 				for (int j = 0; j <= 99; j++)
 				{
-					if (array2[j] != null)
+					if (sectionNames[j] != null)
 					{
 						// Maps the index back to a row: entry 35 becomes bank 3, section 5, row
 						// 350.
-						iGridFX.Cells[checked(j / 10 * 100 + j % 10 * 10), "Section"].Value = array2[j];
+						iGridFX.Cells[checked(j / 10 * 100 + j % 10 * 10), "Section"].Value = sectionNames[j];
 					}
 				}
-				int num6 = 0;
-				foreach (LibraryTrack item4 in list)
+				int missingFiles = 0;
+				foreach (LibraryTrack track in tracks)
 				{
-					iGRow iGRow = iGridFX.Rows[item4.Row];
+					iGRow row = iGridFX.Rows[track.Row];
 					// Each track row copies its bank and section names from the first row of its
 					// bank (row/100*100) and the first row of its section (row/10*10).
-					iGRow.Cells["Bank"].Value = iGridFX.Cells[checked(item4.Row / 100 * 100), "Bank"].Value;
-					iGRow.Cells["Section"].Value = iGridFX.Cells[checked(item4.Row / 10 * 10), "Section"].Value;
-					iGRow.Cells["Name"].Value = item4.Name;
-					iGRow.Cells["Graphic"].Value = item4.Graphic;
-					iGRow.Cells["Fullpath"].Value = item4.FullPath;
-					if (item4.LoopTrack)
+					row.Cells["Bank"].Value = iGridFX.Cells[checked(track.Row / 100 * 100), "Bank"].Value;
+					row.Cells["Section"].Value = iGridFX.Cells[checked(track.Row / 10 * 10), "Section"].Value;
+					row.Cells["Name"].Value = track.Name;
+					row.Cells["Graphic"].Value = track.Graphic;
+					row.Cells["Fullpath"].Value = track.FullPath;
+					if (track.LoopTrack)
 					{
-						iGRow.Cells["Loop"].Value = "1";
-						iGRow.Cells["VisualLength"].Value = "LOOP";
+						row.Cells["Loop"].Value = "1";
+						row.Cells["VisualLength"].Value = "LOOP";
 					}
 					else
 					{
-						iGRow.Cells["Loop"].Value = "0";
-						iGRow.Cells["VisualLength"].Value = modCommon.PlayTimeFormat(item4.Length);
+						row.Cells["Loop"].Value = "0";
+						row.Cells["VisualLength"].Value = modCommon.PlayTimeFormat(track.Length);
 					}
-					iGRow.Cells["Length"].Value = item4.Length;
-					iGRow.Cells["Volume"].Value = item4.Volume;
-					iGRow.Cells["Speed"].Value = item4.Speed;
-					iGRow.Cells["Pitch"].Value = item4.Pitch;
-					iGRow.Cells["Comment"].Value = item4.Comment;
-					iGRow.Cells["Ready"].Value = 1;
+					row.Cells["Length"].Value = track.Length;
+					row.Cells["Volume"].Value = track.Volume;
+					row.Cells["Speed"].Value = track.Speed;
+					row.Cells["Pitch"].Value = track.Pitch;
+					row.Cells["Comment"].Value = track.Comment;
+					row.Cells["Ready"].Value = 1;
 					// A track whose audio file is missing is still loaded; it is only counted for
 					// the report.
-					if (string.IsNullOrEmpty(item4.FullPath) || !File.Exists(item4.FullPath))
+					if (string.IsNullOrEmpty(track.FullPath) || !File.Exists(track.FullPath))
 					{
-						num6 = checked(num6 + 1);
+						missingFiles = checked(missingFiles + 1);
 					}
 				}
 				SetBank();
@@ -435,23 +435,23 @@ namespace BELVEDOR
 				sMyShortName = modCommon.ParseName(sMyFileName);
 				bDirtyLibrary = false;
 				HistoryEvent("Load " + sMyShortName);
-				if (num > 0)
+				if (skipped > 0)
 				{
-					HistoryEvent(Conversions.ToString(num) + " library entries skipped");
+					HistoryEvent(Conversions.ToString(skipped) + " library entries skipped");
 				}
-				if (num6 > 0)
+				if (missingFiles > 0)
 				{
-					HistoryEvent(Conversions.ToString(num6) + " track files not found");
+					HistoryEvent(Conversions.ToString(missingFiles) + " track files not found");
 				}
 				DoRefreshCaption();
 			}
-			catch (Exception value2)
+			catch (Exception ex)
 			{
 				sMyFileName = "";
 				sMyShortName = "";
 				DoRefreshCaption();
-				Logger.Log("Library load failed: " + SourceFile + ": " + value2.ToString(), Logger.LogLevels.Severe);
-				Interaction.MsgBox("The library could not be loaded.\r\n" + value2.Message, MsgBoxStyle.SystemModal, "Error");
+				Logger.Log("Library load failed: " + SourceFile + ": " + ex.ToString(), Logger.LogLevels.Severe);
+				Interaction.MsgBox("The library could not be loaded.\r\n" + ex.Message, MsgBoxStyle.SystemModal, "Error");
 			}
 		}
 
@@ -495,17 +495,17 @@ namespace BELVEDOR
 			}
 			// The row is built by joining the digits, so bank 2, section 0, track 5 gives "205",
 			// that is row 205. This works only because each of the three parts is a single digit.
-			int num = checked((int)Math.Round(Conversion.Val(iCurrentBank.ToString() + iCurrentSection.ToString() + index.ToString())));
+			int row = checked((int)Math.Round(Conversion.Val(iCurrentBank.ToString() + iCurrentSection.ToString() + index.ToString())));
 			frmEditTrack frmEditTrack = new frmEditTrack();
 			frmEditTrack.TopMost = true;
 			frmEditTrack.ThisTrack.iBank = iCurrentBank;
 			frmEditTrack.ThisTrack.iSection = iCurrentSection;
 			frmEditTrack.ThisTrack.iTrack = index;
-			frmEditTrack.ThisTrack.Path = iGridFX.Cells[num, "FullPath"].Text ?? "";
-			frmEditTrack.ThisTrack.Name = iGridFX.Cells[num, "Name"].Text ?? "";
-			frmEditTrack.ThisTrack.Comment = iGridFX.Cells[num, "Comment"].Text ?? "";
-			frmEditTrack.ThisTrack.GraphicPath = iGridFX.Cells[num, "Graphic"].Text ?? "";
-			if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(iGridFX.Cells[num, "Loop"].Value, 1, false)))
+			frmEditTrack.ThisTrack.Path = iGridFX.Cells[row, "FullPath"].Text ?? "";
+			frmEditTrack.ThisTrack.Name = iGridFX.Cells[row, "Name"].Text ?? "";
+			frmEditTrack.ThisTrack.Comment = iGridFX.Cells[row, "Comment"].Text ?? "";
+			frmEditTrack.ThisTrack.GraphicPath = iGridFX.Cells[row, "Graphic"].Text ?? "";
+			if (Conversions.ToBoolean(Operators.ConditionalCompareObjectEqual(iGridFX.Cells[row, "Loop"].Value, 1, false)))
 			{
 				frmEditTrack.ThisTrack.LoopPlay = true;
 			}
@@ -513,7 +513,7 @@ namespace BELVEDOR
 			{
 				frmEditTrack.ThisTrack.LoopPlay = false;
 			}
-			frmEditTrack.ThisTrack.Length = Conversions.ToInteger(iGridFX.Cells[num, "Length"].Value);
+			frmEditTrack.ThisTrack.Length = Conversions.ToInteger(iGridFX.Cells[row, "Length"].Value);
 			// editPreview points to the dialog only while it is open; the finally block clears it
 			// even if ShowDialog throws.
 			editPreview = frmEditTrack;
@@ -540,8 +540,8 @@ namespace BELVEDOR
 		{
 			for (int i = 0; i <= 9; i++)
 			{
-				int num = Conversions.ToInteger(iCurrentBank.ToString() + iCurrentSection.ToString() + i.ToString());
-				if (Conversions.ToBoolean(Operators.ConditionalCompareObjectGreater(iGridFX.Cells[num, "SoundNumb"].Value, 0, false)))
+				int row = Conversions.ToInteger(iCurrentBank.ToString() + iCurrentSection.ToString() + i.ToString());
+				if (Conversions.ToBoolean(Operators.ConditionalCompareObjectGreater(iGridFX.Cells[row, "SoundNumb"].Value, 0, false)))
 				{
 					CheckSetButton(i, "warm");
 				}
@@ -562,35 +562,35 @@ namespace BELVEDOR
 		{
 			// The appearances are built by StyleTrackButtons; before that runs, buttons keep
 			// whatever look they already have.
-			if ((object)appTrackCold == null)
+			if (appTrackCold == null)
 			{
 				return;
 			}
 			int index = int.Parse(Conversions.ToString(button.Tag));
-			bool flag = bTrackHover[index];
+			bool hovered = bTrackHover[index];
 			Infragistics.Win.Appearance appearance = appTrackCold;
-			string text = Conversions.ToString(button.Tag);
+			string caption = Conversions.ToString(button.Tag);
 			// Warm, which means a sound is loaded, takes priority over hover. Both warm and hover
 			// hide the number text so the play graphic shows instead.
 			if (bTrackWarm[index])
 			{
 				appearance = appTrackWarm;
-				text = "";
+				caption = "";
 			}
-			else if (flag)
+			else if (hovered)
 			{
 				appearance = appTrackHover;
-				text = "";
+				caption = "";
 			}
 			// The appearance and text are assigned only when they change, so mouse enter and leave
 			// events do not cause needless repaints.
-			if ((object)button.Appearance != appearance)
+			if (button.Appearance != appearance)
 			{
 				button.Appearance = appearance;
 			}
-			if ((Conversions.ToString(button.Text) ?? "") != (text ?? ""))
+			if ((Conversions.ToString(button.Text) ?? "") != (caption ?? ""))
 			{
-				button.Text = text;
+				button.Text = caption;
 			}
 		}
 
@@ -622,14 +622,14 @@ namespace BELVEDOR
 		{
 			// The previous bitmaps are kept aside and disposed only after every button has been
 			// switched over to the new ones.
-			Bitmap[] array = new Bitmap[4] { imgPlay, imgPlayHot, imgStop, imgStopHot };
+			Bitmap[] oldBitmaps = new Bitmap[4] { imgPlay, imgPlayHot, imgStop, imgStopHot };
 			// The icon is 80% of the font height but never smaller than 10 pixels; a font 20
 			// pixels high gives 16.
-			int num = Math.Max(10, checked((int)Math.Round((double)fnt.Height * 0.8)));
-			imgPlay = DrawPlayGraphic(num, Color.FromArgb(64, 64, 64));
-			imgPlayHot = DrawPlayGraphic(num, Color.FromArgb(0, 160, 0));
-			imgStop = DrawStopGraphic(num, Color.FromArgb(64, 64, 64));
-			imgStopHot = DrawStopGraphic(num, Color.FromArgb(220, 30, 30));
+			int iconSize = Math.Max(10, checked((int)Math.Round(fnt.Height * 0.8)));
+			imgPlay = DrawPlayGraphic(iconSize, Color.FromArgb(64, 64, 64));
+			imgPlayHot = DrawPlayGraphic(iconSize, Color.FromArgb(0, 160, 0));
+			imgStop = DrawStopGraphic(iconSize, Color.FromArgb(64, 64, 64));
+			imgStopHot = DrawStopGraphic(iconSize, Color.FromArgb(220, 30, 30));
 			Infragistics.Win.Appearance normalLook = (Infragistics.Win.Appearance)Bank0.Appearance;
 			Infragistics.Win.Appearance checkedAppearance = (Infragistics.Win.Appearance)Bank0.CheckedAppearance;
 			appTrackCold = BankStyledAppearance(normalLook, null);
@@ -637,52 +637,45 @@ namespace BELVEDOR
 			appTrackWarm = BankStyledAppearance(normalLook, imgPlayHot);
 			// The warm look borrows only those checked-bank colours that are actually set, and
 			// otherwise keeps the normal bank colours.
-			Color backColor = checkedAppearance.BackColor;
-			if (!backColor.IsEmpty)
+			if (!checkedAppearance.BackColor.IsEmpty)
 			{
 				appTrackWarm.BackColor = checkedAppearance.BackColor;
 			}
-			backColor = checkedAppearance.BackColor2;
-			if (!backColor.IsEmpty)
+			if (!checkedAppearance.BackColor2.IsEmpty)
 			{
 				appTrackWarm.BackColor2 = checkedAppearance.BackColor2;
 			}
-			backColor = checkedAppearance.BorderColor;
-			if (!backColor.IsEmpty)
+			if (!checkedAppearance.BorderColor.IsEmpty)
 			{
 				appTrackWarm.BorderColor = checkedAppearance.BorderColor;
 			}
-			backColor = checkedAppearance.ForeColor;
-			if (!backColor.IsEmpty)
+			if (!checkedAppearance.ForeColor.IsEmpty)
 			{
 				appTrackWarm.ForeColor = checkedAppearance.ForeColor;
 			}
-			Infragistics.Win.Appearance normalLook2 = BankStyledAppearance(normalLook, imgStop);
-			UltraButton[] array2 = TrackButtons();
-			foreach (UltraButton ultraButton in array2)
+			Infragistics.Win.Appearance stopLook = BankStyledAppearance(normalLook, imgStop);
+			foreach (UltraButton trackButton in TrackButtons())
 			{
-				ultraButton.UseAppStyling = false;
-				ultraButton.UseHotTracking = DefaultableBoolean.True;
-				ultraButton.ImageList = null;
-				ultraButton.ImageSize = imgPlay.Size;
-				ultraButton.Font = fnt;
-				ultraButton.HotTrackAppearance.Image = null;
-				ultraButton.PressedAppearance.Image = imgPlayHot;
-				SetTrackFace(ultraButton);
+				trackButton.UseAppStyling = false;
+				trackButton.UseHotTracking = DefaultableBoolean.True;
+				trackButton.ImageList = null;
+				trackButton.ImageSize = imgPlay.Size;
+				trackButton.Font = fnt;
+				trackButton.HotTrackAppearance.Image = null;
+				trackButton.PressedAppearance.Image = imgPlayHot;
+				SetTrackFace(trackButton);
 			}
-			UltraButton[] array3 = StopButtons();
-			foreach (UltraButton ultraButton2 in array3)
+			foreach (UltraButton stopButton in StopButtons())
 			{
-				ultraButton2.UseAppStyling = false;
-				ultraButton2.UseHotTracking = DefaultableBoolean.True;
-				ultraButton2.ImageList = null;
-				ultraButton2.ImageSize = imgStop.Size;
-				ultraButton2.Appearance = normalLook2;
-				ultraButton2.HotTrackAppearance.Image = imgStopHot;
-				ultraButton2.PressedAppearance.Image = imgStopHot;
+				stopButton.UseAppStyling = false;
+				stopButton.UseHotTracking = DefaultableBoolean.True;
+				stopButton.ImageList = null;
+				stopButton.ImageSize = imgStop.Size;
+				stopButton.Appearance = stopLook;
+				stopButton.HotTrackAppearance.Image = imgStopHot;
+				stopButton.PressedAppearance.Image = imgStopHot;
 			}
-			Bitmap[] array4 = array;
-			foreach (Bitmap image in array4)
+			foreach (Bitmap image in oldBitmaps)
 			{
 				if (image != null)
 				{
@@ -710,9 +703,9 @@ namespace BELVEDOR
 					graphics.SmoothingMode = SmoothingMode.AntiAlias;
 					graphics.FillPolygon(solidBrush, new PointF[3]
 					{
-						new PointF((float)size * 0.2f, (float)size * 0.1f),
-						new PointF((float)size * 0.92f, (float)size * 0.5f),
-						new PointF((float)size * 0.2f, (float)size * 0.9f)
+						new PointF(size * 0.2f, size * 0.1f),
+						new PointF(size * 0.92f, size * 0.5f),
+						new PointF(size * 0.2f, size * 0.9f)
 					});
 				}
 			}
@@ -724,9 +717,9 @@ namespace BELVEDOR
 			Bitmap bitmap = new Bitmap(size, size);
 			// The inset is 12% of the size and the corner arcs are 30% of it; with size 20 that
 			// gives an inset of 2.4, a square side of 15.2 and an arc box of 6.
-			float num = (float)size * 0.12f;
-			float num2 = (float)size - num * 2f;
-			float num3 = (float)size * 0.3f;
+			float inset = size * 0.12f;
+			float side = size - inset * 2f;
+			float arc = size * 0.3f;
 			using (Graphics graphics = Graphics.FromImage(bitmap))
 			{
 				using (SolidBrush solidBrush = new SolidBrush(fill))
@@ -734,10 +727,10 @@ namespace BELVEDOR
 					using (GraphicsPath graphicsPath = new GraphicsPath())
 					{
 						graphics.SmoothingMode = SmoothingMode.AntiAlias;
-						graphicsPath.AddArc(num, num, num3, num3, 180f, 90f);
-						graphicsPath.AddArc(num + num2 - num3, num, num3, num3, 270f, 90f);
-						graphicsPath.AddArc(num + num2 - num3, num + num2 - num3, num3, num3, 0f, 90f);
-						graphicsPath.AddArc(num, num + num2 - num3, num3, num3, 90f, 90f);
+						graphicsPath.AddArc(inset, inset, arc, arc, 180f, 90f);
+						graphicsPath.AddArc(inset + side - arc, inset, arc, arc, 270f, 90f);
+						graphicsPath.AddArc(inset + side - arc, inset + side - arc, arc, arc, 0f, 90f);
+						graphicsPath.AddArc(inset, inset + side - arc, arc, arc, 90f, 90f);
 						graphicsPath.CloseFigure();
 						graphics.FillPath(solidBrush, graphicsPath);
 					}
@@ -750,8 +743,8 @@ namespace BELVEDOR
 		{
 			for (int i = 0; i <= 9; i++)
 			{
-				int num = Conversions.ToInteger(iCurrentBank.ToString() + iCurrentSection.ToString() + i.ToString());
-				DoDrawTime(i, iGridFX.Cells[num, "Status"].Text ?? "");
+				int row = Conversions.ToInteger(iCurrentBank.ToString() + iCurrentSection.ToString() + i.ToString());
+				DoDrawTime(i, iGridFX.Cells[row, "Status"].Text ?? "");
 			}
 		}
 
@@ -806,30 +799,30 @@ namespace BELVEDOR
 			}
 			// The last row of the target section; for index 347 that is 349. Drops never spill
 			// into the next section.
-			int num = checked(index / 10 * 10 + 9);
-			int num2 = 0;
-			foreach (string text in theFiles)
+			int lastRow = checked(index / 10 * 10 + 9);
+			int filesTried = 0;
+			foreach (string filePath in theFiles)
 			{
-				if (index > num)
+				if (index > lastRow)
 				{
-					HistoryEvent(checked(theFiles.Length - num2).ToString() + " files not added: end of section");
+					HistoryEvent(checked(theFiles.Length - filesTried).ToString() + " files not added: end of section");
 					break;
 				}
-				num2 = checked(num2 + 1);
-				HistoryEvent(text);
+				filesTried = checked(filesTried + 1);
+				HistoryEvent(filePath);
 				try
 				{
-					if (ProcessFileAdd(index, text))
+					if (ProcessFileAdd(index, filePath))
 					{
 						// A file that is rejected does not use up a slot, so the next file tries
 						// the same track.
 						index = checked(index + 1);
 					}
 				}
-				catch (Exception value)
+				catch (Exception ex)
 				{
-					HistoryEvent("Can't add " + modCommon.ParseName(text));
-					Logger.Log("File drop failed: " + text + ": " + value.ToString(), Logger.LogLevels.Severe);
+					HistoryEvent("Can't add " + modCommon.ParseName(filePath));
+					Logger.Log("File drop failed: " + filePath + ": " + ex.ToString(), Logger.LogLevels.Severe);
 				}
 			}
 			DoRefreshCaption();
