@@ -35,16 +35,16 @@ public partial class frmMain : Form
 			sTypeKey = "";
 		}
 		uTabsBtm.SuspendLayout();
-		int num = 0;
-		if (uTabsBtm.Tabs.Count > num)
+		int tabIndex = 0;
+		if (uTabsBtm.Tabs.Count > tabIndex)
 		{
 			if (Operators.CompareString(AppState.sDisplayLanguage, "HEB", TextCompare: false) == 0)
 			{
-				uTabsBtm.Tabs[num].Text = modCommon.fTranslate.lblHakol.Text;
+				uTabsBtm.Tabs[tabIndex].Text = modCommon.fTranslate.lblHakol.Text;
 			}
 			else
 			{
-				uTabsBtm.Tabs[num].Text = "All";
+				uTabsBtm.Tabs[tabIndex].Text = "All";
 			}
 		}
 		else if (Operators.CompareString(AppState.sDisplayLanguage, "HEB", TextCompare: false) == 0)
@@ -56,35 +56,35 @@ public partial class frmMain : Form
 			uTabsBtm.Tabs.Add().Text = "All";
 		}
 
-		num++;
+		tabIndex++;
 		DebugLog debugLog = new DebugLog();
 		SortedList<string, int> sortedList = library.ForEachSongList(btmTabValue);
 		debugLog.Tick(sortedList.Count.ToString() + " Bottom tabs list built, Stopwatch = ");
-		string text = "";
+		string lastKey = "";
 		foreach (string key in sortedList.Keys)
 		{
-			if (Operators.CompareString(key.ToLower(), text, TextCompare: false) != 0)
+			if (Operators.CompareString(key.ToLower(), lastKey, TextCompare: false) != 0)
 			{
-				if (uTabsBtm.Tabs.Count > num)
+				if (uTabsBtm.Tabs.Count > tabIndex)
 				{
-					uTabsBtm.Tabs[num].Text = key;
-					uTabsBtm.Tabs[num].Visible = true;
+					uTabsBtm.Tabs[tabIndex].Text = key;
+					uTabsBtm.Tabs[tabIndex].Visible = true;
 				}
 				else
 				{
 					uTabsBtm.Tabs.Add().Text = key;
 				}
 
-				num++;
-				text = key.ToLower();
+				tabIndex++;
+				lastKey = key.ToLower();
 			}
 		}
-		debugLog.Tick(num.ToString() + " Bottom tabs valued, Stopwatch = ");
-		while (num < uTabsBtm.Tabs.Count)
+		debugLog.Tick(tabIndex.ToString() + " Bottom tabs valued, Stopwatch = ");
+		while (tabIndex < uTabsBtm.Tabs.Count)
 		{
-			uTabsBtm.Tabs[num].Visible = false;
+			uTabsBtm.Tabs[tabIndex].Visible = false;
 
-			num++;
+			tabIndex++;
 		}
 		uTabsBtm.ResumeLayout();
 		UpdateTabWidths(uTabsBtm);
@@ -96,20 +96,18 @@ public partial class frmMain : Form
 
 	private void ResizeLibrary()
 	{
-		_ = bShowSubTabs;
 		try
 		{
-			int num = checked(pnlLibraryData.Height - panelLibraryGrid.Top);
-			if (panelLibraryGrid.Height != num)
+			int gridHeight = checked(pnlLibraryData.Height - panelLibraryGrid.Top);
+			if (panelLibraryGrid.Height != gridHeight)
 			{
-				panelLibraryGrid.Height = num;
+				panelLibraryGrid.Height = gridHeight;
 			}
 		}
 		catch (Exception ex)
 		{
 			ProjectData.SetProjectError(ex);
-			Exception ex2 = ex;
-			AppState.Log(ex2, AppState.LogLevels.Normal);
+			AppState.Log(ex, AppState.LogLevels.Normal);
 			ProjectData.ClearProjectError();
 		}
 	}
