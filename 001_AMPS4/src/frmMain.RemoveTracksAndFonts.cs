@@ -147,13 +147,13 @@ public partial class frmMain : Form
 			return;
 		}
 
-		iGrid[] array = new iGrid[3]
+		iGrid[] lists = new iGrid[3]
 		{
 			iGridPlayList1,
 			iGridPlayList2,
 			iGridRequestList1
 		};
-		foreach (iGrid grid in array)
+		foreach (iGrid grid in lists)
 		{
 			try
 			{
@@ -162,8 +162,7 @@ public partial class frmMain : Form
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				AppState.Log(ex2, AppState.LogLevels.Normal);
+				AppState.Log(ex, AppState.LogLevels.Normal);
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -182,13 +181,13 @@ public partial class frmMain : Form
 			return;
 		}
 
-		iGrid[] array = new iGrid[3]
+		iGrid[] lists = new iGrid[3]
 		{
 			iGridPlayList1,
 			iGridPlayList2,
 			iGridRequestList1
 		};
-		foreach (iGrid iGridToUse in array)
+		foreach (iGrid iGridToUse in lists)
 		{
 			try
 			{
@@ -226,8 +225,7 @@ public partial class frmMain : Form
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				AppState.Log(ex2, AppState.LogLevels.Normal);
+				AppState.Log(ex, AppState.LogLevels.Normal);
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -240,17 +238,17 @@ public partial class frmMain : Form
 		{
 			return;
 		}
-		bool flag = false;
+		bool anySelected = false;
 		grid.PerformAction(iGActions.DeselectAllRows);
 		foreach (iGRow row in grid.Rows)
 		{
 			if (row.Cells["SongObj"].Value is PlayListSong playListSong && playListSong.SongObj != null && playListSong.SongObj.ID == songId)
 			{
 				row.Selected = true;
-				flag = true;
+				anySelected = true;
 			}
 		}
-		if (flag)
+		if (anySelected)
 		{
 			IK_GridManagersHelper.DelSelItems(grid);
 			int countOut = 0;
@@ -261,16 +259,16 @@ public partial class frmMain : Form
 
 	private int CountVisibleSelectedRows(iGrid mygrid)
 	{
-		int num = 0;
+		int count = 0;
 		foreach (iGRow selectedRow in mygrid.SelectedRows)
 		{
 			if (selectedRow.Visible)
 			{
-				num = checked(num + 1);
+				count = checked(count + 1);
 			}
 		}
 
-		return num;
+		return count;
 	}
 
 	private bool ConfirmDeleteRows(int count, string firstTitle, bool PurgeFile, IWin32Window owner)
