@@ -273,51 +273,48 @@ public partial class frmMain : Form
 
 	private bool ConfirmDeleteRows(int count, string firstTitle, bool PurgeFile, IWin32Window owner)
 	{
-		bool result = true;
-		bool flag = PurgeFile;
-		if (flag)
+		bool prompt = true;
+		if (PurgeFile)
 		{
-			result = Conversions.ToBoolean(modReg.ReadSetting("Options", "DeletePrompt", "1"));
+			prompt = Conversions.ToBoolean(modReg.ReadSetting("Options", "DeletePrompt", "1"));
 		}
-		else if (!flag)
+		else if (!PurgeFile)
 		{
-			result = Conversions.ToBoolean(modReg.ReadSetting("Options", "RemovePrompt", "1"));
+			prompt = Conversions.ToBoolean(modReg.ReadSetting("Options", "RemovePrompt", "1"));
 		}
 
-		if (result)
+		if (prompt)
 		{
 			frmConfirm1 frmConfirm = new frmConfirm1();
-			string text = firstTitle;
-			Func<string, string, string> func = (string key, string sEnglish) => modTranslation.GetText("frmMain", key) ?? sEnglish;
+			Func<string, string, string> translate = (string key, string sEnglish) => modTranslation.GetText("frmMain", key) ?? sEnglish;
 			if (Operators.CompareString(AppState.sDisplayLanguage, "HEB", TextCompare: false) == 0)
 			{
 				frmConfirm.RightToLeft = RightToLeft.Yes;
 			}
-			flag = PurgeFile;
-			if (flag)
+			if (PurgeFile)
 			{
 				if (count > 1)
 				{
-					frmConfirm.Text = func("msgDeleteTracksTitle", "Remove and Delete Tracks");
-					frmConfirm.lblInfo.Text = string.Format(func("msgDeleteTracks", "Delete {0} tracks from the hard drive?"), count);
+					frmConfirm.Text = translate("msgDeleteTracksTitle", "Remove and Delete Tracks");
+					frmConfirm.lblInfo.Text = string.Format(translate("msgDeleteTracks", "Delete {0} tracks from the hard drive?"), count);
 				}
 				else
 				{
-					frmConfirm.Text = func("msgDeleteTrackTitle", "Remove and Delete Track");
-					frmConfirm.lblInfo.Text = func("msgDeleteTrack", "Delete track from the hard drive?") + "\r\n" + text;
+					frmConfirm.Text = translate("msgDeleteTrackTitle", "Remove and Delete Track");
+					frmConfirm.lblInfo.Text = translate("msgDeleteTrack", "Delete track from the hard drive?") + "\r\n" + firstTitle;
 				}
 			}
-			else if (!flag)
+			else if (!PurgeFile)
 			{
 				if (count > 1)
 				{
-					frmConfirm.Text = func("msgRemoveTracksTitle", "Remove Tracks");
-					frmConfirm.lblInfo.Text = string.Format(func("msgRemoveTracks", "Remove {0} tracks from the library?"), count);
+					frmConfirm.Text = translate("msgRemoveTracksTitle", "Remove Tracks");
+					frmConfirm.lblInfo.Text = string.Format(translate("msgRemoveTracks", "Remove {0} tracks from the library?"), count);
 				}
 				else
 				{
-					frmConfirm.Text = func("msgRemoveTrackTitle", "Remove Track");
-					frmConfirm.lblInfo.Text = func("msgRemoveTrack", "Remove track from the media library?") + "\r\n" + text;
+					frmConfirm.Text = translate("msgRemoveTrackTitle", "Remove Track");
+					frmConfirm.lblInfo.Text = translate("msgRemoveTrack", "Remove track from the media library?") + "\r\n" + firstTitle;
 				}
 			}
 
@@ -330,12 +327,11 @@ public partial class frmMain : Form
 
 			if (frmConfirm.chkHideDialog.Checked)
 			{
-				flag = PurgeFile;
-				if (flag)
+				if (PurgeFile)
 				{
 					modReg.WriteSetting("Options", "DeletePrompt", "0");
 				}
-				else if (!flag)
+				else if (!PurgeFile)
 				{
 					modReg.WriteSetting("Options", "RemovePrompt", "0");
 				}
