@@ -343,82 +343,81 @@ public partial class frmMain : Form
 
 	private void DoDeleteRows(bool PurgeFile)
 	{
-		int num = CountVisibleSelectedRows(iGridLibrary);
-		if (num > 0)
+		int selectedCount = CountVisibleSelectedRows(iGridLibrary);
+		if (selectedCount > 0)
 		{
-			int num2 = iGridLibrary.SelectedRows[0].Index;
+			int firstVisibleIndex = iGridLibrary.SelectedRows[0].Index;
 			foreach (iGRow selectedRow in iGridLibrary.SelectedRows)
 			{
 				if (selectedRow.Visible)
 				{
-					num2 = selectedRow.Index;
+					firstVisibleIndex = selectedRow.Index;
 					break;
 				}
 			}
 
-			if (!ConfirmDeleteRows(num, iGridLibrary.Cells[num2, "#" + 1.ToString()].Text, PurgeFile, this))
+			if (!ConfirmDeleteRows(selectedCount, iGridLibrary.Cells[firstVisibleIndex, KEY_Title].Text, PurgeFile, this))
 			{
 				return;
 			}
 
-			List<string> list = new List<string>();
-			for (int num3 = checked(iGridLibrary.SelectedRows.Count - 1); num3 >= 0; num3 = checked(num3 - 1))
+			List<string> loadedOnDeck = new List<string>();
+			for (int i = checked(iGridLibrary.SelectedRows.Count - 1); i >= 0; i = checked(i - 1))
 			{
-				iGRow iGRow = iGridLibrary.SelectedRows[num3];
-				if (iGRow.Visible)
+				iGRow row = iGridLibrary.SelectedRows[i];
+				if (row.Visible)
 				{
-					Song song = (Song)iGRow.Cells["SongObj"].Value;
-					string text = Conversions.ToString(song.GetField("#" + 5.ToString()));
-					if (LibraryHooks.IsFileLoadedInPlayer != null && LibraryHooks.IsFileLoadedInPlayer(text))
+					Song song = (Song)row.Cells["SongObj"].Value;
+					string filePath = Conversions.ToString(song.GetField("#" + ((int)FieldKeyValue.FullPath).ToString()));
+					if (LibraryHooks.IsFileLoadedInPlayer != null && LibraryHooks.IsFileLoadedInPlayer(filePath))
 					{
-						list.Add(Path.GetFileName(text));
+						loadedOnDeck.Add(Path.GetFileName(filePath));
 						continue;
 					}
 					RemoveSongFromPlayList(song);
 					song.Delete();
-					iGridLibrary.Rows.RemoveAt(iGRow.Index);
+					iGridLibrary.Rows.RemoveAt(row.Index);
 					iVisibleRows = checked(iVisibleRows - 1);
 					if (PurgeFile)
 					{
-						if (library.FindSongByKeyCaseIgnore("#" + 5.ToString(), text) == null)
+						if (library.FindSongByKeyCaseIgnore("#" + ((int)FieldKeyValue.FullPath).ToString(), filePath) == null)
 						{
-							if (File.Exists(text))
+							if (File.Exists(filePath))
 							{
 								try
 								{
 									// In the platform's separators (the library keeps "\"), as the file system's path checks need.
-									Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(text.Replace('\\', Path.DirectorySeparatorChar), Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin);
+									Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(filePath.Replace('\\', Path.DirectorySeparatorChar), Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin);
 								}
 								catch (Exception ex)
 								{
 									ProjectData.SetProjectError(ex);
-									Exception ex2 = ex;
-									AppState.Log(ex2, AppState.LogLevels.Normal);
-									frmFancyMsgBox.ShowMsg(ex2.Message, MsgBoxStyle.OkOnly, "File Error");
+									AppState.Log(ex, AppState.LogLevels.Normal);
+									frmFancyMsgBox.ShowMsg(ex.Message, MsgBoxStyle.OkOnly, "File Error");
 									ProjectData.ClearProjectError();
 								}
 							}
 							else
 							{
-								frmFancyMsgBox.ShowMsg(text + "\r\nFile not found", MsgBoxStyle.OkOnly, "Could not delete file");
+								frmFancyMsgBox.ShowMsg(filePath + "\r\nFile not found", MsgBoxStyle.OkOnly, "Could not delete file");
 							}
 						}
 						else
 						{
-							frmFancyMsgBox.ShowMsg(text + "\r\nFile used by another track", MsgBoxStyle.OkOnly, "Could not delete file");
+							frmFancyMsgBox.ShowMsg(filePath + "\r\nFile used by another track", MsgBoxStyle.OkOnly, "Could not delete file");
 						}
 					}
 				}
 			}
-			FocusOnNearestRow(num2);
+			FocusOnNearestRow(firstVisibleIndex);
 			if (iGridLibrary.CurRow != null)
 			{
 				iGridLibrary.CurRow.Selected = true;
 				iGridLibrary.CurRow.EnsureVisible();
 			}
-			if (list.Count > 0)
+			if (loadedOnDeck.Count > 0)
 			{
-				frmFancyMsgBox.ShowMsg("Not removed while loaded on a deck:\r\n" + string.Join("\r\n", list), MsgBoxStyle.Exclamation, "AMPS");
+				frmFancyMsgBox.ShowMsg("Not removed while loaded on a deck:\r\n" + string.Join("\r\n", loadedOnDeck), MsgBoxStyle.Exclamation, "AMPS");
 			}
 		}
 		RefreshStatus();
@@ -438,10 +437,10 @@ public partial class frmMain : Form
 		{
 			return "Not removed: a bulk task is running.";
 		}
-		string text = s.GetField("#" + 5.ToString())?.ToString() ?? "";
-		if (text != "" && LibraryHooks.IsFileLoadedInPlayer != null && LibraryHooks.IsFileLoadedInPlayer(text))
+		string filePath = s.GetField("#" + ((int)FieldKeyValue.FullPath).ToString())?.ToString() ?? "";
+		if (filePath != "" && LibraryHooks.IsFileLoadedInPlayer != null && LibraryHooks.IsFileLoadedInPlayer(filePath))
 		{
-			return "Not removed while loaded on a deck: " + Path.GetFileName(text);
+			return "Not removed while loaded on a deck: " + Path.GetFileName(filePath);
 		}
 		return "";
 	}
@@ -456,39 +455,39 @@ public partial class frmMain : Form
 		{
 			return false;
 		}
-		iGRow iGRow = library.FindGridRowByID(s.ID);
-		if (iGRow == null)
+		iGRow row = library.FindGridRowByID(s.ID);
+		if (row == null)
 		{
 			return false;
 		}
-		string text = RemoveRefusal(s);
-		if (text != "")
+		string refusal = RemoveRefusal(s);
+		if (refusal != "")
 		{
-			frmFancyMsgBox.ShowMsg(text, MsgBoxStyle.Exclamation, "AMPS");
+			frmFancyMsgBox.ShowMsg(refusal, MsgBoxStyle.Exclamation, "AMPS");
 			return false;
 		}
-		if (!ConfirmDeleteRows(1, iGRow.Cells["#" + 1.ToString()].Text, false, owner))
+		if (!ConfirmDeleteRows(1, row.Cells[KEY_Title].Text, false, owner))
 		{
 			return false;
 		}
-		text = RemoveRefusal(s);
-		if (text != "")
+		refusal = RemoveRefusal(s);
+		if (refusal != "")
 		{
-			frmFancyMsgBox.ShowMsg(text, MsgBoxStyle.Exclamation, "AMPS");
+			frmFancyMsgBox.ShowMsg(refusal, MsgBoxStyle.Exclamation, "AMPS");
 			return false;
 		}
-		iGRow = library.FindGridRowByID(s.ID);
-		if (iGRow == null)
+		row = library.FindGridRowByID(s.ID);
+		if (row == null)
 		{
 			return false;
 		}
 		RemoveSongFromPlayList(s);
 		s.Delete();
-		if (iGRow.Visible)
+		if (row.Visible)
 		{
 			iVisibleRows = checked(iVisibleRows - 1);
 		}
-		iGridLibrary.Rows.RemoveAt(iGRow.Index);
+		iGridLibrary.Rows.RemoveAt(row.Index);
 		RefreshStatus();
 		PrepareSearchCollection();
 		sQueryLast = "***";
@@ -509,45 +508,44 @@ public partial class frmMain : Form
 		{
 			return "";
 		}
-		string text = RemoveRefusal(s);
-		if (text != "")
+		string refusal = RemoveRefusal(s);
+		if (refusal != "")
 		{
-			return text;
+			return refusal;
 		}
-		string text2 = s.GetField("#" + 5.ToString())?.ToString() ?? "";
-		iGRow iGRow = library.FindGridRowByID(s.ID);
+		string filePath = s.GetField("#" + ((int)FieldKeyValue.FullPath).ToString())?.ToString() ?? "";
+		iGRow row = library.FindGridRowByID(s.ID);
 		RemoveSongFromPlayList(s);
 		s.Delete();
-		if (iGRow != null)
+		if (row != null)
 		{
-			if (iGRow.Visible)
+			if (row.Visible)
 			{
 				iVisibleRows = checked(iVisibleRows - 1);
 			}
-			iGridLibrary.Rows.RemoveAt(iGRow.Index);
+			iGridLibrary.Rows.RemoveAt(row.Index);
 		}
-		if (!deleteFile || string.IsNullOrEmpty(text2))
+		if (!deleteFile || string.IsNullOrEmpty(filePath))
 		{
 			return "";
 		}
-		if (library.FindSongByKeyCaseIgnore("#" + 5.ToString(), text2) != null)
+		if (library.FindSongByKeyCaseIgnore("#" + ((int)FieldKeyValue.FullPath).ToString(), filePath) != null)
 		{
-			return text2 + ": used by another track, not deleted";
+			return filePath + ": used by another track, not deleted";
 		}
-		if (!File.Exists(text2))
+		if (!File.Exists(filePath))
 		{
-			return text2 + ": file not found";
+			return filePath + ": file not found";
 		}
 		try
 		{
-			Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(text2, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin);
+			Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(filePath, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin);
 		}
 		catch (Exception ex)
 		{
 			ProjectData.SetProjectError(ex);
-			Exception ex2 = ex;
-			AppState.Log(ex2, AppState.LogLevels.Normal);
-			string result = text2 + ": " + ex2.Message;
+			AppState.Log(ex, AppState.LogLevels.Normal);
+			string result = filePath + ": " + ex.Message;
 			ProjectData.ClearProjectError();
 			return result;
 		}
@@ -568,27 +566,27 @@ public partial class frmMain : Form
 
 	private void FocusOnNearestRow(int row)
 	{
-		int num = row;
-		while (num < iGridLibrary.Rows.Count)
+		int index = row;
+		while (index < iGridLibrary.Rows.Count)
 		{
-			if (iGridLibrary.Rows[num].Visible)
+			if (iGridLibrary.Rows[index].Visible)
 			{
-				iGridLibrary.CurRow = iGridLibrary.Rows[num];
+				iGridLibrary.CurRow = iGridLibrary.Rows[index];
 				return;
 			}
 
-			num = checked(num + 1);
+			index = checked(index + 1);
 		}
-		num = Math.Min(row, checked(iGridLibrary.Rows.Count - 1));
-		while (num >= 0)
+		index = Math.Min(row, checked(iGridLibrary.Rows.Count - 1));
+		while (index >= 0)
 		{
-			if (iGridLibrary.Rows[num].Visible)
+			if (iGridLibrary.Rows[index].Visible)
 			{
-				iGridLibrary.CurRow = iGridLibrary.Rows[num];
+				iGridLibrary.CurRow = iGridLibrary.Rows[index];
 				return;
 			}
 
-			num = checked(num - 1);
+			index = checked(index - 1);
 		}
 		iGridLibrary.CurRow = null;
 	}
