@@ -611,16 +611,16 @@ public partial class frmMain : Form
 	private void DoSetModePlayer()
 	{
 		Stopwatch stopwatch = Stopwatch.StartNew();
-		long num = 0L;
+		long phaseStart = 0L;
 		Application.UseWaitCursor = true;
 		Cursor.Current = Cursors.WaitCursor;
 		Update();
 		myDisplayMode = 1;
 		PanelsLoad();
-		AppState.Log("TRANSITION TM->Player PanelsLoad=" + checked(stopwatch.ElapsedMilliseconds - num).ToString() + "ms", AppState.LogLevels.Timing);
-		num = stopwatch.ElapsedMilliseconds;
+		AppState.Log("TRANSITION TM->Player PanelsLoad=" + checked(stopwatch.ElapsedMilliseconds - phaseStart).ToString() + "ms", AppState.LogLevels.Timing);
+		phaseStart = stopwatch.ElapsedMilliseconds;
 		DoSetDisplayMode(myDisplayMode, false);
-		AppState.Log("TRANSITION TM->Player DoSetDisplayMode=" + checked(stopwatch.ElapsedMilliseconds - num).ToString() + "ms", AppState.LogLevels.Timing);
+		AppState.Log("TRANSITION TM->Player DoSetDisplayMode=" + checked(stopwatch.ElapsedMilliseconds - phaseStart).ToString() + "ms", AppState.LogLevels.Timing);
 		Application.UseWaitCursor = false;
 		Cursor.Current = Cursors.Default;
 		stopwatch.Stop();
