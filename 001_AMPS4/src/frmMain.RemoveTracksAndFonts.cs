@@ -669,40 +669,38 @@ public partial class frmMain : Form
 		if (AMPS4.Properties.Settings.Default.bCustomRowColor)
 		{
 			b2ColorRows = true;
-			TenTec.Windows.iGridLib.iGrid obj = iGridLibrary;
-			obj.BackColorOddRows = AMPS4.Properties.Settings.Default.RowColor1;
-			obj.BackColorEvenRows = AMPS4.Properties.Settings.Default.RowColor2;
+			iGridLibrary.BackColorOddRows = AMPS4.Properties.Settings.Default.RowColor1;
+			iGridLibrary.BackColorEvenRows = AMPS4.Properties.Settings.Default.RowColor2;
 			return;
 		}
 
-		string text = @"C:\AMPS\custom\4800\skins\";
-		string text2 = modReg.ReadSetting("Options", "Skin", "");
-		if (text2.Length > 0)
+		string skinFolder = @"C:\AMPS\custom\4800\skins\";
+		string skinName = modReg.ReadSetting("Options", "Skin", "");
+		if (skinName.Length > 0)
 		{
-			text = @"C:\AMPS\custom\4800\skins\" + text2;
+			skinFolder = @"C:\AMPS\custom\4800\skins\" + skinName;
 		}
-		Color colorFromFile = modTasks.DoGetColorFromFile(text + "\\libraryeven_back.png");
-		Color colorFromFile2 = modTasks.DoGetColorFromFile(text + "\\libraryodd_back.png");
+		Color evenColor = modTasks.DoGetColorFromFile(skinFolder + "\\libraryeven_back.png");
+		Color oddColor = modTasks.DoGetColorFromFile(skinFolder + "\\libraryodd_back.png");
 		b2ColorRows = true;
-		TenTec.Windows.iGridLib.iGrid obj2 = iGridLibrary;
-		obj2.BackColorOddRows = colorFromFile2;
-		obj2.BackColorEvenRows = colorFromFile;
+		iGridLibrary.BackColorOddRows = oddColor;
+		iGridLibrary.BackColorEvenRows = evenColor;
 	}
 
 	private void ProcessFont1()
 	{
-		string setting = modReg.ReadSetting("Fonts", "Font1Name", modTasks.GetDefaultConfigFont());
-		int fromStringDefault = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font1Size", "9"));
-		bool boolean2 = Conversions.ToBoolean(modReg.ReadSetting("Fonts", "Font1Bold", "False"));
+		string fontName = modReg.ReadSetting("Fonts", "Font1Name", modTasks.GetDefaultConfigFont());
+		int fontSize = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font1Size", "9"));
+		bool bold = Conversions.ToBoolean(modReg.ReadSetting("Fonts", "Font1Bold", "False"));
 		FontStyle style = FontStyle.Regular;
-		if (boolean2)
+		if (bold)
 		{
 			style = FontStyle.Bold;
 		}
 		Font font;
 		try
 		{
-			font = new Font(setting, (float)fromStringDefault, style);
+			font = new Font(fontName, fontSize, style);
 		}
 		catch (Exception ex)
 		{
@@ -726,13 +724,13 @@ public partial class frmMain : Form
 
 	private void ProcessFont2()
 	{
-		string setting = modReg.ReadSetting("Fonts", "Font2Name", modTasks.GetDefaultConfigFont());
-		int fromStringDefault = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font2Size", "9"));
+		string fontName = modReg.ReadSetting("Fonts", "Font2Name", modTasks.GetDefaultConfigFont());
+		int fontSize = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font2Size", "9"));
 		FontStyle style = FontStyle.Regular;
 		Font font;
 		try
 		{
-			font = new Font(setting, (float)fromStringDefault, style);
+			font = new Font(fontName, fontSize, style);
 		}
 		catch (Exception ex)
 		{
@@ -750,18 +748,18 @@ public partial class frmMain : Form
 
 	private void ProcessFont3()
 	{
-		string setting = modReg.ReadSetting("Fonts", "Font3Name", modTasks.GetDefaultConfigFont());
-		int fromStringDefault = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font3Size", "8"));
-		bool boolean2 = Conversions.ToBoolean(modReg.ReadSetting("Fonts", "Font3Bold", "False"));
+		string fontName = modReg.ReadSetting("Fonts", "Font3Name", modTasks.GetDefaultConfigFont());
+		int fontSize = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font3Size", "8"));
+		bool bold = Conversions.ToBoolean(modReg.ReadSetting("Fonts", "Font3Bold", "False"));
 		FontStyle style = FontStyle.Regular;
-		if (boolean2)
+		if (bold)
 		{
 			style = FontStyle.Bold;
 		}
 		Font font;
 		try
 		{
-			font = new Font(setting, (float)fromStringDefault, style);
+			font = new Font(fontName, fontSize, style);
 		}
 		catch (Exception ex)
 		{
@@ -779,18 +777,18 @@ public partial class frmMain : Form
 
 	private void ProcessFont4()
 	{
-		string setting = modReg.ReadSetting("Fonts", "Font4Name", modTasks.GetDefaultConfigFont());
-		int fromStringDefault = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font4Size", "9"));
-		bool boolean2 = Conversions.ToBoolean(modReg.ReadSetting("Fonts", "Font4Bold", "False"));
+		string fontName = modReg.ReadSetting("Fonts", "Font4Name", modTasks.GetDefaultConfigFont());
+		int fontSize = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font4Size", "9"));
+		bool bold = Conversions.ToBoolean(modReg.ReadSetting("Fonts", "Font4Bold", "False"));
 		FontStyle style = FontStyle.Regular;
-		if (boolean2)
+		if (bold)
 		{
 			style = FontStyle.Bold;
 		}
 		Font font;
 		try
 		{
-			font = new Font(setting, (float)fromStringDefault, style);
+			font = new Font(fontName, fontSize, style);
 		}
 		catch (Exception ex)
 		{
@@ -805,13 +803,13 @@ public partial class frmMain : Form
 
 	private void ProcessFont5()
 	{
-		string setting = modReg.ReadSetting("Fonts", "Font5Name", modTasks.GetDefaultConfigFont());
-		int fromStringDefault = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font5Size", "9"));
+		string fontName = modReg.ReadSetting("Fonts", "Font5Name", modTasks.GetDefaultConfigFont());
+		int fontSize = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font5Size", "9"));
 		FontStyle style = FontStyle.Regular;
 		Font font;
 		try
 		{
-			font = new Font(setting, (float)fromStringDefault, style);
+			font = new Font(fontName, fontSize, style);
 		}
 		catch (Exception ex)
 		{
@@ -826,18 +824,18 @@ public partial class frmMain : Form
 
 	private void ProcessFont6()
 	{
-		string setting = modReg.ReadSetting("Fonts", "Font6Name", modTasks.GetDefaultConfigFont());
-		int fromStringDefault = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font6Size", "18"));
-		bool boolean2 = Conversions.ToBoolean(modReg.ReadSetting("Fonts", "Font6Bold", "True"));
+		string fontName = modReg.ReadSetting("Fonts", "Font6Name", modTasks.GetDefaultConfigFont());
+		int fontSize = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font6Size", "18"));
+		bool bold = Conversions.ToBoolean(modReg.ReadSetting("Fonts", "Font6Bold", "True"));
 		FontStyle style = FontStyle.Regular;
-		if (boolean2)
+		if (bold)
 		{
 			style = FontStyle.Bold;
 		}
 		Font font;
 		try
 		{
-			font = new Font(setting, (float)fromStringDefault, style);
+			font = new Font(fontName, fontSize, style);
 		}
 		catch (Exception ex)
 		{
