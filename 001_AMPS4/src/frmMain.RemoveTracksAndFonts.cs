@@ -880,12 +880,12 @@ public partial class frmMain : Form
 			e.DoDefault = false;
 			return;
 		}
-		Field byKeyValue = Field.GetByKeyValue(iGridLibrary.Cols[e.ColIndex].Key);
-		if (byKeyValue != null && Conversions.ToBoolean(byKeyValue.GetColumn("AutoComplete")) & (byKeyValue.Key != FieldKeyValue.IsAmpsUrl))
+		Field field = Field.GetByKeyValue(iGridLibrary.Cols[e.ColIndex].Key);
+		if (field != null && Conversions.ToBoolean(field.GetColumn("AutoComplete")) & (field.Key != FieldKeyValue.IsAmpsUrl))
 		{
 			iGridLibrary.BeginUpdate();
 			iGridLibrary.SuspendLayout();
-			iGridLibrary.Cols[e.ColIndex].CellStyle.DropDownControl = byKeyValue.AutoCompleteList;
+			iGridLibrary.Cols[e.ColIndex].CellStyle.DropDownControl = field.AutoCompleteList;
 			iGridLibrary.Cols[e.ColIndex].CellStyle.TypeFlags = iGCellTypeFlags.SimpleDropDown;
 			iGridLibrary.ResumeLayout();
 			iGridLibrary.EndUpdate();
