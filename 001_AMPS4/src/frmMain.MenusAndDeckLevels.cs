@@ -123,10 +123,10 @@ public partial class frmMain : Form
 					// Panels are not resized while the form is minimized.
 					if (WindowState != FormWindowState.Minimized)
 					{
-						int num = checked(pnlData.Width - 20);
-						if (pnlBoxes.Width != num)
+						int boxesWidth = checked(pnlData.Width - 20);
+						if (pnlBoxes.Width != boxesWidth)
 						{
-							pnlBoxes.Width = num;
+							pnlBoxes.Width = boxesWidth;
 						}
 						ScalePropGrid();
 					}
@@ -159,31 +159,31 @@ public partial class frmMain : Form
 			this.btnFileInfo.ImageSize = imageSize;
 			this.btnMoreInfo.Size = size;
 			this.btnMoreInfo.ImageSize = imageSize;
-			int num = 2;
+			int top = 2;
 			// The five 48-pixel buttons sit in one row, 48 pixels apart from x = 16, so they touch
 			// without overlapping.
-			this.txtFileInfo.Location = new Point(16, num);
-			num = checked(this.txtFileInfo.Bottom + 4);
-			int y = num;
+			this.txtFileInfo.Location = new Point(16, top);
+			top = checked(this.txtFileInfo.Bottom + 4);
+			int y = top;
 			this.cmdPreviewPlay.Location = new Point(16, y);
 			this.btnFileBrowse.Location = new Point(64, y);
 			this.btnFileEdit.Location = new Point(112, y);
 			this.btnFileInfo.Location = new Point(160, y);
 			this.btnMoreInfo.Location = new Point(208, y);
-			num = checked(y + 48 + 2);
-			this.chkAutoPreview.Location = new Point(16, num);
-			// The gaps grow with the font. For Font.Height 13: num2 = 2 + 3 = 5, num3 = 1.0, num4
-			// = 22 + 2 = 24.
-			int num2 = checked(2 + Font.Height / 4);
-			num = checked(this.chkAutoPreview.Bottom + num2);
-			double num3 = (double)Font.Height / 13.0;
-			int num4 = checked((int)Math.Round(22.0 * num3) + 2);
-			int num5 = checked(num + num4);
+			top = checked(y + 48 + 2);
+			this.chkAutoPreview.Location = new Point(16, top);
+			// The gaps grow with the font. For Font.Height 13: gap = 2 + 3 = 5, fontScale = 1.0,
+			// bottomPadding = 22 + 2 = 24.
+			int gap = checked(2 + Font.Height / 4);
+			top = checked(this.chkAutoPreview.Bottom + gap);
+			double fontScale = Font.Height / 13.0;
+			int bottomPadding = checked((int)Math.Round(22.0 * fontScale) + 2);
+			int boxHeight = checked(top + bottomPadding);
 			// The box is only resized when expanded, so a collapsed box keeps its collapsed size.
 			if (ugBox2.Expanded)
 			{
-				ugBox2.ExpandedSize = new Size(ugBox2.Width, num5);
-				ugBox2.Size = new Size(ugBox2.Width, num5);
+				ugBox2.ExpandedSize = new Size(ugBox2.Width, boxHeight);
+				ugBox2.Size = new Size(ugBox2.Width, boxHeight);
 			}
 		}
 	}
@@ -194,12 +194,12 @@ public partial class frmMain : Form
 		{
 			_lastSize_ubBoxPanel6 = this.ubBoxPanel6.Size;
 			this.btnMapHistory.Size = new Size(48, 48);
-			int num = 4;
-			this.iGridDateList.Location = new Point(num, num);
-			// Example: a 300 x 200 panel with num = 4 gives a grid of 300 - 48 - 12 = 240 by 200 -
+			int margin = 4;
+			this.iGridDateList.Location = new Point(margin, margin);
+			// Example: a 300 x 200 panel with margin = 4 gives a grid of 300 - 48 - 12 = 240 by 200 -
 			// 8 = 192, leaving 4 pixels for the button's margin on its right.
-			this.iGridDateList.Size = checked(new Size(this.ubBoxPanel6.Width - 48 - num * 3, this.ubBoxPanel6.Height - num * 2));
-			this.btnMapHistory.Location = new Point(checked(this.iGridDateList.Right + num), num);
+			this.iGridDateList.Size = checked(new Size(this.ubBoxPanel6.Width - 48 - margin * 3, this.ubBoxPanel6.Height - margin * 2));
+			this.btnMapHistory.Location = new Point(checked(this.iGridDateList.Right + margin), margin);
 		}
 	}
 
