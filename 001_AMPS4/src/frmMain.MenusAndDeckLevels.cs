@@ -205,7 +205,7 @@ public partial class frmMain : Form
 
 	private void PrepareLibraryColAdjustments()
 	{
-		iGridLibrary.Cols["#" + Conversions.ToString(9)].AutoWidth();
+		iGridLibrary.Cols["#" + Conversions.ToString((int)FieldKeyValue.ShowForGroup)].AutoWidth();
 	}
 
 	private void PrepareRules()
