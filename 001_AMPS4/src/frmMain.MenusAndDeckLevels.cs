@@ -579,18 +579,18 @@ public partial class frmMain : Form
 	{
 		// Each group keeps its requests in a playlist named "group-<id>-requests", for example
 		// "group-7-requests".
-		string text = "group-" + Conversions.ToString(groupId) + "-requests";
+		string playListName = "group-" + Conversions.ToString(groupId) + "-requests";
 		if (!GroupRequestsInGrid(groupId))
 		{
 			return;
 		}
-		bool flag = _groupRequestsLoadedFor == -2;
-		var iK_GridInfo = iGridRequestList1.Tag as IK_GridInfo;
-		PlayList playList = iK_GridInfo?.GridObj as PlayList;
-		PlayList playList2 = PlayList.FindByName(text);
+		bool anyGroup = _groupRequestsLoadedFor == -2;
+		var gridInfo = iGridRequestList1.Tag as IK_GridInfo;
+		PlayList gridPlayList = gridInfo?.GridObj as PlayList;
+		PlayList storedPlayList = PlayList.FindByName(playListName);
 		// The grid is bound to the group's own stored playlist, so its rows are already stored.
 		// Detaching is enough, and it is skipped during shutdown.
-		if (!flag && playList != null && playList2 != null && Conversions.ToInteger(playList.GetColumn("ID")) == Conversions.ToInteger(playList2.GetColumn("ID")))
+		if (!anyGroup && gridPlayList != null && storedPlayList != null && Conversions.ToInteger(gridPlayList.GetColumn("ID")) == Conversions.ToInteger(storedPlayList.GetColumn("ID")))
 		{
 			if (!bShuttingDown)
 			{
@@ -601,26 +601,26 @@ public partial class frmMain : Form
 		else
 		{
 			// An empty grid with nothing stored, or in -2 mode, creates no playlist.
-			if (iGridRequestList1.Rows.Count == 0 && (flag || playList2 == null))
+			if (iGridRequestList1.Rows.Count == 0 && (anyGroup || storedPlayList == null))
 			{
 				_groupRequestsLoadedFor = -1;
 				return;
 			}
-			if (playList2 == null)
+			if (storedPlayList == null)
 			{
-				playList2 = PlayList.GetOrCreate(text);
+				storedPlayList = PlayList.GetOrCreate(playListName);
 			}
-			if (playList2 != null)
+			if (storedPlayList != null)
 			{
-				int num = Conversions.ToInteger(playList2.GetColumn("ID"));
-				int num2 = 0;
+				int playListId = Conversions.ToInteger(storedPlayList.GetColumn("ID"));
+				int lastOldRowId = 0;
 				// The highest existing row ID is taken before cloning. Only rows with an ID up to
 				// that value are deleted afterwards, so the old entries go and the copies from the
-				// grid stay. In -2 mode num2 stays 0 and nothing is deleted, so the rows are added
+				// grid stay. In -2 mode lastOldRowId stays 0 and nothing is deleted, so the rows are added
 				// to what is stored.
-				if (!flag)
+				if (!anyGroup)
 				{
-					num2 = PooledConnection.ExecuteInteger("select max(ID) from PlayListSongs where PlayListID=" + Conversions.ToString(num));
+					lastOldRowId = PooledConnection.ExecuteInteger("select max(ID) from PlayListSongs where PlayListID=" + Conversions.ToString(playListId));
 				}
 				foreach (iGRow row in iGridRequestList1.Rows)
 				{
@@ -628,12 +628,12 @@ public partial class frmMain : Form
 					// Rows without a PlayListSong or without a song are not copied.
 					if (playListSong != null && playListSong.SongObj != null)
 					{
-						playListSong.Clone(playList2);
+						playListSong.Clone(storedPlayList);
 					}
 				}
-				if (num2 > 0)
+				if (lastOldRowId > 0)
 				{
-					PooledConnection.ExecuteUpdate("delete from PlayListSongs where PlayListID=" + Conversions.ToString(num) + " and ID<=" + Conversions.ToString(num2));
+					PooledConnection.ExecuteUpdate("delete from PlayListSongs where PlayListID=" + Conversions.ToString(playListId) + " and ID<=" + Conversions.ToString(lastOldRowId));
 				}
 				_groupRequestsLoadedFor = -1;
 			}
@@ -642,7 +642,7 @@ public partial class frmMain : Form
 
 	public void LoadGroupRequestList(int groupId)
 	{
-		string text = "group-" + Conversions.ToString(groupId) + "-requests";
+		string playListName = "group-" + Conversions.ToString(groupId) + "-requests";
 		// A list already in the grid for this group is saved before the grid is cleared, so
 		// reloading loses no edits.
 		if (GroupRequestsInGrid(groupId))
@@ -650,7 +650,7 @@ public partial class frmMain : Form
 			SaveGroupRequestList(groupId);
 		}
 		IK_GridManagersHelper.ClearList(iGridRequestList1);
-		FillPlayList(text, iGridRequestList1);
+		FillPlayList(playListName, iGridRequestList1);
 		_groupRequestsLoadedFor = groupId;
 	}
 
@@ -658,8 +658,8 @@ public partial class frmMain : Form
 	{
 		IK_GridManagersHelper.DelSelItems(pPlaylistGrid);
 		// ProcessStops takes a ref counter, which starts at zero here.
-		int num = default;
-		IK_GridManagersHelper.ProcessStops(pPlaylistGrid, ref num);
+		int countOut = default;
+		IK_GridManagersHelper.ProcessStops(pPlaylistGrid, ref countOut);
 	}
 
 	private void DoShowSkinSelect()
