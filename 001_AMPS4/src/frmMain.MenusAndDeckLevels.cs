@@ -719,42 +719,42 @@ public partial class frmMain : Form
 		{
 			case 1:
 			{
-				int num = slSpeedSlider.Value;
+				int speed = slSpeedSlider.Value;
 				// The slider holds speed minus an offset: 90 when iUseSsDSP is 0, otherwise 75.
 				// Example: slider 10 gives speed 100 with offset 90, or 85 with offset 75. With an
 				// offset of 75 the result is never below LIVE_EVENT_MAX_TRIES.
 				if (AppState.iUseSsDSP == 0)
 				{
-					num = checked(num + 90);
+					speed = checked(speed + 90);
 				}
 				else
 				{
-					num = checked(num + 75);
-					if (num < LIVE_EVENT_MAX_TRIES)
+					speed = checked(speed + 75);
+					if (speed < LIVE_EVENT_MAX_TRIES)
 					{
-						num = LIVE_EVENT_MAX_TRIES;
+						speed = LIVE_EVENT_MAX_TRIES;
 					}
 				}
-				Publics.SongPlaying[1].SetSpeed(num, userChange);
+				Publics.SongPlaying[1].SetSpeed(speed, userChange);
 				lblSpeedStatus.Text = Publics.SongPlaying[1].VisualSpeed;
 				break;
 			}
 			case 2:
 			{
-				int num2 = slSpeedSlider2.Value;
+				int speed = slSpeedSlider2.Value;
 				if (AppState.iUseSsDSP == 0)
 				{
-					num2 = checked(num2 + 90);
+					speed = checked(speed + 90);
 				}
 				else
 				{
-					num2 = checked(num2 + 75);
-					if (num2 < LIVE_EVENT_MAX_TRIES)
+					speed = checked(speed + 75);
+					if (speed < LIVE_EVENT_MAX_TRIES)
 					{
-						num2 = LIVE_EVENT_MAX_TRIES;
+						speed = LIVE_EVENT_MAX_TRIES;
 					}
 				}
-				Publics.SongPlaying[2].SetSpeed(num2, userChange);
+				Publics.SongPlaying[2].SetSpeed(speed, userChange);
 				lblSpeedStatus2.Text = Publics.SongPlaying[2].VisualSpeed;
 				break;
 			}
@@ -767,7 +767,7 @@ public partial class frmMain : Form
 	{
 		// bFLDNQ is set while the sliders change and then restored to its earlier value, not
 		// simply cleared, so nested calls keep the caller's state.
-		bool flag = bFLDNQ;
+		bool wasFLDNQ = bFLDNQ;
 		bFLDNQ = true;
 		if (AppState.iUseSsDSP > 0)
 		{
@@ -777,10 +777,10 @@ public partial class frmMain : Form
 			lblSpeedPlus2.Text = "";
 			// The slider is set from the deck speed minus the same offset UpdateSpeed adds back,
 			// 75 here and 90 below.
-			int minVal = checked(Publics.SongPlaying[1].Speed - 75);
-			modCommon.SetSliderRange(slSpeedSlider, LIVE_EVENT_MAX_TRIES, minVal);
-			int minVal2 = checked(Publics.SongPlaying[2].Speed - 75);
-			modCommon.SetSliderRange(slSpeedSlider2, LIVE_EVENT_MAX_TRIES, minVal2);
+			int speedValue1 = checked(Publics.SongPlaying[1].Speed - 75);
+			modCommon.SetSliderRange(slSpeedSlider, LIVE_EVENT_MAX_TRIES, speedValue1);
+			int speedValue2 = checked(Publics.SongPlaying[2].Speed - 75);
+			modCommon.SetSliderRange(slSpeedSlider2, LIVE_EVENT_MAX_TRIES, speedValue2);
 		}
 		else
 		{
@@ -788,20 +788,20 @@ public partial class frmMain : Form
 			lblSpeedPlus.Text = "";
 			lblSpeedMinus2.Text = "";
 			lblSpeedPlus2.Text = "";
-			int minVal3 = checked(Publics.SongPlaying[1].Speed - 90);
-			modCommon.SetSliderRange(slSpeedSlider, 20, minVal3);
-			int minVal4 = checked(Publics.SongPlaying[2].Speed - 90);
-			modCommon.SetSliderRange(slSpeedSlider2, 20, minVal4);
+			int speedValue1 = checked(Publics.SongPlaying[1].Speed - 90);
+			modCommon.SetSliderRange(slSpeedSlider, 20, speedValue1);
+			int speedValue2 = checked(Publics.SongPlaying[2].Speed - 90);
+			modCommon.SetSliderRange(slSpeedSlider2, 20, speedValue2);
 		}
 		// Pitch slider value = (PitchAdjust + 250) / 2 when iUseSsDSP is 2, otherwise (PitchAdjust
 		// + 150) / 2. Example: PitchAdjust 0 gives 125 or 75, and UpdatePitch turns those back
 		// into 0.
 		if (AppState.iUseSsDSP == 2)
 		{
-			int minVal5 = checked((int)Math.Round(Math.Round((double)(Publics.SongPlaying[1].PitchAdjust + 250) / 10.0 * 5.0)));
-			modCommon.SetSliderRange(slPitchSlider, 250, minVal5);
-			int minVal6 = checked((int)Math.Round(Math.Round((double)(Publics.SongPlaying[2].PitchAdjust + 250) / 10.0 * 5.0)));
-			modCommon.SetSliderRange(slPitchSlider2, 250, minVal6);
+			int pitchValue1 = checked((int)Math.Round(Math.Round((Publics.SongPlaying[1].PitchAdjust + 250) / 10.0 * 5.0)));
+			modCommon.SetSliderRange(slPitchSlider, 250, pitchValue1);
+			int pitchValue2 = checked((int)Math.Round(Math.Round((Publics.SongPlaying[2].PitchAdjust + 250) / 10.0 * 5.0)));
+			modCommon.SetSliderRange(slPitchSlider2, 250, pitchValue2);
 			// Slider value 75 is a bend of 75 * 2 - 150 = 0. The hidden bend sliders are set there
 			// so they add nothing to PitchDelta.
 			slPitchBend.Value = 75;
@@ -816,19 +816,19 @@ public partial class frmMain : Form
 			lblPitchBPlus2.Enabled = false;
 			lblPitchBMinus2.Enabled = false;
 			lblPitchBendZero2.Enabled = false;
-			float num = DisplayFormat.CalcSemitonesFromPitchPct(Publics.SongPlaying[1].PitchAdjust);
-			lblPitchTStatus.Text = DisplayFormat.FormatSemitoneLabel(num);
+			float semitones1 = DisplayFormat.CalcSemitonesFromPitchPct(Publics.SongPlaying[1].PitchAdjust);
+			lblPitchTStatus.Text = DisplayFormat.FormatSemitoneLabel(semitones1);
 			lblPitchBStatus.Text = "st";
-			float num2 = DisplayFormat.CalcSemitonesFromPitchPct(Publics.SongPlaying[2].PitchAdjust);
-			lblPitchTStatus2.Text = DisplayFormat.FormatSemitoneLabel(num2);
+			float semitones2 = DisplayFormat.CalcSemitonesFromPitchPct(Publics.SongPlaying[2].PitchAdjust);
+			lblPitchTStatus2.Text = DisplayFormat.FormatSemitoneLabel(semitones2);
 			lblPitchBStatus2.Text = "st";
 		}
 		else
 		{
-			int minVal7 = checked((int)Math.Round(Math.Round((double)(Publics.SongPlaying[1].PitchAdjust + 150) / 10.0 * 5.0)));
-			modCommon.SetSliderRange(slPitchSlider, 150, minVal7);
-			int minVal8 = checked((int)Math.Round(Math.Round((double)(Publics.SongPlaying[2].PitchAdjust + 150) / 10.0 * 5.0)));
-			modCommon.SetSliderRange(slPitchSlider2, 150, minVal8);
+			int pitchValue1 = checked((int)Math.Round(Math.Round((Publics.SongPlaying[1].PitchAdjust + 150) / 10.0 * 5.0)));
+			modCommon.SetSliderRange(slPitchSlider, 150, pitchValue1);
+			int pitchValue2 = checked((int)Math.Round(Math.Round((Publics.SongPlaying[2].PitchAdjust + 150) / 10.0 * 5.0)));
+			modCommon.SetSliderRange(slPitchSlider2, 150, pitchValue2);
 			slPitchBend.Visible = true;
 			slPitchBend.Enabled = true;
 			slPitchBend2.Visible = true;
@@ -840,7 +840,7 @@ public partial class frmMain : Form
 			lblPitchBMinus2.Enabled = true;
 			lblPitchBendZero2.Enabled = true;
 		}
-		bFLDNQ = flag;
+		bFLDNQ = wasFLDNQ;
 	}
 
 	private void UpdatePitch(int index)
@@ -852,13 +852,13 @@ public partial class frmMain : Form
 				{
 					// This reverses the range set in UpdateSpeedSliderModes: PitchAdjust = value *
 					// 2 - 250 here, or - 150 below. Example: value 130 gives 10, or 110 below.
-					Publics.SongPlaying[1].PitchAdjust = checked((int)Math.Round(Math.Round((double)slPitchSlider.Value / 5.0 * 10.0)) - 250);
+					Publics.SongPlaying[1].PitchAdjust = checked((int)Math.Round(Math.Round(slPitchSlider.Value / 5.0 * 10.0)) - 250);
 				}
 				else
 				{
-					Publics.SongPlaying[1].PitchAdjust = checked((int)Math.Round(Math.Round((double)slPitchSlider.Value / 5.0 * 10.0)) - 150);
+					Publics.SongPlaying[1].PitchAdjust = checked((int)Math.Round(Math.Round(slPitchSlider.Value / 5.0 * 10.0)) - 150);
 				}
-				Publics.SongPlaying[1].PitchBend = checked((int)Math.Round((double)slPitchBend.Value / 5.0 * 10.0 - 150.0));
+				Publics.SongPlaying[1].PitchBend = checked((int)Math.Round(slPitchBend.Value / 5.0 * 10.0 - 150.0));
 				// PitchDelta is the sum of fine pitch and bend; the visual values come from
 				// CalcVisualPitch after it is set.
 				Publics.SongPlaying[1].PitchDelta = checked(Publics.SongPlaying[1].PitchAdjust + Publics.SongPlaying[1].PitchBend);
@@ -870,21 +870,21 @@ public partial class frmMain : Form
 				// value and "st".
 				if (AppState.iUseSsDSP == 2)
 				{
-					float num = DisplayFormat.CalcSemitonesFromPitchPct(Publics.SongPlaying[1].PitchAdjust);
-					lblPitchTStatus.Text = DisplayFormat.FormatSemitoneLabel(num);
+					float semitones = DisplayFormat.CalcSemitonesFromPitchPct(Publics.SongPlaying[1].PitchAdjust);
+					lblPitchTStatus.Text = DisplayFormat.FormatSemitoneLabel(semitones);
 					lblPitchBStatus.Text = "st";
 				}
 				break;
 			case 2:
 				if (AppState.iUseSsDSP == 2)
 				{
-					Publics.SongPlaying[2].PitchAdjust = checked((int)Math.Round(Math.Round((double)slPitchSlider2.Value / 5.0 * 10.0)) - 250);
+					Publics.SongPlaying[2].PitchAdjust = checked((int)Math.Round(Math.Round(slPitchSlider2.Value / 5.0 * 10.0)) - 250);
 				}
 				else
 				{
-					Publics.SongPlaying[2].PitchAdjust = checked((int)Math.Round(Math.Round((double)slPitchSlider2.Value / 5.0 * 10.0)) - 150);
+					Publics.SongPlaying[2].PitchAdjust = checked((int)Math.Round(Math.Round(slPitchSlider2.Value / 5.0 * 10.0)) - 150);
 				}
-				Publics.SongPlaying[2].PitchBend = checked((int)Math.Round((double)slPitchBend2.Value / 5.0 * 10.0 - 150.0));
+				Publics.SongPlaying[2].PitchBend = checked((int)Math.Round(slPitchBend2.Value / 5.0 * 10.0 - 150.0));
 				Publics.SongPlaying[2].PitchDelta = checked(Publics.SongPlaying[2].PitchAdjust + Publics.SongPlaying[2].PitchBend);
 				DisplayFormat.CalcVisualPitch(2);
 				lblPitchStatus2.Text = Publics.SongPlaying[2].VisualPitch;
@@ -892,8 +892,8 @@ public partial class frmMain : Form
 				lblPitchTStatus2.Text = Publics.SongPlaying[2].VisualPitchT;
 				if (AppState.iUseSsDSP == 2)
 				{
-					float num = DisplayFormat.CalcSemitonesFromPitchPct(Publics.SongPlaying[2].PitchAdjust);
-					lblPitchTStatus2.Text = DisplayFormat.FormatSemitoneLabel(num);
+					float semitones = DisplayFormat.CalcSemitonesFromPitchPct(Publics.SongPlaying[2].PitchAdjust);
+					lblPitchTStatus2.Text = DisplayFormat.FormatSemitoneLabel(semitones);
 					lblPitchBStatus2.Text = "st";
 				}
 				break;
