@@ -722,7 +722,7 @@ public partial class frmMain : Form
 				int speed = slSpeedSlider.Value;
 				// The slider holds speed minus an offset: 90 when iUseSsDSP is 0, otherwise 75.
 				// Example: slider 10 gives speed 100 with offset 90, or 85 with offset 75. With an
-				// offset of 75 the result is never below LIVE_EVENT_MAX_TRIES.
+				// offset of 75 the result is never below 50.
 				if (AppState.iUseSsDSP == 0)
 				{
 					speed = checked(speed + 90);
@@ -730,9 +730,9 @@ public partial class frmMain : Form
 				else
 				{
 					speed = checked(speed + 75);
-					if (speed < LIVE_EVENT_MAX_TRIES)
+					if (speed < 50)
 					{
-						speed = LIVE_EVENT_MAX_TRIES;
+						speed = 50;
 					}
 				}
 				Publics.SongPlaying[1].SetSpeed(speed, userChange);
@@ -749,9 +749,9 @@ public partial class frmMain : Form
 				else
 				{
 					speed = checked(speed + 75);
-					if (speed < LIVE_EVENT_MAX_TRIES)
+					if (speed < 50)
 					{
-						speed = LIVE_EVENT_MAX_TRIES;
+						speed = 50;
 					}
 				}
 				Publics.SongPlaying[2].SetSpeed(speed, userChange);
@@ -778,9 +778,9 @@ public partial class frmMain : Form
 			// The slider is set from the deck speed minus the same offset UpdateSpeed adds back,
 			// 75 here and 90 below.
 			int speedValue1 = checked(Publics.SongPlaying[1].Speed - 75);
-			modCommon.SetSliderRange(slSpeedSlider, LIVE_EVENT_MAX_TRIES, speedValue1);
+			modCommon.SetSliderRange(slSpeedSlider, 50, speedValue1);
 			int speedValue2 = checked(Publics.SongPlaying[2].Speed - 75);
-			modCommon.SetSliderRange(slSpeedSlider2, LIVE_EVENT_MAX_TRIES, speedValue2);
+			modCommon.SetSliderRange(slSpeedSlider2, 50, speedValue2);
 		}
 		else
 		{
