@@ -454,22 +454,22 @@ public partial class frmMain : Form
 	private void btnFileInfo_Click(object sender, EventArgs e)
 	{
 		FocusGrid();
-		string text = txtFileInfo.Text;
+		string filePath = txtFileInfo.Text;
 		// txtFileInfo holds the full path of the file; MP3 files open the MP3 view and all other
 		// types open the general view.
-		if (!File.Exists(text))
+		if (!File.Exists(filePath))
 		{
-			frmFancyMsgBox.ShowMsg(text + "\r\nFile not found", MsgBoxStyle.OkOnly, "File error");
+			frmFancyMsgBox.ShowMsg(filePath + "\r\nFile not found", MsgBoxStyle.OkOnly, "File error");
 			return;
 		}
-		if (text.ToLower().EndsWith(".mp3"))
+		if (filePath.ToLower().EndsWith(".mp3"))
 		{
 			var mp3Info = new frmFI_mp3();
 			if (Operators.CompareString(AppState.sDisplayLanguage, "HEB", TextCompare: false) == 0)
 			{
 				mp3Info.RightToLeft = RightToLeft.Yes;
 			}
-			mp3Info.myPath = text;
+			mp3Info.myPath = filePath;
 			mp3Info.ReadFile();
 			mp3Info.ShowDialog(this);
 			mp3Info.Dispose();
@@ -480,7 +480,7 @@ public partial class frmMain : Form
 		{
 			frmFI_any.RightToLeft = RightToLeft.Yes;
 		}
-		frmFI_any.myPath = text;
+		frmFI_any.myPath = filePath;
 		frmFI_any.ReadFile();
 		frmFI_any.ShowDialog(this);
 		frmFI_any.Dispose();
