@@ -133,13 +133,13 @@ namespace AMPS4
 				this._subTabFontCheckPending = false;
 				// Rescales the recorded size to the current DPI; 10 pt recorded at 144 DPI becomes
 				// 6.67 pt at 96 DPI.
-				float num = this._subTabFontSize * (float)this.DeviceDpi / (float)this._subTabFontDpi;
+				float targetSize = this._subTabFontSize * this.DeviceDpi / this._subTabFontDpi;
 				Font font = this.cmbSubTab.Font;
 				// The 0.1 pt tolerance stops float rounding from setting the font again, which
 				// would raise FontChanged and loop.
-				if (Math.Abs(font.Size - num) > 0.1f)
+				if (Math.Abs(font.Size - targetSize) > 0.1f)
 				{
-					this.cmbSubTab.Font = new Font(font.FontFamily, num, font.Style, font.Unit, font.GdiCharSet, font.GdiVerticalFont);
+					this.cmbSubTab.Font = new Font(font.FontFamily, targetSize, font.Style, font.Unit, font.GdiCharSet, font.GdiVerticalFont);
 				}
 			}));
 		}
