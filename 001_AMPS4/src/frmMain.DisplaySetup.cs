@@ -423,7 +423,7 @@ namespace AMPS4
 			// Fill box region and resize fields
 			bool bDone = true;
 			// This starting value is overwritten before use by half of pnlData's height.
-			int MaxH = INFO_TIP_HOVER_MS;
+			int MaxH = 400;
 			// The loop grows from fixed base heights of 185 and 650, so repeated calls do not
 			// build on each other.
 			ugBox1.Height = 185;
