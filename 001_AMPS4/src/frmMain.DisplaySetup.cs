@@ -100,20 +100,20 @@ namespace AMPS4
 			double scale = this.txtSearch.Height / 24d;
 			// Math.Round gives a whole double whose text int.Parse reads back, so this is a
 			// rounded integer conversion.
-			int sc1 = int.Parse(Math.Round(27d * scale).ToString());
-			int sc2 = int.Parse(Math.Round(24d * scale).ToString());
-			int sc3 = int.Parse(Math.Round(30d * scale).ToString());
-			int sc4 = int.Parse(Math.Round(16d * scale).ToString());
-			this.btSearchRefresh.Size = new Size(sc2, this.txtSearch.Height);
-			this.btSearchRefresh.ImageSize = new Size(sc4, sc4);
+			int searchWidth = int.Parse(Math.Round(27d * scale).ToString());
+			int refreshWidth = int.Parse(Math.Round(24d * scale).ToString());
+			int columnWidth = int.Parse(Math.Round(30d * scale).ToString());
+			int iconSize = int.Parse(Math.Round(16d * scale).ToString());
+			this.btSearchRefresh.Size = new Size(refreshWidth, this.txtSearch.Height);
+			this.btSearchRefresh.ImageSize = new Size(iconSize, iconSize);
 			this.btSearchRefresh.Margin = this.txtSearch.Margin;
-			this.btSearch.Size = new Size(sc1, this.txtSearch.Height);
-			this.btSearch.ImageSize = new Size(sc4, sc4);
+			this.btSearch.Size = new Size(searchWidth, this.txtSearch.Height);
+			this.btSearch.ImageSize = new Size(iconSize, iconSize);
 			this.btSearch.Margin = this.txtSearch.Margin;
 			// Overwrites the first column width, so any Absolute scaling above for that column is
 			// replaced by the height-based value.
 			if (this.pnlSearchA2.ColumnStyles.Count > 0)
-				this.pnlSearchA2.ColumnStyles[0].Width = sc3;
+				this.pnlSearchA2.ColumnStyles[0].Width = columnWidth;
 		}
 
 		// Restore the sub-tab font size when it drifts from the current DPI
