@@ -84,9 +84,9 @@ namespace AMPS4
 				iGCell c = cells[uc.ColIndex];
 				if (uc.Key == KEY_FlagMark)
 				{
-					int flag = Conversions.ToInteger(s.GetField(FieldKeyValue.FlagMark) is DBNull ? 5 : s.GetField(FieldKeyValue.FlagMark) ?? 5);
-					c.Value = flag;
-					SelectFlag(row.Index, flag >= 0 && flag <= 5 ? (modCommon.LetterFlag)flag : modCommon.LetterFlag.Clear, false);
+					int flagMark = Conversions.ToInteger(s.GetField(FieldKeyValue.FlagMark) is DBNull ? 5 : s.GetField(FieldKeyValue.FlagMark) ?? 5);
+					c.Value = flagMark;
+					SelectFlag(row.Index, flagMark >= 0 && flagMark <= 5 ? (modCommon.LetterFlag)flagMark : modCommon.LetterFlag.Clear, false);
 				}
 				else if (uc.IsImage)
 				{
