@@ -123,10 +123,10 @@ public partial class frmMain : Form
 					// Panels are not resized while the form is minimized.
 					if (WindowState != FormWindowState.Minimized)
 					{
-						int num = checked(pnlData.Width - 20);
-						if (pnlBoxes.Width != num)
+						int boxesWidth = checked(pnlData.Width - 20);
+						if (pnlBoxes.Width != boxesWidth)
 						{
-							pnlBoxes.Width = num;
+							pnlBoxes.Width = boxesWidth;
 						}
 						ScalePropGrid();
 					}
@@ -159,31 +159,31 @@ public partial class frmMain : Form
 			this.btnFileInfo.ImageSize = imageSize;
 			this.btnMoreInfo.Size = size;
 			this.btnMoreInfo.ImageSize = imageSize;
-			int num = 2;
+			int top = 2;
 			// The five 48-pixel buttons sit in one row, 48 pixels apart from x = 16, so they touch
 			// without overlapping.
-			this.txtFileInfo.Location = new Point(16, num);
-			num = checked(this.txtFileInfo.Bottom + 4);
-			int y = num;
+			this.txtFileInfo.Location = new Point(16, top);
+			top = checked(this.txtFileInfo.Bottom + 4);
+			int y = top;
 			this.cmdPreviewPlay.Location = new Point(16, y);
 			this.btnFileBrowse.Location = new Point(64, y);
 			this.btnFileEdit.Location = new Point(112, y);
 			this.btnFileInfo.Location = new Point(160, y);
 			this.btnMoreInfo.Location = new Point(208, y);
-			num = checked(y + 48 + 2);
-			this.chkAutoPreview.Location = new Point(16, num);
-			// The gaps grow with the font. For Font.Height 13: num2 = 2 + 3 = 5, num3 = 1.0, num4
-			// = 22 + 2 = 24.
-			int num2 = checked(2 + Font.Height / 4);
-			num = checked(this.chkAutoPreview.Bottom + num2);
-			double num3 = (double)Font.Height / 13.0;
-			int num4 = checked((int)Math.Round(22.0 * num3) + 2);
-			int num5 = checked(num + num4);
+			top = checked(y + 48 + 2);
+			this.chkAutoPreview.Location = new Point(16, top);
+			// The gaps grow with the font. For Font.Height 13: gap = 2 + 3 = 5, fontScale = 1.0,
+			// bottomPadding = 22 + 2 = 24.
+			int gap = checked(2 + Font.Height / 4);
+			top = checked(this.chkAutoPreview.Bottom + gap);
+			double fontScale = Font.Height / 13.0;
+			int bottomPadding = checked((int)Math.Round(22.0 * fontScale) + 2);
+			int boxHeight = checked(top + bottomPadding);
 			// The box is only resized when expanded, so a collapsed box keeps its collapsed size.
 			if (ugBox2.Expanded)
 			{
-				ugBox2.ExpandedSize = new Size(ugBox2.Width, num5);
-				ugBox2.Size = new Size(ugBox2.Width, num5);
+				ugBox2.ExpandedSize = new Size(ugBox2.Width, boxHeight);
+				ugBox2.Size = new Size(ugBox2.Width, boxHeight);
 			}
 		}
 	}
@@ -194,18 +194,18 @@ public partial class frmMain : Form
 		{
 			_lastSize_ubBoxPanel6 = this.ubBoxPanel6.Size;
 			this.btnMapHistory.Size = new Size(48, 48);
-			int num = 4;
-			this.iGridDateList.Location = new Point(num, num);
-			// Example: a 300 x 200 panel with num = 4 gives a grid of 300 - 48 - 12 = 240 by 200 -
+			int margin = 4;
+			this.iGridDateList.Location = new Point(margin, margin);
+			// Example: a 300 x 200 panel with margin = 4 gives a grid of 300 - 48 - 12 = 240 by 200 -
 			// 8 = 192, leaving 4 pixels for the button's margin on its right.
-			this.iGridDateList.Size = checked(new Size(this.ubBoxPanel6.Width - 48 - num * 3, this.ubBoxPanel6.Height - num * 2));
-			this.btnMapHistory.Location = new Point(checked(this.iGridDateList.Right + num), num);
+			this.iGridDateList.Size = checked(new Size(this.ubBoxPanel6.Width - 48 - margin * 3, this.ubBoxPanel6.Height - margin * 2));
+			this.btnMapHistory.Location = new Point(checked(this.iGridDateList.Right + margin), margin);
 		}
 	}
 
 	private void PrepareLibraryColAdjustments()
 	{
-		iGridLibrary.Cols["#" + Conversions.ToString(9)].AutoWidth();
+		iGridLibrary.Cols["#" + Conversions.ToString((int)FieldKeyValue.ShowForGroup)].AutoWidth();
 	}
 
 	private void PrepareRules()
@@ -454,22 +454,22 @@ public partial class frmMain : Form
 	private void btnFileInfo_Click(object sender, EventArgs e)
 	{
 		FocusGrid();
-		string text = txtFileInfo.Text;
+		string filePath = txtFileInfo.Text;
 		// txtFileInfo holds the full path of the file; MP3 files open the MP3 view and all other
 		// types open the general view.
-		if (!File.Exists(text))
+		if (!File.Exists(filePath))
 		{
-			frmFancyMsgBox.ShowMsg(text + "\r\nFile not found", MsgBoxStyle.OkOnly, "File error");
+			frmFancyMsgBox.ShowMsg(filePath + "\r\nFile not found", MsgBoxStyle.OkOnly, "File error");
 			return;
 		}
-		if (text.ToLower().EndsWith(".mp3"))
+		if (filePath.ToLower().EndsWith(".mp3"))
 		{
 			var mp3Info = new frmFI_mp3();
 			if (Operators.CompareString(AppState.sDisplayLanguage, "HEB", TextCompare: false) == 0)
 			{
 				mp3Info.RightToLeft = RightToLeft.Yes;
 			}
-			mp3Info.myPath = text;
+			mp3Info.myPath = filePath;
 			mp3Info.ReadFile();
 			mp3Info.ShowDialog(this);
 			mp3Info.Dispose();
@@ -480,7 +480,7 @@ public partial class frmMain : Form
 		{
 			frmFI_any.RightToLeft = RightToLeft.Yes;
 		}
-		frmFI_any.myPath = text;
+		frmFI_any.myPath = filePath;
 		frmFI_any.ReadFile();
 		frmFI_any.ShowDialog(this);
 		frmFI_any.Dispose();
@@ -579,18 +579,18 @@ public partial class frmMain : Form
 	{
 		// Each group keeps its requests in a playlist named "group-<id>-requests", for example
 		// "group-7-requests".
-		string text = "group-" + Conversions.ToString(groupId) + "-requests";
+		string playListName = "group-" + Conversions.ToString(groupId) + "-requests";
 		if (!GroupRequestsInGrid(groupId))
 		{
 			return;
 		}
-		bool flag = _groupRequestsLoadedFor == -2;
-		var iK_GridInfo = iGridRequestList1.Tag as IK_GridInfo;
-		PlayList playList = iK_GridInfo?.GridObj as PlayList;
-		PlayList playList2 = PlayList.FindByName(text);
+		bool anyGroup = _groupRequestsLoadedFor == -2;
+		var gridInfo = iGridRequestList1.Tag as IK_GridInfo;
+		PlayList gridPlayList = gridInfo?.GridObj as PlayList;
+		PlayList storedPlayList = PlayList.FindByName(playListName);
 		// The grid is bound to the group's own stored playlist, so its rows are already stored.
 		// Detaching is enough, and it is skipped during shutdown.
-		if (!flag && playList != null && playList2 != null && Conversions.ToInteger(playList.GetColumn("ID")) == Conversions.ToInteger(playList2.GetColumn("ID")))
+		if (!anyGroup && gridPlayList != null && storedPlayList != null && Conversions.ToInteger(gridPlayList.GetColumn("ID")) == Conversions.ToInteger(storedPlayList.GetColumn("ID")))
 		{
 			if (!bShuttingDown)
 			{
@@ -601,26 +601,26 @@ public partial class frmMain : Form
 		else
 		{
 			// An empty grid with nothing stored, or in -2 mode, creates no playlist.
-			if (iGridRequestList1.Rows.Count == 0 && (flag || playList2 == null))
+			if (iGridRequestList1.Rows.Count == 0 && (anyGroup || storedPlayList == null))
 			{
 				_groupRequestsLoadedFor = -1;
 				return;
 			}
-			if (playList2 == null)
+			if (storedPlayList == null)
 			{
-				playList2 = PlayList.GetOrCreate(text);
+				storedPlayList = PlayList.GetOrCreate(playListName);
 			}
-			if (playList2 != null)
+			if (storedPlayList != null)
 			{
-				int num = Conversions.ToInteger(playList2.GetColumn("ID"));
-				int num2 = 0;
+				int playListId = Conversions.ToInteger(storedPlayList.GetColumn("ID"));
+				int lastOldRowId = 0;
 				// The highest existing row ID is taken before cloning. Only rows with an ID up to
 				// that value are deleted afterwards, so the old entries go and the copies from the
-				// grid stay. In -2 mode num2 stays 0 and nothing is deleted, so the rows are added
+				// grid stay. In -2 mode lastOldRowId stays 0 and nothing is deleted, so the rows are added
 				// to what is stored.
-				if (!flag)
+				if (!anyGroup)
 				{
-					num2 = PooledConnection.ExecuteInteger("select max(ID) from PlayListSongs where PlayListID=" + Conversions.ToString(num));
+					lastOldRowId = PooledConnection.ExecuteInteger("select max(ID) from PlayListSongs where PlayListID=" + Conversions.ToString(playListId));
 				}
 				foreach (iGRow row in iGridRequestList1.Rows)
 				{
@@ -628,12 +628,12 @@ public partial class frmMain : Form
 					// Rows without a PlayListSong or without a song are not copied.
 					if (playListSong != null && playListSong.SongObj != null)
 					{
-						playListSong.Clone(playList2);
+						playListSong.Clone(storedPlayList);
 					}
 				}
-				if (num2 > 0)
+				if (lastOldRowId > 0)
 				{
-					PooledConnection.ExecuteUpdate("delete from PlayListSongs where PlayListID=" + Conversions.ToString(num) + " and ID<=" + Conversions.ToString(num2));
+					PooledConnection.ExecuteUpdate("delete from PlayListSongs where PlayListID=" + Conversions.ToString(playListId) + " and ID<=" + Conversions.ToString(lastOldRowId));
 				}
 				_groupRequestsLoadedFor = -1;
 			}
@@ -642,7 +642,7 @@ public partial class frmMain : Form
 
 	public void LoadGroupRequestList(int groupId)
 	{
-		string text = "group-" + Conversions.ToString(groupId) + "-requests";
+		string playListName = "group-" + Conversions.ToString(groupId) + "-requests";
 		// A list already in the grid for this group is saved before the grid is cleared, so
 		// reloading loses no edits.
 		if (GroupRequestsInGrid(groupId))
@@ -650,7 +650,7 @@ public partial class frmMain : Form
 			SaveGroupRequestList(groupId);
 		}
 		IK_GridManagersHelper.ClearList(iGridRequestList1);
-		FillPlayList(text, iGridRequestList1);
+		FillPlayList(playListName, iGridRequestList1);
 		_groupRequestsLoadedFor = groupId;
 	}
 
@@ -658,8 +658,8 @@ public partial class frmMain : Form
 	{
 		IK_GridManagersHelper.DelSelItems(pPlaylistGrid);
 		// ProcessStops takes a ref counter, which starts at zero here.
-		int num = default;
-		IK_GridManagersHelper.ProcessStops(pPlaylistGrid, ref num);
+		int countOut = default;
+		IK_GridManagersHelper.ProcessStops(pPlaylistGrid, ref countOut);
 	}
 
 	private void DoShowSkinSelect()
@@ -719,42 +719,42 @@ public partial class frmMain : Form
 		{
 			case 1:
 			{
-				int num = slSpeedSlider.Value;
+				int speed = slSpeedSlider.Value;
 				// The slider holds speed minus an offset: 90 when iUseSsDSP is 0, otherwise 75.
 				// Example: slider 10 gives speed 100 with offset 90, or 85 with offset 75. With an
-				// offset of 75 the result is never below LIVE_EVENT_MAX_TRIES.
+				// offset of 75 the result is never below 50.
 				if (AppState.iUseSsDSP == 0)
 				{
-					num = checked(num + 90);
+					speed = checked(speed + 90);
 				}
 				else
 				{
-					num = checked(num + 75);
-					if (num < LIVE_EVENT_MAX_TRIES)
+					speed = checked(speed + 75);
+					if (speed < 50)
 					{
-						num = LIVE_EVENT_MAX_TRIES;
+						speed = 50;
 					}
 				}
-				Publics.SongPlaying[1].SetSpeed(num, userChange);
+				Publics.SongPlaying[1].SetSpeed(speed, userChange);
 				lblSpeedStatus.Text = Publics.SongPlaying[1].VisualSpeed;
 				break;
 			}
 			case 2:
 			{
-				int num2 = slSpeedSlider2.Value;
+				int speed = slSpeedSlider2.Value;
 				if (AppState.iUseSsDSP == 0)
 				{
-					num2 = checked(num2 + 90);
+					speed = checked(speed + 90);
 				}
 				else
 				{
-					num2 = checked(num2 + 75);
-					if (num2 < LIVE_EVENT_MAX_TRIES)
+					speed = checked(speed + 75);
+					if (speed < 50)
 					{
-						num2 = LIVE_EVENT_MAX_TRIES;
+						speed = 50;
 					}
 				}
-				Publics.SongPlaying[2].SetSpeed(num2, userChange);
+				Publics.SongPlaying[2].SetSpeed(speed, userChange);
 				lblSpeedStatus2.Text = Publics.SongPlaying[2].VisualSpeed;
 				break;
 			}
@@ -767,7 +767,7 @@ public partial class frmMain : Form
 	{
 		// bFLDNQ is set while the sliders change and then restored to its earlier value, not
 		// simply cleared, so nested calls keep the caller's state.
-		bool flag = bFLDNQ;
+		bool wasFLDNQ = bFLDNQ;
 		bFLDNQ = true;
 		if (AppState.iUseSsDSP > 0)
 		{
@@ -777,10 +777,10 @@ public partial class frmMain : Form
 			lblSpeedPlus2.Text = "";
 			// The slider is set from the deck speed minus the same offset UpdateSpeed adds back,
 			// 75 here and 90 below.
-			int minVal = checked(Publics.SongPlaying[1].Speed - 75);
-			modCommon.SetSliderRange(slSpeedSlider, LIVE_EVENT_MAX_TRIES, minVal);
-			int minVal2 = checked(Publics.SongPlaying[2].Speed - 75);
-			modCommon.SetSliderRange(slSpeedSlider2, LIVE_EVENT_MAX_TRIES, minVal2);
+			int speedValue1 = checked(Publics.SongPlaying[1].Speed - 75);
+			modCommon.SetSliderRange(slSpeedSlider, 50, speedValue1);
+			int speedValue2 = checked(Publics.SongPlaying[2].Speed - 75);
+			modCommon.SetSliderRange(slSpeedSlider2, 50, speedValue2);
 		}
 		else
 		{
@@ -788,20 +788,20 @@ public partial class frmMain : Form
 			lblSpeedPlus.Text = "";
 			lblSpeedMinus2.Text = "";
 			lblSpeedPlus2.Text = "";
-			int minVal3 = checked(Publics.SongPlaying[1].Speed - 90);
-			modCommon.SetSliderRange(slSpeedSlider, 20, minVal3);
-			int minVal4 = checked(Publics.SongPlaying[2].Speed - 90);
-			modCommon.SetSliderRange(slSpeedSlider2, 20, minVal4);
+			int speedValue1 = checked(Publics.SongPlaying[1].Speed - 90);
+			modCommon.SetSliderRange(slSpeedSlider, 20, speedValue1);
+			int speedValue2 = checked(Publics.SongPlaying[2].Speed - 90);
+			modCommon.SetSliderRange(slSpeedSlider2, 20, speedValue2);
 		}
 		// Pitch slider value = (PitchAdjust + 250) / 2 when iUseSsDSP is 2, otherwise (PitchAdjust
 		// + 150) / 2. Example: PitchAdjust 0 gives 125 or 75, and UpdatePitch turns those back
 		// into 0.
 		if (AppState.iUseSsDSP == 2)
 		{
-			int minVal5 = checked((int)Math.Round(Math.Round((double)(Publics.SongPlaying[1].PitchAdjust + 250) / 10.0 * 5.0)));
-			modCommon.SetSliderRange(slPitchSlider, 250, minVal5);
-			int minVal6 = checked((int)Math.Round(Math.Round((double)(Publics.SongPlaying[2].PitchAdjust + 250) / 10.0 * 5.0)));
-			modCommon.SetSliderRange(slPitchSlider2, 250, minVal6);
+			int pitchValue1 = checked((int)Math.Round(Math.Round((Publics.SongPlaying[1].PitchAdjust + 250) / 10.0 * 5.0)));
+			modCommon.SetSliderRange(slPitchSlider, 250, pitchValue1);
+			int pitchValue2 = checked((int)Math.Round(Math.Round((Publics.SongPlaying[2].PitchAdjust + 250) / 10.0 * 5.0)));
+			modCommon.SetSliderRange(slPitchSlider2, 250, pitchValue2);
 			// Slider value 75 is a bend of 75 * 2 - 150 = 0. The hidden bend sliders are set there
 			// so they add nothing to PitchDelta.
 			slPitchBend.Value = 75;
@@ -816,19 +816,19 @@ public partial class frmMain : Form
 			lblPitchBPlus2.Enabled = false;
 			lblPitchBMinus2.Enabled = false;
 			lblPitchBendZero2.Enabled = false;
-			float num = DisplayFormat.CalcSemitonesFromPitchPct(Publics.SongPlaying[1].PitchAdjust);
-			lblPitchTStatus.Text = DisplayFormat.FormatSemitoneLabel(num);
+			float semitones1 = DisplayFormat.CalcSemitonesFromPitchPct(Publics.SongPlaying[1].PitchAdjust);
+			lblPitchTStatus.Text = DisplayFormat.FormatSemitoneLabel(semitones1);
 			lblPitchBStatus.Text = "st";
-			float num2 = DisplayFormat.CalcSemitonesFromPitchPct(Publics.SongPlaying[2].PitchAdjust);
-			lblPitchTStatus2.Text = DisplayFormat.FormatSemitoneLabel(num2);
+			float semitones2 = DisplayFormat.CalcSemitonesFromPitchPct(Publics.SongPlaying[2].PitchAdjust);
+			lblPitchTStatus2.Text = DisplayFormat.FormatSemitoneLabel(semitones2);
 			lblPitchBStatus2.Text = "st";
 		}
 		else
 		{
-			int minVal7 = checked((int)Math.Round(Math.Round((double)(Publics.SongPlaying[1].PitchAdjust + 150) / 10.0 * 5.0)));
-			modCommon.SetSliderRange(slPitchSlider, 150, minVal7);
-			int minVal8 = checked((int)Math.Round(Math.Round((double)(Publics.SongPlaying[2].PitchAdjust + 150) / 10.0 * 5.0)));
-			modCommon.SetSliderRange(slPitchSlider2, 150, minVal8);
+			int pitchValue1 = checked((int)Math.Round(Math.Round((Publics.SongPlaying[1].PitchAdjust + 150) / 10.0 * 5.0)));
+			modCommon.SetSliderRange(slPitchSlider, 150, pitchValue1);
+			int pitchValue2 = checked((int)Math.Round(Math.Round((Publics.SongPlaying[2].PitchAdjust + 150) / 10.0 * 5.0)));
+			modCommon.SetSliderRange(slPitchSlider2, 150, pitchValue2);
 			slPitchBend.Visible = true;
 			slPitchBend.Enabled = true;
 			slPitchBend2.Visible = true;
@@ -840,7 +840,7 @@ public partial class frmMain : Form
 			lblPitchBMinus2.Enabled = true;
 			lblPitchBendZero2.Enabled = true;
 		}
-		bFLDNQ = flag;
+		bFLDNQ = wasFLDNQ;
 	}
 
 	private void UpdatePitch(int index)
@@ -852,13 +852,13 @@ public partial class frmMain : Form
 				{
 					// This reverses the range set in UpdateSpeedSliderModes: PitchAdjust = value *
 					// 2 - 250 here, or - 150 below. Example: value 130 gives 10, or 110 below.
-					Publics.SongPlaying[1].PitchAdjust = checked((int)Math.Round(Math.Round((double)slPitchSlider.Value / 5.0 * 10.0)) - 250);
+					Publics.SongPlaying[1].PitchAdjust = checked((int)Math.Round(Math.Round(slPitchSlider.Value / 5.0 * 10.0)) - 250);
 				}
 				else
 				{
-					Publics.SongPlaying[1].PitchAdjust = checked((int)Math.Round(Math.Round((double)slPitchSlider.Value / 5.0 * 10.0)) - 150);
+					Publics.SongPlaying[1].PitchAdjust = checked((int)Math.Round(Math.Round(slPitchSlider.Value / 5.0 * 10.0)) - 150);
 				}
-				Publics.SongPlaying[1].PitchBend = checked((int)Math.Round((double)slPitchBend.Value / 5.0 * 10.0 - 150.0));
+				Publics.SongPlaying[1].PitchBend = checked((int)Math.Round(slPitchBend.Value / 5.0 * 10.0 - 150.0));
 				// PitchDelta is the sum of fine pitch and bend; the visual values come from
 				// CalcVisualPitch after it is set.
 				Publics.SongPlaying[1].PitchDelta = checked(Publics.SongPlaying[1].PitchAdjust + Publics.SongPlaying[1].PitchBend);
@@ -870,21 +870,21 @@ public partial class frmMain : Form
 				// value and "st".
 				if (AppState.iUseSsDSP == 2)
 				{
-					float num = DisplayFormat.CalcSemitonesFromPitchPct(Publics.SongPlaying[1].PitchAdjust);
-					lblPitchTStatus.Text = DisplayFormat.FormatSemitoneLabel(num);
+					float semitones = DisplayFormat.CalcSemitonesFromPitchPct(Publics.SongPlaying[1].PitchAdjust);
+					lblPitchTStatus.Text = DisplayFormat.FormatSemitoneLabel(semitones);
 					lblPitchBStatus.Text = "st";
 				}
 				break;
 			case 2:
 				if (AppState.iUseSsDSP == 2)
 				{
-					Publics.SongPlaying[2].PitchAdjust = checked((int)Math.Round(Math.Round((double)slPitchSlider2.Value / 5.0 * 10.0)) - 250);
+					Publics.SongPlaying[2].PitchAdjust = checked((int)Math.Round(Math.Round(slPitchSlider2.Value / 5.0 * 10.0)) - 250);
 				}
 				else
 				{
-					Publics.SongPlaying[2].PitchAdjust = checked((int)Math.Round(Math.Round((double)slPitchSlider2.Value / 5.0 * 10.0)) - 150);
+					Publics.SongPlaying[2].PitchAdjust = checked((int)Math.Round(Math.Round(slPitchSlider2.Value / 5.0 * 10.0)) - 150);
 				}
-				Publics.SongPlaying[2].PitchBend = checked((int)Math.Round((double)slPitchBend2.Value / 5.0 * 10.0 - 150.0));
+				Publics.SongPlaying[2].PitchBend = checked((int)Math.Round(slPitchBend2.Value / 5.0 * 10.0 - 150.0));
 				Publics.SongPlaying[2].PitchDelta = checked(Publics.SongPlaying[2].PitchAdjust + Publics.SongPlaying[2].PitchBend);
 				DisplayFormat.CalcVisualPitch(2);
 				lblPitchStatus2.Text = Publics.SongPlaying[2].VisualPitch;
@@ -892,8 +892,8 @@ public partial class frmMain : Form
 				lblPitchTStatus2.Text = Publics.SongPlaying[2].VisualPitchT;
 				if (AppState.iUseSsDSP == 2)
 				{
-					float num = DisplayFormat.CalcSemitonesFromPitchPct(Publics.SongPlaying[2].PitchAdjust);
-					lblPitchTStatus2.Text = DisplayFormat.FormatSemitoneLabel(num);
+					float semitones = DisplayFormat.CalcSemitonesFromPitchPct(Publics.SongPlaying[2].PitchAdjust);
+					lblPitchTStatus2.Text = DisplayFormat.FormatSemitoneLabel(semitones);
 					lblPitchBStatus2.Text = "st";
 				}
 				break;

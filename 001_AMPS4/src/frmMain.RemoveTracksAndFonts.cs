@@ -35,16 +35,16 @@ public partial class frmMain : Form
 			sTypeKey = "";
 		}
 		uTabsBtm.SuspendLayout();
-		int num = 0;
-		if (uTabsBtm.Tabs.Count > num)
+		int tabIndex = 0;
+		if (uTabsBtm.Tabs.Count > tabIndex)
 		{
 			if (Operators.CompareString(AppState.sDisplayLanguage, "HEB", TextCompare: false) == 0)
 			{
-				uTabsBtm.Tabs[num].Text = modCommon.fTranslate.lblHakol.Text;
+				uTabsBtm.Tabs[tabIndex].Text = modCommon.fTranslate.lblHakol.Text;
 			}
 			else
 			{
-				uTabsBtm.Tabs[num].Text = "All";
+				uTabsBtm.Tabs[tabIndex].Text = "All";
 			}
 		}
 		else if (Operators.CompareString(AppState.sDisplayLanguage, "HEB", TextCompare: false) == 0)
@@ -56,35 +56,35 @@ public partial class frmMain : Form
 			uTabsBtm.Tabs.Add().Text = "All";
 		}
 
-		num++;
+		tabIndex++;
 		DebugLog debugLog = new DebugLog();
 		SortedList<string, int> sortedList = library.ForEachSongList(btmTabValue);
 		debugLog.Tick(sortedList.Count.ToString() + " Bottom tabs list built, Stopwatch = ");
-		string text = "";
+		string lastKey = "";
 		foreach (string key in sortedList.Keys)
 		{
-			if (Operators.CompareString(key.ToLower(), text, TextCompare: false) != 0)
+			if (Operators.CompareString(key.ToLower(), lastKey, TextCompare: false) != 0)
 			{
-				if (uTabsBtm.Tabs.Count > num)
+				if (uTabsBtm.Tabs.Count > tabIndex)
 				{
-					uTabsBtm.Tabs[num].Text = key;
-					uTabsBtm.Tabs[num].Visible = true;
+					uTabsBtm.Tabs[tabIndex].Text = key;
+					uTabsBtm.Tabs[tabIndex].Visible = true;
 				}
 				else
 				{
 					uTabsBtm.Tabs.Add().Text = key;
 				}
 
-				num++;
-				text = key.ToLower();
+				tabIndex++;
+				lastKey = key.ToLower();
 			}
 		}
-		debugLog.Tick(num.ToString() + " Bottom tabs valued, Stopwatch = ");
-		while (num < uTabsBtm.Tabs.Count)
+		debugLog.Tick(tabIndex.ToString() + " Bottom tabs valued, Stopwatch = ");
+		while (tabIndex < uTabsBtm.Tabs.Count)
 		{
-			uTabsBtm.Tabs[num].Visible = false;
+			uTabsBtm.Tabs[tabIndex].Visible = false;
 
-			num++;
+			tabIndex++;
 		}
 		uTabsBtm.ResumeLayout();
 		UpdateTabWidths(uTabsBtm);
@@ -96,20 +96,18 @@ public partial class frmMain : Form
 
 	private void ResizeLibrary()
 	{
-		_ = bShowSubTabs;
 		try
 		{
-			int num = checked(pnlLibraryData.Height - panelLibraryGrid.Top);
-			if (panelLibraryGrid.Height != num)
+			int gridHeight = checked(pnlLibraryData.Height - panelLibraryGrid.Top);
+			if (panelLibraryGrid.Height != gridHeight)
 			{
-				panelLibraryGrid.Height = num;
+				panelLibraryGrid.Height = gridHeight;
 			}
 		}
 		catch (Exception ex)
 		{
 			ProjectData.SetProjectError(ex);
-			Exception ex2 = ex;
-			AppState.Log(ex2, AppState.LogLevels.Normal);
+			AppState.Log(ex, AppState.LogLevels.Normal);
 			ProjectData.ClearProjectError();
 		}
 	}
@@ -149,13 +147,13 @@ public partial class frmMain : Form
 			return;
 		}
 
-		iGrid[] array = new iGrid[3]
+		iGrid[] lists = new iGrid[3]
 		{
 			iGridPlayList1,
 			iGridPlayList2,
 			iGridRequestList1
 		};
-		foreach (iGrid grid in array)
+		foreach (iGrid grid in lists)
 		{
 			try
 			{
@@ -164,8 +162,7 @@ public partial class frmMain : Form
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				AppState.Log(ex2, AppState.LogLevels.Normal);
+				AppState.Log(ex, AppState.LogLevels.Normal);
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -184,13 +181,13 @@ public partial class frmMain : Form
 			return;
 		}
 
-		iGrid[] array = new iGrid[3]
+		iGrid[] lists = new iGrid[3]
 		{
 			iGridPlayList1,
 			iGridPlayList2,
 			iGridRequestList1
 		};
-		foreach (iGrid iGridToUse in array)
+		foreach (iGrid iGridToUse in lists)
 		{
 			try
 			{
@@ -228,8 +225,7 @@ public partial class frmMain : Form
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				AppState.Log(ex2, AppState.LogLevels.Normal);
+				AppState.Log(ex, AppState.LogLevels.Normal);
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -242,17 +238,17 @@ public partial class frmMain : Form
 		{
 			return;
 		}
-		bool flag = false;
+		bool anySelected = false;
 		grid.PerformAction(iGActions.DeselectAllRows);
 		foreach (iGRow row in grid.Rows)
 		{
 			if (row.Cells["SongObj"].Value is PlayListSong playListSong && playListSong.SongObj != null && playListSong.SongObj.ID == songId)
 			{
 				row.Selected = true;
-				flag = true;
+				anySelected = true;
 			}
 		}
-		if (flag)
+		if (anySelected)
 		{
 			IK_GridManagersHelper.DelSelItems(grid);
 			int countOut = 0;
@@ -263,65 +259,62 @@ public partial class frmMain : Form
 
 	private int CountVisibleSelectedRows(iGrid mygrid)
 	{
-		int num = 0;
+		int count = 0;
 		foreach (iGRow selectedRow in mygrid.SelectedRows)
 		{
 			if (selectedRow.Visible)
 			{
-				num = checked(num + 1);
+				count = checked(count + 1);
 			}
 		}
 
-		return num;
+		return count;
 	}
 
 	private bool ConfirmDeleteRows(int count, string firstTitle, bool PurgeFile, IWin32Window owner)
 	{
-		bool result = true;
-		bool flag = PurgeFile;
-		if (flag)
+		bool prompt = true;
+		if (PurgeFile)
 		{
-			result = Conversions.ToBoolean(modReg.ReadSetting("Options", "DeletePrompt", "1"));
+			prompt = Conversions.ToBoolean(modReg.ReadSetting("Options", "DeletePrompt", "1"));
 		}
-		else if (!flag)
+		else if (!PurgeFile)
 		{
-			result = Conversions.ToBoolean(modReg.ReadSetting("Options", "RemovePrompt", "1"));
+			prompt = Conversions.ToBoolean(modReg.ReadSetting("Options", "RemovePrompt", "1"));
 		}
 
-		if (result)
+		if (prompt)
 		{
 			frmConfirm1 frmConfirm = new frmConfirm1();
-			string text = firstTitle;
-			Func<string, string, string> func = (string key, string sEnglish) => modTranslation.GetText("frmMain", key) ?? sEnglish;
+			Func<string, string, string> translate = (string key, string sEnglish) => modTranslation.GetText("frmMain", key) ?? sEnglish;
 			if (Operators.CompareString(AppState.sDisplayLanguage, "HEB", TextCompare: false) == 0)
 			{
 				frmConfirm.RightToLeft = RightToLeft.Yes;
 			}
-			flag = PurgeFile;
-			if (flag)
+			if (PurgeFile)
 			{
 				if (count > 1)
 				{
-					frmConfirm.Text = func("msgDeleteTracksTitle", "Remove and Delete Tracks");
-					frmConfirm.lblInfo.Text = string.Format(func("msgDeleteTracks", "Delete {0} tracks from the hard drive?"), count);
+					frmConfirm.Text = translate("msgDeleteTracksTitle", "Remove and Delete Tracks");
+					frmConfirm.lblInfo.Text = string.Format(translate("msgDeleteTracks", "Delete {0} tracks from the hard drive?"), count);
 				}
 				else
 				{
-					frmConfirm.Text = func("msgDeleteTrackTitle", "Remove and Delete Track");
-					frmConfirm.lblInfo.Text = func("msgDeleteTrack", "Delete track from the hard drive?") + "\r\n" + text;
+					frmConfirm.Text = translate("msgDeleteTrackTitle", "Remove and Delete Track");
+					frmConfirm.lblInfo.Text = translate("msgDeleteTrack", "Delete track from the hard drive?") + "\r\n" + firstTitle;
 				}
 			}
-			else if (!flag)
+			else if (!PurgeFile)
 			{
 				if (count > 1)
 				{
-					frmConfirm.Text = func("msgRemoveTracksTitle", "Remove Tracks");
-					frmConfirm.lblInfo.Text = string.Format(func("msgRemoveTracks", "Remove {0} tracks from the library?"), count);
+					frmConfirm.Text = translate("msgRemoveTracksTitle", "Remove Tracks");
+					frmConfirm.lblInfo.Text = string.Format(translate("msgRemoveTracks", "Remove {0} tracks from the library?"), count);
 				}
 				else
 				{
-					frmConfirm.Text = func("msgRemoveTrackTitle", "Remove Track");
-					frmConfirm.lblInfo.Text = func("msgRemoveTrack", "Remove track from the media library?") + "\r\n" + text;
+					frmConfirm.Text = translate("msgRemoveTrackTitle", "Remove Track");
+					frmConfirm.lblInfo.Text = translate("msgRemoveTrack", "Remove track from the media library?") + "\r\n" + firstTitle;
 				}
 			}
 
@@ -334,12 +327,11 @@ public partial class frmMain : Form
 
 			if (frmConfirm.chkHideDialog.Checked)
 			{
-				flag = PurgeFile;
-				if (flag)
+				if (PurgeFile)
 				{
 					modReg.WriteSetting("Options", "DeletePrompt", "0");
 				}
-				else if (!flag)
+				else if (!PurgeFile)
 				{
 					modReg.WriteSetting("Options", "RemovePrompt", "0");
 				}
@@ -351,82 +343,81 @@ public partial class frmMain : Form
 
 	private void DoDeleteRows(bool PurgeFile)
 	{
-		int num = CountVisibleSelectedRows(iGridLibrary);
-		if (num > 0)
+		int selectedCount = CountVisibleSelectedRows(iGridLibrary);
+		if (selectedCount > 0)
 		{
-			int num2 = iGridLibrary.SelectedRows[0].Index;
+			int firstVisibleIndex = iGridLibrary.SelectedRows[0].Index;
 			foreach (iGRow selectedRow in iGridLibrary.SelectedRows)
 			{
 				if (selectedRow.Visible)
 				{
-					num2 = selectedRow.Index;
+					firstVisibleIndex = selectedRow.Index;
 					break;
 				}
 			}
 
-			if (!ConfirmDeleteRows(num, iGridLibrary.Cells[num2, "#" + 1.ToString()].Text, PurgeFile, this))
+			if (!ConfirmDeleteRows(selectedCount, iGridLibrary.Cells[firstVisibleIndex, KEY_Title].Text, PurgeFile, this))
 			{
 				return;
 			}
 
-			List<string> list = new List<string>();
-			for (int num3 = checked(iGridLibrary.SelectedRows.Count - 1); num3 >= 0; num3 = checked(num3 - 1))
+			List<string> loadedOnDeck = new List<string>();
+			for (int i = checked(iGridLibrary.SelectedRows.Count - 1); i >= 0; i = checked(i - 1))
 			{
-				iGRow iGRow = iGridLibrary.SelectedRows[num3];
-				if (iGRow.Visible)
+				iGRow row = iGridLibrary.SelectedRows[i];
+				if (row.Visible)
 				{
-					Song song = (Song)iGRow.Cells["SongObj"].Value;
-					string text = Conversions.ToString(song.GetField("#" + 5.ToString()));
-					if (LibraryHooks.IsFileLoadedInPlayer != null && LibraryHooks.IsFileLoadedInPlayer(text))
+					Song song = (Song)row.Cells["SongObj"].Value;
+					string filePath = Conversions.ToString(song.GetField("#" + ((int)FieldKeyValue.FullPath).ToString()));
+					if (LibraryHooks.IsFileLoadedInPlayer != null && LibraryHooks.IsFileLoadedInPlayer(filePath))
 					{
-						list.Add(Path.GetFileName(text));
+						loadedOnDeck.Add(Path.GetFileName(filePath));
 						continue;
 					}
 					RemoveSongFromPlayList(song);
 					song.Delete();
-					iGridLibrary.Rows.RemoveAt(iGRow.Index);
+					iGridLibrary.Rows.RemoveAt(row.Index);
 					iVisibleRows = checked(iVisibleRows - 1);
 					if (PurgeFile)
 					{
-						if (library.FindSongByKeyCaseIgnore("#" + 5.ToString(), text) == null)
+						if (library.FindSongByKeyCaseIgnore("#" + ((int)FieldKeyValue.FullPath).ToString(), filePath) == null)
 						{
-							if (File.Exists(text))
+							if (File.Exists(filePath))
 							{
 								try
 								{
 									// In the platform's separators (the library keeps "\"), as the file system's path checks need.
-									Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(text.Replace('\\', Path.DirectorySeparatorChar), Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin);
+									Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(filePath.Replace('\\', Path.DirectorySeparatorChar), Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin);
 								}
 								catch (Exception ex)
 								{
 									ProjectData.SetProjectError(ex);
-									Exception ex2 = ex;
-									AppState.Log(ex2, AppState.LogLevels.Normal);
-									frmFancyMsgBox.ShowMsg(ex2.Message, MsgBoxStyle.OkOnly, "File Error");
+									AppState.Log(ex, AppState.LogLevels.Normal);
+									frmFancyMsgBox.ShowMsg(ex.Message, MsgBoxStyle.OkOnly, "File Error");
 									ProjectData.ClearProjectError();
 								}
 							}
 							else
 							{
-								frmFancyMsgBox.ShowMsg(text + "\r\nFile not found", MsgBoxStyle.OkOnly, "Could not delete file");
+								frmFancyMsgBox.ShowMsg(filePath + "\r\nFile not found", MsgBoxStyle.OkOnly, "Could not delete file");
 							}
 						}
 						else
 						{
-							frmFancyMsgBox.ShowMsg(text + "\r\nFile used by another track", MsgBoxStyle.OkOnly, "Could not delete file");
+							frmFancyMsgBox.ShowMsg(filePath + "\r\nFile used by another track", MsgBoxStyle.OkOnly, "Could not delete file");
 						}
 					}
 				}
 			}
-			FocusOnNearestRow(num2);
+			FocusOnNearestRow(firstVisibleIndex);
 			if (iGridLibrary.CurRow != null)
 			{
 				iGridLibrary.CurRow.Selected = true;
 				iGridLibrary.CurRow.EnsureVisible();
 			}
-			if (list.Count > 0)
+			if (loadedOnDeck.Count > 0)
 			{
-				frmFancyMsgBox.ShowMsg("Not removed while loaded on a deck:\r\n" + string.Join("\r\n", list), MsgBoxStyle.Exclamation, "AMPS");
+				frmFancyMsgBox.ShowMsg("Not removed while loaded on a deck:\r\n" + string.Join("\r\n", loadedOnDeck), MsgBoxStyle.Exclamation, "AMPS");
 			}
 		}
 		RefreshStatus();
@@ -446,10 +437,10 @@ public partial class frmMain : Form
 		{
 			return "Not removed: a bulk task is running.";
 		}
-		string text = s.GetField("#" + 5.ToString())?.ToString() ?? "";
-		if (text != "" && LibraryHooks.IsFileLoadedInPlayer != null && LibraryHooks.IsFileLoadedInPlayer(text))
+		string filePath = s.GetField("#" + ((int)FieldKeyValue.FullPath).ToString())?.ToString() ?? "";
+		if (filePath != "" && LibraryHooks.IsFileLoadedInPlayer != null && LibraryHooks.IsFileLoadedInPlayer(filePath))
 		{
-			return "Not removed while loaded on a deck: " + Path.GetFileName(text);
+			return "Not removed while loaded on a deck: " + Path.GetFileName(filePath);
 		}
 		return "";
 	}
@@ -464,39 +455,39 @@ public partial class frmMain : Form
 		{
 			return false;
 		}
-		iGRow iGRow = library.FindGridRowByID(s.ID);
-		if (iGRow == null)
+		iGRow row = library.FindGridRowByID(s.ID);
+		if (row == null)
 		{
 			return false;
 		}
-		string text = RemoveRefusal(s);
-		if (text != "")
+		string refusal = RemoveRefusal(s);
+		if (refusal != "")
 		{
-			frmFancyMsgBox.ShowMsg(text, MsgBoxStyle.Exclamation, "AMPS");
+			frmFancyMsgBox.ShowMsg(refusal, MsgBoxStyle.Exclamation, "AMPS");
 			return false;
 		}
-		if (!ConfirmDeleteRows(1, iGRow.Cells["#" + 1.ToString()].Text, false, owner))
+		if (!ConfirmDeleteRows(1, row.Cells[KEY_Title].Text, false, owner))
 		{
 			return false;
 		}
-		text = RemoveRefusal(s);
-		if (text != "")
+		refusal = RemoveRefusal(s);
+		if (refusal != "")
 		{
-			frmFancyMsgBox.ShowMsg(text, MsgBoxStyle.Exclamation, "AMPS");
+			frmFancyMsgBox.ShowMsg(refusal, MsgBoxStyle.Exclamation, "AMPS");
 			return false;
 		}
-		iGRow = library.FindGridRowByID(s.ID);
-		if (iGRow == null)
+		row = library.FindGridRowByID(s.ID);
+		if (row == null)
 		{
 			return false;
 		}
 		RemoveSongFromPlayList(s);
 		s.Delete();
-		if (iGRow.Visible)
+		if (row.Visible)
 		{
 			iVisibleRows = checked(iVisibleRows - 1);
 		}
-		iGridLibrary.Rows.RemoveAt(iGRow.Index);
+		iGridLibrary.Rows.RemoveAt(row.Index);
 		RefreshStatus();
 		PrepareSearchCollection();
 		sQueryLast = "***";
@@ -517,45 +508,44 @@ public partial class frmMain : Form
 		{
 			return "";
 		}
-		string text = RemoveRefusal(s);
-		if (text != "")
+		string refusal = RemoveRefusal(s);
+		if (refusal != "")
 		{
-			return text;
+			return refusal;
 		}
-		string text2 = s.GetField("#" + 5.ToString())?.ToString() ?? "";
-		iGRow iGRow = library.FindGridRowByID(s.ID);
+		string filePath = s.GetField("#" + ((int)FieldKeyValue.FullPath).ToString())?.ToString() ?? "";
+		iGRow row = library.FindGridRowByID(s.ID);
 		RemoveSongFromPlayList(s);
 		s.Delete();
-		if (iGRow != null)
+		if (row != null)
 		{
-			if (iGRow.Visible)
+			if (row.Visible)
 			{
 				iVisibleRows = checked(iVisibleRows - 1);
 			}
-			iGridLibrary.Rows.RemoveAt(iGRow.Index);
+			iGridLibrary.Rows.RemoveAt(row.Index);
 		}
-		if (!deleteFile || string.IsNullOrEmpty(text2))
+		if (!deleteFile || string.IsNullOrEmpty(filePath))
 		{
 			return "";
 		}
-		if (library.FindSongByKeyCaseIgnore("#" + 5.ToString(), text2) != null)
+		if (library.FindSongByKeyCaseIgnore("#" + ((int)FieldKeyValue.FullPath).ToString(), filePath) != null)
 		{
-			return text2 + ": used by another track, not deleted";
+			return filePath + ": used by another track, not deleted";
 		}
-		if (!File.Exists(text2))
+		if (!File.Exists(filePath))
 		{
-			return text2 + ": file not found";
+			return filePath + ": file not found";
 		}
 		try
 		{
-			Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(text2, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin);
+			Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(filePath, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin);
 		}
 		catch (Exception ex)
 		{
 			ProjectData.SetProjectError(ex);
-			Exception ex2 = ex;
-			AppState.Log(ex2, AppState.LogLevels.Normal);
-			string result = text2 + ": " + ex2.Message;
+			AppState.Log(ex, AppState.LogLevels.Normal);
+			string result = filePath + ": " + ex.Message;
 			ProjectData.ClearProjectError();
 			return result;
 		}
@@ -576,27 +566,27 @@ public partial class frmMain : Form
 
 	private void FocusOnNearestRow(int row)
 	{
-		int num = row;
-		while (num < iGridLibrary.Rows.Count)
+		int index = row;
+		while (index < iGridLibrary.Rows.Count)
 		{
-			if (iGridLibrary.Rows[num].Visible)
+			if (iGridLibrary.Rows[index].Visible)
 			{
-				iGridLibrary.CurRow = iGridLibrary.Rows[num];
+				iGridLibrary.CurRow = iGridLibrary.Rows[index];
 				return;
 			}
 
-			num = checked(num + 1);
+			index = checked(index + 1);
 		}
-		num = Math.Min(row, checked(iGridLibrary.Rows.Count - 1));
-		while (num >= 0)
+		index = Math.Min(row, checked(iGridLibrary.Rows.Count - 1));
+		while (index >= 0)
 		{
-			if (iGridLibrary.Rows[num].Visible)
+			if (iGridLibrary.Rows[index].Visible)
 			{
-				iGridLibrary.CurRow = iGridLibrary.Rows[num];
+				iGridLibrary.CurRow = iGridLibrary.Rows[index];
 				return;
 			}
 
-			num = checked(num - 1);
+			index = checked(index - 1);
 		}
 		iGridLibrary.CurRow = null;
 	}
@@ -621,16 +611,16 @@ public partial class frmMain : Form
 	private void DoSetModePlayer()
 	{
 		Stopwatch stopwatch = Stopwatch.StartNew();
-		long num = 0L;
+		long phaseStart = 0L;
 		Application.UseWaitCursor = true;
 		Cursor.Current = Cursors.WaitCursor;
 		Update();
 		myDisplayMode = 1;
 		PanelsLoad();
-		AppState.Log("TRANSITION TM->Player PanelsLoad=" + checked(stopwatch.ElapsedMilliseconds - num).ToString() + "ms", AppState.LogLevels.Timing);
-		num = stopwatch.ElapsedMilliseconds;
+		AppState.Log("TRANSITION TM->Player PanelsLoad=" + checked(stopwatch.ElapsedMilliseconds - phaseStart).ToString() + "ms", AppState.LogLevels.Timing);
+		phaseStart = stopwatch.ElapsedMilliseconds;
 		DoSetDisplayMode(myDisplayMode, false);
-		AppState.Log("TRANSITION TM->Player DoSetDisplayMode=" + checked(stopwatch.ElapsedMilliseconds - num).ToString() + "ms", AppState.LogLevels.Timing);
+		AppState.Log("TRANSITION TM->Player DoSetDisplayMode=" + checked(stopwatch.ElapsedMilliseconds - phaseStart).ToString() + "ms", AppState.LogLevels.Timing);
 		Application.UseWaitCursor = false;
 		Cursor.Current = Cursors.Default;
 		stopwatch.Stop();
@@ -679,40 +669,38 @@ public partial class frmMain : Form
 		if (AMPS4.Properties.Settings.Default.bCustomRowColor)
 		{
 			b2ColorRows = true;
-			TenTec.Windows.iGridLib.iGrid obj = iGridLibrary;
-			obj.BackColorOddRows = AMPS4.Properties.Settings.Default.RowColor1;
-			obj.BackColorEvenRows = AMPS4.Properties.Settings.Default.RowColor2;
+			iGridLibrary.BackColorOddRows = AMPS4.Properties.Settings.Default.RowColor1;
+			iGridLibrary.BackColorEvenRows = AMPS4.Properties.Settings.Default.RowColor2;
 			return;
 		}
 
-		string text = @"C:\AMPS\custom\4800\skins\";
-		string text2 = modReg.ReadSetting("Options", "Skin", "");
-		if (text2.Length > 0)
+		string skinFolder = @"C:\AMPS\custom\4800\skins\";
+		string skinName = modReg.ReadSetting("Options", "Skin", "");
+		if (skinName.Length > 0)
 		{
-			text = @"C:\AMPS\custom\4800\skins\" + text2;
+			skinFolder = @"C:\AMPS\custom\4800\skins\" + skinName;
 		}
-		Color colorFromFile = modTasks.DoGetColorFromFile(text + "\\libraryeven_back.png");
-		Color colorFromFile2 = modTasks.DoGetColorFromFile(text + "\\libraryodd_back.png");
+		Color evenColor = modTasks.DoGetColorFromFile(skinFolder + "\\libraryeven_back.png");
+		Color oddColor = modTasks.DoGetColorFromFile(skinFolder + "\\libraryodd_back.png");
 		b2ColorRows = true;
-		TenTec.Windows.iGridLib.iGrid obj2 = iGridLibrary;
-		obj2.BackColorOddRows = colorFromFile2;
-		obj2.BackColorEvenRows = colorFromFile;
+		iGridLibrary.BackColorOddRows = oddColor;
+		iGridLibrary.BackColorEvenRows = evenColor;
 	}
 
 	private void ProcessFont1()
 	{
-		string setting = modReg.ReadSetting("Fonts", "Font1Name", modTasks.GetDefaultConfigFont());
-		int fromStringDefault = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font1Size", "9"));
-		bool boolean2 = Conversions.ToBoolean(modReg.ReadSetting("Fonts", "Font1Bold", "False"));
+		string fontName = modReg.ReadSetting("Fonts", "Font1Name", modTasks.GetDefaultConfigFont());
+		int fontSize = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font1Size", "9"));
+		bool bold = Conversions.ToBoolean(modReg.ReadSetting("Fonts", "Font1Bold", "False"));
 		FontStyle style = FontStyle.Regular;
-		if (boolean2)
+		if (bold)
 		{
 			style = FontStyle.Bold;
 		}
 		Font font;
 		try
 		{
-			font = new Font(setting, (float)fromStringDefault, style);
+			font = new Font(fontName, fontSize, style);
 		}
 		catch (Exception ex)
 		{
@@ -736,13 +724,13 @@ public partial class frmMain : Form
 
 	private void ProcessFont2()
 	{
-		string setting = modReg.ReadSetting("Fonts", "Font2Name", modTasks.GetDefaultConfigFont());
-		int fromStringDefault = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font2Size", "9"));
+		string fontName = modReg.ReadSetting("Fonts", "Font2Name", modTasks.GetDefaultConfigFont());
+		int fontSize = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font2Size", "9"));
 		FontStyle style = FontStyle.Regular;
 		Font font;
 		try
 		{
-			font = new Font(setting, (float)fromStringDefault, style);
+			font = new Font(fontName, fontSize, style);
 		}
 		catch (Exception ex)
 		{
@@ -760,18 +748,18 @@ public partial class frmMain : Form
 
 	private void ProcessFont3()
 	{
-		string setting = modReg.ReadSetting("Fonts", "Font3Name", modTasks.GetDefaultConfigFont());
-		int fromStringDefault = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font3Size", "8"));
-		bool boolean2 = Conversions.ToBoolean(modReg.ReadSetting("Fonts", "Font3Bold", "False"));
+		string fontName = modReg.ReadSetting("Fonts", "Font3Name", modTasks.GetDefaultConfigFont());
+		int fontSize = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font3Size", "8"));
+		bool bold = Conversions.ToBoolean(modReg.ReadSetting("Fonts", "Font3Bold", "False"));
 		FontStyle style = FontStyle.Regular;
-		if (boolean2)
+		if (bold)
 		{
 			style = FontStyle.Bold;
 		}
 		Font font;
 		try
 		{
-			font = new Font(setting, (float)fromStringDefault, style);
+			font = new Font(fontName, fontSize, style);
 		}
 		catch (Exception ex)
 		{
@@ -789,18 +777,18 @@ public partial class frmMain : Form
 
 	private void ProcessFont4()
 	{
-		string setting = modReg.ReadSetting("Fonts", "Font4Name", modTasks.GetDefaultConfigFont());
-		int fromStringDefault = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font4Size", "9"));
-		bool boolean2 = Conversions.ToBoolean(modReg.ReadSetting("Fonts", "Font4Bold", "False"));
+		string fontName = modReg.ReadSetting("Fonts", "Font4Name", modTasks.GetDefaultConfigFont());
+		int fontSize = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font4Size", "9"));
+		bool bold = Conversions.ToBoolean(modReg.ReadSetting("Fonts", "Font4Bold", "False"));
 		FontStyle style = FontStyle.Regular;
-		if (boolean2)
+		if (bold)
 		{
 			style = FontStyle.Bold;
 		}
 		Font font;
 		try
 		{
-			font = new Font(setting, (float)fromStringDefault, style);
+			font = new Font(fontName, fontSize, style);
 		}
 		catch (Exception ex)
 		{
@@ -815,13 +803,13 @@ public partial class frmMain : Form
 
 	private void ProcessFont5()
 	{
-		string setting = modReg.ReadSetting("Fonts", "Font5Name", modTasks.GetDefaultConfigFont());
-		int fromStringDefault = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font5Size", "9"));
+		string fontName = modReg.ReadSetting("Fonts", "Font5Name", modTasks.GetDefaultConfigFont());
+		int fontSize = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font5Size", "9"));
 		FontStyle style = FontStyle.Regular;
 		Font font;
 		try
 		{
-			font = new Font(setting, (float)fromStringDefault, style);
+			font = new Font(fontName, fontSize, style);
 		}
 		catch (Exception ex)
 		{
@@ -836,18 +824,18 @@ public partial class frmMain : Form
 
 	private void ProcessFont6()
 	{
-		string setting = modReg.ReadSetting("Fonts", "Font6Name", modTasks.GetDefaultConfigFont());
-		int fromStringDefault = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font6Size", "18"));
-		bool boolean2 = Conversions.ToBoolean(modReg.ReadSetting("Fonts", "Font6Bold", "True"));
+		string fontName = modReg.ReadSetting("Fonts", "Font6Name", modTasks.GetDefaultConfigFont());
+		int fontSize = Conversions.ToInteger(modReg.ReadSetting("Fonts", "Font6Size", "18"));
+		bool bold = Conversions.ToBoolean(modReg.ReadSetting("Fonts", "Font6Bold", "True"));
 		FontStyle style = FontStyle.Regular;
-		if (boolean2)
+		if (bold)
 		{
 			style = FontStyle.Bold;
 		}
 		Font font;
 		try
 		{
-			font = new Font(setting, (float)fromStringDefault, style);
+			font = new Font(fontName, fontSize, style);
 		}
 		catch (Exception ex)
 		{
@@ -892,12 +880,12 @@ public partial class frmMain : Form
 			e.DoDefault = false;
 			return;
 		}
-		Field byKeyValue = Field.GetByKeyValue(iGridLibrary.Cols[e.ColIndex].Key);
-		if (byKeyValue != null && Conversions.ToBoolean(byKeyValue.GetColumn("AutoComplete")) & (byKeyValue.Key != FieldKeyValue.IsAmpsUrl))
+		Field field = Field.GetByKeyValue(iGridLibrary.Cols[e.ColIndex].Key);
+		if (field != null && Conversions.ToBoolean(field.GetColumn("AutoComplete")) & (field.Key != FieldKeyValue.IsAmpsUrl))
 		{
 			iGridLibrary.BeginUpdate();
 			iGridLibrary.SuspendLayout();
-			iGridLibrary.Cols[e.ColIndex].CellStyle.DropDownControl = byKeyValue.AutoCompleteList;
+			iGridLibrary.Cols[e.ColIndex].CellStyle.DropDownControl = field.AutoCompleteList;
 			iGridLibrary.Cols[e.ColIndex].CellStyle.TypeFlags = iGCellTypeFlags.SimpleDropDown;
 			iGridLibrary.ResumeLayout();
 			iGridLibrary.EndUpdate();
