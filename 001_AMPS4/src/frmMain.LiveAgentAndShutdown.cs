@@ -71,7 +71,7 @@ namespace AMPS4
     {
       // The high bit (0x8000) of GetAsyncKeyState means the button is down right now; virtual key
       // 1 is the left button.
-      if (((int) frmMain.GetAsyncKeyState(1) & 32768) != 0)
+      if (((int) frmMain.GetAsyncKeyState(VK_LBUTTON) & 32768) != 0)
       {
         // Record only the first tick of a press, so the start point stays where the drag began.
         if (_dragPollIsDragging)
@@ -85,11 +85,11 @@ namespace AMPS4
           return;
         _dragPollIsDragging = false;
         Point mousePosition = Control.MousePosition;
-        int num1 = Math.Abs(mousePosition.X - _dragPollMouseDownPos.X);
-        int num2 = Math.Abs(mousePosition.Y - _dragPollMouseDownPos.Y);
+        int dx = Math.Abs(mousePosition.X - _dragPollMouseDownPos.X);
+        int dy = Math.Abs(mousePosition.Y - _dragPollMouseDownPos.Y);
         // A release within 50 px on both axes counts as a click. For example, a start at (100,100)
         // and a release at (140,160) is a drag, because Y moved 60.
-        if (num1 <= 50 && num2 <= 50)
+        if (dx <= 50 && dy <= 50)
           return;
         // Elapsed runs on a thread-pool thread, so the repaint fix is marshalled to the UI thread.
         this.BeginInvoke(new Action(() => this.ScheduleDockRepaintFix()));
@@ -198,12 +198,12 @@ namespace AMPS4
           this._sessionErrorShowing = true;
           try
           {
-            string str = "an invalid session";
+            string reason = "an invalid session";
             // "SessionError" is 12 characters, so text from index 13 skips the keyword and one
             // separator; a bare keyword keeps the default wording.
             if (message.Length > 13)
-              str = message.Substring(13).Trim();
-            frmFancyMsgBox.ShowMsg("LiveAgent reported a session error: " + str + ". \r\n\r\nLive features have been disabled.", MsgBoxStyle.Critical, "Session Error", null);
+              reason = message.Substring(13).Trim();
+            frmFancyMsgBox.ShowMsg("LiveAgent reported a session error: " + reason + ". \r\n\r\nLive features have been disabled.", MsgBoxStyle.Critical, "Session Error", null);
           }
           finally
           {
@@ -222,9 +222,10 @@ namespace AMPS4
       {
         if (!message.StartsWith("Event:"))
           return;
-        string str = message.Substring(6).Trim();
+        string eventText = message.Substring(6).Trim();
         // Each event is tagged with the current session number, in the form "session|event".
-        this.LiveEventQueue.Enqueue(modCommon.liveSession.ToString() + "|" + str);
+        this.LiveEventQueue.Enqueue(modCommon.liveSession.ToString() + "|" + eventText);
+
       }
     }
 
@@ -242,30 +243,30 @@ namespace AMPS4
           {
             while (!this.LiveOutgoingQueue.IsEmpty)
             {
-              string str1;
-              if (this.LiveOutgoingQueue.TryPeek(out str1))
+              string entry;
+              if (this.LiveOutgoingQueue.TryPeek(out entry))
               {
-                int num = str1.IndexOf('|');
-                string str2 = str1.Substring(num + 1);
+                int separator = entry.IndexOf('|');
+                string play = entry.Substring(separator + 1);
                 // An entry is discarded when it belongs to an earlier session, when Live is off,
                 // or when this station neither publishes nor publishes on the LAN, so it is never
                 // sent later.
-                if (str1.Substring(0, num) != modCommon.liveSession.ToString() || !modCommon.bLiveOnAir && !modCommon.bLiveBroadcast || !modCommon.bLivePublisher && !modCommon.bLivePublisherLAN)
+                if (entry.Substring(0, separator) != modCommon.liveSession.ToString() || !modCommon.bLiveOnAir && !modCommon.bLiveBroadcast || !modCommon.bLivePublisher && !modCommon.bLivePublisherLAN)
                 {
-                  this.LiveOutgoingQueue.TryDequeue(out str1);
+                  this.LiveOutgoingQueue.TryDequeue(out entry);
                   AppState.Log("Live: dropped a play queued for another session or with Live off", AppState.LogLevels.Info);
                 }
                 else
                 {
-                  bool flag = false;
+                  bool sent = false;
                   MmfChannel playerToAgent = this.PlayerToAgent;
                   if (playerToAgent != null)
-                    flag = playerToAgent.SendMessage(str2, 250);
+                    sent = playerToAgent.SendMessage(play, 250);
                   // Dequeue only after a send succeeds, so a failed play stays at the head for the
                   // next flush.
-                  if (flag)
+                  if (sent)
                   {
-                    this.LiveOutgoingQueue.TryDequeue(out str1);
+                    this.LiveOutgoingQueue.TryDequeue(out entry);
                   }
                   else
                   {
@@ -297,27 +298,28 @@ namespace AMPS4
         return;
       try
       {
-        string str;
-        while (stopwatch.ElapsedMilliseconds < (long) maxMs && this.LiveOutgoingQueue.TryPeek(out str))
+        string entry;
+        while (stopwatch.ElapsedMilliseconds < maxMs && this.LiveOutgoingQueue.TryPeek(out entry))
         {
-          int num = str.IndexOf('|');
+          int separator = entry.IndexOf('|');
           // Unlike the background flush, this also drops an entry that has no '|'.
-          if (num < 0 || !(str.Substring(0, num) == modCommon.liveSession.ToString()) || !modCommon.bLiveOnAir && !modCommon.bLiveBroadcast || !modCommon.bLivePublisher && !modCommon.bLivePublisherLAN)
+          if (separator < 0 || !(entry.Substring(0, separator) == modCommon.liveSession.ToString()) || !modCommon.bLiveOnAir && !modCommon.bLiveBroadcast || !modCommon.bLivePublisher && !modCommon.bLivePublisherLAN)
           {
-            this.LiveOutgoingQueue.TryDequeue(out str);
+            this.LiveOutgoingQueue.TryDequeue(out entry);
           }
           else
           {
-            if (!this.PlayerToAgent.SendMessage(str.Substring(num + 1), 250))
+            if (!this.PlayerToAgent.SendMessage(entry.Substring(separator + 1), 250))
             {
               AppState.Log("Live: " + this.LiveOutgoingQueue.Count.ToString() + " queued play(s) not sent at exit (LiveAgent not reading)", AppState.LogLevels.Info);
               break;
             }
-            this.LiveOutgoingQueue.TryDequeue(out str);
+            this.LiveOutgoingQueue.TryDequeue(out entry);
           }
         }
       }
       finally
+
       {
         Monitor.Exit(this.LivePipeLock);
       }
@@ -331,7 +333,7 @@ namespace AMPS4
     /// </summary>
     public bool SendConfigToLiveAgent()
     {
-      bool flag = false;
+      bool handedOver = false;
       this.ConnectToLiveAgent();
       Action invokeUi = (Action) (() =>
       {
@@ -391,19 +393,19 @@ namespace AMPS4
         }
         // Only an agent that runs before the Live flags are read is told to shut down: one started
         // later, when Live was switched on, would read the shutdown first.
-        bool flag3 = this.IsProcessRunning("LiveAgent", true);
+        bool agentWasRunning = this.IsProcessRunning("LiveAgent", true);
         // Session and magic are only sent as a pair; if either is 0, both go out as 0 and online
         // is false.
-        bool flag1 = modCommon.liveSession != 0 && modCommon.liveMagic != 0;
-        int num1 = flag1 ? modCommon.liveSession : 0;
-        int num2 = flag1 ? modCommon.liveMagic : 0;
-        bool flag2 = flag1 && modCommon.bLiveOnAir;
+        bool hasSession = modCommon.liveSession != 0 && modCommon.liveMagic != 0;
+        int session = hasSession ? modCommon.liveSession : 0;
+        int magic = hasSession ? modCommon.liveMagic : 0;
+        bool online = hasSession && modCommon.bLiveOnAir;
         StringBuilder sb = new StringBuilder();
         sb.Append("CONFIG:{");
-        sb.Append("\"session\":").Append(num1).Append(",");
-        sb.Append("\"magic\":").Append(num2).Append(",");
+        sb.Append("\"session\":").Append(session).Append(",");
+        sb.Append("\"magic\":").Append(magic).Append(",");
         sb.Append("\"broadcast\":").Append(modCommon.bLiveBroadcast.ToString().ToLower()).Append(",");
-        sb.Append("\"online\":").Append(flag2.ToString().ToLower()).Append(",");
+        sb.Append("\"online\":").Append(online.ToString().ToLower()).Append(",");
         // Free-text values pass through JsonEscape because the JSON is built by hand.
         sb.Append("\"machine\":\"").Append(frmMain.JsonEscape(modCommon.liveKey)).Append("\",");
         sb.Append("\"publisher\":").Append(modCommon.bLivePublisher.ToString().ToLower()).Append(",");
@@ -413,16 +415,16 @@ namespace AMPS4
         sb.Append("\"securityMode\":\"").Append(frmMain.JsonEscape(modCommon.liveSecurityMode)).Append("\",");
         sb.Append("\"extraCredential\":\"").Append(frmMain.JsonEscape(modCommon.liveExtraCredential)).Append("\"");
         sb.Append("}");
-        string str2 = sb.ToString();
+        string config = sb.ToString();
         MmfChannel playerToAgent = this.PlayerToAgent;
         if (playerToAgent != null)
         {
-          playerToAgent.SendMessage(str2, 250);
-          flag = true;
+          playerToAgent.SendMessage(config, 250);
+          handedOver = true;
         }
         // The agent is woken when this player is online or broadcasting and is told to shut down
         // otherwise, when it runs.
-        if (flag2 || modCommon.bLiveBroadcast)
+        if (online || modCommon.bLiveBroadcast)
         {
           if (this.PlayerToAgent != null)
           {
@@ -432,11 +434,11 @@ namespace AMPS4
         }
         else
         {
-          if (this.PlayerToAgent != null && flag3)
+          if (this.PlayerToAgent != null && agentWasRunning)
             this.PlayerToAgent.SendMessage("shutdown", 250);
         }
       }
-      return flag;
+      return handedOver;
     }
 
     private static string JsonEscape(string s)
@@ -495,12 +497,12 @@ namespace AMPS4
 
     private void DoStartLiveAgentProcess(bool isStartup)
     {
-      string str1 = Path.Combine(Application.StartupPath, "LiveAgent", "LiveAgent.exe");
-      if (System.IO.File.Exists(str1))
+      string agentPath = Path.Combine(Application.StartupPath, "LiveAgent", "LiveAgent.exe");
+      if (System.IO.File.Exists(agentPath))
       {
         // An existing Zone.Identifier alternate stream marks a downloaded file; GetFileAttributesW
         // returns uint.MaxValue (INVALID_FILE_ATTRIBUTES) when it is absent.
-        string path = str1 + ":Zone.Identifier";
+        string path = agentPath + ":Zone.Identifier";
         if (modCommon.GetFileAttributesW(path) != uint.MaxValue)
         {
           if (frmFancyMsgBox.ShowMsg("Windows SmartScreen has blocked LiveAgent.exe from running correctly. Would you like AMPS4 to unblock it?", MsgBoxStyle.YesNo | MsgBoxStyle.Question, "Live Agent Blocked", null) != MsgBoxResult.Yes)
@@ -511,7 +513,7 @@ namespace AMPS4
           if (!modCommon.DeleteFileW(path))
           {
             frmFancyMsgBox.ShowMsg("Could not unblock automatically. The file properties will now be shown. Please check the 'Unblock' box at the bottom and click OK.", MsgBoxStyle.Information, "Manual Unblock Required", null);
-            shell32.DisplayFileProperties(str1);
+            shell32.DisplayFileProperties(agentPath);
             this.LiveAgentExpectedRunning = false;
             return;
           }
@@ -521,7 +523,8 @@ namespace AMPS4
           try
           {
             // Only the Process handle is released; the agent itself keeps running.
-            System.Diagnostics.Process.Start(str1)?.Dispose();
+            System.Diagnostics.Process.Start(agentPath)?.Dispose();
+
           }
           catch (Exception ex)
           {
