@@ -71,7 +71,7 @@ namespace AMPS4
     {
       // The high bit (0x8000) of GetAsyncKeyState means the button is down right now; virtual key
       // 1 is the left button.
-      if (((int) frmMain.GetAsyncKeyState(VK_LBUTTON) & 32768) != 0)
+      if ((frmMain.GetAsyncKeyState(VK_LBUTTON) & 32768) != 0)
       {
         // Record only the first tick of a press, so the start point stays where the drag began.
         if (_dragPollIsDragging)
@@ -139,7 +139,7 @@ namespace AMPS4
         // exists or after it is gone.
         if (!this.IsHandleCreated || this.IsDisposed)
           return;
-        this.BeginInvoke(new MethodInvoker((MethodInvoker) (() =>
+        this.BeginInvoke(new MethodInvoker(() =>
         {
           modCommon.liveSession = 0;
           modCommon.liveMagic = 0;
@@ -209,7 +209,7 @@ namespace AMPS4
           {
             this._sessionErrorShowing = false;
           }
-        })));
+        }));
       }
       else if (message.Equals("I am awake", StringComparison.OrdinalIgnoreCase))
       {
@@ -335,7 +335,7 @@ namespace AMPS4
     {
       bool handedOver = false;
       this.ConnectToLiveAgent();
-      Action invokeUi = (Action) (() =>
+      Action invokeUi = () =>
       {
         if (modCommon.bLiveOnAir || modCommon.bLiveBroadcast)
         {
@@ -348,10 +348,10 @@ namespace AMPS4
         {
           this.picLiveDark.Visible = true;
           this.picLive.Visible = false;
-          this.picCloudPublish.Image = (Image) null;
-          this.picCloudSubscribe.Image = (Image) null;
+          this.picCloudPublish.Image = null;
+          this.picCloudSubscribe.Image = null;
         }
-      });
+      };
       // With no handle yet there is no window to update, so the icon refresh is skipped.
       if (this.IsHandleCreated)
       {
@@ -359,7 +359,7 @@ namespace AMPS4
         {
           try
           {
-            this.BeginInvoke((Delegate) invokeUi);
+            this.BeginInvoke(invokeUi);
           }
           catch (Exception ex)
           {
@@ -387,7 +387,7 @@ namespace AMPS4
           // Off the UI thread, the settings write is sent to the UI thread; the key in memory is
           // already set, so the JSON below uses it.
           if (this.InvokeRequired && this.IsHandleCreated)
-            this.BeginInvoke((Delegate) new MethodInvoker((MethodInvoker) (() => modReg.WriteSetting("Live", "LiveKey", newKey))));
+            this.BeginInvoke(new MethodInvoker(() => modReg.WriteSetting("Live", "LiveKey", newKey)));
           else
             modReg.WriteSetting("Live", "LiveKey", newKey);
         }
@@ -466,7 +466,7 @@ namespace AMPS4
             stringBuilder.Append("\\t");
             continue;
         }
-        if ((int) c < 32)
+        if (c < 32)
           stringBuilder.Append("\\u").Append(((int) c).ToString("x4"));
         else
           stringBuilder.Append(c);
@@ -588,8 +588,8 @@ namespace AMPS4
                 {
                   this.picLiveDark.Visible = true;
                   this.picLive.Visible = false;
-                  this.picCloudPublish.Image = (Image) null;
-                  this.picCloudSubscribe.Image = (Image) null;
+                  this.picCloudPublish.Image = null;
+                  this.picCloudSubscribe.Image = null;
                 }
               }));
           }
@@ -671,7 +671,7 @@ namespace AMPS4
           sExitAmps = "Exit AMPS";
         }
         using (frmExitPrompt frmExitPrompt = new frmExitPrompt(AppState.sDisplayLanguage, sQuitProgram, sExitAmps))
-          dialogResult = frmExitPrompt.ShowDialog((IWin32Window) this);
+          dialogResult = frmExitPrompt.ShowDialog(this);
         DialogResult dr = dialogResult;
         // Non-short-circuit '|'; either Cancel or No keeps the application open.
         if (dr == DialogResult.Cancel | dr == DialogResult.No)
@@ -729,7 +729,7 @@ namespace AMPS4
       this.bShuttingDown = true;
       // Pending plays are flushed before "shutdown" is sent, because the agent stops reading after
       // it.
-      this.ShutdownStep("live queue", (Action) (() => this.SendQueuedLivePlays(1500)));
+      this.ShutdownStep("live queue", () => this.SendQueuedLivePlays(1500));
       try
       {
         MmfChannel playerToAgent = this.PlayerToAgent;
@@ -740,43 +740,43 @@ namespace AMPS4
       {
       }
       AppState.Log("Exiting ... Version " + Application.ProductVersion.ToString(), AppState.LogLevels.Info);
-      this.ShutdownStep("ffmpeg temps", (Action) (() => AudioTranscoder.AbortAllForShutdown()));
+      this.ShutdownStep("ffmpeg temps", () => AudioTranscoder.AbortAllForShutdown());
       // After a failed load, nothing is saved, so partial state cannot overwrite good settings;
       // the process exits here.
       if (!modCommon.bLoadSuccessful)
         this.DoEmergencyShutDown();
-      this.ShutdownStep("vmmShow stop", (Action) (() =>
+      this.ShutdownStep("vmmShow stop", () =>
       {
         if (this._vmmSongId < 0)
           return;
         this.SignalVMMPosition(this._vmmDeck, true);
-      }));
+      });
       this.ShutdownStep("startup settings", new Action(this.DoSaveStartupSettings));
       if (!modCommon.bProPanels && this.iPanelMode > -1)
-        this.ShutdownStep("panel layout", (Action) (() => this.SavePanelsBinary("amps")));
+        this.ShutdownStep("panel layout", () => this.SavePanelsBinary("amps"));
       if (modCommon.bAutoLoadRequestListsPerGroup)
-        this.ShutdownStep("request list", (Action) (() => this.SaveGroupRequestList(AppState.GroupID)));
-      this.ShutdownStep("library load cancel", (Action) (() =>
+        this.ShutdownStep("request list", () => this.SaveGroupRequestList(AppState.GroupID));
+      this.ShutdownStep("library load cancel", () =>
       {
         if (!this.library.Loading)
           return;
         this.library.Cancel();
-      }));
+      });
       this.tmrClock.Enabled = false;
-      this.ShutdownStep("signal watcher", (Action) (() =>
+      this.ShutdownStep("signal watcher", () =>
       {
         if (this.fWatcher == null)
           return;
         this.fWatcher.StopWatcher();
         this.fWatcher.Dispose();
-      }));
-      this.fWatcher = (frmSignalWatcher) null;
+      });
+      this.fWatcher = null;
       this.ShutdownStep("notepad", new Action(this.DoSaveNotepad));
       this.ShutdownStep("notes file", new Action(this.DoSaveNotepadBinary));
       this.myNotepads = null;
-      this.ShutdownStep("Settings", (Action) (() => Settings.Default.Save()));
+      this.ShutdownStep("Settings", () => Settings.Default.Save());
       this.ShutdownStep("MiniFx", new Action(this.DoSaveMiniFx));
-      this.ShutdownStep("options", (Action) (() =>
+      this.ShutdownStep("options", () =>
       {
         if (this.bFastKeys)
           modReg.WriteSetting("Options", "FastKeys", "1");
@@ -787,15 +787,15 @@ namespace AMPS4
           modReg.WriteSetting("Options", "Hybrid", "1");
         else
           modReg.WriteSetting("Options", "Hybrid", "0");
-      }));
-      this.ShutdownStep("settings file", (Action) (() => AppState.iniAMPS4.Commit()));
+      });
+      this.ShutdownStep("settings file", () => AppState.iniAMPS4.Commit());
       this.ShutdownStep("column format", new Action(this.CommitLibraryColumnFormat));
       // The sound engine is stopped before held-back tag writes, so files being played are
       // released first.
-      this.ShutdownStep("sound core", (Action) (() => SongPlayObject.Kill()));
-      this.ShutdownStep("held-back tag writes", (Action) (() => ID3Tag.WritePendingAtShutdown()));
-      this.ShutdownStep("audio form", (Action) (() => modCommon.fAudio.Dispose()));
-      this.ShutdownStep("translation form", (Action) (() => modCommon.fTranslate.Dispose()));
+      this.ShutdownStep("sound core", () => SongPlayObject.Kill());
+      this.ShutdownStep("held-back tag writes", () => ID3Tag.WritePendingAtShutdown());
+      this.ShutdownStep("audio form", () => modCommon.fAudio.Dispose());
+      this.ShutdownStep("translation form", () => modCommon.fTranslate.Dispose());
       try
       {
         // Background database writes are drained before LostWrites is read below.
