@@ -225,7 +225,6 @@ namespace AMPS4
         string eventText = message.Substring(6).Trim();
         // Each event is tagged with the current session number, in the form "session|event".
         this.LiveEventQueue.Enqueue(modCommon.liveSession.ToString() + "|" + eventText);
-
       }
     }
 
@@ -319,7 +318,6 @@ namespace AMPS4
         }
       }
       finally
-
       {
         Monitor.Exit(this.LivePipeLock);
       }
@@ -524,7 +522,6 @@ namespace AMPS4
           {
             // Only the Process handle is released; the agent itself keeps running.
             System.Diagnostics.Process.Start(agentPath)?.Dispose();
-
           }
           catch (Exception ex)
           {
