@@ -151,15 +151,15 @@ public partial class frmMain : Form
                 // pairs. They serve as a fallback and as a tie-breaker.
                 if (!string.IsNullOrEmpty(textFileName))
                 {
-                    string sName = FieldText(song.GetField((FieldKeyValue)5));
+                    string sName = FieldText(song.GetField(FieldKeyValue.FullPath));
                     try { sName = Path.GetFileName(sName); } catch { }
                     if (string.Equals(sName, textFileName, StringComparison.OrdinalIgnoreCase)) lstFileName.Add(song);
                 }
                 if (lstPairs.Count == 0) continue;
                 asHeb = new string[] {
-                    M3uPlaylist.RepairHebrewMojibake(FieldText(song.GetField((FieldKeyValue)31))),
-                    (FieldText(song.GetField("#" + 1.ToString()))),
-                    (FieldText(song.GetField("#" + 21.ToString())))
+                    M3uPlaylist.RepairHebrewMojibake(FieldText(song.GetField(FieldKeyValue.ID3Title))),
+                    (FieldText(song.GetField(KEY_Title))),
+                    (FieldText(song.GetField(KEY_TitleHEB)))
                 };
                 foreach (string[] lstPair in lstPairs)
                 {
@@ -168,7 +168,7 @@ public partial class frmMain : Form
                     // in both lists.
                     if (!SameText(lstPair[0], asHeb)) continue;
                     if (!string.IsNullOrEmpty(lstPair[1]) && SameText(lstPair[1], new string[] {
-                        M3uPlaylist.RepairHebrewMojibake(FieldText(song.GetField((FieldKeyValue)32))),
+                        M3uPlaylist.RepairHebrewMojibake(FieldText(song.GetField(FieldKeyValue.ID3Artist))),
                         SongArtist(song, false), SongArtist(song, true) }))
                     {
                         if (!exact.Contains(song)) exact.Add(song);
@@ -226,10 +226,10 @@ public partial class frmMain : Form
         {
             vmmLrcSource.LyricsEng = Convert.ToString(s.GetField("#" + 17.ToString())).Trim();
             vmmLrcSource.LyricsHeb = Convert.ToString(s.GetField("#" + 25.ToString())).Trim();
-            vmmLrcSource.MediaPath = Convert.ToString(s.GetField((FieldKeyValue)5)).Trim();
-            vmmLrcSource.TitleEng = Convert.ToString(s.GetField("#" + 1.ToString())).Trim();
-            vmmLrcSource.TitleHeb = Convert.ToString(s.GetField("#" + 21.ToString())).Trim();
-            SongType songType = SongType.GetSongTypeByID(Conversions.ToInteger(s.GetField("#" + 18.ToString())));
+            vmmLrcSource.MediaPath = Convert.ToString(s.GetField(FieldKeyValue.FullPath)).Trim();
+            vmmLrcSource.TitleEng = Convert.ToString(s.GetField(KEY_Title)).Trim();
+            vmmLrcSource.TitleHeb = Convert.ToString(s.GetField(KEY_TitleHEB)).Trim();
+            SongType songType = SongType.GetSongTypeByID(Conversions.ToInteger(s.GetField(KEY_TypeID)));
             // A title is used for the lyrics name only if it still has characters after file-name
             // cleaning.
             if (!string.IsNullOrEmpty(modTasks.SafeFileName(vmmLrcSource.TitleEng)))
@@ -269,67 +269,67 @@ public partial class frmMain : Form
         if (xmlElement is null) return;
         // Lyrics fields that already hold an .lrc path are used directly. A non-empty field that
         // is not an .lrc path blocks every fallback for that language.
-        string text = IsLrcPath(src.LyricsEng) ? src.LyricsEng : "";
-        string text2 = IsLrcPath(src.LyricsHeb) ? src.LyricsHeb : "";
-        bool flag = string.IsNullOrEmpty(src.LyricsEng);
-        bool flag2 = string.IsNullOrEmpty(src.LyricsHeb);
-        if (flag && !string.IsNullOrEmpty(src.FolderEng) && FileExistsQuietly(src.FolderEng + ".lrc"))
+        string lrcEng = IsLrcPath(src.LyricsEng) ? src.LyricsEng : "";
+        string lrcHeb = IsLrcPath(src.LyricsHeb) ? src.LyricsHeb : "";
+        bool noLyricsEng = string.IsNullOrEmpty(src.LyricsEng);
+        bool noLyricsHeb = string.IsNullOrEmpty(src.LyricsHeb);
+        if (noLyricsEng && !string.IsNullOrEmpty(src.FolderEng) && FileExistsQuietly(src.FolderEng + ".lrc"))
         {
-            text = src.FolderEng + ".lrc";
+            lrcEng = src.FolderEng + ".lrc";
         }
-        if (flag2 && !string.IsNullOrEmpty(src.FolderHeb) && FileExistsQuietly(src.FolderHeb + ".lrc"))
+        if (noLyricsHeb && !string.IsNullOrEmpty(src.FolderHeb) && FileExistsQuietly(src.FolderHeb + ".lrc"))
         {
-            text2 = src.FolderHeb + ".lrc";
+            lrcHeb = src.FolderHeb + ".lrc";
         }
         // The media folder is searched only for a language whose field is empty and for which no
         // title-named file was found.
-        if ((flag && string.IsNullOrEmpty(text)) || (flag2 && string.IsNullOrEmpty(text2)))
+        if ((noLyricsEng && string.IsNullOrEmpty(lrcEng)) || (noLyricsHeb && string.IsNullOrEmpty(lrcHeb)))
         {
             foreach (string sPath in MediaLrcCandidates(src))
             {
                 // A file already chosen for one language is not offered to the other.
-                if (SamePath(sPath, text) || SamePath(sPath, text2)) continue;
+                if (SamePath(sPath, lrcEng) || SamePath(sPath, lrcHeb)) continue;
                 // The language is guessed from letter counts. A file with neither Hebrew nor Latin
                 // letters gets no language and is skipped.
                 string language = LrcFileLanguage(sPath);
-                if (language == "ENG" && flag && string.IsNullOrEmpty(text))
+                if (language == "ENG" && noLyricsEng && string.IsNullOrEmpty(lrcEng))
                 {
-                    text = sPath;
+                    lrcEng = sPath;
                 }
-                else if (language == "HEB" && flag2 && string.IsNullOrEmpty(text2))
+                else if (language == "HEB" && noLyricsHeb && string.IsNullOrEmpty(lrcHeb))
                 {
-                    text2 = sPath;
+                    lrcHeb = sPath;
                 }
             }
         }
-        AppendLrc(doc, xmlElement, "ENG", text);
-        AppendLrc(doc, xmlElement, "HEB", text2);
+        AppendLrc(doc, xmlElement, "ENG", lrcEng);
+        AppendLrc(doc, xmlElement, "HEB", lrcHeb);
     }
     private static List<string> MediaLrcCandidates(VmmLrcSource src)
     {
-        List<string> list = new List<string>();
-        if (string.IsNullOrEmpty(src.MediaPath)) return list;
+        List<string> candidates = new List<string>();
+        if (string.IsNullOrEmpty(src.MediaPath)) return candidates;
         try
         {
             string directoryName = Path.GetDirectoryName(src.MediaPath);
             // Candidates are the media file with an .lrc extension, then the titles as file names
             // in the media folder. Duplicates by full path and missing files are dropped, and any
             // error yields the list so far.
-            List<string> list2 = new List<string> { Path.ChangeExtension(src.MediaPath, ".lrc") };
-            foreach (string text in new[] { src.TitleEng, src.TitleHeb })
+            List<string> paths = new List<string> { Path.ChangeExtension(src.MediaPath, ".lrc") };
+            foreach (string title in new[] { src.TitleEng, src.TitleHeb })
             {
-                string text2 = modTasks.SafeFileName(text);
-                if (!string.IsNullOrEmpty(text2)) list2.Add(Path.Combine(directoryName, text2 + ".lrc"));
+                string safeName = modTasks.SafeFileName(title);
+                if (!string.IsNullOrEmpty(safeName)) paths.Add(Path.Combine(directoryName, safeName + ".lrc"));
             }
-            foreach (string text3 in list2)
+            foreach (string path in paths)
             {
-                if (!list.Exists((string p) => SamePath(p, text3)) && FileExistsQuietly(text3)) list.Add(text3);
+                if (!candidates.Exists((string p) => SamePath(p, path)) && FileExistsQuietly(path)) candidates.Add(path);
             }
         }
         catch (Exception)
         {
         }
-        return list;
+        return candidates;
     }
     private static bool SamePath(string a, string b)
     {
@@ -344,27 +344,27 @@ public partial class frmMain : Form
         try
         {
             LrcLyrics lrcLyrics = LrcLyrics.Parse(LrcLyrics.ReadTextFile(sPath));
-            int num = 0;
-            int num2 = 0;
+            int hebrewLetters = 0;
+            int latinLetters = 0;
             foreach (LrcLyrics.LrcLine lrcLine in lrcLyrics.Lines)
             {
-                string text = lrcLine.Text;
-                for (int i = 0; i < text.Length; i++)
+                string lineText = lrcLine.Text;
+                for (int i = 0; i < lineText.Length; i++)
                 {
-                    char c = text[i];
+                    char c = lineText[i];
                     if (c >= '\u05d0' && c <= '\u05ea')
                     {
-                        num = checked(num + 1);
+                        hebrewLetters = checked(hebrewLetters + 1);
                     }
                     else if (c >= 'A' && c <= 'Z' || c >= 'a' && c <= 'z')
                     {
-                        num2 = checked(num2 + 1);
+                        latinLetters = checked(latinLetters + 1);
                     }
                 }
             }
-            if (num == 0 && num2 == 0) return "";
+            if (hebrewLetters == 0 && latinLetters == 0) return "";
             // A tie goes to ENG. For example, 10 Hebrew and 10 Latin letters gives "ENG".
-            return (num > num2) ? "HEB" : "ENG";
+            return (hebrewLetters > latinLetters) ? "HEB" : "ENG";
         }
         catch (Exception)
         {
@@ -393,13 +393,13 @@ public partial class frmMain : Form
         if (string.IsNullOrEmpty(sPath)) return;
         try
         {
-            string text = LrcLyrics.ReadTextFile(sPath);
+            string lrcText = LrcLyrics.ReadTextFile(sPath);
             // Files with no timed lines are not attached, so plain-text lyrics are never sent as
             // LRC.
-            if (!LrcLyrics.Parse(text).HasTimedLines) return;
+            if (!LrcLyrics.Parse(lrcText).HasTimedLines) return;
             // The size limit is checked in UTF-8 bytes, not characters, so Hebrew text counts
             // about two bytes per letter.
-            if (Encoding.UTF8.GetByteCount(text) > VMM_LRC_MAX_BYTES)
+            if (Encoding.UTF8.GetByteCount(lrcText) > VMM_LRC_MAX_BYTES)
             {
                 AppState.Log("VMM: LRC lyrics not sent, file too large: " + sPath, AppState.LogLevels.Error);
                 return;
@@ -407,7 +407,7 @@ public partial class frmMain : Form
             XmlElement xmlElement = doc.CreateElement("Lrc");
             xmlElement.SetAttribute("Language", sLang);
             xmlElement.SetAttribute("File", Path.GetFileName(sPath));
-            xmlElement.AppendChild(doc.CreateTextNode(text));
+            xmlElement.AppendChild(doc.CreateTextNode(lrcText));
             song.AppendChild(xmlElement);
         }
         catch (Exception ex)
