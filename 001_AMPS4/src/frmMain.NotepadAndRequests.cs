@@ -172,8 +172,7 @@ public partial class frmMain : Form
 		catch (Exception ex)
 		{
 			ProjectData.SetProjectError(ex);
-			Exception ex2 = ex;
-			AppState.Log(ex2, AppState.LogLevels.Critical);
+			AppState.Log(ex, AppState.LogLevels.Critical);
 			ProjectData.ClearProjectError();
 		}
 	}
@@ -311,14 +310,14 @@ public partial class frmMain : Form
 
 	private void PrepareNotepad()
 	{
-		Color color = (Color)Properties.Settings.Default["myNotesBackColor"];
-		RichTextNotePad.BackColor = color;
-		rTextLiveNotes.BackColor = color;
-		Color color2 = (Color)Properties.Settings.Default["myNotesFontColor"];
+		Color backColor = (Color)Properties.Settings.Default["myNotesBackColor"];
+		RichTextNotePad.BackColor = backColor;
+		rTextLiveNotes.BackColor = backColor;
+		Color foreColor = (Color)Properties.Settings.Default["myNotesFontColor"];
 		Font font = (Font)Properties.Settings.Default["myNotesFont"];
-		RichTextNotePad.ForeColor = color2;
+		RichTextNotePad.ForeColor = foreColor;
 		RichTextNotePad.Font = font;
-		rTextLiveNotes.ForeColor = color2;
+		rTextLiveNotes.ForeColor = foreColor;
 		rTextLiveNotes.Font = font;
 		// The page list always holds at least one entry after loading, so RefreshNotepad can index
 		// page 1 even when the file is empty.
@@ -366,14 +365,14 @@ public partial class frmMain : Form
 		frmCustLogo.ShowDialog(this);
 		if (frmCustLogo.bDirty)
 		{
-			string text = frmCustLogo.txtLogoPath.Text;
-			if (string.IsNullOrEmpty(text))
+			string logoPath = frmCustLogo.txtLogoPath.Text;
+			if (string.IsNullOrEmpty(logoPath))
 			{
 				pbDJLogo.BackgroundImage = null;
 			}
 			else
 			{
-				modCommon.DoLoadDJLogo(pbDJLogo, text);
+				modCommon.DoLoadDJLogo(pbDJLogo, logoPath);
 			}
 		}
 		frmCustLogo.Dispose();
@@ -381,9 +380,9 @@ public partial class frmMain : Form
 
 	private void btnMapHistory_MouseDown(object sender, MouseEventArgs e)
 	{
-		Control obj = (Control)sender;
+		Control button = (Control)sender;
 		myWindowPos = new Point(e.X, e.Y);
-		myWindowPos = obj.PointToScreen(myWindowPos);
+		myWindowPos = button.PointToScreen(myWindowPos);
 	}
 
 	private void igridCalendar_Click(object sender, EventArgs e)
@@ -435,8 +434,7 @@ public partial class frmMain : Form
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				AppState.Log("LoadComplete failed: " + ex2.ToString(), AppState.LogLevels.Critical);
+				AppState.Log("LoadComplete failed: " + ex.ToString(), AppState.LogLevels.Critical);
 				// On failure the live-request handling is still released, and if startup has not
 				// finished, the splash is closed and the form is shown so the message box is not
 				// left hidden.
@@ -458,7 +456,7 @@ public partial class frmMain : Form
 					Opacity = 1.0;
 					Visible = true;
 				}
-				frmFancyMsgBox.ShowMsg("The library loaded with an error:\r\n" + ex2.Message + "\r\n\r\nDetails are in the AMPS log.", MsgBoxStyle.OkOnly, "AMPS", null);
+				frmFancyMsgBox.ShowMsg("The library loaded with an error:\r\n" + ex.Message + "\r\n\r\nDetails are in the AMPS log.", MsgBoxStyle.OkOnly, "AMPS", null);
 				ProjectData.ClearProjectError();
 			}
 		}
@@ -533,17 +531,17 @@ public partial class frmMain : Form
 		}
 		CommitLibraryColumnFormat();
 		frmToolsOptions frmToolsOptions = new frmToolsOptions();
-		bool flag = false;
+		bool restartWorld = false;
 		if (AppState.sDisplayLanguage == "HEB")
 		{
 			frmToolsOptions.RightToLeft = RightToLeft.Yes;
 		}
-		frmToolsOptions.iGridUDF.Font = ((Control)(object)IGridFields).Font;
-		frmToolsOptions.iGridTypes.Font = ((Control)(object)IGridFields).Font;
-		frmToolsOptions.iGridPaths.Font = ((Control)(object)IGridFields).Font;
-		frmToolsOptions.iGridCats.Font = ((Control)(object)IGridFields).Font;
-		frmToolsOptions.iGridPaths.Font = ((Control)(object)IGridFields).Font;
-		frmToolsOptions.uTabOptions.Font = ((Control)(object)uTabsTop).Font;
+		frmToolsOptions.iGridUDF.Font = IGridFields.Font;
+		frmToolsOptions.iGridTypes.Font = IGridFields.Font;
+		frmToolsOptions.iGridPaths.Font = IGridFields.Font;
+		frmToolsOptions.iGridCats.Font = IGridFields.Font;
+		frmToolsOptions.iGridPaths.Font = IGridFields.Font;
+		frmToolsOptions.uTabOptions.Font = uTabsTop.Font;
 		frmToolsOptions.ShowDialog(this);
 		if (frmToolsOptions.DialogResult == DialogResult.Cancel)
 		{
@@ -563,12 +561,12 @@ public partial class frmMain : Form
 						item.SetColumn("LibraryZOrder", Conversions.ToString(Conversions.ToInteger(item.GetColumn("PropertyzOrder"))));
 					}
 				}
-				flag = true;
+				restartWorld = true;
 			}
 			if (frmToolsOptions.bTypeDirty)
 			{
 				InitializeTypes();
-				flag = true;
+				restartWorld = true;
 			}
 			if (frmToolsOptions.bCatsDirty)
 			{
@@ -578,12 +576,12 @@ public partial class frmMain : Form
 			if (frmToolsOptions.bGroupDirty)
 			{
 				PrepareGroups();
-				flag = true;
+				restartWorld = true;
 			}
 			frmToolsOptions.Dispose();
 			// Changes to fields, types or groups invalidate the library cache, so the cache is
 			// deleted before the world restarts.
-			if (flag)
+			if (restartWorld)
 			{
 				LibraryCache.DeleteCache();
 				DoRestartWorld(false);
@@ -599,7 +597,7 @@ public partial class frmMain : Form
 			return;
 		}
 		frmPreferences frmPreferences = null;
-		bool flag = false;
+		bool launchExpert = false;
 		Stopwatch stopwatch = null;
 		try
 		{
@@ -664,23 +662,22 @@ public partial class frmMain : Form
 			// one instance is offered at a time.
 			if (frmPreferences.bExpertSettings && !modCommon.bExpertBusy && frmFancyMsgBox.ShowMsg("Do you want to launch the expert settings screen?", MsgBoxStyle.YesNo, "Expert Settings", null) == MsgBoxResult.Yes)
 			{
-				flag = true;
+				launchExpert = true;
 			}
 			frmPreferences.Dispose();
 			// Launch the expert screen only after the preferences dialog has
 			// been disposed.
-			if (flag)
+			if (launchExpert)
 			{
 				modCommon.bExpertBusy = true;
 				frmExpertSettings frmExpertSettings = new frmExpertSettings();
 				frmExpertSettings.Show();
 			}
 		}
-		catch (Exception ex2)
+		catch (Exception ex)
 		{
-			ProjectData.SetProjectError(ex2);
-			Exception ex3 = ex2;
-			AppState.Log("Error in OpenPreferences: " + ex3.ToString(), AppState.LogLevels.Critical);
+			ProjectData.SetProjectError(ex);
+			AppState.Log("Error in OpenPreferences: " + ex.ToString(), AppState.LogLevels.Critical);
 			ProjectData.ClearProjectError();
 		}
 		finally
@@ -694,9 +691,9 @@ public partial class frmMain : Form
 
 	private void btMoreInfo_MouseDown(object sender, MouseEventArgs e)
 	{
-		Control obj = (Control)sender;
+		Control button = (Control)sender;
 		myWindowPos = new Point(e.X, e.Y);
-		myWindowPos = obj.PointToScreen(myWindowPos);
+		myWindowPos = button.PointToScreen(myWindowPos);
 	}
 
 	private void mnuWinProLoad_Click(object sender, EventArgs e)
@@ -846,7 +843,7 @@ public partial class frmMain : Form
 
 	private void DoRequestsTick()
 	{
-		List<string> list = new List<string>();
+		List<string> retryItems = new List<string>();
 		string item = "";
 		int processed = 0;
 		// LiveEventsPerTick bounds one tick so a burst never freezes the UI.
@@ -883,7 +880,7 @@ public partial class frmMain : Form
 					// Not there yet (writer still in flight) — retry a bounded
 					// number of ticks instead of dropping the request.
 					if (RetryLiveEventLater(item, "file not found: " + sFile))
-						list.Add(item);
+						retryItems.Add(item);
 					continue;
 				}
 				string payload;
@@ -894,10 +891,9 @@ public partial class frmMain : Form
 				catch (IOException ex)
 				{
 					ProjectData.SetProjectError(ex);
-					IOException ex2 = ex;
 					// Locked/partial — the writer is mid-write; retry bounded.
-					if (RetryLiveEventLater(item, ex2.Message))
-						list.Add(item);
+					if (RetryLiveEventLater(item, ex.Message))
+						retryItems.Add(item);
 					ProjectData.ClearProjectError();
 					continue;
 				}
@@ -918,14 +914,14 @@ public partial class frmMain : Form
 				string idVk = modMain.ExtractJsonString(payload, "ID_VK");
 				// The song id is looked up under three spellings of the key, in order: SongID,
 				// songID, songid.
-				string text = modMain.ExtractJsonString(payload, "SongID");
-				if (string.IsNullOrEmpty(text))
+				string songId = modMain.ExtractJsonString(payload, "SongID");
+				if (string.IsNullOrEmpty(songId))
 				{
-					text = modMain.ExtractJsonString(payload, "songID");
+					songId = modMain.ExtractJsonString(payload, "songID");
 				}
-				if (string.IsNullOrEmpty(text))
+				if (string.IsNullOrEmpty(songId))
 				{
-					text = modMain.ExtractJsonString(payload, "songid");
+					songId = modMain.ExtractJsonString(payload, "songid");
 				}
 				Song song = null;
 				// The first lookup key is "ID_DK_ID_VK", for example 12_34. If that misses, a
@@ -947,12 +943,12 @@ public partial class frmMain : Form
 				}
 				// The SongID lookup is only a fallback, used when the dancebook keys found no
 				// match.
-				if (song == null && !string.IsNullOrEmpty(text))
+				if (song == null && !string.IsNullOrEmpty(songId))
 				{
-					Song song2 = CachedSong(dictDancebookSongIDs, text);
-					if (song2 != null)
+					Song songById = CachedSong(dictDancebookSongIDs, songId);
+					if (songById != null)
 					{
-						song = song2;
+						song = songById;
 					}
 				}
 				if (song != null)
@@ -992,20 +988,19 @@ public partial class frmMain : Form
 					action();
 				}
 			}
-			catch (Exception ex3)
+			catch (Exception ex)
 			{
-				ProjectData.SetProjectError(ex3);
-				Exception ex4 = ex3;
-				AppState.Log("Error processing queued LiveAgent event: " + ex4.Message, AppState.LogLevels.Critical);
+				ProjectData.SetProjectError(ex);
+				AppState.Log("Error processing queued LiveAgent event: " + ex.Message, AppState.LogLevels.Critical);
 				ProjectData.ClearProjectError();
 			}
 		}
 		// The grid batch ends before the failed items are re-queued, so those retries are handled
 		// on later ticks and not in this drain.
 		EndLiveGridBatch();
-		foreach (string item2 in list)
+		foreach (string retryItem in retryItems)
 		{
-			LiveEventQueue.Enqueue(item2);
+			LiveEventQueue.Enqueue(retryItem);
 		}
 		// A filter request deferred while the drain was running is applied once here.
 		if (bRequestPending)
