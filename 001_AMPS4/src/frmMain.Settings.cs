@@ -240,9 +240,9 @@ namespace AMPS4
                     int indexSearch = 0;
                     if (gridInfo.PlayListMode != PlayListModeEnum.Destructive)
                     {
-                        int idx0 = (gridInfo.manager as IK_PlayListManager).ItemLocked;
-                        if(idx0 >= 0 && idx0 < Publics.SongPlaying[index].grid.Rows.Count)
-                        indexSearch = idx0;
+                        int lockedRow = (gridInfo.manager as IK_PlayListManager).ItemLocked;
+                        if(lockedRow >= 0 && lockedRow < Publics.SongPlaying[index].grid.Rows.Count)
+                        indexSearch = lockedRow;
                     }
                     if (Publics.SongPlaying[index].grid.Rows.Count > 0)
                     {
@@ -955,14 +955,14 @@ namespace AMPS4
                 if (Conversions.ToBoolean(group.GetColumn("Active")) == true)
                 {
                     iGroupsCount = iGroupsCount + 1;
-                    var w = new System.Windows.Forms.ToolStripMenuItem(((object)group.GetColumn("Name")).ToString());
+                    var w = new System.Windows.Forms.ToolStripMenuItem(group.GetColumn("Name").ToString());
                     w.Tag = Conversions.ToInteger(group.GetColumn("ID"));
                     mnuGroups.DropDownItems.Add(w);
-                    if (oldGroupId != 0 ? Conversions.ToInteger(group.GetColumn("ID")) == oldGroupId : ((object)group.GetColumn("Name")).Equals(CurrentGroupName))
+                    if (oldGroupId != 0 ? Conversions.ToInteger(group.GetColumn("ID")) == oldGroupId : group.GetColumn("Name").Equals(CurrentGroupName))
                     {
                         AppState.GroupID = Conversions.ToInteger(group.GetColumn("ID"));
                         w.Checked = true;
-                        sCurrentGroupName = ((object)group.GetColumn("Name")).ToString();
+                        sCurrentGroupName = group.GetColumn("Name").ToString();
                     }
                     if (firstGroupId == 0)
                     {
