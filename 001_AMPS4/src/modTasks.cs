@@ -364,11 +364,10 @@ namespace AMPS4
 					}
 				}
 
-				foreach (TenTec.Windows.iGridLib.iGRow row_loopVariable in snapshot)
+				foreach (TenTec.Windows.iGridLib.iGRow r in snapshot)
 				{
-					var r = row_loopVariable;
 					n = n + 1;
-					decimal pct = (decimal)Convert.ToDecimal(Math.Round(n / (double)N * 100, 0));
+					decimal pct = Convert.ToDecimal(Math.Round(n / (double)N * 100, 0));
 					if (pct != wPercent)
 					{
 						wPercent = (int)Math.Round(pct);
@@ -376,9 +375,9 @@ namespace AMPS4
 					}
 
 					{
-						TenTec.Windows.iGridLib.iGRowCellCollection withBlock2 = r.Cells;
-						sName = Conversions.ToString(withBlock2["#" + Conversions.ToString((int)FieldKeyValue.Name)].Value);
-						sNameStatus = Conversions.ToString(withBlock2["#" + Conversions.ToString((int)FieldKeyValue.NameHeb)].Value);
+						TenTec.Windows.iGridLib.iGRowCellCollection cells = r.Cells;
+						sName = Conversions.ToString(cells["#" + Conversions.ToString((int)FieldKeyValue.Name)].Value);
+						sNameStatus = Conversions.ToString(cells["#" + Conversions.ToString((int)FieldKeyValue.NameHeb)].Value);
 					}
 
 					if (Operators.CompareString(AppState.sDisplayLanguage, "HEB", false) == 0)
@@ -805,11 +804,10 @@ namespace AMPS4
 			string sTitle = "";
 			int wPercent = 99;
 			{
-				foreach (TenTec.Windows.iGridLib.iGRow row_loopVariable in LibraryRowsSnapshot())
+				foreach (TenTec.Windows.iGridLib.iGRow r in LibraryRowsSnapshot())
 				{
-					var r = row_loopVariable;
 					n = n + 1;
-					decimal pct = (decimal)Convert.ToDecimal(Math.Round((double)((double)((double)n / N) * 100), 0));
+					decimal pct = Convert.ToDecimal(Math.Round((double)n / N * 100, 0));
 					if (pct != wPercent)
 					{
 						wPercent = (int)Math.Round(pct);
@@ -950,11 +948,10 @@ namespace AMPS4
 			var GroupList = Group.GetAll();
 			int eachID = 0;
 			{
-				foreach (TenTec.Windows.iGridLib.iGRow row_loopVariable in LibraryRowsSnapshot())
+				foreach (TenTec.Windows.iGridLib.iGRow r in LibraryRowsSnapshot())
 				{
-					var r = row_loopVariable;
 					n = n + 1;
-					decimal pct = (decimal)Convert.ToDecimal(Math.Round((double)((double)((double)n / N) * 100), 0));
+					decimal pct = Convert.ToDecimal(Math.Round((double)n / N * 100, 0));
 					if (pct != wPercent)
 					{
 						wPercent = (int)Math.Round(pct);
@@ -1586,18 +1583,18 @@ namespace AMPS4
 						name.AppendChild(xmlDoc.CreateTextNode("Type"));
 						field.AppendChild(name);
 
-						foreach (string str in Publics.fMain.library.ForEachSongList(s =>
+						foreach (string valueText in Publics.fMain.library.ForEachSongList(s =>
 						{
 							if (s is null)
 								return null;
-							var obj = s.GetField(FieldKeyValue.DanceDance);
-							if (obj != null && !obj.GetType().Name.Equals("DBNull") && obj.ToString().Length > 0)
-								return obj.ToString();
+							var fieldValue = s.GetField(FieldKeyValue.DanceDance);
+							if (fieldValue != null && !fieldValue.GetType().Name.Equals("DBNull") && fieldValue.ToString().Length > 0)
+								return fieldValue.ToString();
 							return null;
 						}).Keys)
 						{
 							var value = xmlDoc.CreateElement("Value");
-							value.AppendChild(xmlDoc.CreateTextNode(str));
+							value.AppendChild(xmlDoc.CreateTextNode(valueText));
 							field.AppendChild(value);
 						}
 						root.AppendChild(field);
@@ -1608,18 +1605,18 @@ namespace AMPS4
 						name1.AppendChild(xmlDoc.CreateTextNode("סוג"));
 						field1.AppendChild(name1);
 
-						foreach (string str in Publics.fMain.library.ForEachSongList(s =>
+						foreach (string valueText in Publics.fMain.library.ForEachSongList(s =>
 						{
 							if(s is null)
 								return null;
-							var obj = s.GetField(FieldKeyValue.DanceDanceheb);
-							if (obj != null && !obj.GetType().Name.Equals("DBNull") && obj.ToString().Length > 0)
-								return obj.ToString();
+							var fieldValue = s.GetField(FieldKeyValue.DanceDanceheb);
+							if (fieldValue != null && !fieldValue.GetType().Name.Equals("DBNull") && fieldValue.ToString().Length > 0)
+								return fieldValue.ToString();
 							return null;
 						}).Keys)
 						{
 							var value = xmlDoc.CreateElement("Value");
-							value.AppendChild(xmlDoc.CreateTextNode(str));
+							value.AppendChild(xmlDoc.CreateTextNode(valueText));
 							field1.AppendChild(value);
 						}
 						root.AppendChild(field1);
@@ -1666,10 +1663,10 @@ namespace AMPS4
 
 						// Every other field lists its autocomplete values under its own display
 						// name.
-						foreach (string str in fld.AutoCompleteValues().Keys)
+						foreach (string valueText in fld.AutoCompleteValues().Keys)
 						{
 							var value = xmlDoc.CreateElement("Value");
-							value.AppendChild(xmlDoc.CreateTextNode(str));
+							value.AppendChild(xmlDoc.CreateTextNode(valueText));
 							field.AppendChild(value);
 						}
 
@@ -2034,9 +2031,8 @@ namespace AMPS4
 			int iPitch;
 			string sPitch;
 			{
-				foreach (TenTec.Windows.iGridLib.iGRow row_loopVariable in LibraryRowsSnapshot())
+				foreach (TenTec.Windows.iGridLib.iGRow r in LibraryRowsSnapshot())
 				{
-					var r = row_loopVariable;
 					n = n + 1;
 					// The percent is compared after rounding, so the bar moves once per whole
 					// percent.
@@ -2048,9 +2044,9 @@ namespace AMPS4
 					}
 
 					{
-						TenTec.Windows.iGridLib.iGRowCellCollection withBlock2 = r.Cells;
-						sArtist = Conversions.ToString(withBlock2["#" + Conversions.ToString((int)FieldKeyValue.Name)].Value);
-						sTitle = Conversions.ToString(withBlock2["#" + Conversions.ToString((int)FieldKeyValue.NameHeb)].Value);
+						TenTec.Windows.iGridLib.iGRowCellCollection cells = r.Cells;
+						sArtist = Conversions.ToString(cells["#" + Conversions.ToString((int)FieldKeyValue.Name)].Value);
+						sTitle = Conversions.ToString(cells["#" + Conversions.ToString((int)FieldKeyValue.NameHeb)].Value);
 					}
 
 					if (Operators.CompareString(AppState.sDisplayLanguage, "HEB", false) == 0)
@@ -2184,9 +2180,8 @@ namespace AMPS4
 			var GroupList = Group.GetAll();
 			int eachID = 0;
 			{
-				foreach (TenTec.Windows.iGridLib.iGRow row_loopVariable in LibraryRowsSnapshot())
+				foreach (TenTec.Windows.iGridLib.iGRow r in LibraryRowsSnapshot())
 				{
-					var r = row_loopVariable;
 					n = n + 1;
 					decimal pct = (decimal)((double)n / N * 100);
 					if ((int)Math.Round(pct) != wPercent)
@@ -2321,9 +2316,8 @@ namespace AMPS4
 			string sCurrentChar = "";
 			string sFirstChar = "";
 			{
-				foreach (TenTec.Windows.iGridLib.iGRow row_loopVariable in LibraryRowsSnapshot())
+				foreach (TenTec.Windows.iGridLib.iGRow r in LibraryRowsSnapshot())
 				{
-					var r = row_loopVariable;
 					n = n + 1;
 					decimal pct = (decimal)((double)n / N * 100);
 					if ((int)Math.Round(pct) != wPercent)
