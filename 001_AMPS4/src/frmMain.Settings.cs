@@ -590,17 +590,16 @@ namespace AMPS4
         private void iGridLibrary_KeyDown(object sender, System.Windows.Forms.KeyEventArgs e)
         {
 
-            var withBlock = e;
-            var KeyCode = withBlock.KeyCode;
+            var KeyCode = e.KeyCode;
             if (KeyCode == System.Windows.Forms.Keys.Escape)
             {
-                withBlock.Handled = true;
+                e.Handled = true;
                 ClearSearch2();
                 return;
             }
             else if (KeyCode == System.Windows.Forms.Keys.Delete)
             {
-                withBlock.Handled = true;
+                e.Handled = true;
                 if (txtSearch.Text.Length > 0)
                 {
                     // Delete behaves like Backspace on the filter text: it drops the last
@@ -610,12 +609,12 @@ namespace AMPS4
             }
             else if (KeyCode == System.Windows.Forms.Keys.Return)
             {
-                withBlock.Handled = true;
+                e.Handled = true;
                 return;
             }
             else if (KeyCode == System.Windows.Forms.Keys.Back)
             {
-                withBlock.Handled = true;
+                e.Handled = true;
                 if (txtSearch.Text.Length > 0)
                 {
                     txtSearch.Text = txtSearch.Text.Substring(0, txtSearch.TextLength - 1);
@@ -625,7 +624,7 @@ namespace AMPS4
             {
                 if (bFastKeys)
                 {
-                    withBlock.Handled = true;
+                    e.Handled = true;
                     DoBackBtn(1);
                     return;
                 }
@@ -634,7 +633,7 @@ namespace AMPS4
             {
                 if (bFastKeys)
                 {
-                    withBlock.Handled = true;
+                    e.Handled = true;
                     DoNextBtn(1);
                     return;
                 }
@@ -643,30 +642,29 @@ namespace AMPS4
         private void iGridLibrary_KeyPress(object sender, System.Windows.Forms.KeyPressEventArgs e)
         {
 
-            var withBlock = e;
             // these two if statements allow a filter box behavior for these letters and numbers
-            char KeyAscii = withBlock.KeyChar;
-            if (char.IsLetterOrDigit(withBlock.KeyChar))
+            char KeyAscii = e.KeyChar;
+            if (char.IsLetterOrDigit(e.KeyChar))
             {
                 // Filter Box behavior
-                txtSearch.Text += withBlock.KeyChar.ToString();
+                txtSearch.Text += e.KeyChar.ToString();
             }
-            else if (char.IsPunctuation(withBlock.KeyChar))
+            else if (char.IsPunctuation(e.KeyChar))
             {
                 // Filter Box behavior
-                txtSearch.Text += withBlock.KeyChar.ToString();
+                txtSearch.Text += e.KeyChar.ToString();
             }
             // keypress for Keys.Space in txtSearch, to the iGrid
             else if ((KeyAscii.ToString() ?? "") == " " & txtSearch.Text.Length == 0 & bFastKeys)
             {
                 DoPlayPause();
-                withBlock.Handled = true;
+                e.Handled = true;
                 return;
             }
             else if ((KeyAscii.ToString() ?? "") == " ")
             {
                 // handled keypress on spacebar, while txtSearch had the focus
-                txtSearch.Text += withBlock.KeyChar.ToString();
+                txtSearch.Text += e.KeyChar.ToString();
                 return;
             }
         }
