@@ -258,13 +258,13 @@ namespace AMPS4
             if (!string.IsNullOrEmpty(candidate.Type)) parts.Add(candidate.Type);
             if (!string.IsNullOrEmpty(candidate.Year)) parts.Add(candidate.Year);
 
-            string flag = "";
-            if (candidate.IsTypo) flag = isENG ? "Typo" : "שגיאת כתיב";
-            if (candidate.IsAlt) flag = isENG ? "Alias" : "כינוי";
+            string tag = "";
+            if (candidate.IsTypo) tag = isENG ? "Typo" : "שגיאת כתיב";
+            if (candidate.IsAlt) tag = isENG ? "Alias" : "כינוי";
             // Flags are checked in order and each overwrites the last, so Version beats Alias,
             // which beats Typo; at most one tag is shown.
-            if (candidate.VersionKey != candidate.DbKey) flag = isENG ? "Version" : "גרסה";
-            if (!string.IsNullOrEmpty(flag)) parts.Add($"[{flag}]");
+            if (candidate.VersionKey != candidate.DbKey) tag = isENG ? "Version" : "גרסה";
+            if (!string.IsNullOrEmpty(tag)) parts.Add($"[{tag}]");
 
             var lblInfo = new Label
             {
