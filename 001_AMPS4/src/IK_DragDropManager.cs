@@ -99,16 +99,16 @@ namespace AMPS4
             {
                 if (mygrid.SelectedRows[i].Visible)
                 {
-                    object obj = mygrid.SelectedRows[i].Cells["SongObj"].Value;
+                    object songObj = mygrid.SelectedRows[i].Cells["SongObj"].Value;
 
-                    if (obj != null && obj.GetType().Name.Equals("PlayListSong"))
+                    if (songObj != null && songObj.GetType().Name.Equals("PlayListSong"))
                     {
-                        obj = ((PlayListSong)obj).SongObj;
+                        songObj = ((PlayListSong)songObj).SongObj;
                     }
 
                     filesIndex -= 1;
 
-                    if (obj == null)
+                    if (songObj == null)
                     {
                         // Rows without a song, such as stop markers, still take a slot, as an
                         // empty path.
@@ -116,7 +116,7 @@ namespace AMPS4
                     }
                     else
                     {
-                        files[filesIndex] = (string)((Song)obj).GetField(FieldKeyValue.FileName);
+                        files[filesIndex] = (string)((Song)songObj).GetField(FieldKeyValue.FileName);
                     }
                 }
             }
