@@ -71,7 +71,7 @@ namespace AMPS4
     {
       // The high bit (0x8000) of GetAsyncKeyState means the button is down right now; virtual key
       // 1 is the left button.
-      if (((int) frmMain.GetAsyncKeyState(1) & 32768) != 0)
+      if ((frmMain.GetAsyncKeyState(VK_LBUTTON) & 32768) != 0)
       {
         // Record only the first tick of a press, so the start point stays where the drag began.
         if (_dragPollIsDragging)
@@ -85,11 +85,11 @@ namespace AMPS4
           return;
         _dragPollIsDragging = false;
         Point mousePosition = Control.MousePosition;
-        int num1 = Math.Abs(mousePosition.X - _dragPollMouseDownPos.X);
-        int num2 = Math.Abs(mousePosition.Y - _dragPollMouseDownPos.Y);
+        int dx = Math.Abs(mousePosition.X - _dragPollMouseDownPos.X);
+        int dy = Math.Abs(mousePosition.Y - _dragPollMouseDownPos.Y);
         // A release within 50 px on both axes counts as a click. For example, a start at (100,100)
         // and a release at (140,160) is a drag, because Y moved 60.
-        if (num1 <= 50 && num2 <= 50)
+        if (dx <= 50 && dy <= 50)
           return;
         // Elapsed runs on a thread-pool thread, so the repaint fix is marshalled to the UI thread.
         this.BeginInvoke(new Action(() => this.ScheduleDockRepaintFix()));
@@ -139,7 +139,7 @@ namespace AMPS4
         // exists or after it is gone.
         if (!this.IsHandleCreated || this.IsDisposed)
           return;
-        this.BeginInvoke(new MethodInvoker((MethodInvoker) (() =>
+        this.BeginInvoke(new MethodInvoker(() =>
         {
           modCommon.liveSession = 0;
           modCommon.liveMagic = 0;
@@ -198,18 +198,18 @@ namespace AMPS4
           this._sessionErrorShowing = true;
           try
           {
-            string str = "an invalid session";
+            string reason = "an invalid session";
             // "SessionError" is 12 characters, so text from index 13 skips the keyword and one
             // separator; a bare keyword keeps the default wording.
             if (message.Length > 13)
-              str = message.Substring(13).Trim();
-            frmFancyMsgBox.ShowMsg("LiveAgent reported a session error: " + str + ". \r\n\r\nLive features have been disabled.", MsgBoxStyle.Critical, "Session Error", null);
+              reason = message.Substring(13).Trim();
+            frmFancyMsgBox.ShowMsg("LiveAgent reported a session error: " + reason + ". \r\n\r\nLive features have been disabled.", MsgBoxStyle.Critical, "Session Error", null);
           }
           finally
           {
             this._sessionErrorShowing = false;
           }
-        })));
+        }));
       }
       else if (message.Equals("I am awake", StringComparison.OrdinalIgnoreCase))
       {
@@ -222,9 +222,9 @@ namespace AMPS4
       {
         if (!message.StartsWith("Event:"))
           return;
-        string str = message.Substring(6).Trim();
+        string eventText = message.Substring(6).Trim();
         // Each event is tagged with the current session number, in the form "session|event".
-        this.LiveEventQueue.Enqueue(modCommon.liveSession.ToString() + "|" + str);
+        this.LiveEventQueue.Enqueue(modCommon.liveSession.ToString() + "|" + eventText);
       }
     }
 
@@ -242,30 +242,30 @@ namespace AMPS4
           {
             while (!this.LiveOutgoingQueue.IsEmpty)
             {
-              string str1;
-              if (this.LiveOutgoingQueue.TryPeek(out str1))
+              string entry;
+              if (this.LiveOutgoingQueue.TryPeek(out entry))
               {
-                int num = str1.IndexOf('|');
-                string str2 = str1.Substring(num + 1);
+                int separator = entry.IndexOf('|');
+                string play = entry.Substring(separator + 1);
                 // An entry is discarded when it belongs to an earlier session, when Live is off,
                 // or when this station neither publishes nor publishes on the LAN, so it is never
                 // sent later.
-                if (str1.Substring(0, num) != modCommon.liveSession.ToString() || !modCommon.bLiveOnAir && !modCommon.bLiveBroadcast || !modCommon.bLivePublisher && !modCommon.bLivePublisherLAN)
+                if (entry.Substring(0, separator) != modCommon.liveSession.ToString() || !modCommon.bLiveOnAir && !modCommon.bLiveBroadcast || !modCommon.bLivePublisher && !modCommon.bLivePublisherLAN)
                 {
-                  this.LiveOutgoingQueue.TryDequeue(out str1);
+                  this.LiveOutgoingQueue.TryDequeue(out entry);
                   AppState.Log("Live: dropped a play queued for another session or with Live off", AppState.LogLevels.Info);
                 }
                 else
                 {
-                  bool flag = false;
+                  bool sent = false;
                   MmfChannel playerToAgent = this.PlayerToAgent;
                   if (playerToAgent != null)
-                    flag = playerToAgent.SendMessage(str2, 250);
+                    sent = playerToAgent.SendMessage(play, 250);
                   // Dequeue only after a send succeeds, so a failed play stays at the head for the
                   // next flush.
-                  if (flag)
+                  if (sent)
                   {
-                    this.LiveOutgoingQueue.TryDequeue(out str1);
+                    this.LiveOutgoingQueue.TryDequeue(out entry);
                   }
                   else
                   {
@@ -297,23 +297,23 @@ namespace AMPS4
         return;
       try
       {
-        string str;
-        while (stopwatch.ElapsedMilliseconds < (long) maxMs && this.LiveOutgoingQueue.TryPeek(out str))
+        string entry;
+        while (stopwatch.ElapsedMilliseconds < maxMs && this.LiveOutgoingQueue.TryPeek(out entry))
         {
-          int num = str.IndexOf('|');
+          int separator = entry.IndexOf('|');
           // Unlike the background flush, this also drops an entry that has no '|'.
-          if (num < 0 || !(str.Substring(0, num) == modCommon.liveSession.ToString()) || !modCommon.bLiveOnAir && !modCommon.bLiveBroadcast || !modCommon.bLivePublisher && !modCommon.bLivePublisherLAN)
+          if (separator < 0 || !(entry.Substring(0, separator) == modCommon.liveSession.ToString()) || !modCommon.bLiveOnAir && !modCommon.bLiveBroadcast || !modCommon.bLivePublisher && !modCommon.bLivePublisherLAN)
           {
-            this.LiveOutgoingQueue.TryDequeue(out str);
+            this.LiveOutgoingQueue.TryDequeue(out entry);
           }
           else
           {
-            if (!this.PlayerToAgent.SendMessage(str.Substring(num + 1), 250))
+            if (!this.PlayerToAgent.SendMessage(entry.Substring(separator + 1), 250))
             {
               AppState.Log("Live: " + this.LiveOutgoingQueue.Count.ToString() + " queued play(s) not sent at exit (LiveAgent not reading)", AppState.LogLevels.Info);
               break;
             }
-            this.LiveOutgoingQueue.TryDequeue(out str);
+            this.LiveOutgoingQueue.TryDequeue(out entry);
           }
         }
       }
@@ -331,9 +331,9 @@ namespace AMPS4
     /// </summary>
     public bool SendConfigToLiveAgent()
     {
-      bool flag = false;
+      bool handedOver = false;
       this.ConnectToLiveAgent();
-      Action invokeUi = (Action) (() =>
+      Action invokeUi = () =>
       {
         if (modCommon.bLiveOnAir || modCommon.bLiveBroadcast)
         {
@@ -346,10 +346,10 @@ namespace AMPS4
         {
           this.picLiveDark.Visible = true;
           this.picLive.Visible = false;
-          this.picCloudPublish.Image = (Image) null;
-          this.picCloudSubscribe.Image = (Image) null;
+          this.picCloudPublish.Image = null;
+          this.picCloudSubscribe.Image = null;
         }
-      });
+      };
       // With no handle yet there is no window to update, so the icon refresh is skipped.
       if (this.IsHandleCreated)
       {
@@ -357,7 +357,7 @@ namespace AMPS4
         {
           try
           {
-            this.BeginInvoke((Delegate) invokeUi);
+            this.BeginInvoke(invokeUi);
           }
           catch (Exception ex)
           {
@@ -385,25 +385,25 @@ namespace AMPS4
           // Off the UI thread, the settings write is sent to the UI thread; the key in memory is
           // already set, so the JSON below uses it.
           if (this.InvokeRequired && this.IsHandleCreated)
-            this.BeginInvoke((Delegate) new MethodInvoker((MethodInvoker) (() => modReg.WriteSetting("Live", "LiveKey", newKey))));
+            this.BeginInvoke(new MethodInvoker(() => modReg.WriteSetting("Live", "LiveKey", newKey)));
           else
             modReg.WriteSetting("Live", "LiveKey", newKey);
         }
         // Only an agent that runs before the Live flags are read is told to shut down: one started
         // later, when Live was switched on, would read the shutdown first.
-        bool flag3 = this.IsProcessRunning("LiveAgent", true);
+        bool agentWasRunning = this.IsProcessRunning("LiveAgent", true);
         // Session and magic are only sent as a pair; if either is 0, both go out as 0 and online
         // is false.
-        bool flag1 = modCommon.liveSession != 0 && modCommon.liveMagic != 0;
-        int num1 = flag1 ? modCommon.liveSession : 0;
-        int num2 = flag1 ? modCommon.liveMagic : 0;
-        bool flag2 = flag1 && modCommon.bLiveOnAir;
+        bool hasSession = modCommon.liveSession != 0 && modCommon.liveMagic != 0;
+        int session = hasSession ? modCommon.liveSession : 0;
+        int magic = hasSession ? modCommon.liveMagic : 0;
+        bool online = hasSession && modCommon.bLiveOnAir;
         StringBuilder sb = new StringBuilder();
         sb.Append("CONFIG:{");
-        sb.Append("\"session\":").Append(num1).Append(",");
-        sb.Append("\"magic\":").Append(num2).Append(",");
+        sb.Append("\"session\":").Append(session).Append(",");
+        sb.Append("\"magic\":").Append(magic).Append(",");
         sb.Append("\"broadcast\":").Append(modCommon.bLiveBroadcast.ToString().ToLower()).Append(",");
-        sb.Append("\"online\":").Append(flag2.ToString().ToLower()).Append(",");
+        sb.Append("\"online\":").Append(online.ToString().ToLower()).Append(",");
         // Free-text values pass through JsonEscape because the JSON is built by hand.
         sb.Append("\"machine\":\"").Append(frmMain.JsonEscape(modCommon.liveKey)).Append("\",");
         sb.Append("\"publisher\":").Append(modCommon.bLivePublisher.ToString().ToLower()).Append(",");
@@ -413,16 +413,16 @@ namespace AMPS4
         sb.Append("\"securityMode\":\"").Append(frmMain.JsonEscape(modCommon.liveSecurityMode)).Append("\",");
         sb.Append("\"extraCredential\":\"").Append(frmMain.JsonEscape(modCommon.liveExtraCredential)).Append("\"");
         sb.Append("}");
-        string str2 = sb.ToString();
+        string config = sb.ToString();
         MmfChannel playerToAgent = this.PlayerToAgent;
         if (playerToAgent != null)
         {
-          playerToAgent.SendMessage(str2, 250);
-          flag = true;
+          playerToAgent.SendMessage(config, 250);
+          handedOver = true;
         }
         // The agent is woken when this player is online or broadcasting and is told to shut down
         // otherwise, when it runs.
-        if (flag2 || modCommon.bLiveBroadcast)
+        if (online || modCommon.bLiveBroadcast)
         {
           if (this.PlayerToAgent != null)
           {
@@ -432,11 +432,11 @@ namespace AMPS4
         }
         else
         {
-          if (this.PlayerToAgent != null && flag3)
+          if (this.PlayerToAgent != null && agentWasRunning)
             this.PlayerToAgent.SendMessage("shutdown", 250);
         }
       }
-      return flag;
+      return handedOver;
     }
 
     private static string JsonEscape(string s)
@@ -464,7 +464,7 @@ namespace AMPS4
             stringBuilder.Append("\\t");
             continue;
         }
-        if ((int) c < 32)
+        if (c < 32)
           stringBuilder.Append("\\u").Append(((int) c).ToString("x4"));
         else
           stringBuilder.Append(c);
@@ -495,12 +495,12 @@ namespace AMPS4
 
     private void DoStartLiveAgentProcess(bool isStartup)
     {
-      string str1 = Path.Combine(Application.StartupPath, "LiveAgent", "LiveAgent.exe");
-      if (System.IO.File.Exists(str1))
+      string agentPath = Path.Combine(Application.StartupPath, "LiveAgent", "LiveAgent.exe");
+      if (System.IO.File.Exists(agentPath))
       {
         // An existing Zone.Identifier alternate stream marks a downloaded file; GetFileAttributesW
         // returns uint.MaxValue (INVALID_FILE_ATTRIBUTES) when it is absent.
-        string path = str1 + ":Zone.Identifier";
+        string path = agentPath + ":Zone.Identifier";
         if (modCommon.GetFileAttributesW(path) != uint.MaxValue)
         {
           if (frmFancyMsgBox.ShowMsg("Windows SmartScreen has blocked LiveAgent.exe from running correctly. Would you like AMPS4 to unblock it?", MsgBoxStyle.YesNo | MsgBoxStyle.Question, "Live Agent Blocked", null) != MsgBoxResult.Yes)
@@ -511,7 +511,7 @@ namespace AMPS4
           if (!modCommon.DeleteFileW(path))
           {
             frmFancyMsgBox.ShowMsg("Could not unblock automatically. The file properties will now be shown. Please check the 'Unblock' box at the bottom and click OK.", MsgBoxStyle.Information, "Manual Unblock Required", null);
-            shell32.DisplayFileProperties(str1);
+            shell32.DisplayFileProperties(agentPath);
             this.LiveAgentExpectedRunning = false;
             return;
           }
@@ -521,7 +521,7 @@ namespace AMPS4
           try
           {
             // Only the Process handle is released; the agent itself keeps running.
-            System.Diagnostics.Process.Start(str1)?.Dispose();
+            System.Diagnostics.Process.Start(agentPath)?.Dispose();
           }
           catch (Exception ex)
           {
@@ -585,8 +585,8 @@ namespace AMPS4
                 {
                   this.picLiveDark.Visible = true;
                   this.picLive.Visible = false;
-                  this.picCloudPublish.Image = (Image) null;
-                  this.picCloudSubscribe.Image = (Image) null;
+                  this.picCloudPublish.Image = null;
+                  this.picCloudSubscribe.Image = null;
                 }
               }));
           }
@@ -668,7 +668,7 @@ namespace AMPS4
           sExitAmps = "Exit AMPS";
         }
         using (frmExitPrompt frmExitPrompt = new frmExitPrompt(AppState.sDisplayLanguage, sQuitProgram, sExitAmps))
-          dialogResult = frmExitPrompt.ShowDialog((IWin32Window) this);
+          dialogResult = frmExitPrompt.ShowDialog(this);
         DialogResult dr = dialogResult;
         // Non-short-circuit '|'; either Cancel or No keeps the application open.
         if (dr == DialogResult.Cancel | dr == DialogResult.No)
@@ -726,7 +726,7 @@ namespace AMPS4
       this.bShuttingDown = true;
       // Pending plays are flushed before "shutdown" is sent, because the agent stops reading after
       // it.
-      this.ShutdownStep("live queue", (Action) (() => this.SendQueuedLivePlays(1500)));
+      this.ShutdownStep("live queue", () => this.SendQueuedLivePlays(1500));
       try
       {
         MmfChannel playerToAgent = this.PlayerToAgent;
@@ -737,43 +737,43 @@ namespace AMPS4
       {
       }
       AppState.Log("Exiting ... Version " + Application.ProductVersion.ToString(), AppState.LogLevels.Info);
-      this.ShutdownStep("ffmpeg temps", (Action) (() => AudioTranscoder.AbortAllForShutdown()));
+      this.ShutdownStep("ffmpeg temps", () => AudioTranscoder.AbortAllForShutdown());
       // After a failed load, nothing is saved, so partial state cannot overwrite good settings;
       // the process exits here.
       if (!modCommon.bLoadSuccessful)
         this.DoEmergencyShutDown();
-      this.ShutdownStep("vmmShow stop", (Action) (() =>
+      this.ShutdownStep("vmmShow stop", () =>
       {
         if (this._vmmSongId < 0)
           return;
         this.SignalVMMPosition(this._vmmDeck, true);
-      }));
+      });
       this.ShutdownStep("startup settings", new Action(this.DoSaveStartupSettings));
       if (!modCommon.bProPanels && this.iPanelMode > -1)
-        this.ShutdownStep("panel layout", (Action) (() => this.SavePanelsBinary("amps")));
+        this.ShutdownStep("panel layout", () => this.SavePanelsBinary("amps"));
       if (modCommon.bAutoLoadRequestListsPerGroup)
-        this.ShutdownStep("request list", (Action) (() => this.SaveGroupRequestList(AppState.GroupID)));
-      this.ShutdownStep("library load cancel", (Action) (() =>
+        this.ShutdownStep("request list", () => this.SaveGroupRequestList(AppState.GroupID));
+      this.ShutdownStep("library load cancel", () =>
       {
         if (!this.library.Loading)
           return;
         this.library.Cancel();
-      }));
+      });
       this.tmrClock.Enabled = false;
-      this.ShutdownStep("signal watcher", (Action) (() =>
+      this.ShutdownStep("signal watcher", () =>
       {
         if (this.fWatcher == null)
           return;
         this.fWatcher.StopWatcher();
         this.fWatcher.Dispose();
-      }));
-      this.fWatcher = (frmSignalWatcher) null;
+      });
+      this.fWatcher = null;
       this.ShutdownStep("notepad", new Action(this.DoSaveNotepad));
       this.ShutdownStep("notes file", new Action(this.DoSaveNotepadBinary));
       this.myNotepads = null;
-      this.ShutdownStep("Settings", (Action) (() => Settings.Default.Save()));
+      this.ShutdownStep("Settings", () => Settings.Default.Save());
       this.ShutdownStep("MiniFx", new Action(this.DoSaveMiniFx));
-      this.ShutdownStep("options", (Action) (() =>
+      this.ShutdownStep("options", () =>
       {
         if (this.bFastKeys)
           modReg.WriteSetting("Options", "FastKeys", "1");
@@ -784,15 +784,15 @@ namespace AMPS4
           modReg.WriteSetting("Options", "Hybrid", "1");
         else
           modReg.WriteSetting("Options", "Hybrid", "0");
-      }));
-      this.ShutdownStep("settings file", (Action) (() => AppState.iniAMPS4.Commit()));
+      });
+      this.ShutdownStep("settings file", () => AppState.iniAMPS4.Commit());
       this.ShutdownStep("column format", new Action(this.CommitLibraryColumnFormat));
       // The sound engine is stopped before held-back tag writes, so files being played are
       // released first.
-      this.ShutdownStep("sound core", (Action) (() => SongPlayObject.Kill()));
-      this.ShutdownStep("held-back tag writes", (Action) (() => ID3Tag.WritePendingAtShutdown()));
-      this.ShutdownStep("audio form", (Action) (() => modCommon.fAudio.Dispose()));
-      this.ShutdownStep("translation form", (Action) (() => modCommon.fTranslate.Dispose()));
+      this.ShutdownStep("sound core", () => SongPlayObject.Kill());
+      this.ShutdownStep("held-back tag writes", () => ID3Tag.WritePendingAtShutdown());
+      this.ShutdownStep("audio form", () => modCommon.fAudio.Dispose());
+      this.ShutdownStep("translation form", () => modCommon.fTranslate.Dispose());
       try
       {
         // Background database writes are drained before LostWrites is read below.
