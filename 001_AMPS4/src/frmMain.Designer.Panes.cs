@@ -1855,7 +1855,7 @@ namespace AMPS4
             this.pnlClockFace.Font = new System.Drawing.Font("Segoe UI", 9F, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, ((byte) (0)));
             this.pnlClockFace.Location = new System.Drawing.Point(0, 0);
             this.pnlClockFace.Name = "pnlClockFace";
-            this.pnlClockFace.Size = new System.Drawing.Size(175, LIVE_EVENT_MAX_TRIES);
+            this.pnlClockFace.Size = new System.Drawing.Size(175, 50);
             this.pnlClockFace.TabIndex = 0;
             // 
             // lblTime
@@ -2253,7 +2253,7 @@ namespace AMPS4
             this.ugSearchOptions.MinimumSize = new System.Drawing.Size(180, 74);
             this.ugSearchOptions.Name = "ugSearchOptions";
             this.ugSearchOptions.Size = new System.Drawing.Size(180, 74);
-            this.ugSearchOptions.TabIndex = LIVE_EVENT_MAX_TRIES;
+            this.ugSearchOptions.TabIndex = 50;
             // 
             // cmbSubTab
             // 
@@ -2286,7 +2286,7 @@ namespace AMPS4
             this.pnlSearchC2.RowCount = 1;
             this.pnlSearchC2.RowStyles.Add(new System.Windows.Forms.RowStyle());
             this.pnlSearchC2.Size = new System.Drawing.Size(164, 23);
-            this.pnlSearchC2.TabIndex = LIVE_EVENT_MAX_TRIES;
+            this.pnlSearchC2.TabIndex = 50;
             // 
             // chkSubCats
             // 

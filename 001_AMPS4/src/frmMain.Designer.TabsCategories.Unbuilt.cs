@@ -174,7 +174,7 @@ private void InitializeComponentPart4()
             this.pnlCategories.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
             this.pnlCategories.Name = "pnlCategories";
             this.pnlCategories.RightToLeft = System.Windows.Forms.RightToLeft.No;
-            this.pnlCategories.Size = new System.Drawing.Size(199, LIVE_EVENT_MAX_TRIES);
+            this.pnlCategories.Size = new System.Drawing.Size(199, 50);
             this.pnlCategories.TabIndex = 21;
             // 
             // panelCats

@@ -177,7 +177,7 @@ namespace AMPS4
 			pnlCategories.Margin = new System.Windows.Forms.Padding(4, 2, 4, 2);
 			pnlCategories.Name = "pnlCategories";
 			pnlCategories.RightToLeft = System.Windows.Forms.RightToLeft.No;
-			pnlCategories.Size = new System.Drawing.Size(199, LIVE_EVENT_MAX_TRIES);
+			pnlCategories.Size = new System.Drawing.Size(199, 50);
 			pnlCategories.TabIndex = 21;
 			// 
 			// panelCats

@@ -593,7 +593,7 @@ namespace AMPS4
             // Build progress window
             Form progressForm = new Form();
             progressForm.Text = "Play History Analysis";
-            progressForm.Size = new Size(INFO_TIP_HOVER_MS, 100);
+            progressForm.Size = new Size(400, 100);
             progressForm.StartPosition = FormStartPosition.CenterScreen;
             progressForm.FormBorderStyle = FormBorderStyle.FixedToolWindow;
             progressForm.ControlBox = false;
@@ -629,7 +629,7 @@ namespace AMPS4
                 {
                     rowIdx += 1;
                     // Update progress every 50 rows and yield
-                    if (rowIdx % LIVE_EVENT_MAX_TRIES == 0)
+                    if (rowIdx % 50 == 0)
                     {
                         pbar.Value = Math.Min(rowIdx, pbar.Maximum);
                         lblStatus.Text = string.Format("Scanning {0} of {1}...", rowIdx, pbar.Maximum);
