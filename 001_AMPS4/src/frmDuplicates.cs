@@ -671,8 +671,9 @@ namespace AMPS4
             }
             try
             {
-                // Pairs are written only when both IDs are still loaded, which prunes pairs for
-                // tracks that are gone; before any search, every pair is kept unchanged.
+                // Pairs are written only when both IDs are still in the library, filtered out or
+                // not, which prunes pairs for tracks that are gone; before any search, every pair
+                // is kept unchanged.
                 IEnumerable<string> keep = _ignored.Where(k =>
                 {
                     if (_entries.Count == 0)
@@ -680,8 +681,8 @@ namespace AMPS4
                         return true; // nothing loaded yet: keep the file as it is
                     }
                     string[] parts = k.Split('/');
-                    return _entries.ContainsKey(Conversions.ToInteger(parts[0])) &&
-                           _entries.ContainsKey(Conversions.ToInteger(parts[1]));
+                    return Publics.fMain.library.FindGridRowByID(Conversions.ToInteger(parts[0])) != null &&
+                           Publics.fMain.library.FindGridRowByID(Conversions.ToInteger(parts[1])) != null;
                 });
                 // The list is written to a temporary file and then swapped in, so a failed write
                 // never leaves the real list half written.

@@ -1,5 +1,7 @@
 // The Duplicate Finder (Tools > Duplicate Finder, clicked), behind the licence check.
 using System;
+using System.Data.OleDb;
+using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Runtime.ExceptionServices;
@@ -124,6 +126,73 @@ namespace CsTests.AMPS4Tests
             finally
             {
                 timer.Dispose();
+                MainWindow.Stop(f);
+            }
+        }
+
+        [Fact]
+        public void APairMarkedNotDuplicatesUnderAFilterKeepsTheSavedPairOfTheTracksItHides()
+        {
+            Tracks.Reset();
+            Song hora = Track("hora", "Hora Medura", 1);
+            Song horaCopy = Track("hora (1)", "Hora Medura", 1);
+            Song debka = Track("debka", "Debka Dalia", 1);
+            Song debkaCopy = Track("debka (1)", "Debka Dalia", 1);
+            BackgroundWriter.Flush();
+            // The list beside the library holds the two Debka Dalia from an earlier session.
+            string notDup = new OleDbConnectionStringBuilder(PooledConnection.ConnectionString).DataSource + ".notdup";
+            File.WriteAllText(notDup, debka.ID + "/" + debkaCopy.ID);
+
+            frmMain f = MainWindow.Start();
+            Exception failure = null;
+            var timer = new Timer { Interval = 50 };
+            int step = 0;
+            timer.Tick += (s, e) =>
+            {
+                try
+                {
+                    frmDuplicates dlg = Application.OpenForms.OfType<frmDuplicates>().FirstOrDefault();
+                    if (dlg == null)
+                        return;
+                    if (step == 0)
+                    {
+                        step = 1;
+                        Click(Find<Button>(dlg, "Find Duplicates"));
+                    }
+                    else if (step == 1 && Find<Button>(dlg, "Not duplicates").Enabled)
+                    {
+                        step = 2;
+                        Click(Find<Button>(dlg, "Not duplicates"));
+                    }
+                    else if (step == 2)
+                    {
+                        timer.Stop();
+                        dlg.Close();
+                    }
+                }
+                catch (Exception ex)
+                {
+                    failure = ex;
+                    timer.Stop();
+                    Application.OpenForms.OfType<Form>().LastOrDefault(x => x.Modal)?.Close();
+                }
+            };
+            try
+            {
+                // The search shows only the Hora Medura; the Debka Dalia stay in the library.
+                f.txtSearch.Text = "hora";
+                MainWindow.Until(() => !(bool)MainWindow.Get(f, "bWorkerBusy") && f.iGridLibrary.Rows.Cast<iGRow>().Count(r => r.Visible) == 2);
+                timer.Start();
+                f.mnuToolsDuplicates.PerformClick();
+                if (failure != null)
+                    ExceptionDispatchInfo.Capture(failure).Throw();
+                Assert.Equal(new[] { hora.ID + "/" + horaCopy.ID, debka.ID + "/" + debkaCopy.ID }.OrderBy(k => k, StringComparer.Ordinal),
+                    File.ReadAllLines(notDup));
+            }
+            finally
+            {
+                timer.Dispose();
+                File.Delete(notDup);
                 MainWindow.Stop(f);
             }
         }
