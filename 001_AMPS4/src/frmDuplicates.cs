@@ -1998,11 +1998,13 @@ namespace AMPS4
             {
                 return;
             }
+            int previewId = _previewId;
             _previewId = 0;
             SongPlayObject player = Publics.SongPlaying[0];
             try
             {
-                if (player != null)
+                // A player that another track has taken over is left playing it.
+                if (player != null && (player.mSong == null || player.mSong.ID == previewId))
                 {
                     if (player.SoundNum > 0)
                     {
