@@ -650,6 +650,7 @@ namespace AMPS4
                     if (s == null)
                         continue;
 
+                    tmprec.dbKey = s.ID;
                     tmprec.Name = s.Title;
                     tmprec.sPlayHistory = s.HistoryString;
 
