@@ -218,16 +218,17 @@ namespace AMPS4
         public void TakeSongsFrom(PlayList staging)
         {
             // Takes the highest song ID in this list before the move. Rows up to that ID are this
-            // list's old songs and are deleted below; the moved rows are kept.
+            // list's old songs and are deleted before the move, so moved rows with lower IDs are
+            // kept.
             int n = PooledConnection.ExecuteInteger("select max(ID) from PlayListSongs where PlayListID=" + Convert.ToString(GetColumn("ID")));
 
             var cmds = new List<string>();
-            cmds.Add("update PlayListSongs set PlayListID=" + Convert.ToString(GetColumn("ID")) + " WHERE PlayListID=" + Convert.ToString(staging.GetColumn("ID")));
             if (n > 0)
                 cmds.Add("delete FROM PlayListSongs WHERE PlayListID=" + Convert.ToString(GetColumn("ID")) + " and ID<=" + n.ToString());
+            cmds.Add("update PlayListSongs set PlayListID=" + Convert.ToString(GetColumn("ID")) + " WHERE PlayListID=" + Convert.ToString(staging.GetColumn("ID")));
 
             cmds.Add("delete FROM PlayLists WHERE ID=" + Convert.ToString(staging.GetColumn("ID")));
-            // Move, purge and delete of the staging list are sent together through ExecuteUpdates.
+            // Purge, move and delete of the staging list are sent together through ExecuteUpdates.
             PooledConnection.ExecuteUpdates(cmds.ToArray());
 
             cache = null;

@@ -86,6 +86,14 @@ namespace CsTests.AMPS4Tests
             // Making a list under an existing name empties it and keeps its row.
             Assert.Equal(again.GetColumn("ID"), PlayList.MakeNew("Evening").GetColumn("ID"));
             Assert.Equal(0, PlayList.GetByName("Evening").GetSongs().Count);
+
+            // A staging list's songs replace the list's own, also when the staging rows are older.
+            PlayList staging = PlayList.MakeNew("Evening staging");
+            PlayListSong.MakeNew(staging, songs[2]);
+            PlayListSong.MakeNew(pl, songs[0]);
+            pl.TakeSongsFrom(staging);
+            Assert.Equal(new[] { songs[2].ID }, PlayList.GetByName("Evening").GetSongs().Cast<PlayListSong>().Select(p => p.SongObj.ID).ToArray());
+            Assert.Null(PlayList.GetByName("Evening staging"));
         }
 
         [Fact]
