@@ -605,6 +605,10 @@ namespace SharpLibrary.WinControls
 		{
 			if(image != null)
 			{	
+				// An empty size (the designer's reset) makes the strip one image again, as a newly
+				// assigned strip is.
+				if(value.IsEmpty)
+					value = image.Size;
 				if(stripOrientation == Orientation.Horizontal)
 				{
 					int tempWidth = image.Width;

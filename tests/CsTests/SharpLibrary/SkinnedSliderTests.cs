@@ -46,6 +46,17 @@ namespace CsTests.SharpLibrary
         }
 
         [Fact]
+        public void ATrackerStripIsCutIntoCellsAndAnEmptySizeMakesItOneImageAgain()
+        {
+            var list = new ImageListEx { Image = new Bitmap(48, 12) };
+            list.ImageSize = new Size(12, 12);
+            Assert.Equal(4, list.Count);
+            list.ImageSize = Size.Empty;
+            Assert.Equal(new Size(48, 12), list.ImageSize);
+            Assert.Equal(1, list.Count);
+        }
+
+        [Fact]
         public void ValueStaysInRangeAndChangeIsRaisedOncePerChange()
         {
             var slider = new VSkinnedSlider { Maximum = 20, Value = 10 };
