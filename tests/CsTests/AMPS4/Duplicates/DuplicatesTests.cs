@@ -48,6 +48,34 @@ namespace CsTests.AMPS4Tests
             b.BeginInvoke((Action)b.PerformClick);
         }
 
+        /// <summary>Opens the Duplicate Finder from the menu and runs the step on a timer's ticks until it returns true; a
+        /// step that throws closes the modal window and fails the test.</summary>
+        private static void ShowDuplicates(frmMain f, Func<bool> step)
+        {
+            Exception failure = null;
+            using (var timer = new Timer { Interval = 50 })
+            {
+                timer.Tick += (s, e) =>
+                {
+                    try
+                    {
+                        if (step())
+                            timer.Stop();
+                    }
+                    catch (Exception ex)
+                    {
+                        failure = ex;
+                        timer.Stop();
+                        Application.OpenForms.OfType<Form>().LastOrDefault(x => x.Modal)?.Close();
+                    }
+                };
+                timer.Start();
+                f.mnuToolsDuplicates.PerformClick();
+            }
+            if (failure != null)
+                ExceptionDispatchInfo.Capture(failure).Throw();
+        }
+
 
         [Fact]
         public void TwoDuplicatesMergeIntoOneThatKeepsTheirHistory()
@@ -59,20 +87,20 @@ namespace CsTests.AMPS4Tests
             BackgroundWriter.Flush();
 
             frmMain f = MainWindow.Start();
-            Exception failure = null;
-            var timer = new Timer { Interval = 50 };
             int step = 0;
             bool confirmed = false, reported = false;
-            timer.Tick += (s, e) =>
+            try
             {
-                try
+                // Removing tracks needs the Track Manager mode.
+                MainWindow.Call(f, "DoSetModeUtility");
+                ShowDuplicates(f, () =>
                 {
                     frmFancyMsgBox box = Application.OpenForms.OfType<frmFancyMsgBox>().FirstOrDefault();
                     frmDuplicates dlg = Application.OpenForms.OfType<frmDuplicates>().FirstOrDefault();
                     if (box != null)
                     {
                         if ("answered".Equals(box.Tag))
-                            return;
+                            return false;
                         box.Tag = "answered";
                         // The confirmation, then the report; any other box is a refusal.
                         Button yes = Find<Button>(box, "Yes");
@@ -83,7 +111,7 @@ namespace CsTests.AMPS4Tests
                         Click(yes ?? Find<Button>(box, "OK"));
                     }
                     else if (dlg == null)
-                        return;
+                        return false;
                     else if (step == 0)
                     {
                         step = 1;
@@ -98,25 +126,11 @@ namespace CsTests.AMPS4Tests
                     }
                     else if (reported)
                     {
-                        timer.Stop();
                         dlg.Close();
+                        return true;
                     }
-                }
-                catch (Exception ex)
-                {
-                    failure = ex;
-                    timer.Stop();
-                    Application.OpenForms.OfType<Form>().LastOrDefault(x => x.Modal)?.Close();
-                }
-            };
-            try
-            {
-                // Removing tracks needs the Track Manager mode.
-                MainWindow.Call(f, "DoSetModeUtility");
-                timer.Start();
-                f.mnuToolsDuplicates.PerformClick();
-                if (failure != null)
-                    ExceptionDispatchInfo.Capture(failure).Throw();
+                    return false;
+                });
                 Assert.Equal(0, Count("select count(*) from Songs where ID=" + once.ID));
                 Assert.Equal(3, Count("select count(*) from History where SongID=" + often.ID));
                 Assert.Equal(3, Count("select TotalPlays from SongGroup where SongID=" + often.ID));
@@ -125,7 +139,6 @@ namespace CsTests.AMPS4Tests
             }
             finally
             {
-                timer.Dispose();
                 MainWindow.Stop(f);
             }
         }
@@ -144,16 +157,17 @@ namespace CsTests.AMPS4Tests
             File.WriteAllText(notDup, debka.ID + "/" + debkaCopy.ID);
 
             frmMain f = MainWindow.Start();
-            Exception failure = null;
-            var timer = new Timer { Interval = 50 };
             int step = 0;
-            timer.Tick += (s, e) =>
+            try
             {
-                try
+                // The search shows only the Hora Medura; the Debka Dalia stay in the library.
+                f.txtSearch.Text = "hora";
+                MainWindow.Until(() => !(bool)MainWindow.Get(f, "bWorkerBusy") && f.iGridLibrary.Rows.Cast<iGRow>().Count(r => r.Visible) == 2);
+                ShowDuplicates(f, () =>
                 {
                     frmDuplicates dlg = Application.OpenForms.OfType<frmDuplicates>().FirstOrDefault();
                     if (dlg == null)
-                        return;
+                        return false;
                     if (step == 0)
                     {
                         step = 1;
@@ -166,32 +180,16 @@ namespace CsTests.AMPS4Tests
                     }
                     else if (step == 2)
                     {
-                        timer.Stop();
                         dlg.Close();
+                        return true;
                     }
-                }
-                catch (Exception ex)
-                {
-                    failure = ex;
-                    timer.Stop();
-                    Application.OpenForms.OfType<Form>().LastOrDefault(x => x.Modal)?.Close();
-                }
-            };
-            try
-            {
-                // The search shows only the Hora Medura; the Debka Dalia stay in the library.
-                f.txtSearch.Text = "hora";
-                MainWindow.Until(() => !(bool)MainWindow.Get(f, "bWorkerBusy") && f.iGridLibrary.Rows.Cast<iGRow>().Count(r => r.Visible) == 2);
-                timer.Start();
-                f.mnuToolsDuplicates.PerformClick();
-                if (failure != null)
-                    ExceptionDispatchInfo.Capture(failure).Throw();
+                    return false;
+                });
                 Assert.Equal(new[] { hora.ID + "/" + horaCopy.ID, debka.ID + "/" + debkaCopy.ID }.OrderBy(k => k, StringComparer.Ordinal),
                     File.ReadAllLines(notDup));
             }
             finally
             {
-                timer.Dispose();
                 File.Delete(notDup);
                 MainWindow.Stop(f);
             }
